@@ -1,0 +1,180 @@
+Option Strict Off
+Option Explicit On
+Imports System.Data.SqlClient
+Partial Public Class clsSTOKLAR
+	Implements IDisposable
+
+  ''' <summary>
+  ''' Copies the current row of dr into the fields of cSTOKLAR, not into Me. The caller must already
+  ''' have called Read and got True. Otherwise every dr.Item call fails and, with the handler below,
+  ''' no field is set.
+  ''' </summary>
+  Private Sub LoadFrom_SQLDataReader(ByVal dr As SqlDataReader, ByRef cSTOKLAR As clsSTOKLAR)
+    ' Any column that is missing from the query or fails to convert is skipped without notice.
+    ' That field keeps whatever value it had, and loading goes on with the next line. The caller
+    ' gets no signal that the object is only partly filled.
+    On Error Resume Next
+    ' Each line reads a column by name, so the names must match the columns the query selects. A
+    ' renamed or missing column silently leaves its field unchanged.
+    With cSTOKLAR
+      ' The second argument is the value stored when the column is empty. Numeric and flag columns
+      ' fall back to 0, and text columns fall back to an empty string. With Option Strict Off, the
+      ' result is converted to each field's type implicitly.
+      .sto_RECno = IfDBNull(dr.Item("sto_RECno"), 0)
+      .sto_RECid_DBCno = IfDBNull(dr.Item("sto_RECid_DBCno"), 0)
+      .sto_RECid_RECno = IfDBNull(dr.Item("sto_RECid_RECno"), 0)
+      .sto_SpecRECno = IfDBNull(dr.Item("sto_SpecRECno"), 0)
+      .sto_iptal = IfDBNull(dr.Item("sto_iptal"), 0)
+      .sto_fileid = IfDBNull(dr.Item("sto_fileid"), 0)
+      .sto_hidden = IfDBNull(dr.Item("sto_hidden"), 0)
+      .sto_kilitli = IfDBNull(dr.Item("sto_kilitli"), 0)
+      .sto_degisti = IfDBNull(dr.Item("sto_degisti"), 0)
+      .sto_checksum = IfDBNull(dr.Item("sto_checksum"), 0)
+      .sto_create_user = IfDBNull(dr.Item("sto_create_user"), 0)
+      ' An empty date becomes the DateSerial(1900, 1, 1) value rather than Nothing. Code that
+      ' tests for "no date" has to compare against that value.
+      .sto_create_date = IfDBNull(dr.Item("sto_create_date"), DateSerial(1900, 1, 1))
+      .sto_lastup_user = IfDBNull(dr.Item("sto_lastup_user"), 0)
+      .sto_lastup_date = IfDBNull(dr.Item("sto_lastup_date"), DateSerial(1900, 1, 1))
+      .sto_special1 = IfDBNull(dr.Item("sto_special1"), "")
+      .sto_special2 = IfDBNull(dr.Item("sto_special2"), "")
+      .sto_special3 = IfDBNull(dr.Item("sto_special3"), "")
+      .sto_kod = IfDBNull(dr.Item("sto_kod"), "")
+      .sto_isim = IfDBNull(dr.Item("sto_isim"), "")
+      .sto_kisa_ismi = IfDBNull(dr.Item("sto_kisa_ismi"), "")
+      .sto_yabanci_isim = IfDBNull(dr.Item("sto_yabanci_isim"), "")
+      .sto_sat_cari_kod = IfDBNull(dr.Item("sto_sat_cari_kod"), "")
+      .sto_cins = IfDBNull(dr.Item("sto_cins"), 0)
+      .sto_doviz_cinsi = IfDBNull(dr.Item("sto_doviz_cinsi"), 0)
+      .sto_detay_takip = IfDBNull(dr.Item("sto_detay_takip"), 0)
+      .sto_birim1_ad = IfDBNull(dr.Item("sto_birim1_ad"), "")
+      ' The four unit blocks share one pattern. An empty coefficient, weight, size or tare becomes
+      ' 0, so anything that scales by a unit coefficient sees 0 for an empty unit.
+      .sto_birim1_katsayi = IfDBNull(dr.Item("sto_birim1_katsayi"), 0)
+      .sto_birim1_agirlik = IfDBNull(dr.Item("sto_birim1_agirlik"), 0)
+      .sto_birim1_en = IfDBNull(dr.Item("sto_birim1_en"), 0)
+      .sto_birim1_boy = IfDBNull(dr.Item("sto_birim1_boy"), 0)
+      .sto_birim1_yukseklik = IfDBNull(dr.Item("sto_birim1_yukseklik"), 0)
+      .sto_birim1_dara = IfDBNull(dr.Item("sto_birim1_dara"), 0)
+      .sto_birim2_ad = IfDBNull(dr.Item("sto_birim2_ad"), "")
+      .sto_birim2_katsayi = IfDBNull(dr.Item("sto_birim2_katsayi"), 0)
+      .sto_birim2_agirlik = IfDBNull(dr.Item("sto_birim2_agirlik"), 0)
+      .sto_birim2_en = IfDBNull(dr.Item("sto_birim2_en"), 0)
+      .sto_birim2_boy = IfDBNull(dr.Item("sto_birim2_boy"), 0)
+      .sto_birim2_yukseklik = IfDBNull(dr.Item("sto_birim2_yukseklik"), 0)
+      .sto_birim2_dara = IfDBNull(dr.Item("sto_birim2_dara"), 0)
+      .sto_birim3_ad = IfDBNull(dr.Item("sto_birim3_ad"), "")
+      .sto_birim3_katsayi = IfDBNull(dr.Item("sto_birim3_katsayi"), 0)
+      .sto_birim3_agirlik = IfDBNull(dr.Item("sto_birim3_agirlik"), 0)
+      .sto_birim3_en = IfDBNull(dr.Item("sto_birim3_en"), 0)
+      .sto_birim3_boy = IfDBNull(dr.Item("sto_birim3_boy"), 0)
+      .sto_birim3_yukseklik = IfDBNull(dr.Item("sto_birim3_yukseklik"), 0)
+      .sto_birim3_dara = IfDBNull(dr.Item("sto_birim3_dara"), 0)
+      .sto_birim4_ad = IfDBNull(dr.Item("sto_birim4_ad"), "")
+      .sto_birim4_katsayi = IfDBNull(dr.Item("sto_birim4_katsayi"), 0)
+      .sto_birim4_agirlik = IfDBNull(dr.Item("sto_birim4_agirlik"), 0)
+      .sto_birim4_en = IfDBNull(dr.Item("sto_birim4_en"), 0)
+      .sto_birim4_boy = IfDBNull(dr.Item("sto_birim4_boy"), 0)
+      .sto_birim4_yukseklik = IfDBNull(dr.Item("sto_birim4_yukseklik"), 0)
+      .sto_birim4_dara = IfDBNull(dr.Item("sto_birim4_dara"), 0)
+      .sto_muh_kod = IfDBNull(dr.Item("sto_muh_kod"), "")
+      .sto_muh_Iade_kod = IfDBNull(dr.Item("sto_muh_Iade_kod"), "")
+      .sto_muh_sat_muh_kod = IfDBNull(dr.Item("sto_muh_sat_muh_kod"), "")
+      .sto_muh_satIadmuhkod = IfDBNull(dr.Item("sto_muh_satIadmuhkod"), "")
+      .sto_muh_sat_isk_kod = IfDBNull(dr.Item("sto_muh_sat_isk_kod"), "")
+      .sto_muh_aIiskmuhkod = IfDBNull(dr.Item("sto_muh_aIiskmuhkod"), "")
+      .sto_muh_satmalmuhkod = IfDBNull(dr.Item("sto_muh_satmalmuhkod"), "")
+      .sto_yurtdisi_satmuhk = IfDBNull(dr.Item("sto_yurtdisi_satmuhk"), "")
+      .sto_ilavemasmuhkod = IfDBNull(dr.Item("sto_ilavemasmuhkod"), "")
+      .sto_yatirimtesmuhkod = IfDBNull(dr.Item("sto_yatirimtesmuhkod"), "")
+      .sto_depsatmuhkod = IfDBNull(dr.Item("sto_depsatmuhkod"), "")
+      .sto_depsatmalmuhkod = IfDBNull(dr.Item("sto_depsatmalmuhkod"), "")
+      .sto_bagortsatmuhkod = IfDBNull(dr.Item("sto_bagortsatmuhkod"), "")
+      .sto_satfiyfarkmuhkod = IfDBNull(dr.Item("sto_satfiyfarkmuhkod"), "")
+      .sto_karorani = IfDBNull(dr.Item("sto_karorani"), 0)
+      ' Minimum, order and maximum stock all default to 0 independently. Nothing here checks that
+      ' minimum is no greater than maximum.
+      .sto_min_stok = IfDBNull(dr.Item("sto_min_stok"), 0)
+      .sto_siparis_stok = IfDBNull(dr.Item("sto_siparis_stok"), 0)
+      .sto_max_stok = IfDBNull(dr.Item("sto_max_stok"), 0)
+      .sto_ver_sip_birim = IfDBNull(dr.Item("sto_ver_sip_birim"), 0)
+      .sto_al_sip_birim = IfDBNull(dr.Item("sto_al_sip_birim"), 0)
+      .sto_siparis_sure = IfDBNull(dr.Item("sto_siparis_sure"), 0)
+      .sto_perakende_vergi = IfDBNull(dr.Item("sto_perakende_vergi"), 0)
+      .sto_toptan_vergi = IfDBNull(dr.Item("sto_toptan_vergi"), 0)
+      .sto_yer_kod = IfDBNull(dr.Item("sto_yer_kod"), "")
+      .sto_alternatif1 = IfDBNull(dr.Item("sto_alternatif1"), "")
+      .sto_alternatif2 = IfDBNull(dr.Item("sto_alternatif2"), "")
+      .sto_alternatif3 = IfDBNull(dr.Item("sto_alternatif3"), "")
+      .sto_alternatif4 = IfDBNull(dr.Item("sto_alternatif4"), "")
+      .sto_alternatif5 = IfDBNull(dr.Item("sto_alternatif5"), "")
+      .sto_elk_etk_tipi = IfDBNull(dr.Item("sto_elk_etk_tipi"), 0)
+      .sto_raf_etiketli = IfDBNull(dr.Item("sto_raf_etiketli"), 0)
+      .sto_etiket_bas = IfDBNull(dr.Item("sto_etiket_bas"), 0)
+      .sto_satis_dursun = IfDBNull(dr.Item("sto_satis_dursun"), 0)
+      .sto_siparis_dursun = IfDBNull(dr.Item("sto_siparis_dursun"), 0)
+      .sto_malkabul_dursun = IfDBNull(dr.Item("sto_malkabul_dursun"), 0)
+      ' Seven receiving-day values, one per numbered day, each 0 when empty.
+      .sto_malkabul_gun1 = IfDBNull(dr.Item("sto_malkabul_gun1"), 0)
+      .sto_malkabul_gun2 = IfDBNull(dr.Item("sto_malkabul_gun2"), 0)
+      .sto_malkabul_gun3 = IfDBNull(dr.Item("sto_malkabul_gun3"), 0)
+      .sto_malkabul_gun4 = IfDBNull(dr.Item("sto_malkabul_gun4"), 0)
+      .sto_malkabul_gun5 = IfDBNull(dr.Item("sto_malkabul_gun5"), 0)
+      .sto_malkabul_gun6 = IfDBNull(dr.Item("sto_malkabul_gun6"), 0)
+      .sto_malkabul_gun7 = IfDBNull(dr.Item("sto_malkabul_gun7"), 0)
+      ' Seven ordering-day values, filled the same way as the receiving days above.
+      .sto_siparis_gun1 = IfDBNull(dr.Item("sto_siparis_gun1"), 0)
+      .sto_siparis_gun2 = IfDBNull(dr.Item("sto_siparis_gun2"), 0)
+      .sto_siparis_gun3 = IfDBNull(dr.Item("sto_siparis_gun3"), 0)
+      .sto_siparis_gun4 = IfDBNull(dr.Item("sto_siparis_gun4"), 0)
+      .sto_siparis_gun5 = IfDBNull(dr.Item("sto_siparis_gun5"), 0)
+      .sto_siparis_gun6 = IfDBNull(dr.Item("sto_siparis_gun6"), 0)
+      .sto_siparis_gun7 = IfDBNull(dr.Item("sto_siparis_gun7"), 0)
+      .sto_iskon_yapilamaz = IfDBNull(dr.Item("sto_iskon_yapilamaz"), 0)
+      .sto_tasfiyede = IfDBNull(dr.Item("sto_tasfiyede"), 0)
+      .sto_alt_grup_no = IfDBNull(dr.Item("sto_alt_grup_no"), 0)
+      .sto_kategori_kodu = IfDBNull(dr.Item("sto_kategori_kodu"), "")
+      .sto_urun_sorkod = IfDBNull(dr.Item("sto_urun_sorkod"), "")
+      .sto_altgrup_kod = IfDBNull(dr.Item("sto_altgrup_kod"), "")
+      .sto_anagrup_kod = IfDBNull(dr.Item("sto_anagrup_kod"), "")
+      .sto_uretici_kodu = IfDBNull(dr.Item("sto_uretici_kodu"), "")
+      .sto_sektor_kodu = IfDBNull(dr.Item("sto_sektor_kodu"), "")
+      .sto_reyon_kodu = IfDBNull(dr.Item("sto_reyon_kodu"), "")
+      .sto_muhgrup_kodu = IfDBNull(dr.Item("sto_muhgrup_kodu"), "")
+      .sto_ambalaj_kodu = IfDBNull(dr.Item("sto_ambalaj_kodu"), "")
+      .sto_marka_kodu = IfDBNull(dr.Item("sto_marka_kodu"), "")
+      .sto_beden_kodu = IfDBNull(dr.Item("sto_beden_kodu"), "")
+      .sto_renk_kodu = IfDBNull(dr.Item("sto_renk_kodu"), "")
+      .sto_model_kodu = IfDBNull(dr.Item("sto_model_kodu"), "")
+      .sto_sezon_kodu = IfDBNull(dr.Item("sto_sezon_kodu"), "")
+      .sto_hammadde_kodu = IfDBNull(dr.Item("sto_hammadde_kodu"), "")
+      .sto_kalkon_kodu = IfDBNull(dr.Item("sto_kalkon_kodu"), "")
+      .sto_paket_kodu = IfDBNull(dr.Item("sto_paket_kodu"), "")
+      .sto_mkod_artik = IfDBNull(dr.Item("sto_mkod_artik"), "")
+      ' The flag columns below default to 0 when empty, so an empty flag reads the same as a flag
+      ' that is off.
+      .sto_kasa_tarti_fl = IfDBNull(dr.Item("sto_kasa_tarti_fl"), 0)
+      .sto_bedenli_takip = IfDBNull(dr.Item("sto_bedenli_takip"), 0)
+      .sto_renkDetayli = IfDBNull(dr.Item("sto_renkDetayli"), 0)
+      .sto_miktarondalikli_fl = IfDBNull(dr.Item("sto_miktarondalikli_fl"), 0)
+      .sto_pasif_fl = IfDBNull(dr.Item("sto_pasif_fl"), 0)
+      .sto_eksiyedusebilir_fl = IfDBNull(dr.Item("sto_eksiyedusebilir_fl"), 0)
+      .sto_GtipNo = IfDBNull(dr.Item("sto_GtipNo"), "")
+      .sto_puan = IfDBNull(dr.Item("sto_puan"), 0)
+      .sto_komisyon_orani = IfDBNull(dr.Item("sto_komisyon_orani"), 0)
+      .sto_otvuygulama = IfDBNull(dr.Item("sto_otvuygulama"), 0)
+      .sto_otvtutar = IfDBNull(dr.Item("sto_otvtutar"), 0)
+      .sto_otvliste = IfDBNull(dr.Item("sto_otvliste"), 0)
+      .sto_otvbirimi = IfDBNull(dr.Item("sto_otvbirimi"), 0)
+      .sto_prim_orani = IfDBNull(dr.Item("sto_prim_orani"), 0)
+      .sto_garanti_sure = IfDBNull(dr.Item("sto_garanti_sure"), 0)
+      .sto_iplik_Ne_no = IfDBNull(dr.Item("sto_iplik_Ne_no"), 0)
+      .sto_standartmaliyet = IfDBNull(dr.Item("sto_standartmaliyet"), 0)
+      .sto_kanban_kasa_miktari = IfDBNull(dr.Item("sto_kanban_kasa_miktari"), 0)
+      .sto_oivuygulama = IfDBNull(dr.Item("sto_oivuygulama"), 0)
+      .sto_zraporu_stoku_fl = IfDBNull(dr.Item("sto_zraporu_stoku_fl"), 0)
+      .sto_maxiskonto_orani = IfDBNull(dr.Item("sto_maxiskonto_orani"), 0)
+    End With
+  End Sub
+
+End Class

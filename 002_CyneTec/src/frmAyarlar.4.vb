@@ -1,0 +1,4 @@
+Partial Public Class frmAyarlar
+    Inherits System.Windows.Forms.Form
+
+End Class

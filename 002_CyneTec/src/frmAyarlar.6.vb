@@ -1,0 +1,7 @@
+Partial Public Class frmAyarlar
+    Inherits System.Windows.Forms.Form
+
+#Region "Form Elemanları"
+#End Region
+
+End Class

@@ -1,0 +1,4 @@
+Partial Public Class frmFis
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,213 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmUretimFisleri
+    Inherits System.Windows.Forms.Form
+
+#Region " Windows Form Designer generated code "
+
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    Private components As System.ComponentModel.IContainer
+
+    'Bu çağrı Windows Form Tasarımcısı için gereklidir.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.cmdFisSisGonder = New System.Windows.Forms.Button
+        Me.cmdTemizle = New System.Windows.Forms.Button
+        Me.cmdYazdir = New System.Windows.Forms.Button
+        Me.cmdSil = New System.Windows.Forms.Button
+        Me.cmdSisGonder = New System.Windows.Forms.Button
+        Me.cmdKapat = New System.Windows.Forms.Button
+        Me.cmdDuzelt = New System.Windows.Forms.Button
+        Me.cmdYeni = New System.Windows.Forms.Button
+        Me.lwList = New System.Windows.Forms.ListView
+        Me.ColumnHeader3 = New System.Windows.Forms.ColumnHeader
+        Me.ColumnHeader6 = New System.Windows.Forms.ColumnHeader
+        Me.ColumnHeader7 = New System.Windows.Forms.ColumnHeader
+        Me.ColumnHeader1 = New System.Windows.Forms.ColumnHeader
+        Me.ColumnHeader2 = New System.Windows.Forms.ColumnHeader
+        Me.ColumnHeader4 = New System.Windows.Forms.ColumnHeader
+        Me.ColumnHeader14 = New System.Windows.Forms.ColumnHeader
+        Me.lblWait = New System.Windows.Forms.Label
+        Me.SuspendLayout()
+        '
+        'cmdFisSisGonder
+        '
+        Me.cmdFisSisGonder.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular)
+        Me.cmdFisSisGonder.Location = New System.Drawing.Point(58, 209)
+        Me.cmdFisSisGonder.Name = "cmdFisSisGonder"
+        Me.cmdFisSisGonder.Size = New System.Drawing.Size(60, 24)
+        Me.cmdFisSisGonder.TabIndex = 11
+        Me.cmdFisSisGonder.Text = "F.Gönder"
+        Me.cmdFisSisGonder.Visible = False
+        '
+        'cmdTemizle
+        '
+        Me.cmdTemizle.Location = New System.Drawing.Point(120, 209)
+        Me.cmdTemizle.Name = "cmdTemizle"
+        Me.cmdTemizle.Size = New System.Drawing.Size(52, 24)
+        Me.cmdTemizle.TabIndex = 12
+        Me.cmdTemizle.Text = "Temizle"
+        '
+        'cmdYazdir
+        '
+        Me.cmdYazdir.Location = New System.Drawing.Point(176, 181)
+        Me.cmdYazdir.Name = "cmdYazdir"
+        Me.cmdYazdir.Size = New System.Drawing.Size(52, 24)
+        Me.cmdYazdir.TabIndex = 13
+        Me.cmdYazdir.Text = "Yazdır"
+        '
+        'cmdSil
+        '
+        Me.cmdSil.Location = New System.Drawing.Point(120, 181)
+        Me.cmdSil.Name = "cmdSil"
+        Me.cmdSil.Size = New System.Drawing.Size(52, 24)
+        Me.cmdSil.TabIndex = 14
+        Me.cmdSil.Text = "Sil"
+        '
+        'cmdSisGonder
+        '
+        Me.cmdSisGonder.Location = New System.Drawing.Point(4, 209)
+        Me.cmdSisGonder.Name = "cmdSisGonder"
+        Me.cmdSisGonder.Size = New System.Drawing.Size(52, 24)
+        Me.cmdSisGonder.TabIndex = 15
+        Me.cmdSisGonder.Text = "Gönder"
+        '
+        'cmdKapat
+        '
+        Me.cmdKapat.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold)
+        Me.cmdKapat.Location = New System.Drawing.Point(176, 209)
+        Me.cmdKapat.Name = "cmdKapat"
+        Me.cmdKapat.Size = New System.Drawing.Size(52, 24)
+        Me.cmdKapat.TabIndex = 16
+        Me.cmdKapat.Text = "Çıkış"
+        '
+        'cmdDuzelt
+        '
+        Me.cmdDuzelt.Location = New System.Drawing.Point(58, 181)
+        Me.cmdDuzelt.Name = "cmdDuzelt"
+        Me.cmdDuzelt.Size = New System.Drawing.Size(60, 24)
+        Me.cmdDuzelt.TabIndex = 17
+        Me.cmdDuzelt.Text = "Düzelt"
+        '
+        'cmdYeni
+        '
+        Me.cmdYeni.Location = New System.Drawing.Point(4, 181)
+        Me.cmdYeni.Name = "cmdYeni"
+        Me.cmdYeni.Size = New System.Drawing.Size(52, 24)
+        Me.cmdYeni.TabIndex = 18
+        Me.cmdYeni.Text = "Yeni"
+        '
+        'lwList
+        '
+        Me.lwList.Columns.Add(Me.ColumnHeader3)
+        Me.lwList.Columns.Add(Me.ColumnHeader6)
+        Me.lwList.Columns.Add(Me.ColumnHeader7)
+        Me.lwList.Columns.Add(Me.ColumnHeader1)
+        Me.lwList.Columns.Add(Me.ColumnHeader2)
+        Me.lwList.Columns.Add(Me.ColumnHeader4)
+        Me.lwList.Columns.Add(Me.ColumnHeader14)
+        Me.lwList.FullRowSelect = True
+        Me.lwList.HeaderStyle = System.Windows.Forms.ColumnHeaderStyle.Nonclickable
+        Me.lwList.Location = New System.Drawing.Point(0, 3)
+        Me.lwList.Name = "lwList"
+        Me.lwList.Size = New System.Drawing.Size(231, 168)
+        Me.lwList.TabIndex = 19
+        Me.lwList.View = System.Windows.Forms.View.Details
+        '
+        'ColumnHeader3
+        '
+        Me.ColumnHeader3.Text = "ID"
+        Me.ColumnHeader3.Width = 1
+        '
+        'ColumnHeader6
+        '
+        Me.ColumnHeader6.Text = "G"
+        Me.ColumnHeader6.Width = 30
+        '
+        'ColumnHeader7
+        '
+        Me.ColumnHeader7.Text = "Türü"
+        Me.ColumnHeader7.Width = 100
+        '
+        'ColumnHeader1
+        '
+        Me.ColumnHeader1.Text = "E.Seri"
+        Me.ColumnHeader1.Width = 60
+        '
+        'ColumnHeader2
+        '
+        Me.ColumnHeader2.Text = "E.Sıra"
+        Me.ColumnHeader2.Width = 60
+        '
+        'ColumnHeader4
+        '
+        Me.ColumnHeader4.Text = "Tarih"
+        Me.ColumnHeader4.Width = 60
+        '
+        'ColumnHeader14
+        '
+        Me.ColumnHeader14.Text = "NetTutar"
+        Me.ColumnHeader14.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+        Me.ColumnHeader14.Width = 80
+        '
+        'lblWait
+        '
+        Me.lblWait.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.0!, System.Drawing.FontStyle.Bold)
+        Me.lblWait.ForeColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
+        Me.lblWait.Location = New System.Drawing.Point(65, 77)
+        Me.lblWait.Name = "lblWait"
+        Me.lblWait.Size = New System.Drawing.Size(107, 46)
+        Me.lblWait.Text = "Lütfen bekleyiniz.."
+        Me.lblWait.TextAlign = System.Drawing.ContentAlignment.TopCenter
+        Me.lblWait.Visible = False
+        '
+        'frmUretimFisleri
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(96.0!, 96.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
+        Me.AutoScroll = True
+        Me.ClientSize = New System.Drawing.Size(238, 295)
+        Me.ControlBox = False
+        Me.Controls.Add(Me.cmdFisSisGonder)
+        Me.Controls.Add(Me.cmdTemizle)
+        Me.Controls.Add(Me.cmdYazdir)
+        Me.Controls.Add(Me.cmdSil)
+        Me.Controls.Add(Me.cmdSisGonder)
+        Me.Controls.Add(Me.cmdKapat)
+        Me.Controls.Add(Me.cmdDuzelt)
+        Me.Controls.Add(Me.cmdYeni)
+        Me.Controls.Add(Me.lwList)
+        Me.Controls.Add(Me.lblWait)
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "frmUretimFisleri"
+        Me.Text = "Üretim Fişleri"
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents cmdFisSisGonder As System.Windows.Forms.Button
+    Friend WithEvents cmdTemizle As System.Windows.Forms.Button
+    Friend WithEvents cmdYazdir As System.Windows.Forms.Button
+    Friend WithEvents cmdSil As System.Windows.Forms.Button
+    Friend WithEvents cmdSisGonder As System.Windows.Forms.Button
+    Friend WithEvents cmdKapat As System.Windows.Forms.Button
+    Friend WithEvents cmdDuzelt As System.Windows.Forms.Button
+    Friend WithEvents cmdYeni As System.Windows.Forms.Button
+    Friend WithEvents lwList As System.Windows.Forms.ListView
+    Friend WithEvents ColumnHeader3 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader6 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader7 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader4 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader14 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lblWait As System.Windows.Forms.Label
+
+#End Region
+
+End Class
