@@ -444,7 +444,7 @@ L0:
         If iConnActive Then
             StopDBConn()
         End If
-        modDefinitions.ULogDosyasi.Yaz("clsBANKALAR - Select_Online ERR - " & ban_RECno, Err.Description)
+        Debug.WriteLine("clsBANKALAR - Select_Online ERR - " & ban_RECno & " - " & Err.Description)
         Return iResult
 
     End Function

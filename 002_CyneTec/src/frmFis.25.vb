@@ -64,12 +64,12 @@ Partial Public Class frmFis
             If IsNumeric(Siparis_odeme_op) = True Then varsayilan_odeme_op = Siparis_odeme_op
         End If
 
-        Dvz = GetDovizKuru(glb_AlternatifDovizNo, CalismaDovizTuru.CalismaDoviz)
+        Dvz = GetDovizKuru(glb_AlternatifDovizNo, AktifDovizTuru)
         ' A zero rate becomes 1 so the stored rates are never 0 and the alternative cost below
         ' never divides by zero.
         If Dvz = 0 Then Dvz = 1
         'cari doviz kuru
-        CariDvz = GetDovizKuru(cCARI_HESAPLAR.cari_doviz_cinsi, CalismaDovizTuru.CalismaDoviz)
+        CariDvz = GetDovizKuru(cCARI_HESAPLAR.cari_doviz_cinsi, AktifDovizTuru)
         If CariDvz = 0 Then CariDvz = 1
         'end cari doviz kuru
 
@@ -129,7 +129,7 @@ Partial Public Class frmFis
 
                 For i = 0 To CInt((arStokMiktar.Count - 1))
                     StokMiktar1 = CType(arStokMiktar.Item(i), StokMiktar)
-                    StokBakiyeGuncelle(CLng(StokMiktar1.dep_no_kaynak), CStr(StokMiktar1.sto_kod), CInt(StokMiktar1.sth_tip), CDbl(StokMiktar1.sto_miktar))
+                    StokBakiyeGuncelle(CLng(StokMiktar1.dep_no_kaynak), CStr(StokMiktar1.sto_kod), CInt(StokMiktar1.sth_tip), CDbl(StokMiktar1.sto_miktar), False)
 
                 Next
 
@@ -542,7 +542,6 @@ Partial Public Class frmFis
             If i = 0 Then
 
                 With EVRAK_ACIKLAMALARI
-                    .Command = cmd
                     cmd.CommandText = "DELETE EVRAK_ACIKLAMALARI WHERE egk_dosyano = " & CStr(STOK_HAREKETLERI.sth_fileid) & " AND egk_evr_tip = " & CStr(STOK_HAREKETLERI.sth_evraktip) & " AND egk_hareket_tip = " & CStr(STOK_HAREKETLERI.sth_tip) & " AND egk_evr_seri = @evr_seri AND egk_evr_sira = " & CLng(txtEvrakSira.Text)
                     cmd.Parameters.Clear()
                     cmd.Parameters.AddWithValue("@evr_seri", txtEvrakSeri.Text)

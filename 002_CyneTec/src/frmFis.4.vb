@@ -7,7 +7,7 @@ Imports System.Data.SqlServerCe
 Partial Public Class frmFis
     Inherits System.Windows.Forms.Form
 
-    Private Result As MsgBoxResult = MsgBoxResult.Cancel
+    Public Result As MsgBoxResult = MsgBoxResult.Cancel
     Private clSTOK_HAREKETLERI As New ArrayList
     Private clKONSINYE_HAREKETLERI As New ArrayList
     Private clCARI_HESAP_HAREKETLERI As New ArrayList

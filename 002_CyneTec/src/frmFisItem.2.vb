@@ -14,12 +14,12 @@ Partial Public Class frmFisItem
     ''' <summary>
     ''' Cancel is the default, so closing without saving reads as Cancel.
     ''' </summary>
-    Dim Result As MsgBoxResult = MsgBoxResult.Cancel
-    Dim cCARI_HESAPLAR As New clsCARI_HESAPLAR(True)
-    Dim cCARI_HESAP_HAREKETLERI As New clsCARI_HESAP_HAREKETLERI(True, False, "CARI_HESAP_HAREKETLERI")
-    Dim cSTOK_HAREKETLERI As New clsSTOK_HAREKETLERI(True, False, "STOK_HAREKETLERI")
-    Dim cBEDEN_HAREKETLERI As New clsBEDEN_HAREKETLERI(True, False, "BEDEN_HAREKETLERI")
-    Dim cSTOKLAR As New clsSTOKLAR(True)
+    Public Result As MsgBoxResult = MsgBoxResult.Cancel
+    Public cCARI_HESAPLAR As New clsCARI_HESAPLAR(True)
+    Public cCARI_HESAP_HAREKETLERI As New clsCARI_HESAP_HAREKETLERI(True, False, "CARI_HESAP_HAREKETLERI")
+    Public cSTOK_HAREKETLERI As New clsSTOK_HAREKETLERI(True, False, "STOK_HAREKETLERI")
+    Public cBEDEN_HAREKETLERI As New clsBEDEN_HAREKETLERI(True, False, "BEDEN_HAREKETLERI")
+    Public cSTOKLAR As New clsSTOKLAR(True)
     Dim cSTOK_BEDEN_TANIMLARI As New clsSTOK_BEDEN_TANIMLARI(True)
     Dim cSTOK_RENK_TANIMLARI As New clsSTOK_RENK_TANIMLARI(True)
     Dim cMASRAF_HESAPLARI As New clsMASRAF_HESAPLARI(True)
@@ -39,16 +39,16 @@ Partial Public Class frmFisItem
     Dim AnaBirimFiyat As Double = 0
     Dim bConnError As Boolean = False
 
-    Dim SipKalanMiktar As Double = 0
-    Dim Sip_EvrakSeri As String = ""
-    Dim Sip_EvrakSira As Long = 0
-    Dim SipSevk_SIPARISLER As New ArrayList
-    Dim clSTOK_HAREKETLERI As New ArrayList
+    Public SipKalanMiktar As Double = 0
+    Public Sip_EvrakSeri As String = ""
+    Public Sip_EvrakSira As Long = 0
+    Public SipSevk_SIPARISLER As New ArrayList
+    Public clSTOK_HAREKETLERI As New ArrayList
 
-    Dim bCariSecimiZorunlu As Boolean = True
-    Dim hxd_bBirimliBarkod As Boolean = False
-    Dim bEditIndirimSatir(6) As Boolean
-    Dim bEditIndirimGenel(6) As Boolean
+    Public bCariSecimiZorunlu As Boolean = True
+    Public hxd_bBirimliBarkod As Boolean = False
+    Public bEditIndirimSatir(6) As Boolean
+    Public bEditIndirimGenel(6) As Boolean
 
     Public Sub New()                         ' Constructor
         MyBase.New()

@@ -411,8 +411,8 @@ handler:
         Dim nDetailTotal As Long
         Dim nNewPageRowMade As Integer
         On Error GoTo handler
-        Dim i As Long
-        Dim j As Long
+        Dim i As Integer
+        Dim j As Integer
         Dim nVariableChar As Integer
         Dim sLongString As String
         Dim sGroupValue As String
@@ -1311,7 +1311,7 @@ handler:
     Private Function ReplaceFields(ByVal sBand As String, ByVal rs_ As Object, ByVal Fields() As clsField, Optional ByVal bSUM As Boolean = False) As String
         Dim i, j As Long
         Dim bError As Boolean
-        Dim nStart, nEnd As Long
+        Dim nStart, nEnd As Integer
         Dim nSpaces As Integer
         Dim sReplace$
         Dim sOutputField As String
@@ -1564,7 +1564,7 @@ handler:
     ''' </summary>
     Private Sub cmdPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrint.Click
         On Error GoTo handler
-        Dim i As Long
+        Dim i As Integer
         Dim page As Object
         Dim sText As String
 

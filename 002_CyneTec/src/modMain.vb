@@ -34,12 +34,13 @@ Module modMain
     Public glb_DefaultCariRECno As Long = 0
     Public glb_DefaultCariUnvan As String = ""
 
-    Public sRegisterInformation As String = "http://www.vendor.example/register/register_information.xml"
-    Public sRegisterInformationAlternatif As String = "http://203.0.113.10/register/register_information.xml"
-    Public sRegisterInformationAlternatif2 As String = "http://10.0.0.9/register/register_information.xml"
+    ' The licence and update server URLs take their host from the LisansSunucusu setting (see LisansSunucusu).
+    Public sRegisterInformation As String = LisansSunucusu("http://www.vendor.example/register/register_information.xml")
+    Public sRegisterInformationAlternatif As String = LisansSunucusu("http://203.0.113.10/register/register_information.xml")
+    Public sRegisterInformationAlternatif2 As String = LisansSunucusu("http://10.0.0.9/register/register_information.xml")
 
-    Public sUpgradeURL As String = "http://www.vendor.example/updates/MobileUpdates/update_information2005.xml"
-    Public sUpgradeURLAlternatif As String = "http://203.0.113.10/updates/MobileUpdates/update_information2005.xml"
+    Public sUpgradeURL As String = LisansSunucusu("http://www.vendor.example/updates/MobileUpdates/update_information2005.xml")
+    Public sUpgradeURLAlternatif As String = LisansSunucusu("http://203.0.113.10/updates/MobileUpdates/update_information2005.xml")
     Public sUpgradeProgram As String = "CyneTec"
     Public sUpgradeEXEAdi As String
     Public sUpgradeDosya As String
@@ -49,7 +50,7 @@ Module modMain
 
     Public Sub Main()
 
-        sProgramPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetModules(0).FullyQualifiedName) & "\"
+        sProgramPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetModules()(0).FullyQualifiedName) & "\"
 
         sProgramName = System.Reflection.Assembly.GetCallingAssembly.GetName.Name
         sProgramFullPath = sProgramPath & sProgramName
@@ -154,6 +155,14 @@ PERSONEL_SELECT_HATA:
         MsgBox("(PersonelSelect) Hata:" & Err.Number & "-" & Err.Description)
         Exit Function
 
+    End Function
+
+    ''' <summary>
+    ''' Puts the host of the LisansSunucusu setting (appSettings in CyneTec.exe.config) in place of the URL's
+    ''' host. Without the setting the URL has no host and reaches nothing.
+    ''' </summary>
+    Private Function LisansSunucusu(ByVal sURL As String) As String
+        Return "http://" & System.Configuration.ConfigurationManager.AppSettings("LisansSunucusu") & Mid(sURL, InStr(8, sURL, "/"))
     End Function
 
     Private Sub DllDosyalariVarMi()
