@@ -142,3 +142,41 @@ Public Enum typYazdirmaSablonu
     GunSonuSatis = 9003
     Etiket = 9004
 End Enum
+
+''' <summary>
+''' Local bTransfer states of downloaded orders and size lines (frmGuncelle.6), the same values
+''' frmGuncelle.7 writes as numbers: -1 downloaded, -2 touched by a delivery on this device.
+''' </summary>
+Public Enum ECommRetCode
+    iSUCCESS = -1
+    iIN_PROCESS = -2
+End Enum
+
+''' <summary>
+''' Stock card flags as frmFisItem.8 compares them: sto_bedenli_takip / sto_renkDetayli 0 means
+''' no size / colour tracking, sto_detay_takip 2 means batch and lot, sth_tip 1 is an incoming line.
+''' </summary>
+Public Enum enmBedenliTakip
+    Farksiz = 0
+End Enum
+
+Public Enum enmRenkDetayli
+    Farksiz = 0
+End Enum
+
+Public Enum enmStokDetayTakip
+    Parti_Lot_BedenRenk = 2
+End Enum
+
+Public Enum enmHarTip
+    giris = 1
+End Enum
+
+''' <summary>
+''' Where cards are read from; the value of glb_OnlineCariKart (0 local, 1 server).
+''' </summary>
+Public NotInheritable Class Enums
+    Public Enum enmDataLocation
+        iLocal = 0
+    End Enum
+End Class

@@ -1,5 +1,7 @@
 Public Class clsDEPOLAR_ARASI_SIPARISLER
     Implements IDisposable
+    ' Prefix of the text column types in CreateTable_Local: "n" & "VARCHAR(4)" gives nVARCHAR(4).
+    Private Const mCNV As String = "n"
 
     Public ssip_RECno As Long
     Public ssip_RECid_DBCno As Integer

@@ -4,6 +4,14 @@ Imports System.Data.SqlClient
 Public Class clsIHRACAT_DOSYALARI
     Implements IDisposable
 
+    ''' <summary>
+    ''' Called first in the error handlers: writes the failing record and the error to the debug
+    ''' output, as clsBANKALAR does. It leaves Err as it is for the handler's own message.
+    ''' </summary>
+    Private Sub Info()
+        Debug.WriteLine("clsIHRACAT_DOSYALARI ERR - " & ihr_RECno & " - " & Err.Number & " - " & Err.Description)
+    End Sub
+
 
     'TABLE BASED FIELDS
 

@@ -645,7 +645,7 @@ hata:
         Dim Myreader As SqlClient.SqlDataReader
         Dim Mycommand_CE As System.Data.SqlServerCe.SqlCeCommand
         Dim Mycommand As SqlClient.SqlCommand
-        Dim cBarkodFiyatListesi As clsBarkodFiyatListesi
+        Dim cBarkodFiyatListesi As clsSTOK_SATIS_FIYAT_LISTELERI
         Dim bLocalReturn As Boolean = False
         ' The depot number is sent as text, and the retry replaces it with "0".
         Dim sDep As String = CStr(glb_dep_no)
@@ -673,7 +673,7 @@ DELIVER:
             Myreader_CE = Mycommand_CE.ExecuteReader
 
             While Myreader_CE.Read
-                cBarkodFiyatListesi = New clsBarkodFiyatListesi
+                cBarkodFiyatListesi = New clsSTOK_SATIS_FIYAT_LISTELERI(True)
                 cBarkodFiyatListesi.sfiyat_listesirano = CInt(IfDBNull(Myreader_CE("sfiyat_listesirano"), CInt(0)))
                 cBarkodFiyatListesi.sfiyat_fiyati = CDbl(IfDBNull(Myreader_CE("sfiyat_fiyati"), CDbl(0)))
                 colBarkodFiyatListesi.Add(cBarkodFiyatListesi)
@@ -706,7 +706,7 @@ DELIVER:
             Myreader = Mycommand.ExecuteReader
 
             While Myreader.Read
-                cBarkodFiyatListesi = New clsBarkodFiyatListesi
+                cBarkodFiyatListesi = New clsSTOK_SATIS_FIYAT_LISTELERI(True)
                 cBarkodFiyatListesi.sfiyat_listesirano = CInt(IfDBNull(Myreader("sfiyat_listesirano"), CInt(0)))
                 cBarkodFiyatListesi.sfiyat_fiyati = CDbl(IfDBNull(Myreader("sfiyat_fiyati"), CDbl(0)))
                 colBarkodFiyatListesi.Add(cBarkodFiyatListesi)
@@ -727,7 +727,7 @@ DELIVER:
         For i = 0 To arrFiyat1.Count - 1
             nFiyatListesiNo = CInt(arrFiyat1(i))
             For cntr = 0 To colBarkodFiyatListesi.Count - 1
-                cBarkodFiyatListesi = CType(colBarkodFiyatListesi(cntr), clsBarkodFiyatListesi)
+                cBarkodFiyatListesi = CType(colBarkodFiyatListesi(cntr), clsSTOK_SATIS_FIYAT_LISTELERI)
                 If cBarkodFiyatListesi.sfiyat_listesirano = nFiyatListesiNo Then
                     cboFiyat1.Items.Add(cBarkodFiyatListesi.sfiyat_fiyati)
                     bFound = True

@@ -217,6 +217,62 @@ L0:
     End Function
 
     ''' <summary>
+    ''' The inverse of SaveSetting: sets the program variable the setting is saved from, converted
+    ''' to the variable's type. The keys listed are saved under another name than their variable;
+    ''' every other key is the name of its own global in modDefinitions or modMain (glb_*, kisit_*,
+    ''' EvrakTuruShotrcutN, ...). A key with no such global (form settings read with GetSetting)
+    ''' or a value that does not convert is skipped, and the variable keeps its value.
+    ''' </summary>
+    Public Sub SetProperty(ByVal sVariant As String, ByVal sValue As String)
+        On Error Resume Next
+        Dim f As System.Reflection.FieldInfo
+        Select Case sVariant
+            Case "DBServerName" : sServer = sValue
+            Case "DBPort" : nDBPortNo = CLng(sValue)
+            Case "DBDatabase" : sDatabase = sValue
+            Case "DBUserName" : sDBUserName = sValue
+            Case "DBPassword" : sDBPassword = sValue
+            Case "StartCariKod" : sStartCariKod = sValue
+            Case "EndCariKod" : sEndCariKod = sValue
+            Case "Printer" : sPrinter = sValue
+            Case "PrinterPort" : sPrinterPort = sValue
+            Case "PrinterBaudRate" : glb_PrinterBaudRate = CInt(sValue)
+            Case "PrinterIP" : glb_PrinterIP = sValue
+            Case "PrinterIPPortNo" : glb_PrinterIPPortNo = CInt(sValue)
+            Case "PrinterIP2" : glb_PrinterIP2 = sValue
+            Case "PrinterIPPortNo2" : glb_PrinterIPPortNo2 = CInt(sValue)
+            Case "PrnUse" : glb_PrnUse = sValue
+            Case "PrnEtiket" : glb_PrnEtiket = sValue
+            Case "RptFatura" : glb_RptFatura = sValue
+            Case "RptIrsaliye" : glb_RptIrsaliye = sValue
+            Case "RptSiparis" : glb_RptSiparis = sValue
+            Case "RptAmbarFisi" : glb_RptAmbarFisi = sValue
+            Case "RptDepolarArasiSiparisFisi" : glb_RptDepolarArasiSiparisFisi = sValue
+            Case "RptUretimFisi" : glb_RptUretimFisi = sValue
+            Case "RptTahsilat" : glb_RptTahsilat = sValue
+            Case "RptMasraf" : glb_RptMasraf = sValue
+            Case "RptCariDokum" : glb_RptCariDokum = sValue
+            Case "RptCariDokumTahsilat" : glb_RptCariDokumTahsilat = sValue
+            Case "RptStokDokum" : glb_RptStokDokum = sValue
+            Case "RptGunSonuDokum" : glb_RptGunSonu = sValue
+            Case "RptGunSonuSatisDokum" : glb_RptGunSonuSatis = sValue
+            Case "RptEtiket" : glb_RptEtiket = sValue
+            Case "KapaliFaturaKasaSecimi" : glb_KapaliFaturaKasaSecimi = CInt(sValue)
+            Case "TahsilatMakbuzuKasaSecimi" : glb_TahsilatMakbuzuKasaSecimi = CInt(sValue)
+            Case "glb_bDepStoktanFazlaSatamasin" : glb_bDepodakiStoktanFazlaSatamasin = CInt(sValue)
+            Case Else
+                f = GetType(modDefinitions).GetField(sVariant)
+                If f Is Nothing Then f = GetType(modMain).GetField(sVariant)
+                If f Is Nothing Then Exit Sub
+                If f.FieldType.IsEnum Then
+                    f.SetValue(Nothing, [Enum].ToObject(f.FieldType, CLng(sValue)))
+                Else
+                    f.SetValue(Nothing, Convert.ChangeType(sValue, f.FieldType))
+                End If
+        End Select
+    End Sub
+
+    ''' <summary>
     ''' Copies CARI_HESAPLAR into tbCari. An empty local table gets a full reload; otherwise only
     ''' rows stamped at or after the newest local cari_lastup_date are copied. Returns False,
     ''' changing nothing, if either connection is not open.

@@ -95,7 +95,7 @@ LocalDBAc:
         End If
 
         ' Settings must load before CalismaYiliGuncelle, which reads glb_CalismaYili.
-        LoadSettings()
+        ProBAR_SoldaVel.LoadSettings()
         CalismaYiliGuncelle()
         versiyon_kontrol()
 

@@ -1,0 +1,14 @@
+' Tells a desktop run from one on the Windows CE handheld (frmGuncelle.3 shows the full-card
+' download view on the desktop).
+Namespace DetectPlatform
+    Public NotInheritable Class Platform
+        ''' <summary>
+        ''' True on any platform other than Windows CE.
+        ''' </summary>
+        Public Shared ReadOnly Property IsDesktopWindows() As Boolean
+            Get
+                Return Environment.OSVersion.Platform <> PlatformID.WinCE
+            End Get
+        End Property
+    End Class
+End Namespace
