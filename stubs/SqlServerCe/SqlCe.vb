@@ -26,11 +26,12 @@ Namespace System.Data.SqlServerCe
             SqlDialect.RegisterFunctions()
             Dim b As New SqliteConnectionStringBuilder With {.DataSource = sPath, .FailIfMissing = True, .Pooling = False}
             Dim c As New SqliteConnection(b.ToString)
-            c.Open()
-            Using k = c.CreateCommand
-                k.CommandText = "PRAGMA synchronous = OFF"
-                k.ExecuteNonQuery()
-            End Using
+            Try
+                c.Open()
+                Exec(c, "PRAGMA synchronous = OFF; SELECT COUNT(*) FROM sqlite_master")   ' reading the schema fails now on a damaged file
+            Catch
+                c.Dispose() : Throw
+            End Try
             Return c
         End Function
 
@@ -155,7 +156,15 @@ Namespace System.Data.SqlServerCe
             Do While r.Read()
                 Dim v(r.FieldCount - 1) As Object
                 For i = 0 To v.Length - 1
-                    v(i) = SqlDialect.FromDbValue(r.GetValue(i), sDecl(i))
+                    Try
+                        v(i) = SqlDialect.FromDbValue(r.GetValue(i), sDecl(i))
+                    Catch ex As FormatException   ' DATETIME column holding another date text, or a number (SQL CE: days after 1900-01-01)
+                        Try
+                            v(i) = SqlDialect.ParseDate(r.GetString(i))
+                        Catch
+                            v(i) = New Date(1900, 1, 1).AddDays(r.GetDouble(i))
+                        End Try
+                    End Try
                 Next
                 lRows.Add(v)
             Loop

@@ -1,6 +1,10 @@
 ' Stand-in for SQL Server Compact over SQLite: turns the SQL CE / T-SQL text the program sends into SQLite SQL.
 ' Public API (stable; the SQL Server stand-in uses it too):
-'   Translate(sql) As String         one statement -> SQLite text (an ALTER TABLE ADD of n columns gives n statements joined by ";")
+'   Translate(sql) As String         one statement -> SQLite text (an ALTER TABLE ADD of n columns gives n statements joined by ";"):
+'      CREATE TABLE / ALTER TABLE ADD column types (IDENTITY -> INTEGER PRIMARY KEY AUTOINCREMENT, text types COLLATE SQLCE,
+'      DATETIME DEFAULT 0 -> 1900-01-01), index names made table_index, DELETE T WHERE -> DELETE FROM T, CONVERT, GETDATE(),
+'      ISNULL/LEN/SUBSTRING, @@IDENTITY, TOP n -> LIMIT n, WITH (NOLOCK) and (NOLOCK) dropped, [x] and dbo., a..b,
+'      INFORMATION_SCHEMA.TABLES / COLUMNS as subqueries over sqlite_master and pragma_table_info
 '   Tokenize(sql) / JoinTokens(toks) the tokenizer ([x] -> "x", N'..' -> '..') and its inverse
 '   ParseDate(text) As Date          a date text as CONVERT(DATETIME, '..', 102) reads it ('2024-3-5 7:4:9', '2024-3-5', '20240305')
 '   DateLiteral(text) As String      the same as a quoted SQLite literal 'yyyy-MM-dd HH:mm:ss'
@@ -143,6 +147,8 @@ Namespace System.Data.SqlServerCe
                     i = j + 1
                 ElseIf nx = "(" AndAlso (w = "ISNULL" OrElse w = "LEN" OrElse w = "SUBSTRING") Then
                     o.Add(If(w = "ISNULL", "IFNULL", If(w = "LEN", "LENGTH", "SUBSTR"))) : i += 1
+                ElseIf w = "@@IDENTITY" Then
+                    o.Add("last_insert_rowid()") : i += 1
                 ElseIf (w = "DBO" OrElse w = """DBO""") AndAlso nx = "." Then
                     i += 2
                 ElseIf w = "." AndAlso nx = "." Then
