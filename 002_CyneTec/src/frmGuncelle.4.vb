@@ -46,6 +46,20 @@ Partial Public Class frmGuncelle
             txtState.Text = "SQL Servera bağlanılamadı!" & vbNewLine & txtState.Text
         Else
 
+            ' The checkbox is read before the table information and the table objects below use it,
+            ' and cleared after it is read.
+            bDownloadObjects = chkDownloadSysObjects.Checked
+            chkDownloadSysObjects.Checked = False
+            If bDownloadObjects = True Then
+                glb_bDownloadSysObjects = 1
+            Else
+                glb_bDownloadSysObjects = 0
+            End If
+
+            ' The value is saved to the settings store here, after the checkbox has been read and
+            ' glb_bDownloadSysObjects set from it.
+            SaveSetting("glb_bDownloadSysObjects", glb_bDownloadSysObjects)
+
             txtState.Text = "Tablo bilgileri indiriliyor." & vbNewLine & txtState.Text
             Application.DoEvents()
             If DownloadTableInformations(bDownloadObjects) = False Then
@@ -120,20 +134,6 @@ Partial Public Class frmGuncelle
             Dim oOdemeEmirleri As New clsODEME_EMIRLERI
             Dim oIhracatDosyalari As New clsIHRACAT_DOSYALARI
             Dim oEtiketPrint As New clsEtiketPrint
-
-            ' The checkbox is cleared in code before it is read, so glb_bDownloadSysObjects is
-            ' always saved as 0 on this path.
-            chkDownloadSysObjects.Checked = False
-            bDownloadObjects = chkDownloadSysObjects.Checked
-            If bDownloadObjects = True Then
-                glb_bDownloadSysObjects = 1
-            Else
-                glb_bDownloadSysObjects = 0
-            End If
-
-            ' The value is saved to the settings store here, after the checkbox has been read and
-            ' glb_bDownloadSysObjects set from it.
-            SaveSetting("glb_bDownloadSysObjects", glb_bDownloadSysObjects)
 
             Dim bKaldigiYerdenDevam As Boolean = False
             ' A stored step number means an earlier run of the same mode stopped before step 37

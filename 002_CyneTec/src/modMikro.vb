@@ -2207,4 +2207,579 @@ L0:
         MsgBox("(RptGunSonu) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
+#Region "Belge yazdırma sorguları"
+    ''' <summary>
+    ''' Drops and re-creates a document print table: one row per printed line with the document
+    ''' header, the line and the document totals on every row. tmpAmbarFisiPrint, tmpUretimFisiPrint
+    ''' and the tables of the Get*Query functions below share these columns, which the templates read.
+    ''' </summary>
+    Private Function CreatePrintTable(ByVal tmpTable As String) As Boolean
+        On Error GoTo L0
+        Dim sqlv As New SqlCeCommand, rd As SqlCeDataReader, bFound As Boolean, i As Integer
+        Dim sCols As String = ""
+        sqlv.Connection = dbConnCE
+        sqlv.CommandText = "SELECT * FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = @TABLE_NAME"
+        sqlv.Parameters.AddWithValue("@TABLE_NAME", tmpTable)
+        rd = sqlv.ExecuteReader()
+        bFound = rd.Read()
+        rd.Close()
+        sqlv.Parameters.Clear()
+        If bFound Then
+            sqlv.CommandText = "DROP TABLE " & tmpTable
+            sqlv.ExecuteNonQuery()
+        End If
+        For i = 1 To 6
+            sCols &= ",Iskonto" & i & " FLOAT DEFAULT 0,Iskonto" & i & "Yuzde FLOAT DEFAULT 0"
+        Next
+        For i = 0 To 10
+            sCols &= ",ToplamVergi" & i & " FLOAT DEFAULT 0"
+        Next
+        For i = 1 To 10
+            sCols &= ",Aciklama" & i & " nVARCHAR(127) DEFAULT ''"
+        Next
+        sqlv.CommandText = "CREATE TABLE " & tmpTable & " (MID INT IDENTITY(1,1),SatirNo INT DEFAULT 0,Tarih DATETIME,TarihSaat DATETIME," & _
+                           "EvrakSeri nVARCHAR(20) DEFAULT '',EvrakSira INT DEFAULT 0,BelgeNo nVARCHAR(50) DEFAULT ''," & _
+                           "CariKod nVARCHAR(25) DEFAULT '',CariUnvan1 nVARCHAR(127) DEFAULT '',CariUnvan2 nVARCHAR(127) DEFAULT ''," & _
+                           "CariVergiDaire nVARCHAR(50) DEFAULT '',CariVergiNo nVARCHAR(25) DEFAULT '',CariAdres1 nVARCHAR(127) DEFAULT ''," & _
+                           "CariAdres2 nVARCHAR(127) DEFAULT '',CariIlce nVARCHAR(50) DEFAULT '',CariIl nVARCHAR(50) DEFAULT ''," & _
+                           "Personel nVARCHAR(50) DEFAULT '',Depo nVARCHAR(50) DEFAULT '',GirisDepo nVARCHAR(50) DEFAULT '',CikisDepo nVARCHAR(50) DEFAULT ''," & _
+                           "IsEmriNo nVARCHAR(25) DEFAULT '',TeslimTarihi DATETIME,StokKodu nVARCHAR(25) DEFAULT '',StokIsmi nVARCHAR(127) DEFAULT ''," & _
+                           "Barkod nVARCHAR(50) DEFAULT '',RenkKodu nVARCHAR(25) DEFAULT '',Renk nVARCHAR(50) DEFAULT '',BedenKodu nVARCHAR(25) DEFAULT ''," & _
+                           "Beden nVARCHAR(50) DEFAULT '',StokProjeKodu nVARCHAR(25) DEFAULT '',StokProjeAdi nVARCHAR(50) DEFAULT ''," & _
+                           "StokAciklama nVARCHAR(127) DEFAULT '',Aciklama nVARCHAR(127) DEFAULT '',Islem nVARCHAR(50) DEFAULT ''," & _
+                           "VadeTarihi DATETIME,BankaAdi nVARCHAR(50) DEFAULT '',CekNo nVARCHAR(25) DEFAULT '',Borclu nVARCHAR(127) DEFAULT ''," & _
+                           "Miktar FLOAT DEFAULT 0,Birim nVARCHAR(20) DEFAULT '',BirimFiyat FLOAT DEFAULT 0,Tutar FLOAT DEFAULT 0," & _
+                           "Masraf FLOAT DEFAULT 0,IskontoAciklama nVARCHAR(100) DEFAULT '',VergiPntr INT DEFAULT 0,VergiYuzde FLOAT DEFAULT 0," & _
+                           "Vergi FLOAT DEFAULT 0,AraToplam FLOAT DEFAULT 0,ToplamIskonto FLOAT DEFAULT 0,ToplamMasraf FLOAT DEFAULT 0," & _
+                           "ToplamVergi FLOAT DEFAULT 0,Matrah FLOAT DEFAULT 0,NetToplam FLOAT DEFAULT 0,TMiktar FLOAT DEFAULT 0," & _
+                           "TIskontoAciklama nVARCHAR(100) DEFAULT ''" & sCols & ")"
+        sqlv.ExecuteNonQuery()
+        sqlv.Dispose()
+        Return True
+L0:
+        MsgBox("(CreatePrintTable) Hata:" & Err.Number & "-" & Err.Description)
+        Return False
+    End Function
+
+    Public Function Create_tmpAmbarFisiPrint() As Boolean
+        Return CreatePrintTable("tmpAmbarFisiPrint")
+    End Function
+
+    Public Function Create_tmpUretimFisiPrint() As Boolean
+        Return CreatePrintTable("tmpUretimFisiPrint")
+    End Function
+
+    ''' <summary>
+    ''' Copies the lines cmdSource reads (its column names are print table columns) into tmpTable,
+    ''' numbered from 1, then writes the document totals on every row and returns the SELECT that
+    ''' reads the table, or "" after a message on error. Line discount percents are each taken on
+    ''' what the earlier discounts left, as the warehouse slip print does; BirimFiyat is Tutar /
+    ''' Miktar unless the source gives it; ToplamVergiN sums Vergi by VergiPntr.
+    ''' Net = AraToplam - ToplamIskonto + ToplamMasraf + ToplamVergi; Matrah leaves out the tax.
+    ''' </summary>
+    Private Function FillPrintTable(ByVal tmpTable As String, ByVal cmdSource As SqlCeCommand) As String
+        On Error GoTo L0
+        Dim rd As SqlCeDataReader, cmdIns As New SqlCeCommand, sName As String, i As Integer, k As Integer, nSatirNo As Integer
+        Dim sCols As String, sVals As String, sTemp As String, bBirimFiyat As Boolean, nPntr As Integer
+        Dim dTutar As Double, dMiktar As Double, dVergi As Double, dKalan As Double, dYuzde As Double, dSatirIskonto As Double
+        Dim dIsk(6) As Double, dIskTop(6) As Double, dVergiTop(10) As Double
+        Dim dAraToplam As Double, dToplamIskonto As Double, dToplamMasraf As Double, dToplamVergi As Double, dTMiktar As Double
+
+        FillPrintTable = ""
+        If CreatePrintTable(tmpTable) = False Then Exit Function
+        cmdIns.Connection = dbConnCE
+        cmdSource.Connection = dbConnCE
+        rd = cmdSource.ExecuteReader()
+        Do While rd.Read()
+            nSatirNo += 1
+            cmdIns.Parameters.Clear()
+            cmdIns.Parameters.AddWithValue("@SatirNo", nSatirNo)
+            sCols = "SatirNo" : sVals = "@SatirNo"
+            dTutar = 0 : dMiktar = 0 : dVergi = 0 : nPntr = -1 : bBirimFiyat = False
+            For k = 1 To 6 : dIsk(k) = 0 : Next
+            For i = 0 To rd.FieldCount - 1
+                sName = rd.GetName(i)
+                sCols &= "," & sName : sVals &= ",@p" & i
+                cmdIns.Parameters.AddWithValue("@p" & i, rd(sName))
+                Select Case sName
+                    Case "Tutar" : dTutar = IfDBNull(rd(sName), 0)
+                    Case "Miktar" : dMiktar = IfDBNull(rd(sName), 0)
+                    Case "Vergi" : dVergi = IfDBNull(rd(sName), 0)
+                    Case "VergiPntr" : nPntr = IfDBNull(rd(sName), -1)
+                    Case "Masraf" : dToplamMasraf += IfDBNull(rd(sName), 0)
+                    Case "BirimFiyat" : bBirimFiyat = True
+                    Case "Iskonto1", "Iskonto2", "Iskonto3", "Iskonto4", "Iskonto5", "Iskonto6" : dIsk(CInt(Mid(sName, 8))) = IfDBNull(rd(sName), 0)
+                End Select
+            Next
+            dKalan = dTutar : dSatirIskonto = 0 : sTemp = ""
+            For k = 1 To 6
+                dYuzde = 0
+                If dKalan <> 0 Then dYuzde = dIsk(k) / dKalan * 100
+                sCols &= ",Iskonto" & k & "Yuzde" : sVals &= ",@Yuzde" & k
+                cmdIns.Parameters.AddWithValue("@Yuzde" & k, dYuzde)
+                sTemp &= IIf(k = 1, "", " ") & Math.Round(dYuzde, 1)
+                dKalan -= dIsk(k) : dIskTop(k) += dIsk(k) : dSatirIskonto += dIsk(k)
+            Next
+            If dSatirIskonto > 0 Then
+                sCols &= ",IskontoAciklama" : sVals &= ",@IskontoAciklama"
+                cmdIns.Parameters.AddWithValue("@IskontoAciklama", sTemp)
+            End If
+            If bBirimFiyat = False And dMiktar <> 0 Then
+                sCols &= ",BirimFiyat" : sVals &= ",@BirimFiyat"
+                cmdIns.Parameters.AddWithValue("@BirimFiyat", dTutar / dMiktar)
+            End If
+            cmdIns.CommandText = "INSERT INTO " & tmpTable & " (" & sCols & ") VALUES (" & sVals & ")"
+            cmdIns.ExecuteNonQuery()
+            dAraToplam += dTutar : dToplamIskonto += dSatirIskonto : dToplamVergi += dVergi : dTMiktar += dMiktar
+            If nPntr >= 0 And nPntr <= 10 Then dVergiTop(nPntr) += dVergi
+        Loop
+        rd.Close()
+
+        ' The slip-level percents follow the same chain on the totals, e.g. 200 with discounts 20
+        ' and 18 gives "10,00  10,00  ...".
+        dKalan = dAraToplam : sTemp = ""
+        For k = 1 To 6
+            dYuzde = 0
+            If dKalan <> 0 Then dYuzde = dIskTop(k) / dKalan * 100
+            sTemp &= IIf(k = 1, "", "  ") & Format(dYuzde, "#,##0.00")
+            dKalan -= dIskTop(k)
+        Next
+        cmdIns.Parameters.Clear()
+        cmdIns.CommandText = "UPDATE " & tmpTable & " SET AraToplam=@AraToplam,ToplamIskonto=@ToplamIskonto,ToplamMasraf=@ToplamMasraf," & _
+                             "ToplamVergi=@ToplamVergi,Matrah=@Matrah,NetToplam=@NetToplam,TMiktar=@TMiktar,TIskontoAciklama=@TIskontoAciklama"
+        cmdIns.Parameters.AddWithValue("@AraToplam", dAraToplam)
+        cmdIns.Parameters.AddWithValue("@ToplamIskonto", dToplamIskonto)
+        cmdIns.Parameters.AddWithValue("@ToplamMasraf", dToplamMasraf)
+        cmdIns.Parameters.AddWithValue("@ToplamVergi", dToplamVergi)
+        cmdIns.Parameters.AddWithValue("@Matrah", dAraToplam - dToplamIskonto + dToplamMasraf)
+        cmdIns.Parameters.AddWithValue("@NetToplam", dAraToplam - dToplamIskonto + dToplamMasraf + dToplamVergi)
+        cmdIns.Parameters.AddWithValue("@TMiktar", dTMiktar)
+        cmdIns.Parameters.AddWithValue("@TIskontoAciklama", sTemp)
+        For k = 0 To 10
+            cmdIns.CommandText &= ",ToplamVergi" & k & "=@ToplamVergi" & k
+            cmdIns.Parameters.AddWithValue("@ToplamVergi" & k, dVergiTop(k))
+        Next
+        cmdIns.ExecuteNonQuery()
+        cmdIns.Dispose()
+        cmdSource.Dispose()
+
+        FillPrintTable = "SELECT * FROM " & tmpTable & " ORDER BY MID"
+        Exit Function
+L0:
+        If Not rd Is Nothing Then
+            If Not rd.IsClosed Then rd.Close()
+        End If
+        MsgBox("(" & tmpTable & ") Hata:" & Err.Number & "-" & Err.Description)
+    End Function
+
+    ' Customer columns of the print tables (CARI_HESAPLAR K, the address A).
+    Private Const CARI_PRINT_COLS As String = "K.cari_unvan1 AS CariUnvan1,K.cari_unvan2 AS CariUnvan2,K.cari_vdaire_adi AS CariVergiDaire," & _
+        "K.cari_vdaire_no AS CariVergiNo,A.adr_cadde AS CariAdres1,A.adr_sokak AS CariAdres2,A.adr_ilce AS CariIlce,A.adr_il AS CariIl,"
+
+    ''' <summary>
+    ''' The SELECT of a document kept in STOK_HAREKETLERI (lines S, only positive quantities, in
+    ''' line order). sFrom joins S to the row the caller names, sEgk picks the row whose notes
+    ''' (EVRAK_ACIKLAMALARI) print as Aciklama1..10. The quantity is the one of the line's unit; the
+    ''' line note also goes to Barkod, as in the slip's print after saving.
+    ''' </summary>
+    Private Function GetSTHPrintSQL(ByVal sFrom As String, ByVal sEgk As String, ByVal sWhere As String) As String
+        Dim i As Integer, sSQL As String
+        sSQL = "SELECT S.sth_tarih AS Tarih,S.sth_lastup_date AS TarihSaat,S.sth_evrakno_seri AS EvrakSeri,S.sth_evrakno_sira AS EvrakSira," & _
+               "S.sth_belge_no AS BelgeNo,S.sth_cari_kodu AS CariKod," & CARI_PRINT_COLS & _
+               "P.cari_per_adi AS Personel,GD.dep_adi AS GirisDepo,CD.dep_adi AS CikisDepo," & _
+               "S.sth_isemri_gider_kodu AS IsEmriNo,S.sth_stok_kod AS StokKodu,ST.sto_isim AS StokIsmi,ST.sto_renk_kodu AS RenkKodu," & _
+               "ST.sto_beden_kodu AS BedenKodu,S.sth_proje_kodu AS StokProjeKodu,S.sth_aciklama AS StokAciklama,S.sth_aciklama AS Barkod," & _
+               "(CASE S.sth_birim_pntr WHEN 2 THEN S.sth_miktar2 WHEN 3 THEN S.sth_miktar2 WHEN 4 THEN S.sth_miktar2 ELSE S.sth_miktar END) AS Miktar," & _
+               "(CASE S.sth_birim_pntr WHEN 2 THEN ST.sto_birim2_ad WHEN 3 THEN ST.sto_birim3_ad WHEN 4 THEN ST.sto_birim4_ad ELSE ST.sto_birim1_ad END) AS Birim," & _
+               "S.sth_tutar AS Tutar,(S.sth_masraf1 + S.sth_masraf2 + S.sth_masraf3 + S.sth_masraf4) AS Masraf," & _
+               "S.sth_vergi_pntr AS VergiPntr,V.yuzde AS VergiYuzde,S.sth_vergi AS Vergi"
+        For i = 1 To 6
+            sSQL &= ",S.sth_iskonto" & i & " AS Iskonto" & i
+        Next
+        For i = 1 To 10
+            sSQL &= ",E.egk_evracik" & i & " AS Aciklama" & i
+        Next
+        Return sSQL & " FROM " & sFrom & _
+               " LEFT OUTER JOIN STOKLAR ST ON ST.sto_kod = S.sth_stok_kod" & _
+               " LEFT OUTER JOIN CARI_HESAPLAR K ON K.cari_kod = S.sth_cari_kodu" & _
+               " LEFT OUTER JOIN CARI_HESAP_ADRESLERI A ON A.adr_cari_kod = S.sth_cari_kodu AND A.adr_adres_no = S.sth_adres_no" & _
+               " LEFT OUTER JOIN CARI_PERSONEL_TANIMLARI P ON P.cari_per_kod = S.sth_plasiyer_kodu" & _
+               " LEFT OUTER JOIN DEPOLAR GD ON GD.dep_no = S.sth_giris_depo_no" & _
+               " LEFT OUTER JOIN DEPOLAR CD ON CD.dep_no = S.sth_cikis_depo_no" & _
+               " LEFT OUTER JOIN tbVergi V ON V.vergino = S.sth_vergi_pntr" & _
+               " LEFT OUTER JOIN EVRAK_ACIKLAMALARI E ON " & sEgk & _
+               " WHERE S.sth_miktar > 0 AND " & sWhere & " ORDER BY S.sth_satirno"
+    End Function
+
+    ' EVRAK_ACIKLAMALARI keys of a stock document's own notes (line S).
+    Private Const STH_EGK As String = "E.egk_dosyano = S.sth_fileid AND E.egk_evr_tip = S.sth_evraktip AND E.egk_hareket_tip = S.sth_tip" & _
+                                      " AND E.egk_evr_seri = S.sth_evrakno_seri AND E.egk_evr_sira = S.sth_evrakno_sira"
+
+    ''' <summary>
+    ''' Invoice print (glb_RptFatura): the stock lines of the invoice whose header row in
+    ''' CARI_HESAP_HAREKETLERI is cha_RECno, with the invoice's notes.
+    ''' </summary>
+    Public Function GetFaturaQuery(ByVal cha_RECno As Long) As String
+        Dim cmd As New SqlCeCommand
+        cmd.CommandText = GetSTHPrintSQL("CARI_HESAP_HAREKETLERI C INNER JOIN STOK_HAREKETLERI S ON S.sth_fat_recid_recno = C.cha_RECno", _
+                          "E.egk_dosyano = C.cha_fileid AND E.egk_evr_tip = C.cha_evrak_tip AND E.egk_hareket_tip = C.cha_tip" & _
+                          " AND E.egk_evr_seri = C.cha_evrakno_seri AND E.egk_evr_sira = C.cha_evrakno_sira", "C.cha_RECno = @RECno")
+        cmd.Parameters.AddWithValue("@RECno", cha_RECno)
+        Return FillPrintTable("tmpFaturaPrint", cmd)
+    End Function
+
+    ''' <summary>
+    ''' Waybill print (glb_RptIrsaliye): the lines of the waybill that holds sth_RECno, found as
+    ''' frmIrsaliyeler finds them (type, kind, return flag, document type, series and number).
+    ''' </summary>
+    Public Function GetIrsaliyeQuery(ByVal sth_RECno As Long) As String
+        Dim cmd As New SqlCeCommand
+        cmd.CommandText = GetSTHPrintSQL("STOK_HAREKETLERI H INNER JOIN STOK_HAREKETLERI S ON S.sth_tip = H.sth_tip AND S.sth_cins = H.sth_cins" & _
+                          " AND S.sth_normal_iade = H.sth_normal_iade AND S.sth_evraktip = H.sth_evraktip" & _
+                          " AND S.sth_evrakno_seri = H.sth_evrakno_seri AND S.sth_evrakno_sira = H.sth_evrakno_sira", STH_EGK, "H.sth_RECno = @RECno")
+        cmd.Parameters.AddWithValue("@RECno", sth_RECno)
+        Return FillPrintTable("tmpIrsaliyePrint", cmd)
+    End Function
+
+    ''' <summary>
+    ''' Warehouse slip print (glb_RptAmbarFisi) from the list: fills tmpAmbarFisiPrint, the table the
+    ''' slip's own print after saving uses, with the slip that holds sth_RECno (document type,
+    ''' series and number, as frmAmbarFisleri finds its lines).
+    ''' </summary>
+    Public Function GetAmbarFisiQuery(ByVal sth_RECno As Long, Optional ByVal tmpTable As String = "tmpAmbarFisiPrint") As String
+        Dim cmd As New SqlCeCommand
+        cmd.CommandText = GetSTHPrintSQL("STOK_HAREKETLERI H INNER JOIN STOK_HAREKETLERI S ON S.sth_evraktip = H.sth_evraktip" & _
+                          " AND S.sth_evrakno_seri = H.sth_evrakno_seri AND S.sth_evrakno_sira = H.sth_evrakno_sira", STH_EGK, "H.sth_RECno = @RECno")
+        cmd.Parameters.AddWithValue("@RECno", sth_RECno)
+        Return FillPrintTable(tmpTable, cmd)
+    End Function
+
+    ''' <summary>
+    ''' Production slip print (glb_RptUretimFisi) from the list: the slip found as a warehouse slip
+    ''' is, into tmpUretimFisiPrint like the print after saving.
+    ''' </summary>
+    Public Function GetUretimFisiQuery(ByVal sth_RECno As Long) As String
+        Return GetAmbarFisiQuery(sth_RECno, "tmpUretimFisiPrint")
+    End Function
+
+    ''' <summary>
+    ''' Consignment waybill print (printed with glb_RptIrsaliye): the KONSINYE_HAREKETLERI lines of
+    ''' the document that holds kon_RECno (type, series, number), positive quantities only.
+    ''' </summary>
+    Public Function GetKonsinyeIrsaliyeQuery(ByVal kon_RECno As Long) As String
+        Dim cmd As New SqlCeCommand
+        cmd.CommandText = "SELECT S.kon_tarih AS Tarih,S.kon_lastup_date AS TarihSaat,S.kon_evrakno_seri AS EvrakSeri,S.kon_evrakno_sira AS EvrakSira," & _
+                          "S.kon_belge_no AS BelgeNo,S.kon_cari_kod AS CariKod," & CARI_PRINT_COLS & _
+                          "P.cari_per_adi AS Personel,D.dep_adi AS Depo,S.kon_stok_kod AS StokKodu," & _
+                          "ST.sto_isim AS StokIsmi,ST.sto_renk_kodu AS RenkKodu,ST.sto_beden_kodu AS BedenKodu,S.kons_projekodu AS StokProjeKodu," & _
+                          "S.kon_aciklama AS StokAciklama,S.kon_miktar AS Miktar,ST.sto_birim1_ad AS Birim" & _
+                          " FROM KONSINYE_HAREKETLERI H INNER JOIN KONSINYE_HAREKETLERI S ON S.kon_tip = H.kon_tip" & _
+                          " AND S.kon_evrakno_seri = H.kon_evrakno_seri AND S.kon_evrakno_sira = H.kon_evrakno_sira" & _
+                          " LEFT OUTER JOIN STOKLAR ST ON ST.sto_kod = S.kon_stok_kod" & _
+                          " LEFT OUTER JOIN CARI_HESAPLAR K ON K.cari_kod = S.kon_cari_kod" & _
+                          " LEFT OUTER JOIN CARI_HESAP_ADRESLERI A ON A.adr_cari_kod = S.kon_cari_kod AND A.adr_adres_no = S.kon_sevk_adresno" & _
+                          " LEFT OUTER JOIN CARI_PERSONEL_TANIMLARI P ON P.cari_per_kod = S.kon_satici_kod" & _
+                          " LEFT OUTER JOIN DEPOLAR D ON D.dep_no = S.kon_depono" & _
+                          " WHERE S.kon_miktar > 0 AND H.kon_RECno = @RECno ORDER BY S.kon_satirno"
+        cmd.Parameters.AddWithValue("@RECno", kon_RECno)
+        Return FillPrintTable("tmpIrsaliyePrint", cmd)
+    End Function
+
+    ''' <summary>
+    ''' Inter-warehouse order print (glb_RptDepolarArasiSiparisFisi, or the warehouse slip template):
+    ''' the DEPOLAR_ARASI_SIPARISLER lines with the series and number of ssip_RECno, and the notes.
+    ''' </summary>
+    Public Function GetDepolarArasiSiparisFisiQuery(ByVal ssip_RECno As Long) As String
+        Dim cmd As New SqlCeCommand, i As Integer
+        cmd.CommandText = "SELECT S.ssip_tarih AS Tarih,S.ssip_lastup_date AS TarihSaat,S.ssip_evrakno_seri AS EvrakSeri,S.ssip_evrakno_sira AS EvrakSira," & _
+                          "S.ssip_belgeno AS BelgeNo,GD.dep_adi AS GirisDepo,CD.dep_adi AS CikisDepo,S.ssip_teslim_tarih AS TeslimTarihi," & _
+                          "S.ssip_stok_kod AS StokKodu,ST.sto_isim AS StokIsmi,ST.sto_renk_kodu AS RenkKodu,ST.sto_beden_kodu AS BedenKodu," & _
+                          "S.ssip_aciklama AS StokAciklama,S.ssip_miktar AS Miktar,ST.sto_birim1_ad AS Birim,S.ssip_b_fiyat AS BirimFiyat,S.ssip_tutar AS Tutar"
+        For i = 1 To 10
+            cmd.CommandText &= ",E.egk_evracik" & i & " AS Aciklama" & i
+        Next
+        cmd.CommandText &= " FROM DEPOLAR_ARASI_SIPARISLER H INNER JOIN DEPOLAR_ARASI_SIPARISLER S" & _
+                           " ON S.ssip_evrakno_seri = H.ssip_evrakno_seri AND S.ssip_evrakno_sira = H.ssip_evrakno_sira" & _
+                           " LEFT OUTER JOIN STOKLAR ST ON ST.sto_kod = S.ssip_stok_kod" & _
+                           " LEFT OUTER JOIN DEPOLAR GD ON GD.dep_no = S.ssip_girdepo" & _
+                           " LEFT OUTER JOIN DEPOLAR CD ON CD.dep_no = S.ssip_cikdepo" & _
+                           " LEFT OUTER JOIN EVRAK_ACIKLAMALARI E ON E.egk_dosyano = S.ssip_fileid AND E.egk_evr_seri = S.ssip_evrakno_seri" & _
+                           " AND E.egk_evr_sira = S.ssip_evrakno_sira" & _
+                           " WHERE H.ssip_RECno = @RECno ORDER BY S.ssip_satirno"
+        cmd.Parameters.AddWithValue("@RECno", ssip_RECno)
+        Return FillPrintTable("tmpDepolarArasiSiparisPrint", cmd)
+    End Function
+
+    ''' <summary>
+    ''' Order print (glb_RptSiparis): the SIPARISLER lines of the order that holds sip_RECno (file,
+    ''' type, kind, series and number, as frmSiparisler finds them), with the order's notes.
+    ''' Quantities are in the main unit.
+    ''' </summary>
+    Public Function GetSiparisQuery(ByVal sip_RECno As Long) As String
+        Dim cmd As New SqlCeCommand, i As Integer
+        cmd.CommandText = "SELECT S.sip_tarih AS Tarih,S.sip_lastup_date AS TarihSaat,S.sip_evrakno_seri AS EvrakSeri,S.sip_evrakno_sira AS EvrakSira," & _
+                          "S.sip_belgeno AS BelgeNo,S.sip_musteri_kod AS CariKod," & CARI_PRINT_COLS & _
+                          "P.cari_per_adi AS Personel,D.dep_adi AS Depo,S.sip_teslim_tarih AS TeslimTarihi," & _
+                          "S.sip_stok_kod AS StokKodu,ST.sto_isim AS StokIsmi,ST.sto_renk_kodu AS RenkKodu,ST.sto_beden_kodu AS BedenKodu," & _
+                          "S.sip_projekodu AS StokProjeKodu,S.sip_aciklama AS StokAciklama,S.sip_miktar AS Miktar,ST.sto_birim1_ad AS Birim," & _
+                          "S.sip_b_fiyat AS BirimFiyat,S.sip_tutar AS Tutar,(S.sip_masraf_1 + S.sip_masraf_2 + S.sip_masraf_3 + S.sip_masraf_4) AS Masraf," & _
+                          "S.sip_vergi_pntr AS VergiPntr,V.yuzde AS VergiYuzde,S.sip_vergi AS Vergi"
+        For i = 1 To 6
+            cmd.CommandText &= ",S.sip_iskonto_" & i & " AS Iskonto" & i
+        Next
+        For i = 1 To 10
+            cmd.CommandText &= ",E.egk_evracik" & i & " AS Aciklama" & i
+        Next
+        cmd.CommandText &= " FROM SIPARISLER H INNER JOIN SIPARISLER S ON S.sip_fileid = H.sip_fileid AND S.sip_tip = H.sip_tip" & _
+                           " AND S.sip_cins = H.sip_cins AND S.sip_evrakno_seri = H.sip_evrakno_seri AND S.sip_evrakno_sira = H.sip_evrakno_sira" & _
+                           " LEFT OUTER JOIN STOKLAR ST ON ST.sto_kod = S.sip_stok_kod" & _
+                           " LEFT OUTER JOIN CARI_HESAPLAR K ON K.cari_kod = S.sip_musteri_kod" & _
+                           " LEFT OUTER JOIN CARI_HESAP_ADRESLERI A ON A.adr_cari_kod = S.sip_musteri_kod AND A.adr_adres_no = S.sip_adresno" & _
+                           " LEFT OUTER JOIN CARI_PERSONEL_TANIMLARI P ON P.cari_per_kod = S.sip_satici_kod" & _
+                           " LEFT OUTER JOIN DEPOLAR D ON D.dep_no = S.sip_depono" & _
+                           " LEFT OUTER JOIN tbVergi V ON V.vergino = S.sip_vergi_pntr" & _
+                           " LEFT OUTER JOIN EVRAK_ACIKLAMALARI E ON E.egk_dosyano = S.sip_fileid AND E.egk_hareket_tip = S.sip_tip" & _
+                           " AND E.egk_evr_seri = S.sip_evrakno_seri AND E.egk_evr_sira = S.sip_evrakno_sira" & _
+                           " WHERE H.sip_RECno = @RECno ORDER BY S.sip_satirno"
+        cmd.Parameters.AddWithValue("@RECno", sip_RECno)
+        Return FillPrintTable("tmpSiparisPrint", cmd)
+    End Function
+
+    ''' <summary>
+    ''' Expense voucher print (glb_RptMasraf): the rows (cha_evrak_tip 37) with the series and number
+    ''' of cha_RECno; the cash box is the header (CariKod, CariUnvan1), each expense account a line.
+    ''' </summary>
+    Public Function GetMasrafQuery(ByVal cha_RECno As Long) As String
+        Dim cmd As New SqlCeCommand
+        cmd.CommandText = "SELECT S.cha_tarihi AS Tarih,S.cha_lastup_date AS TarihSaat,S.cha_evrakno_seri AS EvrakSeri,S.cha_evrakno_sira AS EvrakSira," & _
+                          "S.cha_belge_no AS BelgeNo,S.cha_kod AS CariKod,KS.kas_isim AS CariUnvan1,P.cari_per_adi AS Personel," & _
+                          "S.cha_kasa_hizkod AS StokKodu,M.his_isim AS StokIsmi,S.cha_projekodu AS StokProjeKodu,S.cha_aciklama AS Aciklama,S.cha_meblag AS Tutar" & _
+                          " FROM CARI_HESAP_HAREKETLERI H INNER JOIN CARI_HESAP_HAREKETLERI S ON S.cha_evrak_tip = H.cha_evrak_tip" & _
+                          " AND S.cha_evrakno_seri = H.cha_evrakno_seri AND S.cha_evrakno_sira = H.cha_evrakno_sira" & _
+                          " LEFT OUTER JOIN KASALAR KS ON KS.kas_kod = S.cha_kod" & _
+                          " LEFT OUTER JOIN MASRAF_HESAPLARI M ON M.his_kod = S.cha_kasa_hizkod" & _
+                          " LEFT OUTER JOIN CARI_PERSONEL_TANIMLARI P ON P.cari_per_kod = S.cha_satici_kodu" & _
+                          " WHERE H.cha_RECno = @RECno ORDER BY S.cha_satir_no"
+        cmd.Parameters.AddWithValue("@RECno", cha_RECno)
+        Return FillPrintTable("tmpMasrafPrint", cmd)
+    End Function
+
+    ''' <summary>
+    ''' Collection receipt print (glb_RptTahsilat): the receipt's lines (cha_evrak_tip 1) by series
+    ''' and number, each with its kind and, for cheques, notes and cards, the payment order's due
+    ''' date, bank, number and debtor.
+    ''' </summary>
+    Public Function GetTahsilatQuery(ByVal sSeri As String, ByVal nSira As Long) As String
+        Dim cmd As New SqlCeCommand
+        cmd.CommandText = "SELECT S.cha_tarihi AS Tarih,S.cha_lastup_date AS TarihSaat,S.cha_evrakno_seri AS EvrakSeri,S.cha_evrakno_sira AS EvrakSira," & _
+                          "S.cha_belge_no AS BelgeNo,S.cha_kod AS CariKod," & CARI_PRINT_COLS & _
+                          "P.cari_per_adi AS Personel," & _
+                          "(CASE S.cha_cinsi WHEN 0 THEN 'Nakit' WHEN 1 THEN 'Çek' WHEN 2 THEN 'Senet' WHEN 19 THEN 'Kredi Kartı' END) AS Islem," & _
+                          "S.cha_aciklama AS Aciklama,S.cha_meblag AS Tutar,O.sck_vade AS VadeTarihi,O.sck_banka_adres1 AS BankaAdi,O.sck_no AS CekNo,O.sck_borclu AS Borclu" & _
+                          " FROM CARI_HESAP_HAREKETLERI S" & _
+                          " LEFT OUTER JOIN CARI_HESAPLAR K ON K.cari_kod = S.cha_kod" & _
+                          " LEFT OUTER JOIN CARI_HESAP_ADRESLERI A ON A.adr_cari_kod = S.cha_kod AND A.adr_adres_no = K.cari_fatura_adres_no" & _
+                          " LEFT OUTER JOIN CARI_PERSONEL_TANIMLARI P ON P.cari_per_kod = S.cha_satici_kodu" & _
+                          " LEFT OUTER JOIN ODEME_EMIRLERI O ON O.sck_ilk_evrak_seri = S.cha_evrakno_seri AND O.sck_ilk_evrak_sira_no = S.cha_evrakno_sira" & _
+                          " AND O.sck_ilk_evrak_satir_no = S.cha_satir_no AND O.sck_sahip_cari_kodu = S.cha_kod" & _
+                          " WHERE S.cha_evrak_tip = 1 AND S.cha_evrakno_seri = @seri AND S.cha_evrakno_sira = @sira ORDER BY S.cha_satir_no"
+        cmd.Parameters.AddWithValue("@seri", sSeri & "")
+        cmd.Parameters.AddWithValue("@sira", nSira)
+        Return FillPrintTable("tmpTahsilatPrint", cmd)
+    End Function
+
+    ' Name of a customer movement, as the movement download (frmGuncelle CARI_HAREKETLER) writes it.
+    Private Const CHA_ISLEM As String = "(CASE cha_evrak_tip WHEN 63 THEN (CASE cha_normal_Iade WHEN 0 THEN 'Satış Faturası' WHEN 1 THEN 'Satış iade Faturası' END)" & _
+        " WHEN 1 THEN 'Nakit Tahsilat' WHEN 4 THEN 'Çek Tahsilat' WHEN 3 THEN 'Senet Tahsilat' WHEN 29 THEN 'Açılış Fişi' WHEN 2 THEN 'Kasa Tahsilat Fişi'" & _
+        " WHEN 0 THEN 'Alış Faturası(iade)' WHEN 32 THEN 'Alacak Dekontu' WHEN 65 THEN 'Kasa Tediye Fişi' WHEN 35 THEN 'Bnk.Giden Havale Fişi' WHEN" & _
+        " 31 THEN 'Borç Dekontu' WHEN 64 THEN 'Tediye Makbuzu' WHEN 34 THEN 'Bnk.Gelen Havale Fişi' ELSE 'Bilinmiyor' END)"
+
+    ''' <summary>
+    ''' Server query (T-SQL) for frmCariRapor's online grid: the customer's movements with the
+    ''' columns of the local CARI_HAREKETLER view (Tarih, Islem, Tutar, Aciklama, SeriNo, SiraNo,
+    ''' Satici), filtered by frmFilter's cha_tarihi text. The caller fills a data adapter from the
+    ''' text, so the code goes in as a quoted literal.
+    ''' </summary>
+    Public Function GetCariDokumQuery(ByVal sCariKod As String, ByVal sFilter As String) As String
+        Return "SELECT H.cha_tarihi AS Tarih," & CHA_ISLEM & " AS Islem,(CASE cha_tip WHEN 0 THEN cha_meblag WHEN 1 THEN - 1 * cha_meblag END) AS Tutar," & _
+               "H.cha_aciklama AS Aciklama,H.cha_evrakno_seri AS SeriNo,H.cha_evrakno_sira AS SiraNo,H.cha_satici_kodu AS Satici" & _
+               " FROM CARI_HESAP_HAREKETLERI H WITH (NOLOCK) WHERE (H.cha_cari_cins = 0) AND (H.cha_kod = '" & Replace(sCariKod & "", "'", "''") & "') " & _
+               sFilter & " ORDER BY H.cha_tarihi"
+    End Function
+
+    ''' <summary>
+    ''' Server query for the customer statement print (glb_RptCariDokum; frmCariRapor reads it from
+    ''' dbConn, which it has opened): the movements with CariKod, CariUnvan1, SaticiKodu and
+    ''' SaticiAdi, and on every row Bakiye, the customer's balance from fn_CariHesapDurum as the
+    ''' online report shows it.
+    ''' </summary>
+    Public Function GetCariDokumPRNQuery(ByVal sCariKod As String, ByVal sFilter As String) As String
+        On Error GoTo L0
+        Dim cmd As New SqlClient.SqlCommand, rd As SqlClient.SqlDataReader, mBakiye As Double = 0
+        cmd.Connection = dbConn
+        cmd.CommandText = "SELECT (ISNULL(E,0)-ISNULL(F,0)) as mBakiye FROM dbo.fn_CariHesapDurum('0',0,@cari_kod,0,NULL,NULL,'',0)"
+        cmd.Parameters.AddWithValue("@cari_kod", sCariKod & "")
+        rd = cmd.ExecuteReader()
+        If rd.Read() Then mBakiye = IfDBNull(rd("mBakiye"), 0)
+        rd.Close()
+        cmd.Dispose()
+        GetCariDokumPRNQuery = "SELECT H.cha_tarihi AS Tarih,K.cari_kod AS CariKod,K.cari_unvan1 AS CariUnvan1," & CHA_ISLEM & " AS Islem," & _
+               "(CASE cha_tip WHEN 0 THEN cha_meblag WHEN 1 THEN - 1 * cha_meblag END) AS Tutar,H.cha_aciklama AS Aciklama," & _
+               "H.cha_evrakno_seri AS SeriNo,H.cha_evrakno_sira AS SiraNo,H.cha_satici_kodu AS SaticiKodu,P.cari_per_adi AS SaticiAdi," & _
+               CommaToPoint(mBakiye) & " AS Bakiye FROM CARI_HESAP_HAREKETLERI H WITH (NOLOCK)" & _
+               " LEFT OUTER JOIN CARI_HESAPLAR K WITH (NOLOCK) ON K.cari_kod = H.cha_kod" & _
+               " LEFT OUTER JOIN CARI_PERSONEL_TANIMLARI P WITH (NOLOCK) ON P.cari_per_kod = H.cha_satici_kodu" & _
+               " WHERE (H.cha_cari_cins = 0) AND (H.cha_kod = '" & Replace(sCariKod & "", "'", "''") & "') " & sFilter & " ORDER BY H.cha_tarihi"
+        Exit Function
+L0:
+        If Not rd Is Nothing Then rd.Close()
+        MsgBox("(GetCariDokumPRNQuery) Hata:" & Err.Number & "-" & Err.Description)
+    End Function
+
+    ''' <summary>
+    ''' Stock list print of a warehouse (glb_RptStokDokum): StokKodu, StokIsmi, Birim, Miktar,
+    ''' DepoNo, DepoAdi. bOnline gives the server query (quantity from fn_DepodakiMiktar, every
+    ''' stock), otherwise the local one (the stocks with a STOKBAKIYE row in the warehouse), as
+    ''' frmStokSorgu lists them; sWhere is added to the WHERE clause.
+    ''' </summary>
+    Public Function GetStokDokumPRNQuery(ByVal sWhere As String, ByVal dep_no As Long, ByVal bOnline As Boolean) As String
+        If bOnline Then
+            Return "SELECT STOKLAR.sto_kod AS StokKodu,STOKLAR.sto_isim AS StokIsmi,STOKLAR.sto_birim1_ad AS Birim," & _
+                   "dbo.fn_DepodakiMiktar(STOKLAR.sto_kod," & dep_no & ",'18991230') AS Miktar," & dep_no & " AS DepoNo,D.dep_adi AS DepoAdi" & _
+                   " FROM STOKLAR WITH (NOLOCK) LEFT OUTER JOIN DEPOLAR D WITH (NOLOCK) ON D.dep_no = " & dep_no & _
+                   " WHERE 1=1 " & sWhere & " ORDER BY STOKLAR.sto_kod"
+        End If
+        Return "SELECT STOKLAR.sto_kod AS StokKodu,STOKLAR.sto_isim AS StokIsmi,STOKLAR.sto_birim1_ad AS Birim," & _
+               "STOKBAKIYE.sto_miktar AS Miktar,STOKBAKIYE.sto_dep_no AS DepoNo,DEPOLAR.dep_adi AS DepoAdi" & _
+               " FROM STOKBAKIYE INNER JOIN STOKLAR ON STOKBAKIYE.sto_kod = STOKLAR.sto_kod" & _
+               " LEFT OUTER JOIN DEPOLAR ON DEPOLAR.dep_no = STOKBAKIYE.sto_dep_no" & _
+               " WHERE STOKBAKIYE.sto_dep_no = " & dep_no & " " & sWhere & " ORDER BY STOKLAR.sto_kod"
+    End Function
+#End Region
+
+    ''' <summary>
+    ''' Sends the visits changed on the terminal (ZIYARET_HAREKETLERI, bTransfer 0) to the server,
+    ''' one transaction per visit, and marks each one sent (bTransfer 1) after its commit.
+    ''' </summary>
+    Public Function SendToServer_Route() As Boolean
+        On Error GoTo L2
+        Dim sqlcmdLocal As New SqlCeCommand, sqlcmdLocal2 As New SqlCeCommand, rd As SqlCeDataReader
+        Dim bDisconnect As Boolean, zyrt_RECno As Int64, trans As SqlClient.SqlTransaction
+        Dim cZIYARET_HAREKETLERI As New clsZIYARET_HAREKETLERI(False)
+        SendToServer_Route = False
+        If dbConn.State <> ConnectionState.Open Then
+            If StartDBConn() = False Then
+                MsgBox("Uzak sunucu bağlantısı yapılamadı!", vbInformation)
+                Exit Function
+            Else
+                bDisconnect = True
+            End If
+        End If
+        sqlcmdLocal.Connection = dbConnCE
+        sqlcmdLocal2.Connection = dbConnCE
+        sqlcmdLocal.CommandText = "SELECT zyrt_RECno FROM ZIYARET_HAREKETLERI WHERE bTransfer = 0"
+        rd = sqlcmdLocal.ExecuteReader()
+        Do While rd.Read()
+            cZIYARET_HAREKETLERI = New clsZIYARET_HAREKETLERI(True)
+            cZIYARET_HAREKETLERI.zyrt_RECno = IfDBNull(rd.Item("zyrt_RECno"), 0)
+            zyrt_RECno = cZIYARET_HAREKETLERI.zyrt_RECno
+            If cZIYARET_HAREKETLERI.Select_Local() = True Then
+                On Error GoTo L1
+                trans = dbConn.BeginTransaction(IsolationLevel.ReadUncommitted)
+                If cZIYARET_HAREKETLERI.UploadToServer(trans) = False Then GoTo L1
+                trans.Commit()
+                On Error GoTo L2
+                sqlcmdLocal2.Parameters.Clear()
+                sqlcmdLocal2.CommandText = "UPDATE ZIYARET_HAREKETLERI SET bTransfer = 1 WHERE zyrt_RECno = @zyrt_RECno"
+                sqlcmdLocal2.Parameters.AddWithValue("@zyrt_RECno", zyrt_RECno)
+                sqlcmdLocal2.ExecuteNonQuery()
+            End If
+        Loop
+        rd.Close()
+        rd.Dispose()
+        sqlcmdLocal.Dispose()
+        sqlcmdLocal2.Dispose()
+        If bDisconnect = True Then StopDBConn()
+        Return True
+L1:
+        If Not trans Is Nothing And dbConn.State = ConnectionState.Open Then trans.Rollback()
+        If Not rd Is Nothing Then rd.Close()
+        If bDisconnect = True Then StopDBConn()
+        MsgBox("(TransError_SendToServer_Route) Hata:" & Err.Number & "-" & Err.Description)
+        Exit Function
+L2:
+        If Not rd Is Nothing Then rd.Close()
+        If bDisconnect = True Then StopDBConn()
+        MsgBox("(SendToServer_Route) Hata:" & Err.Number & "-" & Err.Description)
+    End Function
+
+    ''' <summary>
+    ''' Sends the route-plan tasks done on the terminal (tbRoot, bGorevTamam 1 and bTransfer 0) to
+    ''' the server tbRoot and marks each one sent (bTransfer 1). clsRoot.UploadToServer takes no
+    ''' transaction, so each task is written and marked on its own.
+    ''' </summary>
+    Public Function SendToServer_Root() As Boolean
+        On Error GoTo L0
+        Dim sqlcmdLocal As New SqlCeCommand, rd As SqlCeDataReader, bDisconnect As Boolean
+        Dim cRoot As New clsRoot
+        SendToServer_Root = False
+        If dbConn.State <> ConnectionState.Open Then
+            If StartDBConn() = False Then
+                MsgBox("Uzak sunucu bağlantısı yapılamadı!", vbInformation)
+                Exit Function
+            Else
+                bDisconnect = True
+            End If
+        End If
+        sqlcmdLocal.Connection = dbConnCE
+        sqlcmdLocal.CommandText = "SELECT nRootID FROM tbRoot WHERE bTransfer = 0 AND bGorevTamam = 1"
+        rd = sqlcmdLocal.ExecuteReader()
+        Do While rd.Read()
+            cRoot = New clsRoot
+            cRoot.nRootID = IfDBNull(rd.Item("nRootID"), 0)
+            If cRoot.Select_Local() = True Then
+                If cRoot.UploadToServer() = False Then GoTo L0
+                cRoot.bTransfer = 1
+                cRoot.Update_Local()
+            End If
+        Loop
+        rd.Close()
+        rd.Dispose()
+        sqlcmdLocal.Dispose()
+        If bDisconnect = True Then StopDBConn()
+        Return True
+L0:
+        If Not rd Is Nothing Then rd.Close()
+        If bDisconnect = True Then StopDBConn()
+        MsgBox("(SendToServer_Root) Hata:" & Err.Number & "-" & Err.Description)
+    End Function
+
+    ''' <summary>
+    ''' "Stokları dosyaya yaz": writes the local stock list (code;name;main unit, one stock a line)
+    ''' to \My Documents\Stoklar.txt, replacing the file, and tells how many were written.
+    ''' </summary>
+    Public Sub StoklariDosyayaYaz()
+        On Error GoTo L0
+        Dim sqlv As New SqlCeCommand, rd As SqlCeDataReader, sw As System.IO.StreamWriter, n As Integer
+        Dim sFile As String = "\My Documents\Stoklar.txt"
+        If Not System.IO.Directory.Exists("\My Documents") Then System.IO.Directory.CreateDirectory("\My Documents")
+        sw = System.IO.File.CreateText(sFile)
+        sqlv.Connection = dbConnCE
+        sqlv.CommandText = "SELECT sto_kod,sto_isim,sto_birim1_ad FROM STOKLAR ORDER BY sto_kod"
+        rd = sqlv.ExecuteReader()
+        Do While rd.Read()
+            sw.WriteLine(IfDBNull(rd("sto_kod"), "") & ";" & IfDBNull(rd("sto_isim"), "") & ";" & IfDBNull(rd("sto_birim1_ad"), ""))
+            n += 1
+        Loop
+        rd.Close()
+        sw.Close()
+        sqlv.Dispose()
+        MsgBox(n & " stok " & sFile & " dosyasına yazıldı.", MsgBoxStyle.Information)
+        Exit Sub
+L0:
+        If Not rd Is Nothing Then rd.Close()
+        If Not sw Is Nothing Then sw.Close()
+        MsgBox("(StoklariDosyayaYaz) Hata:" & Err.Number & "-" & Err.Description)
+    End Sub
+
 End Module
