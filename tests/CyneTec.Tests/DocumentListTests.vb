@@ -23,78 +23,142 @@ Public Class DocumentListTests
         Return cmd.ExecuteScalar()
     End Function
 
-    ' A fresh program behind the licence check, pointed at the ERP stand-in; a customer, a stock card and two
-    ' warehouses as a download leaves them; printing to a file without preview, with a template for each
-    ' document print named sName (Fatura, Irsaliye, ...) holding the number, the lines and the net total.
+    ' INSERT INTO sTable (sCols) VALUES (@p0, @p1, ...).
+    Private Shared Sub Ekle(ByVal sTable As String, ByVal sCols As String, ByVal ParamArray values() As Object)
+        Local("INSERT INTO " & sTable & " (" & sCols & ") VALUES (" & String.Join(",", values.Select(Function(v, i) "@p" & i)) & ")", values)
+    End Sub
+
+    Private Function Sunucu(ByVal sql As String) As Integer
+        Return oSql.Query(sql).Rows.Count
+    End Function
+
+    ' A fresh program behind the licence check, pointed at the ERP stand-in, with the local tables a full
+    ' download with table information leaves (frmGuncelle makes them through the table classes); a customer, a
+    ' stock card, two warehouses, a cash box and an expense account; printing to a file without preview, each
+    ' document print with its template.
     Private Sub Hazirla()
         TestEnv.FreshProgram()
         TestEnv.BehindLicence()
         Assert.True(oSql.Connect())
+        Assert.True(DownloadTableInformations(True))
+        Dim o As Object() = {New clsCARI_HESAPLAR(, True), New clsCARI_HESAP_ADRESLERI(False, True), New clsDEPOLAR(False, True), New clsSTOKLAR(False, True),
+            New clsKASALAR(False, True), New clsCARI_PERSONEL_TANIMLARI(False, True), New clsSIPARISLER(False, True), New clsKONSINYE_HAREKETLERI(False, True),
+            New clsMASRAF_HESAPLARI, New clsCARI_HESAP_HAREKETLERI(), New clsSTOK_HAREKETLERI(, , "STOK_HAREKETLERI"), New clsBEDEN_HAREKETLERI(, , "BEDEN_HAREKETLERI"),
+            New clsSAYIM_SONUCLARI, New clsDEPOLAR_ARASI_SIPARISLER, New clsEVRAK_ACIKLAMALARI, New clsPROFORMA_SIPARISLER, New clsODEME_EMIRLERI, New clsEtiketPrint}
         StopDBConn()
-        Local("INSERT INTO CARI_HESAPLAR (cari_kod, cari_unvan1) VALUES ('C001', 'Müşteri Bir')")
-        Local("INSERT INTO CARI_HESAPLAR_BAKIYE (cari_kod, mIslemBakiye) VALUES ('C001', 0)")
-        Local("INSERT INTO STOKLAR (sto_kod, sto_isim, sto_birim1_ad) VALUES ('S001', 'Stok Bir', 'ADET')")
-        Local("INSERT INTO DEPOLAR (dep_no, dep_adi) VALUES (1, 'Merkez')")
-        Local("INSERT INTO DEPOLAR (dep_no, dep_adi) VALUES (2, 'Şube')")
-        glb_PrnUse = "FILE" : sPrinterPort = "FILE" : glb_bPrintPreview = 0
+        Ekle("CARI_HESAPLAR", "cari_kod,cari_unvan1", "C001", "Müşteri Bir")
+        Ekle("CARI_HESAPLAR_BAKIYE", "cari_kod,mIslemBakiye", "C001", 0)
+        Ekle("STOKLAR", "sto_kod,sto_isim,sto_birim1_ad", "S001", "Stok Bir", "ADET")
+        Ekle("DEPOLAR", "dep_no,dep_adi", 1, "Merkez")
+        Ekle("DEPOLAR", "dep_no,dep_adi", 2, "Şube")
+        Ekle("KASALAR", "kas_kod,kas_isim", "K01", "Kasa Bir")
+        Ekle("MASRAF_HESAPLARI", "his_kod,his_isim", "M01", "Yakıt")
+        glb_PrnUse = "FILE" : sPrinterPort = "FILE" : glb_bPrintPreview = 0 : kisit_StokFisYazdirma = 1
         For Each sAd As String In {"Fatura", "Irsaliye", "Siparis", "AmbarFisi", "UretimFisi", "Masraf", "Tahsilat"}
-            Sablon(sAd)
+            Sablon(sAd, "NO:[F1   ]-[F2     ]", "[F3      ] [F4      ] [F5      ]", "NET:[F6        ]", "EvrakSeri", "EvrakSira", "StokKodu", "Miktar", "Tutar", "NetToplam")
         Next
+        Sablon("Etiket", "", "", "", "sKod", "sBarkod")
+        File.WriteAllText(sProgramPath & "Etiket.prn", "[F1      ] [F2        ]")
         glb_RptFatura = "Fatura" : glb_RptIrsaliye = "Irsaliye" : glb_RptSiparis = "Siparis" : glb_RptAmbarFisi = "AmbarFisi"
-        glb_RptUretimFisi = "UretimFisi" : glb_RptMasraf = "Masraf" : glb_RptTahsilat = "Tahsilat"
+        glb_RptUretimFisi = "UretimFisi" : glb_RptMasraf = "Masraf" : glb_RptTahsilat = "Tahsilat" : glb_RptEtiket = "Etiket" : glb_PrnEtiket = "Etiket"
     End Sub
 
-    ' A band template (frmPrintPreview's XML): header with the document number, one detail line per row
-    ' (stock code, quantity, amount), footer with the net total.
-    Private Shared Sub Sablon(ByVal sAd As String)
+    ' A band template (frmPrintPreview's XML): header, detail (one line a row) and footer bands with the
+    ' fields F1, F2, ... named in order.
+    Private Shared Sub Sablon(ByVal sAd As String, ByVal sHeader As String, ByVal sDetail As String, ByVal sFooter As String, ByVal ParamArray sFields() As String)
         Dim ds As New DataSet("Rapor")
         Dim d As DataTable = ds.Tables.Add("Design"), f As DataTable = ds.Tables.Add("Fields")
         For Each s As String In {"ReportHeader", "Detail", "ReportFooter", "GroupHeader", "GroupFooter", "ReportHeaderVisible", "ReportFooterVisible",
                                  "GroupHeaderVisible", "GroupFooterVisible", "DetailVisible", "GroupFieldNo", "DetailCount", "PageFeed", "PageHeight", "PageWidth"}
             d.Columns.Add(s)
         Next
-        d.Rows.Add("NO:[F1   ]-[F2     ]", "[F3      ] [F4      ] [F5      ]", "NET:[F6        ]", "", "", "1", "1", "0", "0", "1", "0", "0", "0", "60", "40")
+        d.Rows.Add(sHeader, sDetail, sFooter, "", "", "1", "1", "0", "0", "1", "0", "0", "0", "60", "40")
         For Each s As String In {"FieldName", "FieldNo", "Alingment", "OutputFormat", "FieldFunction"}
             f.Columns.Add(s)
         Next
-        f.Rows.Add("EvrakSeri", "1", "Left", "", "") : f.Rows.Add("EvrakSira", "2", "Left", "", "")
-        f.Rows.Add("StokKodu", "3", "Left", "", "") : f.Rows.Add("Miktar", "4", "Right", "0.00", "")
-        f.Rows.Add("Tutar", "5", "Right", "0.00", "") : f.Rows.Add("NetToplam", "6", "Right", "0.00", "")
+        For i As Integer = 0 To sFields.Length - 1
+            f.Rows.Add(sFields(i), CStr(i + 1), If(i = 3 Or i = 4 Or i = 5, "Right", "Left"), If(i = 3 Or i = 4 Or i = 5, "0.00", ""), "")
+        Next
         ds.WriteXml(sProgramPath & sAd & ".xml")
     End Sub
 
-    ' The text of the last print of template sAd written to the print folder.
-    Private Shared Function SonBaski(ByVal sAd As String) As String
-        Dim oDosya As FileInfo = New DirectoryInfo("/My Documents/PelleTor Print").GetFiles(sAd & "-*.txt").OrderBy(Function(x) x.LastWriteTimeUtc).LastOrDefault()
+    ' The text of the newest print file in the print folder (taken away), or "" when none.
+    Private Shared Function SonBaski() As String
+        Dim d As New DirectoryInfo("/My Documents/PelleTor Print")
+        If Not d.Exists Then Return ""
+        Dim oDosya As FileInfo = d.GetFiles("*.txt").OrderBy(Function(x) x.LastWriteTimeUtc).LastOrDefault()
         If oDosya Is Nothing Then Return ""
         SonBaski = File.ReadAllText(oDosya.FullName)
         oDosya.Delete()
     End Function
 
-    ' An invoice (open wholesale sale) as frmFis saves it: header row, one stock line, the stock and customer
-    ' balances moved; returns cha_RECno.
-    Private Shared Function Fatura(ByVal sSeri As String, ByVal nSira As Long, ByVal nRECno As Long) As Long
-        Local("INSERT INTO CARI_HESAP_HAREKETLERI (cha_RECno, cha_fileid, cha_tarihi, cha_tip, cha_cinsi, cha_normal_Iade, cha_evrak_tip, cha_satir_no, " &
-              "cha_evrakno_seri, cha_evrakno_sira, cha_cari_cins, cha_kod, cha_ciro_cari_kodu, cha_meblag, cha_aratoplam, cha_vergi1, cha_tpoz, bTransfer) " &
-              "VALUES (@p0, 51, @p1, 0, 6, 0, 63, 0, @p2, @p3, 0, 'C001', 'C001', 118, 100, 18, 0, 0)", nRECno, Today, sSeri, nSira)
-        StokSatiri(4, 1, sSeri, nSira, nRECno * 10, "sth_fat_recid_recno", nRECno)
-        Local("UPDATE CARI_HESAPLAR_BAKIYE SET mIslemBakiye = mIslemBakiye + 118 WHERE cari_kod = 'C001'")
-        Return nRECno
-    End Function
+#Region "Documents as the entry forms save them"
 
-    ' A stock line (2 x S001 for 100 + 18 tax, warehouse 1 -> 2) of the given document type and movement type,
-    ' with the stock balance moved as the entry forms move it; sLink names an extra column set to nLink.
-    Private Shared Sub StokSatiri(ByVal nEvrakTip As Integer, ByVal nTip As Integer, ByVal sSeri As String, ByVal nSira As Long, ByVal nRECno As Long,
-                                  Optional ByVal sLink As String = "sth_satirno", Optional ByVal nLink As Long = 0, Optional ByVal nCins As Integer = 0)
-        Local("INSERT INTO STOK_HAREKETLERI (sth_RECno, sth_fileid, sth_tarih, sth_tip, sth_cins, sth_normal_iade, sth_evraktip, sth_satirno, sth_evrakno_seri, " &
-              "sth_evrakno_sira, sth_cari_kodu, sth_stok_kod, sth_miktar, sth_tutar, sth_vergi, sth_vergi_pntr, sth_cikis_depo_no, sth_giris_depo_no, bTransfer" &
-              If(sLink = "sth_satirno", "", ", " & sLink) & ") VALUES (@p0, 16, @p1, @p2, @p6, 0, @p3, 0, @p4, @p5, 'C001', 'S001', 2, 100, 18, 1, 1, 2, 0" &
-              If(sLink = "sth_satirno", "", ", @p7") & ")", nRECno, Today, nTip, nEvrakTip, sSeri, nSira, nCins, nLink)
+    ' An open wholesale sale invoice (frmFis): header, its stock line, its customer movement row and the
+    ' customer balance raised by the net 118.
+    Private Shared Sub Fatura(ByVal nRECno As Long, ByVal sSeri As String, ByVal nSira As Long, Optional ByVal bTransfer As Integer = 0)
+        Ekle("CARI_HESAP_HAREKETLERI", "cha_RECno,cha_fileid,cha_tarihi,cha_tip,cha_cinsi,cha_normal_Iade,cha_evrak_tip,cha_satir_no,cha_evrakno_seri,cha_evrakno_sira," &
+             "cha_cari_cins,cha_kod,cha_ciro_cari_kodu,cha_meblag,cha_aratoplam,cha_vergi1,cha_tpoz,bTransfer", nRECno, 51, Today, 0, 6, 0, 63, 0, sSeri, nSira, 0, "C001", "C001", 118, 100, 18, 0, bTransfer)
+        StokSatiri(nRECno * 10, 4, 1, 0, sSeri, nSira, bTransfer, nRECno)
+        Ekle("CARI_HAREKETLER", "car_kod,car_tutar,car_serino,car_sirano,car_carhar_refid", "C001", 118, sSeri, nSira, nRECno)
+        Local("UPDATE CARI_HESAPLAR_BAKIYE SET mIslemBakiye = mIslemBakiye + 118 WHERE cari_kod = 'C001'")
+    End Sub
+
+    ' A stock line (2 x S001 for 100 + 18 tax, warehouse 1 -> 2) with the stock balance moved as the entry
+    ' forms move it (StokBakiyeGuncelle; a transfer takes from 1 and adds to 2).
+    Private Shared Sub StokSatiri(ByVal nRECno As Long, ByVal nEvrakTip As Integer, ByVal nTip As Integer, ByVal nCins As Integer, ByVal sSeri As String, ByVal nSira As Long,
+                                  Optional ByVal bTransfer As Integer = 0, Optional ByVal nFatura As Long = 0, Optional ByVal nSiparis As Long = 0)
+        Ekle("STOK_HAREKETLERI", "sth_RECno,sth_fileid,sth_tarih,sth_tip,sth_cins,sth_normal_iade,sth_evraktip,sth_satirno,sth_evrakno_seri,sth_evrakno_sira,sth_cari_kodu," &
+             "sth_stok_kod,sth_miktar,sth_tutar,sth_vergi,sth_vergi_pntr,sth_cikis_depo_no,sth_giris_depo_no,sth_fat_recid_recno,sth_sip_recid_recno,bTransfer",
+             nRECno, 16, Today, nTip, nCins, 0, nEvrakTip, 0, sSeri, nSira, "C001", "S001", 2, 100, 18, 1, 1, 2, nFatura, nSiparis, bTransfer)
         StokBakiyeGuncelle(1, "S001", nTip, 2, True)
         If nTip = 2 Then StokBakiyeGuncelle(2, "S001", 0, 2, True)
     End Sub
 
-    ' Shows the list form of type T (FormShow), runs action on it, then Çıkış; answers extra message boxes.
+    Private Shared Sub Konsinye(ByVal nRECno As Long, ByVal sSeri As String, ByVal nSira As Long)
+        Ekle("KONSINYE_HAREKETLERI", "kon_RECno,kon_fileid,kon_tip,kon_satirno,kon_evrakno_seri,kon_evrakno_sira,kon_tarih,kon_cari_kod,kon_stok_kod,kon_miktar,kon_depono,bTransfer",
+             nRECno, 46, 0, 0, sSeri, nSira, Today, "C001", "S001", 3, 1, 0)
+    End Sub
+
+    Private Shared Sub Siparis(ByVal nRECno As Long, ByVal sSeri As String, ByVal nSira As Long, Optional ByVal bTransfer As Integer = 0)
+        Ekle("SIPARISLER", "sip_RECno,sip_fileid,sip_tip,sip_cins,sip_satirno,sip_evrakno_seri,sip_evrakno_sira,sip_tarih,sip_teslim_tarih,sip_musteri_kod,sip_stok_kod," &
+             "sip_miktar,sip_teslim_miktar,sip_b_fiyat,sip_tutar,sip_vergi,sip_vergi_pntr,sip_depono,bTransfer", nRECno, 21, 0, 0, 0, sSeri, nSira, Today, Today, "C001", "S001",
+             4, If(bTransfer < 0, 2, 0), 25, 100, 18, 1, 1, bTransfer)
+    End Sub
+
+    Private Shared Sub DepolarArasiSiparis(ByVal nRECno As Long, ByVal sSeri As String, ByVal nSira As Long)
+        Ekle("DEPOLAR_ARASI_SIPARISLER", "ssip_RECno,ssip_fileid,ssip_satirno,ssip_evrakno_seri,ssip_evrakno_sira,ssip_tarih,ssip_teslim_tarih,ssip_stok_kod,ssip_miktar," &
+             "ssip_girdepo,ssip_cikdepo,ssip_create_date,bTransfer", nRECno, 86, 0, sSeri, nSira, Today, Today, "S001", 5, 2, 1, Now, 0)
+    End Sub
+
+    Private Shared Sub Sayim(ByVal nRECno As Long, ByVal nEvrakNo As Long)
+        Ekle("SAYIM_SONUCLARI", "sym_RECno,sym_evrakno,sym_depono,sym_tarihi,sym_satirno,sym_Stokkodu,sym_miktar1,bTransfer", nRECno, nEvrakNo, 1, Today, 0, "S001", 7, 0)
+    End Sub
+
+    ' An expense voucher (frmMasrafFis): two rows of the cash box K01 for the expense account M01.
+    Private Shared Sub Masraf(ByVal nRECno As Long, ByVal sSeri As String, ByVal nSira As Long)
+        For i As Integer = 0 To 1
+            Ekle("CARI_HESAP_HAREKETLERI", "cha_RECno,cha_fileid,cha_tarihi,cha_tip,cha_evrak_tip,cha_satir_no,cha_evrakno_seri,cha_evrakno_sira,cha_cari_cins,cha_kasa_hizmet," &
+                 "cha_kod,cha_kasa_hizkod,cha_meblag,cha_belge_no,bTransfer", nRECno + i, 51, Today, 1, 37, i, sSeri, nSira, 4, 5, "K01", "M01", 30 - 10 * i, "PPC", 0)
+        Next
+    End Sub
+
+    ' A cash collection receipt (frmTahsilatMakbuzu) of 50 from C001, the customer balance lowered by it.
+    Private Shared Sub Tahsilat(ByVal nRECno As Long, ByVal sSeri As String, ByVal nSira As Long)
+        Ekle("CARI_HESAP_HAREKETLERI", "cha_RECno,cha_fileid,cha_tarihi,cha_belge_tarih,cha_tip,cha_cinsi,cha_evrak_tip,cha_satir_no,cha_evrakno_seri,cha_evrakno_sira," &
+             "cha_cari_cins,cha_kod,cha_meblag,bTransfer", nRECno, 51, Today, Today, 1, 0, 1, 0, sSeri, nSira, 0, "C001", 50, 0)
+        Ekle("CARI_HAREKETLER", "car_kod,car_tutar,car_serino,car_sirano,car_carhar_refid", "C001", -50, sSeri, nSira, nRECno)
+        Local("UPDATE CARI_HESAPLAR_BAKIYE SET mIslemBakiye = mIslemBakiye - 50 WHERE cari_kod = 'C001'")
+    End Sub
+
+    Private Shared Sub Etiket(ByVal nID As Long, ByVal sBarkod As String)
+        Ekle("tbEtiketPrint", "nEtiketPrintID,sKod,sIsim,sBarkod,nPrintCount,bTransfer", nID, "S001", "Stok Bir", sBarkod, 3, 0)
+    End Sub
+
+#End Region
+
+    ' Shows the list form of type T (FormShow, as its menu does), runs action on it, then closes it; more
+    ' answers (message boxes, forms opened meanwhile) in answers.
     Private Shared Sub Liste(Of T As Form)(ByVal action As Action(Of T), ByVal ParamArray answers() As TestEnv.DriveStep)
         Dim oSteps As New List(Of TestEnv.DriveStep) From {
             TestEnv.OnForm(Of T)(Sub(f)
@@ -109,45 +173,389 @@ Public Class DocumentListTests
                       End Sub, oSteps.ToArray())
     End Sub
 
-    ' The list's rows as "RECno|G" texts.
+    ' The list's rows as "ID|G" texts.
     Private Shared Function Satirlar(ByVal lw As ListView) As String()
         Return lw.Items.Cast(Of ListViewItem)().Select(Function(x) x.Text & "|" & x.SubItems(1).Text).ToArray()
     End Function
 
-    Private Shared Sub Sec(ByVal lw As ListView, ByVal nRECno As Long)
-        lw.FocusedItem = lw.Items.Cast(Of ListViewItem)().First(Function(x) x.Text = CStr(nRECno))
+    Private Shared Sub Sec(ByVal lw As ListView, ByVal sID As String)
+        lw.FocusedItem = lw.Items.Cast(Of ListViewItem)().First(Function(x) x.Text = sID)
     End Sub
 
-    ' Job 41: the invoice list shows a saved invoice with its customer and net; Yazdır prints it to a file,
-    ' F.Gönder sends it alone, Gönder sends the rest, Temizle clears the sent ones; Yeni offers the invoice types.
+    Private Shared Function Button(ByVal f As Form, ByVal sName As String) As Button
+        Return CType(f.GetType().GetField("_" & sName, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f), Button)
+    End Function
+
+    Private Shared Function Cevap(ByVal sText As String, ByVal nKez As Integer) As TestEnv.DriveStep()
+        Return Enumerable.Range(1, nKez).Select(Function(i) TestEnv.OnMessage(sText, "Yes")).ToArray()
+    End Function
+
+    Private Shared ReadOnly Temizle As TestEnv.DriveStep = TestEnv.OnMessage("Sisteme gönderilmiş kayıtlar silinecektir", "Yes")
+    Private Shared ReadOnly TumFisler As TestEnv.DriveStep = TestEnv.OnMessage("Tüm fişler gönderilecek", "Yes")
+
+    ' The messages of the last Drive other than the confirmations the test answered.
+    Private Shared Function Hatalar() As String()
+        Return TestEnv.Messages.Where(Function(m) Not (m.StartsWith("Sisteme gönderilmiş") Or m.StartsWith("Tüm fişler") Or m.Contains("silmek istediğinizden") Or
+                                                         m.Contains("gonderilsin mi") Or m.Contains("Fişten çıkmak"))).ToArray()
+    End Function
+
+    ' Job 41: the invoice list shows a saved invoice with its customer and net; F.Gönder sends the chosen one
+    ' with its line, Temizle then takes away only the sent one, Gönder sends the rest.
     <Fact>
-    Public Sub FaturalarPrintSendAndClear()
+    Public Sub FaturalarSendOneClearSendAll()
         Hazirla()
-        Fatura("FA", 1, 1) : Fatura("FA", 2, 2)
-        Dim sBaski As String = "", sSatir As String() = Nothing, sGonderildi As String() = Nothing, sSon As String() = Nothing
+        Fatura(1, "FA", 1) : Fatura(2, "FA", 2)
+        Dim sSatir As String() = Nothing, sTek As String() = Nothing, sTemiz As String() = Nothing, sSon As String() = Nothing
         Liste(Of frmFaturalar)(Sub(f)
                                    sSatir = {f.lwList.Items(0).SubItems(6).Text, f.lwList.Items(0).SubItems(7).Text}
-                                   Sec(f.lwList, 1)
-                                   f.cmdYazdir.PerformClick()
-                                   sBaski = SonBaski("Fatura")
+                                   Sec(f.lwList, "1")
                                    f.cmdFisSisGonder.PerformClick()
-                                   sGonderildi = Satirlar(f.lwList)
+                                   sTek = Satirlar(f.lwList)
+                                   f.cmdTemizle.PerformClick()
+                                   sTemiz = Satirlar(f.lwList)
+                                   f.cmdSisGonder.PerformClick()
+                                   sSon = Satirlar(f.lwList)
+                               End Sub, Temizle)
+        Assert.Empty(Hatalar())
+        Assert.Equal({"C001-Müşteri Bir", "118.00"}, sSatir)
+        Assert.Equal({"1|1", "2|0"}, sTek)
+        Assert.Equal({"2|0"}, sTemiz)
+        Assert.Equal({"2|1"}, sSon)
+        Assert.Equal(2, Sunucu("SELECT * FROM CARI_HESAP_HAREKETLERI WHERE cha_evrakno_seri = 'FA' AND cha_evrak_tip = 63 AND cha_meblag = 118"))
+        Assert.Equal(2, Sunucu("SELECT * FROM STOK_HAREKETLERI WHERE sth_evrakno_seri = 'FA' AND sth_stok_kod = 'S001' AND sth_miktar = 2"))
+    End Sub
+
+    ' Issue 8: a saved invoice of two lines (one with a discount) printed from the invoice list to a file holds
+    ' its number, both lines and the net total the print query works out.
+    <Fact>
+    Public Sub FaturaPrintedToAFileHoldsItsLinesAndTotals()
+        Hazirla()
+        Fatura(1, "FP", 7)
+        StokSatiri(11, 4, 1, 0, "FP", 7, 0, 1)
+        Local("UPDATE STOK_HAREKETLERI SET sth_satirno = 1, sth_miktar = 1, sth_tutar = 40, sth_iskonto1 = 10, sth_vergi = 5.4 WHERE sth_RECno = 11")
+        Dim sBaski As String = ""
+        Liste(Of frmFaturalar)(Sub(f)
+                                   Sec(f.lwList, "1")
+                                   f.cmdYazdir.PerformClick()
+                                   sBaski = SonBaski()
+                               End Sub)
+        Assert.Empty(Hatalar())
+        Assert.Equal({"NO:FP   -7", "S001          2.00   100.00", "S001          1.00    40.00", "NET:    153.40"},
+                     sBaski.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(s) s.TrimEnd()).ToArray())
+    End Sub
+
+    ' Job 42: waybills and consignment waybills in one list; Yazdır prints a waybill, F.Gönder sends it, Gönder
+    ' sends the consignment too, Temizle leaves nothing sent.
+    <Fact>
+    Public Sub IrsaliyelerPrintSendAndClear()
+        Hazirla()
+        StokSatiri(5, 1, 1, 0, "IR", 1) : Konsinye(6, "KN", 1)
+        Dim sBaski As String = "", sTek As String() = Nothing, sSon As String() = Nothing
+        Liste(Of frmIrsaliyeler)(Sub(f)
+                                     Sec(f.lwList, "5")
+                                     f.cmdYazdir.PerformClick()
+                                     sBaski = SonBaski()
+                                     f.cmdFisSisGonder.PerformClick()
+                                     sTek = Satirlar(f.lwList)
+                                     f.cmdSisGonder.PerformClick()
+                                     f.cmdTemizle.PerformClick()
+                                     sSon = Satirlar(f.lwList)
+                                 End Sub, TumFisler, Temizle)
+        Assert.Empty(Hatalar())
+        Assert.Contains("S001          2.00   100.00", sBaski)
+        Assert.Equal({"5|1", "6|0"}, sTek)
+        Assert.Empty(sSon)
+        Assert.Equal(1, Sunucu("SELECT * FROM STOK_HAREKETLERI WHERE sth_evrakno_seri = 'IR' AND sth_evraktip = 1"))
+        Assert.Equal(1, Sunucu("SELECT * FROM KONSINYE_HAREKETLERI WHERE kon_evrakno_seri = 'KN' AND kon_miktar = 3"))
+    End Sub
+
+    ' Job 43: the order list shows the order's totals; Yazdır prints it, F.Gönder sends it, Temizle clears it.
+    <Fact>
+    Public Sub SiparislerPrintSendAndClear()
+        Hazirla()
+        Siparis(3, "SP", 1) : Siparis(4, "SP", 2)
+        Dim sSatir As String() = Nothing, sBaski As String = "", sTek As String() = Nothing, sSon As String() = Nothing
+        Liste(Of frmSiparisler)(Sub(f)
+                                    sSatir = {f.lwList.Items(0).SubItems(7).Text, f.lwList.Items(0).SubItems(9).Text}
+                                    Sec(f.lwList, "3")
+                                    f.cmdYazdir.PerformClick()
+                                    sBaski = SonBaski()
+                                    f.cmdFisSisGonder.PerformClick()
+                                    sTek = Satirlar(f.lwList)
+                                    f.cmdSisGonder.PerformClick()
+                                    f.cmdTemizle.PerformClick()
+                                    sSon = Satirlar(f.lwList)
+                                End Sub, TumFisler, Temizle)
+        Assert.Empty(Hatalar())
+        Assert.Equal("NO:SP   -1", sBaski.Split({vbCrLf}, StringSplitOptions.None)(0).TrimEnd())
+        Assert.Contains("S001          4.00   100.00", sBaski)
+        Assert.Equal({"3|1", "4|0"}, sTek)
+        Assert.Empty(sSon)
+        Assert.Equal(2, Sunucu("SELECT * FROM SIPARISLER WHERE sip_evrakno_seri = 'SP' AND sip_miktar = 4"))
+    End Sub
+
+    ' Job 44: a warehouse transfer slip and an inter-warehouse order; Yazdır prints the slip, F.Gönder sends
+    ' it, Gönder sends the order, Temizle clears both.
+    <Fact>
+    Public Sub AmbarFisleriPrintSendAndClear()
+        Hazirla()
+        StokSatiri(7, 2, 2, 6, "AF", 1) : DepolarArasiSiparis(8, "DS", 1)
+        Dim sSatir As String() = Nothing, sBaski As String = "", sTek As String() = Nothing, sSon As String() = Nothing
+        Liste(Of frmAmbarFisleri)(Sub(f)
+                                      sSatir = {f.lwList.Items(0).SubItems(7).Text, f.lwList.Items(0).SubItems(8).Text}
+                                      Sec(f.lwList, "7")
+                                      f.cmdYazdir.PerformClick()
+                                      sBaski = SonBaski()
+                                      f.cmdFisSisGonder.PerformClick()
+                                      sTek = Satirlar(f.lwList)
+                                      f.cmdSisGonder.PerformClick()
+                                      f.cmdTemizle.PerformClick()
+                                      sSon = Satirlar(f.lwList)
+                                  End Sub, Temizle)
+        Assert.Empty(Hatalar())
+        Assert.Equal({"Merkez", "Şube"}, sSatir)
+        Assert.Contains("S001          2.00   100.00", sBaski)
+        Assert.Equal({"7|1", "8|0"}, sTek)
+        Assert.Empty(sSon)
+        Assert.Equal(1, Sunucu("SELECT * FROM STOK_HAREKETLERI WHERE sth_evrakno_seri = 'AF' AND sth_evraktip = 2 AND sth_giris_depo_no = 2"))
+        Assert.Equal(1, Sunucu("SELECT * FROM DEPOLAR_ARASI_SIPARISLER WHERE ssip_evrakno_seri = 'DS' AND ssip_miktar = 5"))
+    End Sub
+
+    ' Job 45: a production slip (consumption for a work order); Yazdır prints it, Gönder sends it, Temizle
+    ' clears it.
+    <Fact>
+    Public Sub UretimFisleriPrintSendAndClear()
+        Hazirla()
+        StokSatiri(9, 0, 1, 7, "UR", 1)
+        Dim sBaski As String = "", sGonderildi As String() = Nothing, sSon As String() = Nothing
+        Liste(Of frmUretimFisleri)(Sub(f)
+                                       Sec(f.lwList, "9")
+                                       f.cmdYazdir.PerformClick()
+                                       sBaski = SonBaski()
+                                       f.cmdSisGonder.PerformClick()
+                                       sGonderildi = Satirlar(f.lwList)
+                                       f.cmdTemizle.PerformClick()
+                                       sSon = Satirlar(f.lwList)
+                                   End Sub, Temizle)
+        Assert.Empty(Hatalar())
+        Assert.Contains("S001          2.00   100.00", sBaski)
+        Assert.Equal({"9|1"}, sGonderildi)
+        Assert.Empty(sSon)
+        Assert.Equal(1, Sunucu("SELECT * FROM STOK_HAREKETLERI WHERE sth_evrakno_seri = 'UR' AND sth_cins = 7"))
+    End Sub
+
+    ' Job 46: counts listed by number with their total; F.Gönder sends one to SAYIM_SONUCLARI, Gönder the
+    ' other, Temizle clears them.
+    <Fact>
+    Public Sub SayimlarSendAndClear()
+        Hazirla()
+        Sayim(1, 501) : Sayim(2, 502)
+        Dim sSatir As String() = Nothing, sTek As String() = Nothing, sSon As String() = Nothing
+        Liste(Of frmSayimlar)(Sub(f)
+                                  sSatir = {f.lwList.Items(0).SubItems(4).Text, f.lwList.Items(0).SubItems(5).Text}
+                                  Sec(f.lwList, "501")
+                                  f.cmdFisSisGonder.PerformClick()
+                                  sTek = Satirlar(f.lwList)
+                                  f.cmdSisGonder.PerformClick()
+                                  f.cmdTemizle.PerformClick()
+                                  sSon = Satirlar(f.lwList)
+                              End Sub, TumFisler, Temizle)
+        Assert.Empty(Hatalar())
+        Assert.Equal({"1-Merkez", "7.00"}, sSatir)
+        Assert.Equal({"501|1", "502|0"}, sTek)
+        Assert.Empty(sSon)
+        Assert.Equal(2, Sunucu("SELECT * FROM SAYIM_SONUCLARI WHERE sym_Stokkodu = 'S001' AND sym_miktar1 = 7"))
+    End Sub
+
+    ' Job 47: an expense voucher of two rows listed with its total; Yazdır prints it through the preview,
+    ' F.Gönder sends both rows, Temizle clears it.
+    <Fact>
+    Public Sub MasrafPrintSendAndClear()
+        Hazirla()
+        Masraf(1, "MS", 1)
+        Dim sSatir As String = "", sBaski As String = "", sTek As String() = Nothing, sSon As String() = Nothing
+        Liste(Of frmMasraf)(Sub(f)
+                                sSatir = f.lwList.Items(0).SubItems(6).Text
+                                Sec(f.lwList, "1")
+                                f.cmdYazdir.PerformClick()
+                                sBaski = SonBaski()
+                                f.cmdFisSisGonder.PerformClick()
+                                sTek = Satirlar(f.lwList)
+                                f.cmdTemizle.PerformClick()
+                                sSon = Satirlar(f.lwList)
+                            End Sub, TestEnv.OnForm(Of frmPrintPreview)(Sub(p) p.cmdPrint.PerformClick()), Temizle)
+        Assert.Empty(Hatalar())
+        Assert.Equal("50.00", sSatir)
+        Assert.Contains("M01           0.00    30.00", sBaski)
+        Assert.Contains("NET:     50.00", sBaski)
+        Assert.Equal({"1|1"}, sTek)
+        Assert.Empty(sSon)
+        Assert.Equal(2, Sunucu("SELECT * FROM CARI_HESAP_HAREKETLERI WHERE cha_evrakno_seri = 'MS' AND cha_evrak_tip = 37 AND cha_kasa_hizkod = 'M01'"))
+    End Sub
+
+    ' Job 48: collection receipts; Gönder first refuses a number the server already has ("Evrak numaraları
+    ' sistemde mevcut"), sends once it is free; Yazdır prints through the preview; Temizle clears it.
+    <Fact>
+    Public Sub TahsilatMakbuzlariPrintCheckSendAndClear()
+        Hazirla()
+        Tahsilat(1, "TH", 1)
+        oSql.Exec("INSERT INTO CARI_HESAP_HAREKETLERI (cha_evrak_tip, cha_evrakno_seri, cha_evrakno_sira) VALUES (1, 'TH', 1)")
+        Dim sSatir As String() = Nothing, sBaski As String = "", sRed As String() = Nothing, sSon As String() = Nothing
+        Liste(Of frmTahsilatMakbuzlari)(Sub(f)
+                                            sSatir = {f.lwList.Items(0).SubItems(5).Text, f.lwList.Items(0).SubItems(6).Text}
+                                            Sec(f.lwList, "1")
+                                            f.cmdYazdir.PerformClick()
+                                            sBaski = SonBaski()
+                                            f.cmdSisGonder.PerformClick()
+                                            sRed = Satirlar(f.lwList)
+                                            oSql.Exec("DELETE FROM CARI_HESAP_HAREKETLERI WHERE cha_evrakno_seri = 'TH'")
+                                            f.cmdSisGonder.PerformClick()
+                                            f.cmdTemizle.PerformClick()
+                                            sSon = Satirlar(f.lwList)
+                                        End Sub, TestEnv.OnForm(Of frmPrintPreview)(Sub(p) p.cmdPrint.PerformClick()), TumFisler, TumFisler, Temizle)
+        Assert.Equal({"Evrak Seri :'TH' Evrak Sıra:1" & vbNewLine & vbNewLine & "Evrak numaraları sistemde mevcut. Lütfen evrak seri ve sıra numaralarını değiştirip tekrar deneyiniz!"}, Hatalar())
+        Assert.Equal({"C001-Müşteri Bir", "50.00"}, sSatir)
+        Assert.Contains("NET:     50.00", sBaski)
+        Assert.Equal({"1|0"}, sRed)
+        Assert.Empty(sSon)
+        Assert.Equal(1, Sunucu("SELECT * FROM CARI_HESAP_HAREKETLERI WHERE cha_evrakno_seri = 'TH' AND cha_meblag = 50"))
+    End Sub
+
+    ' Job 49: labels; Yazdır prints the chosen label through its template, F.Gönder sends it to the server's
+    ' tbEtiketPrint, B.Gönder with glb_bEtiketleriMiktoTablosunaKaydet = 1 puts the rest into ETIKETBAS under
+    ' the label series, Temizle clears the sent ones.
+    <Fact>
+    Public Sub EtiketlerPrintSendAndClear()
+        Hazirla()
+        Etiket(1, "8690001") : Etiket(2, "8690002")
+        glb_EtiketGuncelSeriNo = "ET" : glb_EtiketGuncelSiraNo = 4
+        Dim sBaski As String = "", sTek As String() = Nothing, sSon As String() = Nothing
+        Liste(Of frmEtiketler)(Sub(f)
+                                   Sec(f.lwList, "1")
+                                   f.cmdYazdir.PerformClick()
+                                   sBaski = SonBaski()
+                                   f.cmdFisSisGonder.PerformClick()
+                                   sTek = Satirlar(f.lwList)
+                                   glb_bEtiketleriMiktoTablosunaKaydet = 1
                                    f.cmdSisGonder.PerformClick()
                                    f.cmdTemizle.PerformClick()
                                    sSon = Satirlar(f.lwList)
-                                   f.cmdYeni.PerformClick()
-                               End Sub,
-                               TestEnv.OnMessage("Sisteme gönderilmiş kayıtlar silinecektir", "Yes"),
-                               TestEnv.OnForm(Of frmFisTipSelect)(Sub(t) t.btnCancel.PerformClick()))
-        Assert.Empty(TestEnv.Messages.Where(Function(m) Not m.StartsWith("Sisteme gönderilmiş")))
-        Assert.Equal({"C001-Müşteri Bir", "118.00"}, sSatir)
-        Assert.Contains("NO:FA   -1", sBaski)
-        Assert.Contains("S001          2.00   100.00", sBaski)
-        Assert.Contains("NET:    118.00", sBaski)
-        Assert.Equal({"1|1", "2|0"}, sGonderildi)
+                               End Sub, TestEnv.OnMessage("Barkod sisteme gonderilsin mi?", "Yes"), TestEnv.OnMessage("Barkodlar sisteme gonderilsin mi?", "Yes"))
+        Assert.Empty(Hatalar())
+        Assert.Equal("S001       8690001", sBaski.TrimEnd())
+        Assert.Equal({"1|1", "2|0"}, sTek)
         Assert.Empty(sSon)
-        Assert.Equal(2, oSql.Query("SELECT * FROM CARI_HESAP_HAREKETLERI WHERE cha_evrakno_seri = 'FA'").Rows.Count)
-        Assert.Equal(2, oSql.Query("SELECT * FROM STOK_HAREKETLERI WHERE sth_evrakno_seri = 'FA'").Rows.Count)
+        Assert.Equal(1, Sunucu("SELECT * FROM tbEtiketPrint WHERE sBarkod = '8690001'"))
+        Assert.Equal(1, Sunucu("SELECT * FROM ETIKETBAS WHERE Etkb_Barkodu = '8690002' AND Etkb_evrakno_seri = 'ET' AND Etkb_evrakno_sira = 4"))
+        Assert.Equal(5, glb_EtiketGuncelSiraNo)
+    End Sub
+
+    ' Sil on each list (answered Yes) puts back what the unsent document moved: the invoice its stock, customer
+    ' balance and movement row, the delivered quantity of the downloaded order it served and its linked
+    ' receipt; the waybill and the transfer slip their stock (both warehouses); the receipt the customer
+    ' balance. A sent invoice gives back its stock but not the balance the server now holds.
+    <Fact>
+    Public Sub SilPutsBackWhatTheDocumentMoved()
+        Hazirla()
+        Siparis(900, "SS", 1, -1)
+        Fatura(1, "FS", 1)
+        Local("UPDATE STOK_HAREKETLERI SET sth_sip_recid_recno = 900 WHERE sth_RECno = 10")
+        Tahsilat(2, "TF", 1)
+        Ekle("tbFATURA_TAHSILAT_BAGLANTISI", "Fatura_RecNo,Tahsilat_RecNo,Tahsilat_EvrakSeri,Tahsilat_EvrakSira", 1, 2, "TF", 1)
+        Fatura(3, "FS", 2, 1)
+        StokSatiri(5, 1, 1, 0, "IS", 1) : StokSatiri(7, 2, 2, 6, "AS", 1) : Tahsilat(8, "TS", 1)
+        Assert.Equal(118 + 118 - 100, CDbl(Local("SELECT mIslemBakiye FROM CARI_HESAPLAR_BAKIYE WHERE cari_kod = 'C001'")))
+        Liste(Of frmFaturalar)(Sub(f)
+                                   Sec(f.lwList, "1") : f.cmdSil.PerformClick()
+                                   Sec(f.lwList, "3") : f.cmdSil.PerformClick()
+                               End Sub, Cevap("Fişi silmek istediğinizden emin misiniz?", 2))
+        Liste(Of frmIrsaliyeler)(Sub(f)
+                                     Sec(f.lwList, "5") : f.cmdSil.PerformClick()
+                                 End Sub, Cevap("Fişi silmek istediğinizden emin misiniz?", 1))
+        Liste(Of frmAmbarFisleri)(Sub(f)
+                                      Sec(f.lwList, "7") : f.cmdSil.PerformClick()
+                                  End Sub, Cevap("Fişi silmek istediğinizden emin misiniz?", 1))
+        Liste(Of frmTahsilatMakbuzlari)(Sub(f)
+                                            Sec(f.lwList, "1") : f.cmdSil.PerformClick()
+                                        End Sub, Cevap("evrağı silmek istediğinizden emin misiniz?", 1))
+        Assert.Empty(Hatalar())
+        Assert.Equal(118, CDbl(Local("SELECT mIslemBakiye FROM CARI_HESAPLAR_BAKIYE WHERE cari_kod = 'C001'")))
+        Assert.Equal({0.0, 0.0}, {CDbl(Local("SELECT sto_miktar FROM STOKBAKIYE WHERE sto_dep_no = 1")), CDbl(Local("SELECT sto_miktar FROM STOKBAKIYE WHERE sto_dep_no = 2"))})
+        Assert.Equal(0, CDbl(Local("SELECT sip_teslim_miktar FROM SIPARISLER WHERE sip_RECno = 900")))
+        Assert.Equal(0, CInt(Local("SELECT COUNT(*) FROM CARI_HAREKETLER")))
+        Assert.Equal(0, CInt(Local("SELECT COUNT(*) FROM CARI_HESAP_HAREKETLERI")))
+        Assert.Equal(0, CInt(Local("SELECT COUNT(*) FROM STOK_HAREKETLERI")))
+    End Sub
+
+    ' Düzelt opens the entry form of the focused document; a sent one opens with Kaydet disabled.
+    <Fact>
+    Public Sub DuzeltOfASentDocumentCannotBeSaved()
+        Hazirla()
+        Fatura(1, "FD", 1) : Fatura(2, "FD", 2, 1)
+        StokSatiri(5, 1, 1, 0, "ID", 1, 1) : StokSatiri(7, 2, 2, 6, "AD", 1, 1) : Siparis(3, "SD", 1, 1)
+        Masraf(11, "MD", 1) : Tahsilat(21, "TD", 1) : Sayim(31, 601)
+        Local("UPDATE CARI_HESAP_HAREKETLERI SET bTransfer = 1 WHERE cha_RECno > 10")
+        Local("UPDATE SAYIM_SONUCLARI SET bTransfer = 1")
+        Dim bKaydet As New List(Of Boolean)
+        Dim Kapat = Function(Of F As Form)() TestEnv.OnForm(Of F)(Sub(x)
+                                                                       bKaydet.Add(Button(x, "cmdKaydet").Enabled)
+                                                                       x.Close()
+                                                                   End Sub)
+        Dim Cik As TestEnv.DriveStep() = Cevap("Fişten çıkmak istediğinizden emin misiniz?", 1)
+        Liste(Of frmFaturalar)(Sub(f)
+                                   Sec(f.lwList, "1") : f.cmdDuzelt.PerformClick()
+                                   Sec(f.lwList, "2") : f.cmdDuzelt.PerformClick()
+                               End Sub, Kapat(Of frmFis)(), Kapat(Of frmFis)(), Cik(0), TestEnv.OnMessage("Fişten çıkmak", "Yes"))
+        Liste(Of frmIrsaliyeler)(Sub(f) Sec(f.lwList, "5") : f.cmdDuzelt.PerformClick() : End Sub, Kapat(Of frmFis)(), TestEnv.OnMessage("Fişten çıkmak", "Yes"))
+        Liste(Of frmAmbarFisleri)(Sub(f) Sec(f.lwList, "7") : f.cmdDuzelt.PerformClick() : End Sub, Kapat(Of frmFis)(), TestEnv.OnMessage("Fişten çıkmak", "Yes"))
+        Liste(Of frmSiparisler)(Sub(f) Sec(f.lwList, "3") : f.cmdDuzelt.PerformClick() : End Sub, Kapat(Of frmFis)(), TestEnv.OnMessage("Fişten çıkmak", "Yes"))
+        Liste(Of frmSayimlar)(Sub(f) Sec(f.lwList, "601") : f.cmdDuzelt.PerformClick() : End Sub, Kapat(Of frmFis)(), TestEnv.OnMessage("Fişten çıkmak", "Yes"))
+        Liste(Of frmMasraf)(Sub(f) Sec(f.lwList, "11") : f.cmdDuzelt.PerformClick() : End Sub, Kapat(Of frmMasrafFis)())
+        Liste(Of frmTahsilatMakbuzlari)(Sub(f) Sec(f.lwList, "1") : f.cmdDuzelt.PerformClick() : End Sub, Kapat(Of frmTahsilatMakbuzu)())
+        Assert.Equal({True, False, False, False, False, False, False, False}, bKaydet)
+    End Sub
+
+    ' Yeni on each list opens its entry form (through the type choice where the list has several types).
+    <Fact>
+    Public Sub YeniOpensTheEntryFormOfEachList()
+        Hazirla()
+        Dim sAcilan As New List(Of String)
+        Dim Tip = TestEnv.OnForm(Of frmFisTipSelect)(Sub(t)
+                                                        t.twList.SelectedNode = t.twList.Nodes(0).Nodes(0)
+                                                        t.btnNext.PerformClick()
+                                                    End Sub)
+        Dim Kapat = Function(Of F As Form)() TestEnv.OnForm(Of F)(Sub(x)
+                                                                       sAcilan.Add(x.GetType().Name)
+                                                                       x.Close()
+                                                                   End Sub)
+        Dim Cik As TestEnv.DriveStep = TestEnv.OnMessage("Fişten çıkmak", "Yes")
+        Liste(Of frmFaturalar)(Sub(f) f.cmdYeni.PerformClick(), Tip, Kapat(Of frmFis)(), Cik)
+        Liste(Of frmIrsaliyeler)(Sub(f) f.cmdYeni.PerformClick(), Tip, Kapat(Of frmFis)(), Cik)
+        Liste(Of frmSiparisler)(Sub(f) f.cmdYeni.PerformClick(), Tip, Kapat(Of frmFis)(), Cik)
+        Liste(Of frmAmbarFisleri)(Sub(f) f.cmdYeni.PerformClick(), Tip, Kapat(Of frmFis)(), Cik)
+        Liste(Of frmUretimFisleri)(Sub(f) f.cmdYeni.PerformClick(), Tip, Kapat(Of frmFisUretim)())
+        Liste(Of frmSayimlar)(Sub(f) f.cmdYeni.PerformClick(), Kapat(Of frmFis)(), Cik)
+        Liste(Of frmMasraf)(Sub(f) f.cmdYeni.PerformClick(), Kapat(Of frmMasrafFis)())
+        Liste(Of frmTahsilatMakbuzlari)(Sub(f) f.cmdYeni.PerformClick(), Kapat(Of frmTahsilatMakbuzu)())
+        Liste(Of frmEtiketler)(Sub(f) f.cmdYeni.PerformClick(), Kapat(Of frmEtiketPrint)())
+        Assert.Equal({"frmFis", "frmFis", "frmFis", "frmFis", "frmFisUretim", "frmFis", "frmMasrafFis", "frmTahsilatMakbuzu", "frmEtiketPrint"}, sAcilan)
+    End Sub
+
+    ' kisit_<Module>Yeni/Duzeltme/Silme/Yazdirma = "0" in the settings disables the list's button; the warehouse
+    ' slip ones reach the list through LoadSettings.
+    <Fact>
+    Public Sub KisitSettingsDisableTheListButtons()
+        Hazirla()
+        For Each sModul As String In {"Fatura", "Irsaliye", "Siparis", "StokFis", "Sayim", "MasrafFisi", "Tahsilat"}
+            For Each sIs As String In {"Yeni", "Duzeltme", "Silme", If(sModul = "Tahsilat", "Yazdir", "Yazdirma")}
+                SaveSetting("kisit_" & sModul & sIs, If(sIs = "Silme", "1", "0"))
+            Next
+        Next
+        ProBAR_SoldaVel.LoadSettings()
+        For Each f As Form In {New frmFaturalar, New frmIrsaliyeler, New frmSiparisler, New frmAmbarFisleri, New frmSayimlar, New frmMasraf, New frmTahsilatMakbuzlari}
+            Assert.Equal({False, False, True, False}, {"cmdYeni", "cmdDuzelt", "cmdSil", "cmdYazdir"}.Select(Function(s) Button(f, s).Enabled).ToArray())
+            f.Dispose()
+        Next
     End Sub
 
 End Class

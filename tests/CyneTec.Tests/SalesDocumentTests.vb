@@ -14,6 +14,14 @@ Public Class SalesDocumentTests
         TestEnv.FreshProgram()
         TestEnv.DriveTimeoutSeconds = 20
         TestEnv.BehindLicence()
+        TestEnv.Drive(AddressOf AnaVeri)
+        Assert.Empty(TestEnv.Messages)
+    End Sub
+
+    Shared Sub T(s As String)
+        IO.File.AppendAllText("/tmp/h27.log", Now.ToString("HH:mm:ss ") & s & vbLf)
+    End Sub
+    Private Shared Sub AnaVeri()
         CreateSystemTables()
         For i As Integer = 1 To 2
             Dim d As New clsDEPOLAR(False) With {.dep_no = i, .dep_adi = "DEPO" & i}
@@ -32,8 +40,10 @@ Public Class SalesDocumentTests
             Dim f As New clsSTOK_SATIS_FIYAT_LISTELERI(False) With {.sfiyat_stokkod = s(0), .sfiyat_listesirano = 1, .sfiyat_fiyati = CDbl(s(4)), .sfiyat_doviz = CByte(s(5))}
             f.Insert_Local()
         Next
+        T("stok")
         Dim k As New clsKASALAR(False) With {.kas_kod = "K01", .kas_isim = "NAKIT", .kas_tip = 0}
         k.Insert_Local()
+        T("kasa")
         Yerel("DELETE FROM tbVergi")
         For i As Integer = 1 To 4
             Yerel("INSERT INTO tbVergi (vergino,yuzde,aciklama) VALUES(@p0,@p1,@p2)", i, {0, 1, 8, 18}(i - 1), "KDV %" & {0, 1, 8, 18}(i - 1))
@@ -114,9 +124,12 @@ Public Class SalesDocumentTests
     ' Job 27: an open wholesale invoice for C001 (2 x S001 at 10 USD = 300 TL each, 18% tax), saved and read back.
     <Fact>
     Public Sub AcikSatisFaturasi()
-        Hazirla()
+        T("start") : Hazirla()
+        T("hazir")
         Dim eTip As typEvrakTuru = TipSec("NewFatura", typEvrakTuru.Fatura_AcikToptanSatis)
+        T("tip")
         Dim fFis As New frmFis
+        T("fis")
         TestEnv.Drive(Sub() fFis.FormNew(eTip), Cari("C001"), Okut(BARKOD1), Miktar("2"), Kaydet(),
                       TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"),
                       TestEnv.OnMessage("Fişi yazdırmak ister misiniz?", "No"))

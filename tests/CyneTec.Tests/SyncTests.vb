@@ -25,7 +25,7 @@ Public Class SyncTests
 
     ' ERP movements for the Güncelle steps: the customer's new title and a new stock card, its invoice and collection, an open cheque, a route plan
     ' task for today (@p0) and rep T1, open sales, purchase and inter-warehouse orders for warehouse 1, a visit
-    ' running today and the stock's warehouse card.
+    ' running today, the stock's warehouse card and a sales condition.
     Private Const ErpHareketler As String =
         "UPDATE CARI_HESAPLAR SET cari_unvan1 = 'Müşteri Bir A.Ş.', cari_lastup_date = GETDATE() WHERE cari_kod = 'C001' " &
         "INSERT INTO STOKLAR (sto_kod, sto_isim) VALUES ('S002', 'Stok İki') " &
@@ -37,7 +37,8 @@ Public Class SyncTests
         "INSERT INTO SIPARISLER (sip_tip, sip_cins, sip_depono, sip_miktar, sip_teslim_miktar, sip_kapat_fl, sip_stok_kod, sip_musteri_kod, sip_evrakno_seri, sip_evrakno_sira, sip_tarih) VALUES (1, 0, 1, 6, 0, 0, 'S001', 'C001', 'SV', 1, GETDATE()) " &
         "INSERT INTO DEPOLAR_ARASI_SIPARISLER (ssip_girdepo, ssip_cikdepo, ssip_miktar, ssip_teslim_miktar, ssip_kapat_fl, ssip_stok_kod, ssip_evrakno_seri, ssip_evrakno_sira, ssip_tarih) VALUES (1, 2, 4, 0, 0, 'S001', 'DA', 1, GETDATE()) " &
         "INSERT INTO ZIYARET_HAREKETLERI (zyrt_CariKodu, zyrt_PersonelKodu, zyrt_AdresNo, zyrt_tamamlandi_fl, zyrt_bas_zamani, zyrt_bit_zamani) VALUES ('C001', 'T1', 1, 0, CONVERT(DATETIME, '2020-1-1', 102), CONVERT(DATETIME, '2099-1-1', 102)) " &
-        "INSERT INTO STOK_DEPO_DETAYLARI (sdp_depo_kod, sdp_depo_no, sdp_min_stok) VALUES ('S001', 1, 2)"
+        "INSERT INTO STOK_DEPO_DETAYLARI (sdp_depo_kod, sdp_depo_no, sdp_min_stok) VALUES ('S001', 1, 2) " &
+        "INSERT INTO SATIS_SARTLARI (sat_cari_kod, sat_stok_kod, sat_brut_fiyat, sat_basla_tarih, sat_bitis_tarih) VALUES ('C001', 'S001', 11, CONVERT(DATETIME, '2020-1-1', 102), CONVERT(DATETIME, '2099-1-1', 102))"
 
     Private Shared ReadOnly Sablon As Byte() = Text.Encoding.UTF8.GetBytes("<Rapor/>")
 
@@ -77,24 +78,31 @@ Public Class SyncTests
                       End Sub, oSteps.ToArray())
     End Sub
 
-    ' Job 21 (and DUR of job 20): DUR stops the full download at a step and closing meanwhile is refused; the
-    ' next run offers to resume at that step and ends with every card, the template file and the step cleared.
+    ' Job 21 (and DUR of job 20): DUR stops the full download in step 8 (300 more stock cards) and closing
+    ' meanwhile is refused; the next run resumes step 8 after the cards it has and ends with every card once,
+    ' the template file and the step cleared.
     <Fact>
     Public Sub TumKartlarStoppedByDurResumesAtItsStep()
         Using erp As New SqlStandIn
             Hazirla(erp)
+            Dim sStoklar As New Text.StringBuilder
+            For i As Integer = 2 To 301
+                sStoklar.Append("INSERT INTO STOKLAR (sto_kod) VALUES ('S" & i.ToString("000") & "') ")
+            Next
+            erp.Exec(sStoklar.ToString())
             TumKartlar(TestEnv.OnForm(Of frmGuncelle)(Sub(f)
                                                           f.cmdKapat.PerformClick()
                                                           f.cmdDURDUR.PerformClick()
-                                                      End Sub, Function(f) f.txtState.Text.Contains("CARI_HESAPLAR indiriliyor")))
+                                                      End Sub, Function(f) f.txtState.Text.Contains("STOKLAR indiriliyor")))
             Assert.Contains("İşlem devam ediyor çıkamazsınız!", TestEnv.Messages)
-            Dim sAdim As String = GetSetting("DownServerTumKart", "")
-            Assert.InRange(CInt(sAdim), 3, 35)
+            Assert.Equal("8", GetSetting("DownServerTumKart", ""))
+            Assert.InRange(CInt(Local("SELECT COUNT(*) FROM STOKLAR")), 1, 300)
             Assert.Equal(0, CInt(Local("SELECT COUNT(*) FROM PARTILOT")))
 
-            TumKartlar(TestEnv.OnMessage("Bir önceki güncelleme işlemi yarıda kesilmiş. Adım No: " & sAdim & ".", "Yes"))
-            Assert.Equal({"Tüm veriler indirilsinmi?", "Bir önceki güncelleme işlemi yarıda kesilmiş. Adım No: " & sAdim & "." & vbCrLf & "Kaldığı yerden devam etmek ister misiniz?"}, TestEnv.Messages)
+            TumKartlar(TestEnv.OnMessage("Bir önceki güncelleme işlemi yarıda kesilmiş. Adım No: 8.", "Yes"))
+            Assert.Equal({"Tüm veriler indirilsinmi?", "Bir önceki güncelleme işlemi yarıda kesilmiş. Adım No: 8." & vbCrLf & "Kaldığı yerden devam etmek ister misiniz?"}, TestEnv.Messages)
             Assert.Equal("", GetSetting("DownServerTumKart", "x"))
+            Assert.Equal("301 301", Local("SELECT COUNT(*) FROM STOKLAR") & " " & Local("SELECT COUNT(DISTINCT sto_kod) FROM STOKLAR"))
             Assert.Equal("Müşteri Bir", Local("SELECT cari_unvan1 FROM CARI_HESAPLAR WHERE cari_kod = 'C001'"))
             Assert.Equal("Ankara", Local("SELECT adr_il FROM CARI_HESAP_ADRESLERI WHERE adr_cari_kod = 'C001'"))
             Assert.Equal("S001", Local("SELECT bar_stokkodu FROM BARKOD_TANIMLARI WHERE bar_kodu = '8690001'"))
@@ -142,9 +150,11 @@ Public Class SyncTests
                              c.Checked = True
                          Next
                          f.cmdSeciliOlanlariIndir.PerformClick()
+                         f.btnSatisSartlariIndir.PerformClick() ' the batch leaves this step out
                      End Sub,
                      TestEnv.OnMessage("Indirilecek toplam kayıt:1", "Yes"), TestEnv.OnMessage("Indirilecek toplam kayıt:1", "Yes"),
                      TestEnv.OnMessage("Indirilecek toplam kayıt:1", "Yes"))
+            Assert.Equal(3, TestEnv.Messages.Count)
             Assert.Equal("Müşteri Bir A.Ş.", Local("SELECT cari_unvan1 FROM CARI_HESAPLAR WHERE cari_kod = 'C001'"))
             Assert.Equal("Stok İki", Local("SELECT sto_isim FROM STOKLAR WHERE sto_kod = 'S002'"))
             Assert.Equal(70, CDbl(Local("SELECT A FROM CARI_HESAPLAR_BAKIYE WHERE cari_kod = 'C001'")))
@@ -157,6 +167,7 @@ Public Class SyncTests
             Assert.Equal(4, CDbl(Local("SELECT ssip_miktar FROM DEPOLAR_ARASI_SIPARISLER WHERE bTransfer = -1")))
             Assert.Equal(-1, CInt(Local("SELECT bTransfer FROM ZIYARET_HAREKETLERI WHERE zyrt_CariKodu = 'C001'")))
             Assert.Equal(2, CDbl(Local("SELECT sdp_min_stok FROM STOK_DEPO_DETAYLARI WHERE sdp_depo_kod = 'S001'")))
+            Assert.Equal(11, CDbl(Local("SELECT sat_brut_fiyat FROM SATIS_SARTLARI WHERE sat_cari_kod = 'C001'")))
             Assert.Equal("1", GetSetting("frmGuncelle.RouteIndir", ""))
         End Using
     End Sub
@@ -327,7 +338,7 @@ Public Class SyncTests
     End Sub
 
     ' Job 24: Gönder sends a new customer (renumbered past the server's code, with its address), a new lot and
-    ' barcode, and every document kind, each as its batch, and marks each sent; an invoice whose series and
+    ' barcode, a closed visit and every document kind, each as its batch, and marks each sent; an invoice whose series and
     ' number the server holds is refused with the program's message and stays unsent.
     <Fact>
     Public Sub GonderSendsEveryPendingDocumentAndRefusesADuplicateNumber()
@@ -391,10 +402,10 @@ Public Class SyncTests
         Stok(4, "G", nFatura, 0)
         Araclar(Sub(f) TestEnv.Press(f.btnTumunuTemizle))
         Assert.Empty(TestEnv.Messages)
-        Assert.Equal("G", Local("SELECT cha_evrakno_seri FROM CARI_HESAP_HAREKETLERI"))
-        Assert.Equal("G", Local("SELECT sth_evrakno_seri FROM STOK_HAREKETLERI"))
-        For Each sTablo As String In {"CARI_HESAP_HAREKETLERI", "STOK_HAREKETLERI", "ODEME_EMIRLERI", "SIPARISLER", "PROFORMA_SIPARISLER", "DEPOLAR_ARASI_SIPARISLER", "SAYIM_SONUCLARI"}
-            Assert.True(CInt(Local("SELECT COUNT(*) FROM " & sTablo & " WHERE bTransfer = 1")) = 0, sTablo)
+        Assert.Equal("1 G", Local("SELECT COUNT(*) FROM CARI_HESAP_HAREKETLERI") & " " & Local("SELECT cha_evrakno_seri FROM CARI_HESAP_HAREKETLERI"))
+        Assert.Equal("1 G", Local("SELECT COUNT(*) FROM STOK_HAREKETLERI") & " " & Local("SELECT sth_evrakno_seri FROM STOK_HAREKETLERI"))
+        For Each sTablo As String In {"ODEME_EMIRLERI", "SIPARISLER", "PROFORMA_SIPARISLER", "DEPOLAR_ARASI_SIPARISLER", "SAYIM_SONUCLARI"}
+            Assert.True(CInt(Local("SELECT COUNT(*) FROM " & sTablo)) = 0, sTablo)
         Next
     End Sub
 
@@ -415,8 +426,11 @@ Public Class SyncTests
             zyrt.zyrt_tamamlandi_fl = 1 : zyrt.zyrt_Aciklama = "Görüşüldü" : zyrt.bTransfer = 0
             zyrt.Update_Local()
             Local("UPDATE tbRoot SET dtIslemZamani = GETDATE(), bGorevTamam = 1 WHERE sPersonelKod = 'T1'")
-            Assert.True(SendToServer_Route())
-            Assert.True(SendToServer_Root())
+            TestEnv.Drive(Sub()
+                              Assert.True(SendToServer_Route())
+                              Assert.True(SendToServer_Root())
+                          End Sub)
+            Assert.Empty(TestEnv.Messages)
             Dim dt As DataTable = erp.Query("SELECT zyrt_tamamlandi_fl, zyrt_Aciklama FROM ZIYARET_HAREKETLERI")
             Assert.Equal("1 Görüşüldü", dt.Rows(0)(0) & " " & dt.Rows(0)(1))
             Assert.Equal(1, CInt(erp.Query("SELECT bGorevTamam FROM tbRoot WHERE sPersonelKod = 'T1'").Rows(0)(0)))
