@@ -752,6 +752,13 @@ Partial Public Class frmAyarlar
         End If
         SaveSetting("glb_bSpDisiUrunEklemeyeIzinVer", CStr(glb_bSpDisiUrunEklemeyeIzinVer))
 
+        If chkSiparisDisiUrunlerGruplanmasin.Checked Then
+            glb_bSiparisDisiUrunlerGruplanmasin = 1
+        Else
+            glb_bSiparisDisiUrunlerGruplanmasin = 0
+        End If
+        SaveSetting("glb_bSiparisDisiUrunlerGruplanmasin", CStr(glb_bSiparisDisiUrunlerGruplanmasin))
+
         glb_sDepoList = txtDepoList.Text
         SaveSetting("glb_sDepoList", glb_sDepoList)
 

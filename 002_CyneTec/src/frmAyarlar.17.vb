@@ -277,13 +277,13 @@ Partial Public Class frmAyarlar
             Me.chkRptCariDokumTahsilatSorulsun.Checked = False
         End If
 
-        If modDatabase.GetSetting("glb_bRptGunSonuSorulsun", CStr(0)) = 1 Then
+        If modDatabase.GetSetting("glb_bRptGunSonuDokumSorulsun", CStr(0)) = 1 Then
             Me.chkRptGunSonuSorulsun.Checked = True
         Else
             Me.chkRptGunSonuSorulsun.Checked = False
         End If
 
-        If modDatabase.GetSetting("glb_bRptGunSonuSatisSorulsun", CStr(0)) = 1 Then
+        If modDatabase.GetSetting("glb_bRptGunSonuSatisDokumSor", CStr(0)) = 1 Then
             Me.chkRptGunSonuSatisSorulsun.Checked = True
         Else
             Me.chkRptGunSonuSatisSorulsun.Checked = False

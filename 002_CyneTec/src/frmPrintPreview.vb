@@ -1850,7 +1850,7 @@ handler:
             Exit Sub
         End If
 
-        If glb_PrnUse = "COM" Then
+        If PrnUse = "COM" Then
             If Mid(sHandle, sHandle.Length, 1) <> ":" Then
                 sHandle = sHandle + ":"
             End If

@@ -521,7 +521,7 @@ Public Class CustomerStockReportTests
                                                                      f.txtEUR.Text = "35.75"
                                                                      f.cmdKaydet.PerformClick()
                                                                  End Sub))
-                Assert.Equal(If(bKaydet, {"EUR Kur sayısal değil!"}, {}), TestEnv.Messages)
+                Assert.Equal(If(bKaydet, New String() {"EUR Kur sayısal değil!"}, New String() {}), TestEnv.Messages)
             Next
             Assert.Equal({"30.5 0 0 0", "32.5 35.75 41 0.25"}, oGoster)
             Assert.Equal({32.5, 35.75, 41, 0.25}, {GetDovizKuru(1, CalismaDovizTuru.Satis), GetDovizKuru(2, CalismaDovizTuru.Alis), GetDovizKuru(12, CalismaDovizTuru.EfektifAlis), GetDovizKuru(8, CalismaDovizTuru.EfektifSatis)})

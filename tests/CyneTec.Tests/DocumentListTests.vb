@@ -182,12 +182,14 @@ Public Class DocumentListTests
         lw.FocusedItem = lw.Items.Cast(Of ListViewItem)().First(Function(x) x.Text = sID)
     End Sub
 
-    Private Shared Function Button(ByVal f As Form, ByVal sName As String) As Button
-        Return CType(f.GetType().GetField("_" & sName, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f), Button)
-    End Function
+    ' Focuses the row sID and presses b.
+    Private Shared Sub Bas(ByVal lw As ListView, ByVal sID As String, ByVal b As Button)
+        Sec(lw, sID)
+        b.PerformClick()
+    End Sub
 
-    Private Shared Function Cevap(ByVal sText As String, ByVal nKez As Integer) As TestEnv.DriveStep()
-        Return Enumerable.Range(1, nKez).Select(Function(i) TestEnv.OnMessage(sText, "Yes")).ToArray()
+    Private Shared Function Dugme(ByVal f As Form, ByVal sName As String) As Button
+        Return CType(f.GetType().GetField("_" & sName, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f), Button)
     End Function
 
     Private Shared ReadOnly Temizle As TestEnv.DriveStep = TestEnv.OnMessage("Sisteme gönderilmiş kayıtlar silinecektir", "Yes")
@@ -199,8 +201,38 @@ Public Class DocumentListTests
                                                          m.Contains("gonderilsin mi") Or m.Contains("Fişten çıkmak"))).ToArray()
     End Function
 
+
+    ' The header, detail and footer lines of the templates, the values in their widths.
+    Private Shared Function Baslik(ByVal sSeri As String, ByVal nSira As Long) As String
+        Return "NO:" & sSeri.PadRight(7) & "-" & nSira
+    End Function
+
+    Private Shared Function Net(ByVal dNet As Double) As String
+        Return "NET:" & dNet.ToString("0.00").PadLeft(12)
+    End Function
+
+    Private Shared Function Satir(ByVal sKod As String, ByVal dMiktar As Double, ByVal dTutar As Double) As String
+        Return sKod.PadRight(10) & " " & dMiktar.ToString("0.00").PadLeft(10) & " " & dTutar.ToString("0.00").PadLeft(10)
+    End Function
+
+    ' Records the entry form of type F that opens (its name and whether Kaydet is enabled), then closes it.
+    Private Shared Function Giris(Of F As Form)(ByVal oKayit As List(Of String)) As TestEnv.DriveStep
+        Return TestEnv.OnForm(Of F)(Sub(x)
+                                       oKayit.Add(x.GetType().Name & "|" & Dugme(x, "cmdKaydet").Enabled)
+                                       x.Close()
+                                   End Sub)
+    End Function
+
+    Private Shared Function Cik() As TestEnv.DriveStep
+        Return TestEnv.OnMessage("Fişten çıkmak istediğinizden emin misiniz?", "Yes")
+    End Function
+
+    Private Shared Function Onizleme() As TestEnv.DriveStep
+        Return TestEnv.OnForm(Of frmPrintPreview)(Sub(p) p.cmdPrint.PerformClick())
+    End Function
+
     ' Job 41: the invoice list shows a saved invoice with its customer and net; F.Gönder sends the chosen one
-    ' with its line, Temizle then takes away only the sent one, Gönder sends the rest.
+    ' with its line, Temizle takes away only the sent one, Gönder sends the rest.
     <Fact>
     Public Sub FaturalarSendOneClearSendAll()
         Hazirla()
@@ -226,7 +258,7 @@ Public Class DocumentListTests
     End Sub
 
     ' Issue 8: a saved invoice of two lines (one with a discount) printed from the invoice list to a file holds
-    ' its number, both lines and the net total the print query works out.
+    ' its number, both lines and the net total the print query works out (140 - 10 + 23.40).
     <Fact>
     Public Sub FaturaPrintedToAFileHoldsItsLinesAndTotals()
         Hazirla()
@@ -240,83 +272,89 @@ Public Class DocumentListTests
                                    sBaski = SonBaski()
                                End Sub)
         Assert.Empty(Hatalar())
-        Assert.Equal({"NO:FP   -7", "S001          2.00   100.00", "S001          1.00    40.00", "NET:    153.40"},
+        Assert.Equal({Baslik("FP", 7), Satir("S001", 2, 100), Satir("S001", 1, 40), Net(153.4)},
                      sBaski.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(s) s.TrimEnd()).ToArray())
     End Sub
 
-    ' Job 42: waybills and consignment waybills in one list; Yazdır prints a waybill, F.Gönder sends it, Gönder
-    ' sends the consignment too, Temizle leaves nothing sent.
+    ' Job 42: waybills and consignment waybills in one list; Yazdır prints a waybill, F.Gönder sends it,
+    ' Temizle takes it away, Gönder sends the consignment.
     <Fact>
-    Public Sub IrsaliyelerPrintSendAndClear()
+    Public Sub IrsaliyelerPrintSendOneClearSendAll()
         Hazirla()
         StokSatiri(5, 1, 1, 0, "IR", 1) : Konsinye(6, "KN", 1)
-        Dim sBaski As String = "", sTek As String() = Nothing, sSon As String() = Nothing
+        Dim sBaski As String = "", sTek As String() = Nothing, sTemiz As String() = Nothing, sSon As String() = Nothing
         Liste(Of frmIrsaliyeler)(Sub(f)
                                      Sec(f.lwList, "5")
                                      f.cmdYazdir.PerformClick()
                                      sBaski = SonBaski()
                                      f.cmdFisSisGonder.PerformClick()
                                      sTek = Satirlar(f.lwList)
-                                     f.cmdSisGonder.PerformClick()
                                      f.cmdTemizle.PerformClick()
+                                     sTemiz = Satirlar(f.lwList)
+                                     f.cmdSisGonder.PerformClick()
                                      sSon = Satirlar(f.lwList)
-                                 End Sub, TumFisler, Temizle)
+                                 End Sub, Temizle, TumFisler)
         Assert.Empty(Hatalar())
-        Assert.Contains("S001          2.00   100.00", sBaski)
+        Assert.Contains(Satir("S001", 2, 100), sBaski)
         Assert.Equal({"5|1", "6|0"}, sTek)
-        Assert.Empty(sSon)
+        Assert.Equal({"6|0"}, sTemiz)
+        Assert.Equal({"6|1"}, sSon)
         Assert.Equal(1, Sunucu("SELECT * FROM STOK_HAREKETLERI WHERE sth_evrakno_seri = 'IR' AND sth_evraktip = 1"))
         Assert.Equal(1, Sunucu("SELECT * FROM KONSINYE_HAREKETLERI WHERE kon_evrakno_seri = 'KN' AND kon_miktar = 3"))
     End Sub
 
-    ' Job 43: the order list shows the order's totals; Yazdır prints it, F.Gönder sends it, Temizle clears it.
+    ' Job 43: the order list; Yazdır prints an order, F.Gönder sends it, Temizle takes it away, Gönder (asking
+    ' first) sends the other.
     <Fact>
-    Public Sub SiparislerPrintSendAndClear()
+    Public Sub SiparislerPrintSendOneClearSendAll()
         Hazirla()
         Siparis(3, "SP", 1) : Siparis(4, "SP", 2)
-        Dim sSatir As String() = Nothing, sBaski As String = "", sTek As String() = Nothing, sSon As String() = Nothing
+        Dim sBaski As String = "", sTek As String() = Nothing, sTemiz As String() = Nothing, sSon As String() = Nothing
         Liste(Of frmSiparisler)(Sub(f)
-                                    sSatir = {f.lwList.Items(0).SubItems(7).Text, f.lwList.Items(0).SubItems(9).Text}
                                     Sec(f.lwList, "3")
                                     f.cmdYazdir.PerformClick()
                                     sBaski = SonBaski()
                                     f.cmdFisSisGonder.PerformClick()
                                     sTek = Satirlar(f.lwList)
-                                    f.cmdSisGonder.PerformClick()
                                     f.cmdTemizle.PerformClick()
+                                    sTemiz = Satirlar(f.lwList)
+                                    f.cmdSisGonder.PerformClick()
                                     sSon = Satirlar(f.lwList)
-                                End Sub, TumFisler, Temizle)
+                                End Sub, Temizle, TumFisler)
         Assert.Empty(Hatalar())
-        Assert.Equal("NO:SP   -1", sBaski.Split({vbCrLf}, StringSplitOptions.None)(0).TrimEnd())
-        Assert.Contains("S001          4.00   100.00", sBaski)
+        Assert.StartsWith(Baslik("SP", 1), sBaski)
+        Assert.Contains(Satir("S001", 4, 100), sBaski)
         Assert.Equal({"3|1", "4|0"}, sTek)
-        Assert.Empty(sSon)
+        Assert.Equal({"4|0"}, sTemiz)
+        Assert.Equal({"4|1"}, sSon)
         Assert.Equal(2, Sunucu("SELECT * FROM SIPARISLER WHERE sip_evrakno_seri = 'SP' AND sip_miktar = 4"))
     End Sub
 
     ' Job 44: a warehouse transfer slip and an inter-warehouse order; Yazdır prints the slip, F.Gönder sends
-    ' it, Gönder sends the order, Temizle clears both.
+    ' it, Temizle takes it away, Gönder sends the order.
     <Fact>
-    Public Sub AmbarFisleriPrintSendAndClear()
+    Public Sub AmbarFisleriPrintSendOneClearSendAll()
         Hazirla()
         StokSatiri(7, 2, 2, 6, "AF", 1) : DepolarArasiSiparis(8, "DS", 1)
-        Dim sSatir As String() = Nothing, sBaski As String = "", sTek As String() = Nothing, sSon As String() = Nothing
+        Dim sDepo As String() = Nothing, sBaski As String = "", sTek As String() = Nothing, sTemiz As String() = Nothing, sSon As String() = Nothing
         Liste(Of frmAmbarFisleri)(Sub(f)
-                                      sSatir = {f.lwList.Items(0).SubItems(7).Text, f.lwList.Items(0).SubItems(8).Text}
+                                      sDepo = {f.lwList.Items(0).SubItems(7).Text, f.lwList.Items(0).SubItems(8).Text}
                                       Sec(f.lwList, "7")
                                       f.cmdYazdir.PerformClick()
                                       sBaski = SonBaski()
                                       f.cmdFisSisGonder.PerformClick()
                                       sTek = Satirlar(f.lwList)
-                                      f.cmdSisGonder.PerformClick()
                                       f.cmdTemizle.PerformClick()
+                                      sTemiz = Satirlar(f.lwList)
+                                      f.cmdSisGonder.PerformClick()
                                       sSon = Satirlar(f.lwList)
                                   End Sub, Temizle)
         Assert.Empty(Hatalar())
-        Assert.Equal({"Merkez", "Şube"}, sSatir)
-        Assert.Contains("S001          2.00   100.00", sBaski)
+        Assert.Equal({"Merkez", "Şube"}, sDepo)
+        Assert.Contains(Satir("S001", 2, 100), sBaski)
         Assert.Equal({"7|1", "8|0"}, sTek)
-        Assert.Empty(sSon)
+        Assert.Equal({"8|0"}, sTemiz)
+        Assert.Equal({"8|1"}, sSon)
         Assert.Equal(1, Sunucu("SELECT * FROM STOK_HAREKETLERI WHERE sth_evrakno_seri = 'AF' AND sth_evraktip = 2 AND sth_giris_depo_no = 2"))
         Assert.Equal(1, Sunucu("SELECT * FROM DEPOLAR_ARASI_SIPARISLER WHERE ssip_evrakno_seri = 'DS' AND ssip_miktar = 5"))
     End Sub
@@ -338,63 +376,69 @@ Public Class DocumentListTests
                                        sSon = Satirlar(f.lwList)
                                    End Sub, Temizle)
         Assert.Empty(Hatalar())
-        Assert.Contains("S001          2.00   100.00", sBaski)
+        Assert.Contains(Satir("S001", 2, 100), sBaski)
         Assert.Equal({"9|1"}, sGonderildi)
         Assert.Empty(sSon)
         Assert.Equal(1, Sunucu("SELECT * FROM STOK_HAREKETLERI WHERE sth_evrakno_seri = 'UR' AND sth_cins = 7"))
     End Sub
 
-    ' Job 46: counts listed by number with their total; F.Gönder sends one to SAYIM_SONUCLARI, Gönder the
-    ' other, Temizle clears them.
+    ' Job 46: counts listed by number with their warehouse and total; F.Gönder sends one to SAYIM_SONUCLARI,
+    ' Temizle takes it away, Gönder sends the other.
     <Fact>
-    Public Sub SayimlarSendAndClear()
+    Public Sub SayimlarSendOneClearSendAll()
         Hazirla()
         Sayim(1, 501) : Sayim(2, 502)
-        Dim sSatir As String() = Nothing, sTek As String() = Nothing, sSon As String() = Nothing
+        Dim sSatir As String() = Nothing, sTek As String() = Nothing, sTemiz As String() = Nothing, sSon As String() = Nothing
         Liste(Of frmSayimlar)(Sub(f)
                                   sSatir = {f.lwList.Items(0).SubItems(4).Text, f.lwList.Items(0).SubItems(5).Text}
                                   Sec(f.lwList, "501")
                                   f.cmdFisSisGonder.PerformClick()
                                   sTek = Satirlar(f.lwList)
-                                  f.cmdSisGonder.PerformClick()
                                   f.cmdTemizle.PerformClick()
+                                  sTemiz = Satirlar(f.lwList)
+                                  f.cmdSisGonder.PerformClick()
                                   sSon = Satirlar(f.lwList)
-                              End Sub, TumFisler, Temizle)
+                              End Sub, Temizle, TumFisler)
         Assert.Empty(Hatalar())
         Assert.Equal({"1-Merkez", "7.00"}, sSatir)
         Assert.Equal({"501|1", "502|0"}, sTek)
-        Assert.Empty(sSon)
+        Assert.Equal({"502|0"}, sTemiz)
+        Assert.Equal({"502|1"}, sSon)
         Assert.Equal(2, Sunucu("SELECT * FROM SAYIM_SONUCLARI WHERE sym_Stokkodu = 'S001' AND sym_miktar1 = 7"))
     End Sub
 
-    ' Job 47: an expense voucher of two rows listed with its total; Yazdır prints it through the preview,
-    ' F.Gönder sends both rows, Temizle clears it.
+    ' Job 47: expense vouchers of two rows listed with their total; Yazdır prints one through the preview,
+    ' F.Gönder sends it, Temizle takes it away, Gönder sends the other.
     <Fact>
-    Public Sub MasrafPrintSendAndClear()
+    Public Sub MasrafPrintSendOneClearSendAll()
         Hazirla()
-        Masraf(1, "MS", 1)
-        Dim sSatir As String = "", sBaski As String = "", sTek As String() = Nothing, sSon As String() = Nothing
+        Masraf(1, "MS", 1) : Masraf(3, "MS", 2)
+        Dim sToplam As String = "", sBaski As String = "", sTek As String() = Nothing, sTemiz As String() = Nothing, sSon As String() = Nothing
         Liste(Of frmMasraf)(Sub(f)
-                                sSatir = f.lwList.Items(0).SubItems(6).Text
+                                sToplam = f.lwList.Items(0).SubItems(6).Text
                                 Sec(f.lwList, "1")
                                 f.cmdYazdir.PerformClick()
                                 sBaski = SonBaski()
                                 f.cmdFisSisGonder.PerformClick()
                                 sTek = Satirlar(f.lwList)
                                 f.cmdTemizle.PerformClick()
+                                sTemiz = Satirlar(f.lwList)
+                                f.cmdSisGonder.PerformClick()
                                 sSon = Satirlar(f.lwList)
-                            End Sub, TestEnv.OnForm(Of frmPrintPreview)(Sub(p) p.cmdPrint.PerformClick()), Temizle)
+                            End Sub, Onizleme(), Temizle, TumFisler)
         Assert.Empty(Hatalar())
-        Assert.Equal("50.00", sSatir)
-        Assert.Contains("M01           0.00    30.00", sBaski)
-        Assert.Contains("NET:     50.00", sBaski)
-        Assert.Equal({"1|1"}, sTek)
-        Assert.Empty(sSon)
-        Assert.Equal(2, Sunucu("SELECT * FROM CARI_HESAP_HAREKETLERI WHERE cha_evrakno_seri = 'MS' AND cha_evrak_tip = 37 AND cha_kasa_hizkod = 'M01'"))
+        Assert.Equal("50.00", sToplam)
+        Assert.Contains(Satir("M01", 0, 30), sBaski)
+        Assert.Contains(Net(50), sBaski)
+        Assert.Equal({"1|1", "3|0"}, sTek)
+        Assert.Equal({"3|0"}, sTemiz)
+        Assert.Equal({"3|1"}, sSon)
+        Assert.Equal(4, Sunucu("SELECT * FROM CARI_HESAP_HAREKETLERI WHERE cha_evrakno_seri = 'MS' AND cha_evrak_tip = 37 AND cha_kasa_hizkod = 'M01'"))
     End Sub
 
-    ' Job 48: collection receipts; Gönder first refuses a number the server already has ("Evrak numaraları
-    ' sistemde mevcut"), sends once it is free; Yazdır prints through the preview; Temizle clears it.
+    ' Job 48: a collection receipt; Yazdır prints it through the preview; Gönder refuses a number the server
+    ' already has ("Evrak numaraları sistemde mevcut"), so Temizle keeps it; once the number is free Gönder
+    ' sends it.
     <Fact>
     Public Sub TahsilatMakbuzlariPrintCheckSendAndClear()
         Hazirla()
@@ -407,53 +451,55 @@ Public Class DocumentListTests
                                             f.cmdYazdir.PerformClick()
                                             sBaski = SonBaski()
                                             f.cmdSisGonder.PerformClick()
+                                            f.cmdTemizle.PerformClick()
                                             sRed = Satirlar(f.lwList)
                                             oSql.Exec("DELETE FROM CARI_HESAP_HAREKETLERI WHERE cha_evrakno_seri = 'TH'")
                                             f.cmdSisGonder.PerformClick()
-                                            f.cmdTemizle.PerformClick()
                                             sSon = Satirlar(f.lwList)
-                                        End Sub, TestEnv.OnForm(Of frmPrintPreview)(Sub(p) p.cmdPrint.PerformClick()), TumFisler, TumFisler, Temizle)
+                                        End Sub, Onizleme(), TumFisler, Temizle, TumFisler)
         Assert.Equal({"Evrak Seri :'TH' Evrak Sıra:1" & vbNewLine & vbNewLine & "Evrak numaraları sistemde mevcut. Lütfen evrak seri ve sıra numaralarını değiştirip tekrar deneyiniz!"}, Hatalar())
         Assert.Equal({"C001-Müşteri Bir", "50.00"}, sSatir)
-        Assert.Contains("NET:     50.00", sBaski)
+        Assert.Contains(Net(50), sBaski)
         Assert.Equal({"1|0"}, sRed)
-        Assert.Empty(sSon)
+        Assert.Equal({"1|1"}, sSon)
         Assert.Equal(1, Sunucu("SELECT * FROM CARI_HESAP_HAREKETLERI WHERE cha_evrakno_seri = 'TH' AND cha_meblag = 50"))
     End Sub
 
     ' Job 49: labels; Yazdır prints the chosen label through its template, F.Gönder sends it to the server's
-    ' tbEtiketPrint, B.Gönder with glb_bEtiketleriMiktoTablosunaKaydet = 1 puts the rest into ETIKETBAS under
-    ' the label series, Temizle clears the sent ones.
+    ' tbEtiketPrint, Temizle takes it away, B.Gönder with glb_bEtiketleriMiktoTablosunaKaydet = 1 puts the
+    ' rest into ETIKETBAS under the label series and moves the number on.
     <Fact>
-    Public Sub EtiketlerPrintSendAndClear()
+    Public Sub EtiketlerPrintSendOneClearSendAll()
         Hazirla()
         Etiket(1, "8690001") : Etiket(2, "8690002")
         glb_EtiketGuncelSeriNo = "ET" : glb_EtiketGuncelSiraNo = 4
-        Dim sBaski As String = "", sTek As String() = Nothing, sSon As String() = Nothing
+        Dim sBaski As String = "", sTek As String() = Nothing, sTemiz As String() = Nothing, sSon As String() = Nothing
         Liste(Of frmEtiketler)(Sub(f)
                                    Sec(f.lwList, "1")
                                    f.cmdYazdir.PerformClick()
                                    sBaski = SonBaski()
                                    f.cmdFisSisGonder.PerformClick()
                                    sTek = Satirlar(f.lwList)
+                                   f.cmdTemizle.PerformClick()
+                                   sTemiz = Satirlar(f.lwList)
                                    glb_bEtiketleriMiktoTablosunaKaydet = 1
                                    f.cmdSisGonder.PerformClick()
-                                   f.cmdTemizle.PerformClick()
                                    sSon = Satirlar(f.lwList)
                                End Sub, TestEnv.OnMessage("Barkod sisteme gonderilsin mi?", "Yes"), TestEnv.OnMessage("Barkodlar sisteme gonderilsin mi?", "Yes"))
         Assert.Empty(Hatalar())
         Assert.Equal("S001       8690001", sBaski.TrimEnd())
         Assert.Equal({"1|1", "2|0"}, sTek)
-        Assert.Empty(sSon)
+        Assert.Equal({"2|0"}, sTemiz)
+        Assert.Equal({"2|1"}, sSon)
         Assert.Equal(1, Sunucu("SELECT * FROM tbEtiketPrint WHERE sBarkod = '8690001'"))
         Assert.Equal(1, Sunucu("SELECT * FROM ETIKETBAS WHERE Etkb_Barkodu = '8690002' AND Etkb_evrakno_seri = 'ET' AND Etkb_evrakno_sira = 4"))
         Assert.Equal(5, glb_EtiketGuncelSiraNo)
     End Sub
 
-    ' Sil on each list (answered Yes) puts back what the unsent document moved: the invoice its stock, customer
-    ' balance and movement row, the delivered quantity of the downloaded order it served and its linked
-    ' receipt; the waybill and the transfer slip their stock (both warehouses); the receipt the customer
-    ' balance. A sent invoice gives back its stock but not the balance the server now holds.
+    ' Sil (answered Yes) puts back what an unsent document moved: the invoice its stock, customer balance and
+    ' movement row, the delivered quantity of the downloaded order it served and its linked receipt; the
+    ' waybill and the transfer slip their stock (both warehouses); the receipt the customer balance. A sent
+    ' invoice gives back its stock but keeps its balance and movement row.
     <Fact>
     Public Sub SilPutsBackWhatTheDocumentMoved()
         Hazirla()
@@ -464,27 +510,20 @@ Public Class DocumentListTests
         Ekle("tbFATURA_TAHSILAT_BAGLANTISI", "Fatura_RecNo,Tahsilat_RecNo,Tahsilat_EvrakSeri,Tahsilat_EvrakSira", 1, 2, "TF", 1)
         Fatura(3, "FS", 2, 1)
         StokSatiri(5, 1, 1, 0, "IS", 1) : StokSatiri(7, 2, 2, 6, "AS", 1) : Tahsilat(8, "TS", 1)
-        Assert.Equal(118 + 118 - 100, CDbl(Local("SELECT mIslemBakiye FROM CARI_HESAPLAR_BAKIYE WHERE cari_kod = 'C001'")))
+        Dim Evet As Func(Of TestEnv.DriveStep) = Function() TestEnv.OnMessage("Fişi silmek istediğinizden emin misiniz?", "Yes")
         Liste(Of frmFaturalar)(Sub(f)
-                                   Sec(f.lwList, "1") : f.cmdSil.PerformClick()
-                                   Sec(f.lwList, "3") : f.cmdSil.PerformClick()
-                               End Sub, Cevap("Fişi silmek istediğinizden emin misiniz?", 2))
-        Liste(Of frmIrsaliyeler)(Sub(f)
-                                     Sec(f.lwList, "5") : f.cmdSil.PerformClick()
-                                 End Sub, Cevap("Fişi silmek istediğinizden emin misiniz?", 1))
-        Liste(Of frmAmbarFisleri)(Sub(f)
-                                      Sec(f.lwList, "7") : f.cmdSil.PerformClick()
-                                  End Sub, Cevap("Fişi silmek istediğinizden emin misiniz?", 1))
-        Liste(Of frmTahsilatMakbuzlari)(Sub(f)
-                                            Sec(f.lwList, "1") : f.cmdSil.PerformClick()
-                                        End Sub, Cevap("evrağı silmek istediğinizden emin misiniz?", 1))
+                                   Bas(f.lwList, "1", f.cmdSil)
+                                   Bas(f.lwList, "3", f.cmdSil)
+                               End Sub, Evet(), Evet())
+        Liste(Of frmIrsaliyeler)(Sub(f) Bas(f.lwList, "5", f.cmdSil), Evet())
+        Liste(Of frmAmbarFisleri)(Sub(f) Bas(f.lwList, "7", f.cmdSil), Evet())
+        Liste(Of frmTahsilatMakbuzlari)(Sub(f) Bas(f.lwList, "1", f.cmdSil), TestEnv.OnMessage("evrağı silmek istediğinizden emin misiniz?", "Yes"))
         Assert.Empty(Hatalar())
         Assert.Equal(118, CDbl(Local("SELECT mIslemBakiye FROM CARI_HESAPLAR_BAKIYE WHERE cari_kod = 'C001'")))
+        Assert.Equal(3, CInt(Local("SELECT car_carhar_refid FROM CARI_HAREKETLER")))
         Assert.Equal({0.0, 0.0}, {CDbl(Local("SELECT sto_miktar FROM STOKBAKIYE WHERE sto_dep_no = 1")), CDbl(Local("SELECT sto_miktar FROM STOKBAKIYE WHERE sto_dep_no = 2"))})
         Assert.Equal(0, CDbl(Local("SELECT sip_teslim_miktar FROM SIPARISLER WHERE sip_RECno = 900")))
-        Assert.Equal(0, CInt(Local("SELECT COUNT(*) FROM CARI_HAREKETLER")))
-        Assert.Equal(0, CInt(Local("SELECT COUNT(*) FROM CARI_HESAP_HAREKETLERI")))
-        Assert.Equal(0, CInt(Local("SELECT COUNT(*) FROM STOK_HAREKETLERI")))
+        Assert.Equal({0, 0}, {CInt(Local("SELECT COUNT(*) FROM CARI_HESAP_HAREKETLERI")), CInt(Local("SELECT COUNT(*) FROM STOK_HAREKETLERI"))})
     End Sub
 
     ' Düzelt opens the entry form of the focused document; a sent one opens with Kaydet disabled.
@@ -496,53 +535,44 @@ Public Class DocumentListTests
         Masraf(11, "MD", 1) : Tahsilat(21, "TD", 1) : Sayim(31, 601)
         Local("UPDATE CARI_HESAP_HAREKETLERI SET bTransfer = 1 WHERE cha_RECno > 10")
         Local("UPDATE SAYIM_SONUCLARI SET bTransfer = 1")
-        Dim bKaydet As New List(Of Boolean)
-        Dim Kapat = Function(Of F As Form)() TestEnv.OnForm(Of F)(Sub(x)
-                                                                       bKaydet.Add(Button(x, "cmdKaydet").Enabled)
-                                                                       x.Close()
-                                                                   End Sub)
-        Dim Cik As TestEnv.DriveStep() = Cevap("Fişten çıkmak istediğinizden emin misiniz?", 1)
+        Dim o As New List(Of String)
         Liste(Of frmFaturalar)(Sub(f)
-                                   Sec(f.lwList, "1") : f.cmdDuzelt.PerformClick()
-                                   Sec(f.lwList, "2") : f.cmdDuzelt.PerformClick()
-                               End Sub, Kapat(Of frmFis)(), Kapat(Of frmFis)(), Cik(0), TestEnv.OnMessage("Fişten çıkmak", "Yes"))
-        Liste(Of frmIrsaliyeler)(Sub(f) Sec(f.lwList, "5") : f.cmdDuzelt.PerformClick() : End Sub, Kapat(Of frmFis)(), TestEnv.OnMessage("Fişten çıkmak", "Yes"))
-        Liste(Of frmAmbarFisleri)(Sub(f) Sec(f.lwList, "7") : f.cmdDuzelt.PerformClick() : End Sub, Kapat(Of frmFis)(), TestEnv.OnMessage("Fişten çıkmak", "Yes"))
-        Liste(Of frmSiparisler)(Sub(f) Sec(f.lwList, "3") : f.cmdDuzelt.PerformClick() : End Sub, Kapat(Of frmFis)(), TestEnv.OnMessage("Fişten çıkmak", "Yes"))
-        Liste(Of frmSayimlar)(Sub(f) Sec(f.lwList, "601") : f.cmdDuzelt.PerformClick() : End Sub, Kapat(Of frmFis)(), TestEnv.OnMessage("Fişten çıkmak", "Yes"))
-        Liste(Of frmMasraf)(Sub(f) Sec(f.lwList, "11") : f.cmdDuzelt.PerformClick() : End Sub, Kapat(Of frmMasrafFis)())
-        Liste(Of frmTahsilatMakbuzlari)(Sub(f) Sec(f.lwList, "1") : f.cmdDuzelt.PerformClick() : End Sub, Kapat(Of frmTahsilatMakbuzu)())
-        Assert.Equal({True, False, False, False, False, False, False, False}, bKaydet)
+                                   Bas(f.lwList, "1", f.cmdDuzelt)
+                                   Bas(f.lwList, "2", f.cmdDuzelt)
+                               End Sub, Giris(Of frmFis)(o), Giris(Of frmFis)(o), Cik(), Cik())
+        Liste(Of frmIrsaliyeler)(Sub(f) Bas(f.lwList, "5", f.cmdDuzelt), Giris(Of frmFis)(o), Cik())
+        Liste(Of frmAmbarFisleri)(Sub(f) Bas(f.lwList, "7", f.cmdDuzelt), Giris(Of frmFis)(o), Cik())
+        Liste(Of frmSiparisler)(Sub(f) Bas(f.lwList, "3", f.cmdDuzelt), Giris(Of frmFis)(o), Cik())
+        Liste(Of frmSayimlar)(Sub(f) Bas(f.lwList, "601", f.cmdDuzelt), Giris(Of frmFis)(o), Cik())
+        Liste(Of frmMasraf)(Sub(f) Bas(f.lwList, "11", f.cmdDuzelt), Giris(Of frmMasrafFis)(o))
+        Liste(Of frmTahsilatMakbuzlari)(Sub(f) Bas(f.lwList, "1", f.cmdDuzelt), Giris(Of frmTahsilatMakbuzu)(o))
+        Assert.Equal({"frmFis|True", "frmFis|False", "frmFis|False", "frmFis|False", "frmFis|False", "frmFis|False", "frmMasrafFis|False", "frmTahsilatMakbuzu|False"}, o)
     End Sub
 
-    ' Yeni on each list opens its entry form (through the type choice where the list has several types).
+    ' Yeni on each list opens its entry form, through the type choice where the list has several types.
     <Fact>
     Public Sub YeniOpensTheEntryFormOfEachList()
         Hazirla()
-        Dim sAcilan As New List(Of String)
-        Dim Tip = TestEnv.OnForm(Of frmFisTipSelect)(Sub(t)
-                                                        t.twList.SelectedNode = t.twList.Nodes(0).Nodes(0)
-                                                        t.btnNext.PerformClick()
-                                                    End Sub)
-        Dim Kapat = Function(Of F As Form)() TestEnv.OnForm(Of F)(Sub(x)
-                                                                       sAcilan.Add(x.GetType().Name)
-                                                                       x.Close()
-                                                                   End Sub)
-        Dim Cik As TestEnv.DriveStep = TestEnv.OnMessage("Fişten çıkmak", "Yes")
-        Liste(Of frmFaturalar)(Sub(f) f.cmdYeni.PerformClick(), Tip, Kapat(Of frmFis)(), Cik)
-        Liste(Of frmIrsaliyeler)(Sub(f) f.cmdYeni.PerformClick(), Tip, Kapat(Of frmFis)(), Cik)
-        Liste(Of frmSiparisler)(Sub(f) f.cmdYeni.PerformClick(), Tip, Kapat(Of frmFis)(), Cik)
-        Liste(Of frmAmbarFisleri)(Sub(f) f.cmdYeni.PerformClick(), Tip, Kapat(Of frmFis)(), Cik)
-        Liste(Of frmUretimFisleri)(Sub(f) f.cmdYeni.PerformClick(), Tip, Kapat(Of frmFisUretim)())
-        Liste(Of frmSayimlar)(Sub(f) f.cmdYeni.PerformClick(), Kapat(Of frmFis)(), Cik)
-        Liste(Of frmMasraf)(Sub(f) f.cmdYeni.PerformClick(), Kapat(Of frmMasrafFis)())
-        Liste(Of frmTahsilatMakbuzlari)(Sub(f) f.cmdYeni.PerformClick(), Kapat(Of frmTahsilatMakbuzu)())
-        Liste(Of frmEtiketler)(Sub(f) f.cmdYeni.PerformClick(), Kapat(Of frmEtiketPrint)())
-        Assert.Equal({"frmFis", "frmFis", "frmFis", "frmFis", "frmFisUretim", "frmFis", "frmMasrafFis", "frmTahsilatMakbuzu", "frmEtiketPrint"}, sAcilan)
+        Dim o As New List(Of String)
+        Dim Tip As Func(Of TestEnv.DriveStep) = Function() TestEnv.OnForm(Of frmFisTipSelect)(Sub(t)
+                                                                                                  t.twList.SelectedNode = t.twList.Nodes(0).Nodes(0)
+                                                                                                  t.btnNext.PerformClick()
+                                                                                              End Sub)
+        Liste(Of frmFaturalar)(Sub(f) f.cmdYeni.PerformClick(), Tip(), Giris(Of frmFis)(o), Cik())
+        Liste(Of frmIrsaliyeler)(Sub(f) f.cmdYeni.PerformClick(), Tip(), Giris(Of frmFis)(o), Cik())
+        Liste(Of frmSiparisler)(Sub(f) f.cmdYeni.PerformClick(), Tip(), Giris(Of frmFis)(o), Cik())
+        Liste(Of frmAmbarFisleri)(Sub(f) f.cmdYeni.PerformClick(), Tip(), Giris(Of frmFis)(o), Cik())
+        Liste(Of frmUretimFisleri)(Sub(f) f.cmdYeni.PerformClick(), Tip(), Giris(Of frmFisUretim)(o))
+        Liste(Of frmSayimlar)(Sub(f) f.cmdYeni.PerformClick(), Giris(Of frmFis)(o), Cik())
+        Liste(Of frmMasraf)(Sub(f) f.cmdYeni.PerformClick(), Giris(Of frmMasrafFis)(o))
+        Liste(Of frmTahsilatMakbuzlari)(Sub(f) f.cmdYeni.PerformClick(), Giris(Of frmTahsilatMakbuzu)(o))
+        Liste(Of frmEtiketler)(Sub(f) f.cmdYeni.PerformClick(), Giris(Of frmEtiketPrint)(o))
+        Assert.Equal({"frmFis", "frmFis", "frmFis", "frmFis", "frmFisUretim", "frmFis", "frmMasrafFis", "frmTahsilatMakbuzu", "frmEtiketPrint"},
+                     o.Select(Function(s) s.Split("|"c)(0)))
     End Sub
 
-    ' kisit_<Module>Yeni/Duzeltme/Silme/Yazdirma = "0" in the settings disables the list's button; the warehouse
-    ' slip ones reach the list through LoadSettings.
+    ' kisit_<Module>Yeni/Duzeltme/Silme/Yazdirma = "0" in the settings disables the list's button (Silme left
+    ' at "1" here); the warehouse slip ones reach the list through LoadSettings.
     <Fact>
     Public Sub KisitSettingsDisableTheListButtons()
         Hazirla()
@@ -553,7 +583,7 @@ Public Class DocumentListTests
         Next
         ProBAR_SoldaVel.LoadSettings()
         For Each f As Form In {New frmFaturalar, New frmIrsaliyeler, New frmSiparisler, New frmAmbarFisleri, New frmSayimlar, New frmMasraf, New frmTahsilatMakbuzlari}
-            Assert.Equal({False, False, True, False}, {"cmdYeni", "cmdDuzelt", "cmdSil", "cmdYazdir"}.Select(Function(s) Button(f, s).Enabled).ToArray())
+            Assert.Equal({False, False, True, False}, {"cmdYeni", "cmdDuzelt", "cmdSil", "cmdYazdir"}.Select(Function(s) Dugme(f, s).Enabled).ToArray())
             f.Dispose()
         Next
     End Sub

@@ -22,7 +22,14 @@ Public Class SalesDocumentTests
         IO.File.AppendAllText("/tmp/h27.log", Now.ToString("HH:mm:ss ") & s & vbLf)
     End Sub
     Private Shared Sub AnaVeri()
+        ' The tables the download (frmGuncelle) creates through its table objects.
         CreateSystemTables()
+        Dim oTablolar As Object() = {New clsCARI_HESAPLAR(), New clsCARI_HESAP_ADRESLERI(False), New clsCARI_PERSONEL_TANIMLARI(False), New clsSIPARISLER(False),
+            New clsSTOK_KATEGORILERI(False), New clsSTOK_ANA_GRUPLARI(False), New clsSTOK_ALT_GRUPLARI(False), New clsSTOK_BEDEN_TANIMLARI(False),
+            New clsSTOK_RENK_TANIMLARI(False), New clsPROJELER(False), New clsSORUMLULUK_MERKEZLERI(False), New clsPARTILOT(False),
+            New clsSTOK_SATIS_FIYAT_LISTE_TANIMLARI(False), New clsSATIS_SARTLARI(False, False), New clsKONSINYE_HAREKETLERI(False), New clsSTOK_CARI_ISKONTO_TANIMLARI,
+            New clsTESLIM_TURLERI, New clsODEME_PLANLARI, New clsISEMIRLERI, New clsCARI_HESAP_HAREKETLERI(, , "CARI_HESAP_HAREKETLERI"),
+            New clsSTOK_HAREKETLERI(, , "STOK_HAREKETLERI"), New clsBEDEN_HAREKETLERI(, , "BEDEN_HAREKETLERI"), New clsSTOK_DEPO_DETAYLARI(False)}
         For i As Integer = 1 To 2
             Dim d As New clsDEPOLAR(False) With {.dep_no = i, .dep_adi = "DEPO" & i}
             d.Insert_Local()
@@ -57,6 +64,7 @@ Public Class SalesDocumentTests
         AktifDovizTuru = modDatabase.CalismaDovizTuru.Satis
         glb_dep_RECno = 1
         glb_CariIslemlerdeCariSor = 1
+        glb_CalismaYili = Today.Year
         glb_FatGuncelSeriNo = "A" : glb_FatGuncelSira = 1
         glb_FatAlisGuncelSeriNo = "AI" : glb_FatAlisGuncelSira = 1
         glb_IrsaliyeGuncelSeriNo = "I" : glb_IrsaliyeGuncelSira = 1
@@ -128,9 +136,12 @@ Public Class SalesDocumentTests
         T("hazir")
         Dim eTip As typEvrakTuru = TipSec("NewFatura", typEvrakTuru.Fatura_AcikToptanSatis)
         T("tip")
-        Dim fFis As New frmFis
-        T("fis")
-        TestEnv.Drive(Sub() fFis.FormNew(eTip), Cari("C001"), Okut(BARKOD1), Miktar("2"), Kaydet(),
+        Dim fFis As frmFis = Nothing
+        TestEnv.Drive(Sub()
+                          fFis = New frmFis
+                          T("fis")
+                          fFis.FormNew(eTip)
+                      End Sub, Cari("C001"), Okut(BARKOD1), Miktar("2"), Kaydet(),
                       TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"),
                       TestEnv.OnMessage("Fişi yazdırmak ister misiniz?", "No"))
         Assert.Equal(MsgBoxResult.Ok, fFis.Result)
