@@ -443,8 +443,10 @@ hata:
         End With
 
         ' The caller reads Result after ShowDialog returns. Ok means the line objects were filled.
+        ' A line saved before the dialog is shown (glb_BarkodVarsaDevam) is not closed: closing a
+        ' form never shown disposes it, and Dispose resets Result to Cancel.
         Result = MsgBoxResult.Ok
-        Me.Close()
+        If Me.Visible Then Me.Close()
 
         Exit Sub
 hata:

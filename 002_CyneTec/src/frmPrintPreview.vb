@@ -131,7 +131,7 @@ Public Class frmPrintPreview
         fields(0) = New clsField
         ds = New DataSet()
         If InStr(UCase(sXMLDesignFileName), ".XML") <= 0 Then
-            sXMLDesignFileName = sXMLDesignFileName & ".XML"
+            sXMLDesignFileName = sXMLDesignFileName & ".xml"
         End If
         txtPrnData.Text = ""
 
@@ -469,7 +469,7 @@ handler:
         Sayfalar(1) = txtPrnData
 
         If InStr(UCase(sXMLDesignFileName), ".XML") <= 0 Then
-            sXMLDesignFileName = sXMLDesignFileName & ".XML"
+            sXMLDesignFileName = sXMLDesignFileName & ".xml"
         End If
         txtPrnData.Text = ""
 

@@ -499,13 +499,15 @@ Public Class CustomerStockReportTests
         End Using
     End Sub
 
-    ' Job 56 (opened from documents and receipts): the downloaded rate shows; a rate that is not a number is
+    ' Job 56 (opened from documents and receipts): the downloaded rate of the working rate kind (Ayarlar: selling)
+    ' shows; a rate that is not a number is
     ' refused; Kaydet stores the four rates, which the documents then use and the form shows next time.
     <Fact>
     Public Sub DovizKurlariShowTheDownloadedRateAndSaveNewOnes()
         Using erp As New SqlStandIn
             Kurulum.Yeni(erp)
             Kurulum.Indir()
+            AktifDovizTuru = CalismaDovizTuru.Satis
             Dim oGoster As New List(Of String)
             For Each bKaydet As Boolean In {True, False}
                 TestEnv.Drive(Sub()

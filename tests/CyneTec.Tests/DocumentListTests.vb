@@ -38,13 +38,25 @@ Public Class DocumentListTests
     ' document print with its template.
     Private Sub Hazirla()
         TestEnv.FreshProgram()
+        TestEnv.DriveTimeoutSeconds = 30
         TestEnv.BehindLicence()
         Assert.True(oSql.Connect())
-        Assert.True(DownloadTableInformations(True))
-        Dim o As Object() = {New clsCARI_HESAPLAR(, True), New clsCARI_HESAP_ADRESLERI(False, True), New clsDEPOLAR(False, True), New clsSTOKLAR(False, True),
-            New clsKASALAR(False, True), New clsCARI_PERSONEL_TANIMLARI(False, True), New clsSIPARISLER(False, True), New clsKONSINYE_HAREKETLERI(False, True),
-            New clsMASRAF_HESAPLARI, New clsCARI_HESAP_HAREKETLERI(), New clsSTOK_HAREKETLERI(, , "STOK_HAREKETLERI"), New clsBEDEN_HAREKETLERI(, , "BEDEN_HAREKETLERI"),
-            New clsSAYIM_SONUCLARI, New clsDEPOLAR_ARASI_SIPARISLER, New clsEVRAK_ACIKLAMALARI, New clsPROFORMA_SIPARISLER, New clsODEME_EMIRLERI, New clsEtiketPrint}
+        TestEnv.Drive(Sub()
+                          Assert.True(DownloadTableInformations(True))
+                          Dim o As Object() = {New clsCARI_HESAPLAR(, True), New clsCARI_HESAP_ADRESLERI(False, True), New clsCARI_HESAP_YETKILILERI(False, True),
+                              New clsCARI_HESAP_BOLGELERI(False, True), New clsCARI_HESAP_GRUPLARI(False, True), New clsDEPOLAR(False, True), New clsETIKETBAS(False, True),
+                              New clsCARI_PERSONEL_TANIMLARI(False, True), New clsSIPARISLER(False, True), New clsURUN_RECETELERI(, True), New clsSTOKLAR(False, True),
+                              New clsSTOK_KATEGORILERI(False, True), New clsSTOK_ANA_GRUPLARI(False, True), New clsSTOK_ALT_GRUPLARI(False, True),
+                              New clsSTOK_BEDEN_TANIMLARI(False, True), New clsSTOK_RENK_TANIMLARI(False, True), New clsBARKOD_TANIMLARI(False, True), New clsPROJELER(False, True),
+                              New clsSORUMLULUK_MERKEZLERI(False, True), New clsKASALAR(False, True), New clsBANKALAR(False, True), New clsPARTILOT(False, True),
+                              New clsSTOK_SATIS_FIYAT_LISTE_TANIMLARI(False, True), New clsSATIS_SARTLARI(False, True), New clsKONSINYE_HAREKETLERI(False, True),
+                              New clsZIYARET_HAREKETLERI, New clsSTOK_SATIS_FIYAT_LISTELERI, New clsPROMOSYON_TANIMLARI, New clsSTOK_CARI_ISKONTO_TANIMLARI, New clsHIZMET_HESAPLARI,
+                              New clsTESLIM_TURLERI, New clsDOVIZ_KURLARI, New clsODEME_PLANLARI, New clsMASRAF_HESAPLARI, New clsVERI_TABANLARI, New clsISEMIRLERI,
+                              New clsCARI_HESAP_HAREKETLERI(, , "CARI_HESAP_HAREKETLERI"), New clsSTOK_HAREKETLERI(, , "STOK_HAREKETLERI"), New clsBEDEN_HAREKETLERI(, , "BEDEN_HAREKETLERI"),
+                              New clsSAYIM_SONUCLARI, New clsDEPOLAR_ARASI_SIPARISLER, New clsEVRAK_ACIKLAMALARI, New clsPROFORMA_SIPARISLER, New clsODEME_EMIRLERI,
+                              New clsIHRACAT_DOSYALARI, New clsEtiketPrint}
+                      End Sub)
+        Assert.Equal("", String.Join(" | ", TestEnv.Messages))
         StopDBConn()
         Ekle("CARI_HESAPLAR", "cari_kod,cari_unvan1", "C001", "Müşteri Bir")
         Ekle("CARI_HESAPLAR_BAKIYE", "cari_kod,mIslemBakiye", "C001", 0)
@@ -196,9 +208,9 @@ Public Class DocumentListTests
     Private Shared ReadOnly TumFisler As TestEnv.DriveStep = TestEnv.OnMessage("Tüm fişler gönderilecek", "Yes")
 
     ' The messages of the last Drive other than the confirmations the test answered.
-    Private Shared Function Hatalar() As String()
-        Return TestEnv.Messages.Where(Function(m) Not (m.StartsWith("Sisteme gönderilmiş") Or m.StartsWith("Tüm fişler") Or m.Contains("silmek istediğinizden") Or
-                                                         m.Contains("gonderilsin mi") Or m.Contains("Fişten çıkmak"))).ToArray()
+    Private Shared Function Hatalar() As String
+        Return String.Join(" | ", TestEnv.Messages.Where(Function(m) Not (m.StartsWith("Sisteme gönderilmiş") Or m.StartsWith("Tüm fişler") Or m.Contains("silmek istediğinizden") Or
+                                                         m.Contains("gonderilsin mi") Or m.Contains("Fişten çıkmak"))))
     End Function
 
 
@@ -248,7 +260,7 @@ Public Class DocumentListTests
                                    f.cmdSisGonder.PerformClick()
                                    sSon = Satirlar(f.lwList)
                                End Sub, Temizle)
-        Assert.Empty(Hatalar())
+        Assert.Equal("", Hatalar())
         Assert.Equal({"C001-Müşteri Bir", "118.00"}, sSatir)
         Assert.Equal({"1|1", "2|0"}, sTek)
         Assert.Equal({"2|0"}, sTemiz)
@@ -271,7 +283,7 @@ Public Class DocumentListTests
                                    f.cmdYazdir.PerformClick()
                                    sBaski = SonBaski()
                                End Sub)
-        Assert.Empty(Hatalar())
+        Assert.Equal("", Hatalar())
         Assert.Equal({Baslik("FP", 7), Satir("S001", 2, 100), Satir("S001", 1, 40), Net(153.4)},
                      sBaski.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(s) s.TrimEnd()).ToArray())
     End Sub
@@ -294,7 +306,7 @@ Public Class DocumentListTests
                                      f.cmdSisGonder.PerformClick()
                                      sSon = Satirlar(f.lwList)
                                  End Sub, Temizle, TumFisler)
-        Assert.Empty(Hatalar())
+        Assert.Equal("", Hatalar())
         Assert.Contains(Satir("S001", 2, 100), sBaski)
         Assert.Equal({"5|1", "6|0"}, sTek)
         Assert.Equal({"6|0"}, sTemiz)
@@ -321,7 +333,7 @@ Public Class DocumentListTests
                                     f.cmdSisGonder.PerformClick()
                                     sSon = Satirlar(f.lwList)
                                 End Sub, Temizle, TumFisler)
-        Assert.Empty(Hatalar())
+        Assert.Equal("", Hatalar())
         Assert.StartsWith(Baslik("SP", 1), sBaski)
         Assert.Contains(Satir("S001", 4, 100), sBaski)
         Assert.Equal({"3|1", "4|0"}, sTek)
@@ -349,7 +361,7 @@ Public Class DocumentListTests
                                       f.cmdSisGonder.PerformClick()
                                       sSon = Satirlar(f.lwList)
                                   End Sub, Temizle)
-        Assert.Empty(Hatalar())
+        Assert.Equal("", Hatalar())
         Assert.Equal({"Merkez", "Şube"}, sDepo)
         Assert.Contains(Satir("S001", 2, 100), sBaski)
         Assert.Equal({"7|1", "8|0"}, sTek)
@@ -375,7 +387,7 @@ Public Class DocumentListTests
                                        f.cmdTemizle.PerformClick()
                                        sSon = Satirlar(f.lwList)
                                    End Sub, Temizle)
-        Assert.Empty(Hatalar())
+        Assert.Equal("", Hatalar())
         Assert.Contains(Satir("S001", 2, 100), sBaski)
         Assert.Equal({"9|1"}, sGonderildi)
         Assert.Empty(sSon)
@@ -399,7 +411,7 @@ Public Class DocumentListTests
                                   f.cmdSisGonder.PerformClick()
                                   sSon = Satirlar(f.lwList)
                               End Sub, Temizle, TumFisler)
-        Assert.Empty(Hatalar())
+        Assert.Equal("", Hatalar())
         Assert.Equal({"1-Merkez", "7.00"}, sSatir)
         Assert.Equal({"501|1", "502|0"}, sTek)
         Assert.Equal({"502|0"}, sTemiz)
@@ -426,7 +438,7 @@ Public Class DocumentListTests
                                 f.cmdSisGonder.PerformClick()
                                 sSon = Satirlar(f.lwList)
                             End Sub, Onizleme(), Temizle, TumFisler)
-        Assert.Empty(Hatalar())
+        Assert.Equal("", Hatalar())
         Assert.Equal("50.00", sToplam)
         Assert.Contains(Satir("M01", 0, 30), sBaski)
         Assert.Contains(Net(50), sBaski)
@@ -457,7 +469,7 @@ Public Class DocumentListTests
                                             f.cmdSisGonder.PerformClick()
                                             sSon = Satirlar(f.lwList)
                                         End Sub, Onizleme(), TumFisler, Temizle, TumFisler)
-        Assert.Equal({"Evrak Seri :'TH' Evrak Sıra:1" & vbNewLine & vbNewLine & "Evrak numaraları sistemde mevcut. Lütfen evrak seri ve sıra numaralarını değiştirip tekrar deneyiniz!"}, Hatalar())
+        Assert.Equal("Evrak Seri :'TH' Evrak Sıra:1" & vbNewLine & vbNewLine & "Evrak numaraları sistemde mevcut. Lütfen evrak seri ve sıra numaralarını değiştirip tekrar deneyiniz!", Hatalar())
         Assert.Equal({"C001-Müşteri Bir", "50.00"}, sSatir)
         Assert.Contains(Net(50), sBaski)
         Assert.Equal({"1|0"}, sRed)
@@ -486,7 +498,7 @@ Public Class DocumentListTests
                                    f.cmdSisGonder.PerformClick()
                                    sSon = Satirlar(f.lwList)
                                End Sub, TestEnv.OnMessage("Barkod sisteme gonderilsin mi?", "Yes"), TestEnv.OnMessage("Barkodlar sisteme gonderilsin mi?", "Yes"))
-        Assert.Empty(Hatalar())
+        Assert.Equal("", Hatalar())
         Assert.Equal("S001       8690001", sBaski.TrimEnd())
         Assert.Equal({"1|1", "2|0"}, sTek)
         Assert.Equal({"2|0"}, sTemiz)
@@ -518,7 +530,7 @@ Public Class DocumentListTests
         Liste(Of frmIrsaliyeler)(Sub(f) Bas(f.lwList, "5", f.cmdSil), Evet())
         Liste(Of frmAmbarFisleri)(Sub(f) Bas(f.lwList, "7", f.cmdSil), Evet())
         Liste(Of frmTahsilatMakbuzlari)(Sub(f) Bas(f.lwList, "1", f.cmdSil), TestEnv.OnMessage("evrağı silmek istediğinizden emin misiniz?", "Yes"))
-        Assert.Empty(Hatalar())
+        Assert.Equal("", Hatalar())
         Assert.Equal(118, CDbl(Local("SELECT mIslemBakiye FROM CARI_HESAPLAR_BAKIYE WHERE cari_kod = 'C001'")))
         Assert.Equal(3, CInt(Local("SELECT car_carhar_refid FROM CARI_HAREKETLER")))
         Assert.Equal({0.0, 0.0}, {CDbl(Local("SELECT sto_miktar FROM STOKBAKIYE WHERE sto_dep_no = 1")), CDbl(Local("SELECT sto_miktar FROM STOKBAKIYE WHERE sto_dep_no = 2"))})

@@ -24,12 +24,18 @@ Public Class SalesDocumentTests
     Private Shared Sub AnaVeri()
         ' The tables the download (frmGuncelle) creates through its table objects.
         CreateSystemTables()
-        Dim oTablolar As Object() = {New clsCARI_HESAPLAR(), New clsCARI_HESAP_ADRESLERI(False), New clsCARI_PERSONEL_TANIMLARI(False), New clsSIPARISLER(False),
-            New clsSTOK_KATEGORILERI(False), New clsSTOK_ANA_GRUPLARI(False), New clsSTOK_ALT_GRUPLARI(False), New clsSTOK_BEDEN_TANIMLARI(False),
-            New clsSTOK_RENK_TANIMLARI(False), New clsPROJELER(False), New clsSORUMLULUK_MERKEZLERI(False), New clsPARTILOT(False),
-            New clsSTOK_SATIS_FIYAT_LISTE_TANIMLARI(False), New clsSATIS_SARTLARI(False, False), New clsKONSINYE_HAREKETLERI(False), New clsSTOK_CARI_ISKONTO_TANIMLARI,
-            New clsTESLIM_TURLERI, New clsODEME_PLANLARI, New clsISEMIRLERI, New clsCARI_HESAP_HAREKETLERI(, , "CARI_HESAP_HAREKETLERI"),
-            New clsSTOK_HAREKETLERI(, , "STOK_HAREKETLERI"), New clsBEDEN_HAREKETLERI(, , "BEDEN_HAREKETLERI"), New clsSTOK_DEPO_DETAYLARI(False)}
+        Dim oTablolar As Object() = {New clsCARI_HESAPLAR(, False), New clsCARI_HESAP_ADRESLERI(False, False), New clsCARI_HESAP_YETKILILERI(False, False),
+            New clsCARI_HESAP_BOLGELERI(False, False), New clsCARI_HESAP_GRUPLARI(False, False), New clsDEPOLAR(False, False), New clsETIKETBAS(False, False),
+            New clsCARI_PERSONEL_TANIMLARI(False, False), New clsSIPARISLER(False, False), New clsURUN_RECETELERI(, False), New clsSTOKLAR(False, False),
+            New clsSTOK_KATEGORILERI(False, False), New clsSTOK_ANA_GRUPLARI(False, False), New clsSTOK_ALT_GRUPLARI(False, False),
+            New clsSTOK_BEDEN_TANIMLARI(False, False), New clsSTOK_RENK_TANIMLARI(False, False), New clsBARKOD_TANIMLARI(False, False), New clsPROJELER(False, False),
+            New clsSORUMLULUK_MERKEZLERI(False, False), New clsKASALAR(False, False), New clsBANKALAR(False, False), New clsPARTILOT(False, False),
+            New clsSTOK_SATIS_FIYAT_LISTE_TANIMLARI(False, False), New clsSATIS_SARTLARI(False, False), New clsKONSINYE_HAREKETLERI(False, False),
+            New clsZIYARET_HAREKETLERI, New clsSTOK_SATIS_FIYAT_LISTELERI, New clsPROMOSYON_TANIMLARI, New clsSTOK_CARI_ISKONTO_TANIMLARI, New clsHIZMET_HESAPLARI,
+            New clsTESLIM_TURLERI, New clsDOVIZ_KURLARI, New clsODEME_PLANLARI, New clsMASRAF_HESAPLARI, New clsVERI_TABANLARI, New clsISEMIRLERI,
+            New clsCARI_HESAP_HAREKETLERI(, , "CARI_HESAP_HAREKETLERI"), New clsSTOK_HAREKETLERI(, , "STOK_HAREKETLERI"), New clsBEDEN_HAREKETLERI(, , "BEDEN_HAREKETLERI"),
+            New clsSAYIM_SONUCLARI, New clsDEPOLAR_ARASI_SIPARISLER, New clsEVRAK_ACIKLAMALARI, New clsPROFORMA_SIPARISLER, New clsODEME_EMIRLERI,
+            New clsIHRACAT_DOSYALARI, New clsEtiketPrint}
         For i As Integer = 1 To 2
             Dim d As New clsDEPOLAR(False) With {.dep_no = i, .dep_adi = "DEPO" & i}
             d.Insert_Local()
@@ -85,6 +91,11 @@ Public Class SalesDocumentTests
             Yerel = New DataTable
             If sql.StartsWith("SELECT") Then Yerel.Load(cmd.ExecuteReader()) Else cmd.ExecuteNonQuery()
         End Using
+    End Function
+
+    ' The rows of a local query as "a|b|c" lines.
+    Private Shared Function Satirlar(ByVal sql As String, ByVal ParamArray values() As Object) As String
+        Return String.Join(vbLf, Yerel(sql, values).Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray.Select(Function(x) Convert.ToString(x, Globalization.CultureInfo.InvariantCulture)))))
     End Function
 
     ' The type chooser (family by name: NewFatura, NewIrsaliye, NewSiparis, SelectShortcut) picks eTip by its tree node.
@@ -145,8 +156,7 @@ Public Class SalesDocumentTests
                       TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"),
                       TestEnv.OnMessage("Fişi yazdırmak ister misiniz?", "No"))
         Assert.Equal(MsgBoxResult.Ok, fFis.Result)
-        Dim cha As DataRow = Yerel("SELECT * FROM CARI_HESAP_HAREKETLERI").Rows.Cast(Of DataRow).Single()
-        Assert.Equal({"C001", "A", "1", "63", "600", "108", "708"}, {cha("cha_kod"), cha("cha_evrakno_seri"), cha("cha_evrakno_sira"), cha("cha_evrak_tip"), cha("cha_aratoplam"), cha("cha_vergi4"), cha("cha_meblag")}.Select(Function(x) CStr(x)))
+        Assert.Equal("C001|A|1|63|0|600|108|708", Satirlar("SELECT cha_kod,cha_evrakno_seri,cha_evrakno_sira,cha_evrak_tip,cha_tpoz,cha_aratoplam,cha_vergi4,cha_meblag FROM CARI_HESAP_HAREKETLERI"))
     End Sub
 
 End Class

@@ -73,6 +73,7 @@ Public Class SettingsTests
     ' The master tables Paramatre and frmFis read, as a download leaves them: two warehouses, a cash box.
     Private Shared Sub AnaTablolar()
         CreateSystemTables()
+        ' A table class made with False creates its local table when it is missing.
         Dim s As New clsSORUMLULUK_MERKEZLERI(False), b As New clsBANKALAR(False), p As New clsCARI_PERSONEL_TANIMLARI(False)
         For i As Integer = 1 To 2
             Dim d As New clsDEPOLAR(False) With {.dep_no = i, .dep_adi = "DEPO" & i}
@@ -173,33 +174,47 @@ Public Class SettingsTests
     End Sub
 
     ' Job 12 and issue 7: Ayarlar asks its password (wrong, cancelled, then right); Bağlantı Testi with the typed
-    ' server values on the stand-in's port, on a port nothing listens on, and with a port that is not a number.
+    ' server values on the stand-in's port, on another service's port, and with a port that is not a number.
     <Fact>
     Public Sub AyarlarPasswordAndConnectionTest()
         SaveSetting("AyarlarGirisParolasi", "1234")
-        OnMainMenu(TestEnv.OnForm(Of frmMainMenu)(Sub(f)
-                                                      TestEnv.Press(f.btnSayfa2)
-                                                      TestEnv.Press(f.btnAyarlar)
-                                                      TestEnv.Press(f.btnAyarlar)
-                                                  End Sub),
-                   TestEnv.OnForm(Of frmSifre)(Sub(f)
-                                                   f.txtSifre.Text = "9999"
-                                                   f.btnTamam.PerformClick()
-                                                   f.btnIptal.PerformClick()
-                                               End Sub),
-                   TestEnv.OnForm(Of frmSifre)(Sub(f)
-                                                   f.txtSifre.Text = "1234"
-                                                   f.btnTamam.PerformClick()
-                                               End Sub),
-                   TestEnv.OnForm(Of frmAyarlar)(Sub(f)
-                                                     f.txtServer.Text = "127.0.0.1" : f.txtDatabase.Text = SqlStandIn.Database
-                                                     f.txtDBUserName.Text = SqlStandIn.User : f.txtDBPassword.Text = SqlStandIn.Password
-                                                     For Each sPort As String In {CStr(oSql.Port), CStr(TestEnv.FreePort()), "14x"}
-                                                         f.txtPort.Text = sPort
-                                                         Tikla(f.cmdConnTest)
-                                                     Next
-                                                     f.cmdVazgec.PerformClick()
-                                                 End Sub))
+        ' The other service takes each connection and closes it (on a port nothing listens on SqlClient waits out
+        ' the program's 15 s timeout, with the same result).
+        Dim oBaska As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        oBaska.Start()
+        Threading.Tasks.Task.Run(Sub()
+                                     Try
+                                         Do : oBaska.AcceptTcpClient().Close() : Loop
+                                     Catch
+                                     End Try
+                                 End Sub)
+        Try
+            OnMainMenu(TestEnv.OnForm(Of frmMainMenu)(Sub(f)
+                                                          TestEnv.Press(f.btnSayfa2)
+                                                          TestEnv.Press(f.btnAyarlar)
+                                                          TestEnv.Press(f.btnAyarlar)
+                                                      End Sub),
+                       TestEnv.OnForm(Of frmSifre)(Sub(f)
+                                                       f.txtSifre.Text = "9999"
+                                                       f.btnTamam.PerformClick()
+                                                       f.btnIptal.PerformClick()
+                                                   End Sub),
+                       TestEnv.OnForm(Of frmSifre)(Sub(f)
+                                                       f.txtSifre.Text = "1234"
+                                                       f.btnTamam.PerformClick()
+                                                   End Sub),
+                       TestEnv.OnForm(Of frmAyarlar)(Sub(f)
+                                                         f.txtServer.Text = "127.0.0.1" : f.txtDatabase.Text = SqlStandIn.Database
+                                                         f.txtDBUserName.Text = SqlStandIn.User : f.txtDBPassword.Text = SqlStandIn.Password
+                                                         For Each sPort As String In {CStr(oSql.Port), CStr(CType(oBaska.LocalEndpoint, IPEndPoint).Port), "14x"}
+                                                             f.txtPort.Text = sPort
+                                                             Tikla(f.cmdConnTest)
+                                                         Next
+                                                         f.cmdVazgec.PerformClick()
+                                                     End Sub))
+        Finally
+            oBaska.Stop()
+        End Try
         Dim m As List(Of String) = TestEnv.Messages
         Assert.Equal({"Şifre hatalı!", "Bağlantı başarılı : )"}, m.Take(2))
         Assert.StartsWith("Bağlantı hatası! :(", m(2))

@@ -77,7 +77,7 @@ Public Class StockDocumentTests
     Private Shared Function Tip(ByVal eTip As typEvrakTuru) As TestEnv.DriveStep
         Return TestEnv.OnForm(Of frmFisTipSelect)(Sub(f)
                                                       f.twList.SelectedNode = f.twList.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).First(Function(n) CInt(n.Tag) = eTip)
-                                                      f.btnNext.PerformClick()
+                                                      Bas(f.btnNext)
                                                   End Sub)
     End Function
 
@@ -86,7 +86,7 @@ Public Class StockDocumentTests
         Return {TestEnv.OnForm(Of T)(Sub(f) Bas(dugme(f))),
                 TestEnv.OnForm(Of frmDepoSelect)(Sub(d)
                                                      Sec(d.lwList, CStr(nDepo), 1)
-                                                     d.cmdSec.PerformClick()
+                                                     Bas(d.cmdSec)
                                                  End Sub)}
     End Function
 
@@ -100,17 +100,17 @@ Public Class StockDocumentTests
     Private Shared Function Miktar(ByVal sMiktar As String) As TestEnv.DriveStep
         Return TestEnv.OnForm(Of frmFisItem)(Sub(i)
                                                  i.txtMiktar.Text = sMiktar
-                                                 i.cmdKaydet.PerformClick()
+                                                 Bas(i.cmdKaydet)
                                              End Sub)
     End Function
 
     Private Shared Function Kaydet() As TestEnv.DriveStep()
-        Return {TestEnv.OnForm(Of frmFis)(Sub(f) f.cmdKaydet.PerformClick()), TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes")}
+        Return {TestEnv.OnForm(Of frmFis)(Sub(f) Bas(f.cmdKaydet)), TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes")}
     End Function
 
     ' One warehouse slip of type eTip from Yeni on frmAmbarFisleri: out and in warehouse (0: none), 3 x S001.
     Private Shared Function AmbarFisi(ByVal eTip As typEvrakTuru, ByVal nCikis As Integer, ByVal nGiris As Integer) As IEnumerable(Of TestEnv.DriveStep)
-        Dim s As New List(Of TestEnv.DriveStep) From {TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) f.cmdYeni.PerformClick()), Tip(eTip)}
+        Dim s As New List(Of TestEnv.DriveStep) From {TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) Bas(f.cmdYeni)), Tip(eTip)}
         If nCikis > 0 Then s.AddRange(Depo(Of frmFis)(Function(f) f.cmdCikisDepoSelect, nCikis))
         If nGiris > 0 Then s.AddRange(Depo(Of frmFis)(Function(f) f.cmdGirisDepoSelect, nGiris))
         s.Add(Okut(BARKOD)) : s.Add(Miktar("3"))
@@ -130,20 +130,20 @@ Public Class StockDocumentTests
         s.AddRange(AmbarFisi(typEvrakTuru.AmbarFisi_DepolarArasiSiparisFisi, 1, 2))
         s.AddRange(AmbarFisi(typEvrakTuru.AmbarFisi_DepolarArasiSatisFisi, 2, 1))
         For Each eTip As typEvrakTuru In {typEvrakTuru.AmbarFisi_StokVirmanFisi, typEvrakTuru.AmbarFisi_SarfCikisAmbarFisi, typEvrakTuru.IsEmirleri_UrunGirisFisi}
-            s.Add(TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) f.cmdYeni.PerformClick()))
+            s.Add(TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) Bas(f.cmdYeni)))
             s.Add(Tip(eTip))
-            s.Add(TestEnv.OnForm(Of frmFisTipSelect)(Sub(f) f.btnCancel.PerformClick()))
+            s.Add(TestEnv.OnForm(Of frmFisTipSelect)(Sub(f) Bas(f.btnCancel)))
         Next
         s.Add(TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f)
                                                      Sec(f.lwList, "AF", 4)
-                                                     f.cmdDuzelt.PerformClick()
+                                                     Bas(f.cmdDuzelt)
                                                  End Sub))
         s.Add(TestEnv.OnForm(Of frmFis)(Sub(f)
                                             sOkunan = f.txtEvrakSeri.Text & f.txtEvrakSira.Text & " " & f.txtCikisDepo.Text & ">" & f.txtGirisDepo.Text & " " & f.lwList.Items.Count
-                                            f.cmdVazgec.PerformClick()
+                                            Bas(f.cmdVazgec)
                                         End Sub))
         s.Add(TestEnv.OnMessage("iptal edilecektir", "Yes"))
-        s.Add(TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) f.cmdKapat.PerformClick()))
+        s.Add(TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) Bas(f.cmdKapat)))
         TestEnv.Drive(Sub()
                           Using f As New frmAmbarFisleri
                               f.FormShow()
@@ -165,7 +165,7 @@ Public Class StockDocumentTests
         Hazirla()
         TestEnv.BehindLicence(typUrun.DEMO, True)
         glb_BarkodVarsaDevam = 1
-        Dim s As New List(Of TestEnv.DriveStep) From {TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) f.cmdYeni.PerformClick()), Tip(typEvrakTuru.AmbarFisi_DepolarArasiSevkFisi)}
+        Dim s As New List(Of TestEnv.DriveStep) From {TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) Bas(f.cmdYeni)), Tip(typEvrakTuru.AmbarFisi_DepolarArasiSevkFisi)}
         s.AddRange(Depo(Of frmFis)(Function(f) f.cmdCikisDepoSelect, 1))
         s.AddRange(Depo(Of frmFis)(Function(f) f.cmdGirisDepoSelect, 1))
         s.Add(Okut(BARKOD))
@@ -177,9 +177,9 @@ Public Class StockDocumentTests
         s.AddRange(Depo(Of frmFis)(Function(f) f.cmdGirisDepoSelect, 2))
         s.Add(TestEnv.OnForm(Of frmFis)(Sub(f) f.dtTarih.Value = Today.AddYears(-1)))
         s.AddRange(Kaydet())
-        s.Add(TestEnv.OnForm(Of frmFis)(Sub(f) f.cmdVazgec.PerformClick()))
+        s.Add(TestEnv.OnForm(Of frmFis)(Sub(f) Bas(f.cmdVazgec)))
         s.Add(TestEnv.OnMessage("iptal edilecektir", "Yes"))
-        s.Add(TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) f.cmdKapat.PerformClick()))
+        s.Add(TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) Bas(f.cmdKapat)))
         TestEnv.Drive(Sub()
                           Using f As New frmAmbarFisleri
                               f.FormShow()
@@ -201,23 +201,23 @@ Public Class StockDocumentTests
                           Using f As New frmAmbarFisleri
                               f.FormShow()
                           End Using
-                      End Sub, AmbarFisi(typEvrakTuru.AmbarFisi_DepolarArasiSevkFisi, 1, 2).Concat({TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) f.cmdKapat.PerformClick())}).ToArray())
+                      End Sub, AmbarFisi(typEvrakTuru.AmbarFisi_DepolarArasiSevkFisi, 1, 2).Concat({TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) Bas(f.cmdKapat))}).ToArray())
         glb_AmbarFisiSipGuncelSeriNo = "DS" : glb_AmbarFisiSipGuncelSira = 7
         Dim fOlustur As Action(Of frmSevkedilecekAmbarFisleri) = Sub(f)
                                                                       Sec(f.lwList, "1")
-                                                                      f.cmdSiparisFisiOlustur.PerformClick()
+                                                                      Bas(f.cmdSiparisFisiOlustur)
                                                                   End Sub
         TestEnv.Drive(Sub()
                           Using f As New frmSevkedilecekAmbarFisleri
                               f.FormShow()
                           End Using
                       End Sub,
-                      TestEnv.OnForm(fOlustur), TestEnv.OnForm(Of frmDepoSelect)(Sub(d) d.cmdVazgec.PerformClick()),
+                      TestEnv.OnForm(fOlustur), TestEnv.OnForm(Of frmDepoSelect)(Sub(d) Bas(d.cmdVazgec)),
                       TestEnv.OnForm(fOlustur), TestEnv.OnForm(Of frmDepoSelect)(Sub(d)
                                                                                     Sec(d.lwList, "1", 1)
-                                                                                    d.cmdSec.PerformClick()
+                                                                                    Bas(d.cmdSec)
                                                                                 End Sub),
-                      TestEnv.OnForm(Of frmSevkedilecekAmbarFisleri)(Sub(f) f.cmdKapat.PerformClick()))
+                      TestEnv.OnForm(Of frmSevkedilecekAmbarFisleri)(Sub(f) Bas(f.cmdKapat)))
         Assert.Equal({"Depolar arası sevk fişi oluşturulamadı!", "Yeni bir depolar arası sipariş fişi oluşturuldu!"}, TestEnv.Messages)
         Assert.Equal("DS|7|0|S001|3|1|2|86", Satirlar("SELECT ssip_evrakno_seri,ssip_evrakno_sira,ssip_satirno,ssip_stok_kod,ssip_miktar,ssip_girdepo,ssip_cikdepo,ssip_fileid FROM DEPOLAR_ARASI_SIPARISLER"))
         Assert.Equal(8, glb_AmbarFisiSipGuncelSira)
@@ -229,14 +229,14 @@ Public Class StockDocumentTests
                       End Sub,
                       TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f)
                                                              Sec(f.lwList, "DS", 4)
-                                                             f.cmdDuzelt.PerformClick()
+                                                             Bas(f.cmdDuzelt)
                                                          End Sub),
                       TestEnv.OnForm(Of frmFis)(Sub(f)
                                                     sOkunan = f.txtEvrakSeri.Text & f.txtEvrakSira.Text & " " & f.txtCikisDepo.Text & ">" & f.txtGirisDepo.Text & " " & f.lwList.Items.Count
-                                                    f.cmdVazgec.PerformClick()
+                                                    Bas(f.cmdVazgec)
                                                 End Sub),
                       TestEnv.OnMessage("iptal edilecektir", "Yes"),
-                      TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) f.cmdKapat.PerformClick()))
+                      TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) Bas(f.cmdKapat)))
         Assert.Equal("DS7 2-DEPO2>1-DEPO1 1", sOkunan)
     End Sub
 
@@ -260,61 +260,61 @@ Public Class StockDocumentTests
                               f.FormShow()
                           End Using
                       End Sub,
-                      TestEnv.OnForm(Of frmUretimFisleri)(Sub(f) f.cmdYeni.PerformClick()), Tip(typEvrakTuru.IsEmirleri_UretimeCikisFisi),
-                      TestEnv.OnForm(Of frmFisTipSelect)(Sub(f) f.btnCancel.PerformClick()), TestEnv.OnForm(Of frmUretimFisleri)(Sub(f) f.cmdKapat.PerformClick()))
+                      TestEnv.OnForm(Of frmUretimFisleri)(Sub(f) Bas(f.cmdYeni)), Tip(typEvrakTuru.IsEmirleri_UretimeCikisFisi),
+                      TestEnv.OnForm(Of frmFisTipSelect)(Sub(f) Bas(f.btnCancel)), TestEnv.OnForm(Of frmUretimFisleri)(Sub(f) Bas(f.cmdKapat)))
         Assert.Equal({"Kullandığınız versiyon bu modülü desteklememektedir!"}, TestEnv.Messages)
-        Dim fKaydet As Action(Of frmFisUretim) = Sub(f) f.cmdKaydet.PerformClick()
+        Dim fKaydet As Action(Of frmFisUretim) = Sub(f) Bas(f.cmdKaydet)
         TestEnv.Drive(Sub()
                           Using f As New frmFisUretim
                               f.FormNew(typEvrakTuru.IsEmirleri_UretimeCikisFisi)
                           End Using
                       End Sub,
-                      TestEnv.OnForm(Of frmIsEmirleriSelect)(Sub(f) f.cmdVazgec.PerformClick()),
-                      TestEnv.OnForm(Of frmFisUretim)(Sub(f) f.cmdBul.PerformClick()),
-                      TestEnv.OnForm(Of frmChoise)(Sub(f) f.btn2.PerformClick()),
+                      TestEnv.OnForm(Of frmIsEmirleriSelect)(Sub(f) Bas(f.cmdVazgec)),
+                      TestEnv.OnForm(Of frmFisUretim)(Sub(f) Bas(f.cmdBul)),
+                      TestEnv.OnForm(Of frmChoise)(Sub(f) Bas(f.btn2)),
                       TestEnv.OnForm(Of frmStokSelect2)(Sub(f)
                                                             f.txtKodIsim.Text = "P1"
-                                                            f.cmdListele.PerformClick()
-                                                            f.cmdSec.PerformClick()
+                                                            Bas(f.cmdListele)
+                                                            Bas(f.cmdSec)
                                                         End Sub),
                       TestEnv.OnForm(Of frmInputPanel)(Sub(f)
                                                            f.txtValue.Text = "3"
-                                                           f.btnTamam.PerformClick()
+                                                           Bas(f.btnTamam)
                                                        End Sub),
-                      TestEnv.OnForm(Of frmFisItemUretim)(Sub(f) f.cmdKaydet.PerformClick()),
-                      TestEnv.OnForm(Of frmFisItemUretim)(Sub(f) f.cmdKaydet.PerformClick()),
+                      TestEnv.OnForm(Of frmFisItemUretim)(Sub(f) Bas(f.cmdKaydet)),
+                      TestEnv.OnForm(Of frmFisItemUretim)(Sub(f) Bas(f.cmdKaydet)),
                       TestEnv.OnForm(fKaydet), TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"), TestEnv.OnMessage("yazdırılsın mı?", "No"))
         TestEnv.Drive(Sub()
                           Using f As New frmFisUretim
                               f.FormNew(typEvrakTuru.IsEmirleri_UrunGirisFisi)
                           End Using
                       End Sub,
-                      TestEnv.OnForm(Of frmIsEmirleriSelect)(Sub(f) f.cmdVazgec.PerformClick()),
+                      TestEnv.OnForm(Of frmIsEmirleriSelect)(Sub(f) Bas(f.cmdVazgec)),
                       TestEnv.OnForm(Of frmFisUretim)(Sub(f)
                                                           f.txtBarcode.Text = "P1"
-                                                          f.cmdBul.PerformClick()
+                                                          Bas(f.cmdBul)
                                                       End Sub),
-                      TestEnv.OnForm(Of frmChoise)(Sub(f) f.btn1.PerformClick()),
-                      TestEnv.OnForm(Of frmFisItemUretim)(Sub(f) f.cmdKaydet.PerformClick()),
+                      TestEnv.OnForm(Of frmChoise)(Sub(f) Bas(f.btn1)),
+                      TestEnv.OnForm(Of frmFisItemUretim)(Sub(f) Bas(f.cmdKaydet)),
                       TestEnv.OnForm(Of frmFisItemUretim)(Sub(f) Bas(f.cmdDepoSelect)),
                       TestEnv.OnForm(Of frmDepoSelect)(Sub(d)
                                                            Sec(d.lwList, "2", 1)
-                                                           d.cmdSec.PerformClick()
+                                                           Bas(d.cmdSec)
                                                        End Sub),
                       TestEnv.OnForm(Of frmFisItemUretim)(Sub(f)
                                                               f.txtMiktar.Text = "üç"
-                                                              f.cmdKaydet.PerformClick()
+                                                              Bas(f.cmdKaydet)
                                                           End Sub),
                       TestEnv.OnForm(Of frmFisItemUretim)(Sub(f)
                                                               f.txtMiktar.Text = "3"
-                                                              f.cmdKaydet.PerformClick()
+                                                              Bas(f.cmdKaydet)
                                                           End Sub),
                       TestEnv.OnForm(fKaydet), TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"),
                       TestEnv.OnForm(Of frmFisUretim)(Sub(f) Bas(f.cmdIsEmri)),
                       TestEnv.OnForm(Of frmIsEmirleriSelect)(Sub(f)
-                                                                 f.cmdBul.PerformClick()
+                                                                 Bas(f.cmdBul)
                                                                  Sec(f.lwList, "IE1", 1)
-                                                                 f.cmdSec.PerformClick()
+                                                                 Bas(f.cmdSec)
                                                              End Sub),
                       TestEnv.OnForm(fKaydet), TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"), TestEnv.OnMessage("yazdırılsın mı?", "No"))
         Assert.Equal({"Depo seçilmemiş!", "Miktar sayısal bir ifade olmak zorundadır!", "Kaydetmek istediğinizden emin misiniz?",
@@ -330,13 +330,13 @@ Public Class StockDocumentTests
                       End Sub,
                       TestEnv.OnForm(Of frmUretimFisleri)(Sub(f)
                                                               Sec(f.lwList, "UC", 3)
-                                                              f.cmdDuzelt.PerformClick()
+                                                              Bas(f.cmdDuzelt)
                                                           End Sub),
                       TestEnv.OnForm(Of frmFisUretim)(Sub(f)
                                                           sOkunan = String.Join(",", f.lwList.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text))
-                                                          f.cmdVazgec.PerformClick()
+                                                          Bas(f.cmdVazgec)
                                                       End Sub),
-                      TestEnv.OnForm(Of frmUretimFisleri)(Sub(f) f.cmdKapat.PerformClick()))
+                      TestEnv.OnForm(Of frmUretimFisleri)(Sub(f) Bas(f.cmdKapat)))
         Assert.Equal("K1,K2", sOkunan)
     End Sub
 
