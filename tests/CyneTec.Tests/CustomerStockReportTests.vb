@@ -91,25 +91,28 @@ Friend NotInheritable Class Kurulum
     End Function
 
     ''' <summary>
-    ''' Güncelle as the user runs it: Tüm Kart Bilgilerini İndir (which brings the templates too), then the customer
-    ''' balances, risk balances, stock balances (warehouses 1 and 2), the route and the exchange rates.
+    ''' Güncelle as the user runs it: Tüm Kart Bilgilerini İndir (which brings the templates too), then from the main
+    ''' menu's Güncelle the customer balances, risk balances, stock balances (warehouses 1 and 2), the route and the
+    ''' exchange rates.
     ''' </summary>
     Friend Shared Sub Indir()
         glb_sDepoList = "1,2"
-        TestEnv.Drive(Sub()
-                          Using f As New frmGuncelle
-                              f.FormShow(True)
-                          End Using
-                      End Sub,
-                      TestEnv.OnForm(Of frmGuncelle)(Sub(f)
-                                                         f.cmdTumKartBilgileriniIndir.PerformClick()
-                                                         For Each b As Button In {f.cmdCariBakiyeleriIndir, f.cmdCariRiskBakiyeIndir, f.cmdStokBakiyeleriIndir, f.cmdRouteIndir, f.cmdDovizKuru}
-                                                             b.PerformClick()
-                                                         Next
-                                                         f.cmdKapat.PerformClick()
-                                                     End Sub),
-                      TestEnv.OnMessage("Tüm veriler indirilsinmi?", "Yes"))
-        Assert.Empty(TestEnv.Messages.Where(Function(m) m <> "Tüm veriler indirilsinmi?"))
+        For Each bTumKart As Boolean In {True, False}
+            Dim oSteps As New List(Of TestEnv.DriveStep) From {
+                TestEnv.OnForm(Of frmGuncelle)(Sub(f)
+                                                   For Each b As Button In If(bTumKart, {f.cmdTumKartBilgileriniIndir}, {f.cmdCariBakiyeleriIndir, f.cmdCariRiskBakiyeIndir, f.cmdStokBakiyeleriIndir, f.cmdRouteIndir, f.cmdDovizKuru})
+                                                       b.PerformClick()
+                                                   Next
+                                                   f.cmdKapat.PerformClick()
+                                               End Sub)}
+            If bTumKart Then oSteps.Add(TestEnv.OnMessage("Tüm veriler indirilsinmi?", "Yes"))
+            TestEnv.Drive(Sub()
+                              Using f As New frmGuncelle
+                                  f.FormShow(bTumKart)
+                              End Using
+                          End Sub, oSteps.ToArray())
+            Assert.Empty(TestEnv.Messages.Where(Function(m) m <> "Tüm veriler indirilsinmi?"))
+        Next
     End Sub
 
     Friend Shared Function Local(ByVal sql As String, ByVal ParamArray values() As Object) As Object
@@ -127,6 +130,7 @@ Friend NotInheritable Class Kurulum
         Dim oDosya As FileInfo = New DirectoryInfo("/My Documents/PelleTor Print").GetFiles(sAd & "-*.txt").OrderBy(Function(x) x.LastWriteTimeUtc).LastOrDefault()
         If oDosya Is Nothing Then Return ""
         DosyaBaskisi = File.ReadAllText(oDosya.FullName, Text.Encoding.GetEncoding(28591))
+        File.AppendAllText("/tmp/h15/prints.txt", sAd & ":" & vbLf & DosyaBaskisi & vbLf & "=====" & vbLf)
         oDosya.Delete()
     End Function
 
@@ -171,7 +175,7 @@ Public Class CustomerStockReportTests
                                                               l.Close()
                                                           End Sub))
             Assert.Empty(TestEnv.Messages)
-            Assert.Equal({"frmCariHesapSelect", "frmCariIslemler", "frmFaturalar", "frmCariIslemler"}, TestEnv.FormsSeen)
+            Assert.Equal({"frmCariHesapSelect", "frmCariIslemler", "frmFaturalar"}, TestEnv.FormsSeen)
             Assert.Equal("C001|Müşteri Bir", sCari)
             Assert.Equal({True, True, True, True, True, False}, bDugmeler)
             Assert.Equal("C001", sVarsayilan)

@@ -38,7 +38,7 @@ Public Class DocumentListTests
     ' document print with its template.
     Private Sub Hazirla()
         TestEnv.FreshProgram()
-        TestEnv.DriveTimeoutSeconds = 30
+        TestEnv.DriveTimeoutSeconds = 10
         TestEnv.BehindLicence()
         Assert.True(oSql.Connect())
         TestEnv.Drive(Sub()
@@ -58,13 +58,14 @@ Public Class DocumentListTests
                       End Sub)
         Assert.Equal("", String.Join(" | ", TestEnv.Messages))
         StopDBConn()
-        Ekle("CARI_HESAPLAR", "cari_kod,cari_unvan1", "C001", "Müşteri Bir")
+        With New clsCARI_HESAPLAR(False) : .cari_kod = "C001" : .cari_unvan1 = "Müşteri Bir" : .Insert_Local() : End With
         Ekle("CARI_HESAPLAR_BAKIYE", "cari_kod,mIslemBakiye", "C001", 0)
-        Ekle("STOKLAR", "sto_kod,sto_isim,sto_birim1_ad", "S001", "Stok Bir", "ADET")
-        Ekle("DEPOLAR", "dep_no,dep_adi", 1, "Merkez")
-        Ekle("DEPOLAR", "dep_no,dep_adi", 2, "Şube")
-        Ekle("KASALAR", "kas_kod,kas_isim", "K01", "Kasa Bir")
-        Ekle("MASRAF_HESAPLARI", "his_kod,his_isim", "M01", "Yakıt")
+        With New clsSTOKLAR(False) : .sto_kod = "S001" : .sto_isim = "Stok Bir" : .sto_birim1_ad = "ADET" : .Insert_Local() : End With
+        For i As Integer = 1 To 2
+            With New clsDEPOLAR(False) : .dep_no = i : .dep_adi = {"Merkez", "Şube"}(i - 1) : .Insert_Local() : End With
+        Next
+        With New clsKASALAR(False) : .kas_kod = "K01" : .kas_isim = "Kasa Bir" : .Insert_Local() : End With
+        With New clsMASRAF_HESAPLARI : .his_kod = "M01" : .his_isim = "Yakıt" : .Insert_Local() : End With
         glb_PrnUse = "FILE" : sPrinterPort = "FILE" : glb_bPrintPreview = 0 : kisit_StokFisYazdirma = 1
         For Each sAd As String In {"Fatura", "Irsaliye", "Siparis", "AmbarFisi", "UretimFisi", "Masraf", "Tahsilat"}
             Sablon(sAd, "NO:[F1   ]-[F2     ]", "[F3      ] [F4      ] [F5      ]", "NET:[F6        ]", "EvrakSeri", "EvrakSira", "StokKodu", "Miktar", "Tutar", "NetToplam")
@@ -104,13 +105,17 @@ Public Class DocumentListTests
         oDosya.Delete()
     End Function
 
-#Region "Documents as the entry forms save them"
+#Region "Documents as the entry forms save them (through the table classes' Insert_Local)"
 
     ' An open wholesale sale invoice (frmFis): header, its stock line, its customer movement row and the
     ' customer balance raised by the net 118.
     Private Shared Sub Fatura(ByVal nRECno As Long, ByVal sSeri As String, ByVal nSira As Long, Optional ByVal bTransfer As Integer = 0)
-        Ekle("CARI_HESAP_HAREKETLERI", "cha_RECno,cha_fileid,cha_tarihi,cha_tip,cha_cinsi,cha_normal_Iade,cha_evrak_tip,cha_satir_no,cha_evrakno_seri,cha_evrakno_sira," &
-             "cha_cari_cins,cha_kod,cha_ciro_cari_kodu,cha_meblag,cha_aratoplam,cha_vergi1,cha_tpoz,bTransfer", nRECno, 51, Today, 0, 6, 0, 63, 0, sSeri, nSira, 0, "C001", "C001", 118, 100, 18, 0, bTransfer)
+        With New clsCARI_HESAP_HAREKETLERI(True, False, "CARI_HESAP_HAREKETLERI")
+            .cha_RECno = nRECno : .cha_fileid = 51 : .cha_tarihi = Today : .cha_tip = 0 : .cha_cinsi = 6 : .cha_evrak_tip = 63 : .cha_evrakno_seri = sSeri
+            .cha_evrakno_sira = nSira : .cha_kod = "C001" : .cha_ciro_cari_kodu = "C001" : .cha_meblag = 118 : .cha_aratoplam = 100 : .cha_vergi1 = 18
+            .cha_d_kur = 1 : .cha_altd_kur = 1 : .bTransfer = bTransfer
+            .Insert_Local()
+        End With
         StokSatiri(nRECno * 10, 4, 1, 0, sSeri, nSira, bTransfer, nRECno)
         Ekle("CARI_HAREKETLER", "car_kod,car_tutar,car_serino,car_sirano,car_carhar_refid", "C001", 118, sSeri, nSira, nRECno)
         Local("UPDATE CARI_HESAPLAR_BAKIYE SET mIslemBakiye = mIslemBakiye + 118 WHERE cari_kod = 'C001'")
@@ -120,51 +125,78 @@ Public Class DocumentListTests
     ' forms move it (StokBakiyeGuncelle; a transfer takes from 1 and adds to 2).
     Private Shared Sub StokSatiri(ByVal nRECno As Long, ByVal nEvrakTip As Integer, ByVal nTip As Integer, ByVal nCins As Integer, ByVal sSeri As String, ByVal nSira As Long,
                                   Optional ByVal bTransfer As Integer = 0, Optional ByVal nFatura As Long = 0, Optional ByVal nSiparis As Long = 0)
-        Ekle("STOK_HAREKETLERI", "sth_RECno,sth_fileid,sth_tarih,sth_tip,sth_cins,sth_normal_iade,sth_evraktip,sth_satirno,sth_evrakno_seri,sth_evrakno_sira,sth_cari_kodu," &
-             "sth_stok_kod,sth_miktar,sth_tutar,sth_vergi,sth_vergi_pntr,sth_cikis_depo_no,sth_giris_depo_no,sth_fat_recid_recno,sth_sip_recid_recno,bTransfer",
-             nRECno, 16, Today, nTip, nCins, 0, nEvrakTip, 0, sSeri, nSira, "C001", "S001", 2, 100, 18, 1, 1, 2, nFatura, nSiparis, bTransfer)
+        With New clsSTOK_HAREKETLERI(True, False, "STOK_HAREKETLERI")
+            .sth_RECno = nRECno : .sth_fileid = 16 : .sth_tarih = Today : .sth_tip = nTip : .sth_cins = nCins : .sth_evraktip = nEvrakTip : .sth_evrakno_seri = sSeri
+            .sth_evrakno_sira = nSira : .sth_cari_kodu = "C001" : .sth_stok_kod = "S001" : .sth_miktar = 2 : .sth_tutar = 100 : .sth_vergi = 18 : .sth_vergi_pntr = 1
+            .sth_cikis_depo_no = 1 : .sth_giris_depo_no = 2 : .sth_fat_recid_recno = nFatura : .sth_sip_recid_recno = nSiparis : .sth_har_doviz_kuru = 1
+            .sth_alt_doviz_kuru = 1 : .bTransfer = bTransfer
+            .Insert_Local()
+        End With
         StokBakiyeGuncelle(1, "S001", nTip, 2, True)
         If nTip = 2 Then StokBakiyeGuncelle(2, "S001", 0, 2, True)
     End Sub
 
     Private Shared Sub Konsinye(ByVal nRECno As Long, ByVal sSeri As String, ByVal nSira As Long)
-        Ekle("KONSINYE_HAREKETLERI", "kon_RECno,kon_fileid,kon_tip,kon_satirno,kon_evrakno_seri,kon_evrakno_sira,kon_tarih,kon_cari_kod,kon_stok_kod,kon_miktar,kon_depono,bTransfer",
-             nRECno, 46, 0, 0, sSeri, nSira, Today, "C001", "S001", 3, 1, 0)
+        With New clsKONSINYE_HAREKETLERI(True, False)
+            .kon_RECno = nRECno : .kon_fileid = 46 : .kon_tip = 0 : .kon_evrakno_seri = sSeri : .kon_evrakno_sira = nSira : .kon_tarih = Today
+            .kon_cari_kod = "C001" : .kon_stok_kod = "S001" : .kon_miktar = 3 : .kon_depono = 1
+            .Insert_Local()
+        End With
     End Sub
 
     Private Shared Sub Siparis(ByVal nRECno As Long, ByVal sSeri As String, ByVal nSira As Long, Optional ByVal bTransfer As Integer = 0)
-        Ekle("SIPARISLER", "sip_RECno,sip_fileid,sip_tip,sip_cins,sip_satirno,sip_evrakno_seri,sip_evrakno_sira,sip_tarih,sip_teslim_tarih,sip_musteri_kod,sip_stok_kod," &
-             "sip_miktar,sip_teslim_miktar,sip_b_fiyat,sip_tutar,sip_vergi,sip_vergi_pntr,sip_depono,bTransfer", nRECno, 21, 0, 0, 0, sSeri, nSira, Today, Today, "C001", "S001",
-             4, If(bTransfer < 0, 2, 0), 25, 100, 18, 1, 1, bTransfer)
+        With New clsSIPARISLER(True, False)
+            .sip_RECno = nRECno : .sip_fileid = 21 : .sip_tip = 0 : .sip_cins = 0 : .sip_evrakno_seri = sSeri : .sip_evrakno_sira = nSira : .sip_tarih = Today
+            .sip_teslim_tarih = Today : .sip_musteri_kod = "C001" : .sip_stok_kod = "S001" : .sip_miktar = 4 : .sip_teslim_miktar = If(bTransfer < 0, 2, 0)
+            .sip_b_fiyat = 25 : .sip_tutar = 100 : .sip_vergi = 18 : .sip_vergi_pntr = 1 : .sip_depono = 1 : .sip_doviz_kuru = 1 : .sip_alt_doviz_kuru = 1
+            .bTransfer = bTransfer
+            .Insert_Local()
+        End With
     End Sub
 
     Private Shared Sub DepolarArasiSiparis(ByVal nRECno As Long, ByVal sSeri As String, ByVal nSira As Long)
-        Ekle("DEPOLAR_ARASI_SIPARISLER", "ssip_RECno,ssip_fileid,ssip_satirno,ssip_evrakno_seri,ssip_evrakno_sira,ssip_tarih,ssip_teslim_tarih,ssip_stok_kod,ssip_miktar," &
-             "ssip_girdepo,ssip_cikdepo,ssip_create_date,bTransfer", nRECno, 86, 0, sSeri, nSira, Today, Today, "S001", 5, 2, 1, Now, 0)
+        With New clsDEPOLAR_ARASI_SIPARISLER(True)
+            .ssip_RECno = nRECno : .ssip_fileid = 86 : .ssip_evrakno_seri = sSeri : .ssip_evrakno_sira = nSira : .ssip_tarih = Today : .ssip_teslim_tarih = Today
+            .ssip_stok_kod = "S001" : .ssip_miktar = 5 : .ssip_girdepo = 2 : .ssip_cikdepo = 1 : .ssip_create_date = Now
+            .Insert_Local()
+        End With
     End Sub
 
     Private Shared Sub Sayim(ByVal nRECno As Long, ByVal nEvrakNo As Long)
-        Ekle("SAYIM_SONUCLARI", "sym_RECno,sym_evrakno,sym_depono,sym_tarihi,sym_satirno,sym_Stokkodu,sym_miktar1,bTransfer", nRECno, nEvrakNo, 1, Today, 0, "S001", 7, 0)
+        With New clsSAYIM_SONUCLARI(True)
+            .sym_RECno = nRECno : .sym_evrakno = nEvrakNo : .sym_depono = 1 : .sym_tarihi = Today : .sym_Stokkodu = "S001" : .sym_miktar1 = 7
+            .Insert_Local()
+        End With
     End Sub
 
     ' An expense voucher (frmMasrafFis): two rows of the cash box K01 for the expense account M01.
     Private Shared Sub Masraf(ByVal nRECno As Long, ByVal sSeri As String, ByVal nSira As Long)
         For i As Integer = 0 To 1
-            Ekle("CARI_HESAP_HAREKETLERI", "cha_RECno,cha_fileid,cha_tarihi,cha_tip,cha_evrak_tip,cha_satir_no,cha_evrakno_seri,cha_evrakno_sira,cha_cari_cins,cha_kasa_hizmet," &
-                 "cha_kod,cha_kasa_hizkod,cha_meblag,cha_belge_no,bTransfer", nRECno + i, 51, Today, 1, 37, i, sSeri, nSira, 4, 5, "K01", "M01", 30 - 10 * i, "PPC", 0)
+            With New clsCARI_HESAP_HAREKETLERI(True, False, "CARI_HESAP_HAREKETLERI")
+                .cha_RECno = nRECno + i : .cha_fileid = 51 : .cha_tarihi = Today : .cha_belge_tarih = Today : .cha_tip = 1 : .cha_evrak_tip = 37 : .cha_satir_no = i
+                .cha_evrakno_seri = sSeri : .cha_evrakno_sira = nSira : .cha_cari_cins = 4 : .cha_kasa_hizmet = 5 : .cha_kod = "K01" : .cha_kasa_hizkod = "M01"
+                .cha_meblag = 30 - 10 * i : .cha_belge_no = "PPC" : .cha_d_kur = 1 : .cha_altd_kur = 1
+                .Insert_Local()
+            End With
         Next
     End Sub
 
     ' A cash collection receipt (frmTahsilatMakbuzu) of 50 from C001, the customer balance lowered by it.
     Private Shared Sub Tahsilat(ByVal nRECno As Long, ByVal sSeri As String, ByVal nSira As Long)
-        Ekle("CARI_HESAP_HAREKETLERI", "cha_RECno,cha_fileid,cha_tarihi,cha_belge_tarih,cha_tip,cha_cinsi,cha_evrak_tip,cha_satir_no,cha_evrakno_seri,cha_evrakno_sira," &
-             "cha_cari_cins,cha_kod,cha_meblag,bTransfer", nRECno, 51, Today, Today, 1, 0, 1, 0, sSeri, nSira, 0, "C001", 50, 0)
+        With New clsCARI_HESAP_HAREKETLERI(True, False, "CARI_HESAP_HAREKETLERI")
+            .cha_RECno = nRECno : .cha_fileid = 51 : .cha_tarihi = Today : .cha_belge_tarih = Today : .cha_tip = 1 : .cha_cinsi = 0 : .cha_evrak_tip = 1
+            .cha_evrakno_seri = sSeri : .cha_evrakno_sira = nSira : .cha_kod = "C001" : .cha_meblag = 50 : .cha_d_kur = 1 : .cha_altd_kur = 1
+            .Insert_Local()
+        End With
         Ekle("CARI_HAREKETLER", "car_kod,car_tutar,car_serino,car_sirano,car_carhar_refid", "C001", -50, sSeri, nSira, nRECno)
         Local("UPDATE CARI_HESAPLAR_BAKIYE SET mIslemBakiye = mIslemBakiye - 50 WHERE cari_kod = 'C001'")
     End Sub
 
     Private Shared Sub Etiket(ByVal nID As Long, ByVal sBarkod As String)
-        Ekle("tbEtiketPrint", "nEtiketPrintID,sKod,sIsim,sBarkod,nPrintCount,bTransfer", nID, "S001", "Stok Bir", sBarkod, 3, 0)
+        With New clsEtiketPrint(True)
+            .nEtiketPrintID = nID : .sKod = "S001" : .sIsim = "Stok Bir" : .sBarkod = sBarkod : .nPrintCount = 3 : .dtTarih = Today
+            .Insert_Local()
+        End With
     End Sub
 
 #End Region
@@ -386,7 +418,7 @@ Public Class DocumentListTests
                                        sGonderildi = Satirlar(f.lwList)
                                        f.cmdTemizle.PerformClick()
                                        sSon = Satirlar(f.lwList)
-                                   End Sub, Temizle)
+                                   End Sub)
         Assert.Equal("", Hatalar())
         Assert.Contains(Satir("S001", 2, 100), sBaski)
         Assert.Equal({"9|1"}, sGonderildi)
@@ -593,11 +625,13 @@ Public Class DocumentListTests
                 SaveSetting("kisit_" & sModul & sIs, If(sIs = "Silme", "1", "0"))
             Next
         Next
-        ProBAR_SoldaVel.LoadSettings()
-        For Each f As Form In {New frmFaturalar, New frmIrsaliyeler, New frmSiparisler, New frmAmbarFisleri, New frmSayimlar, New frmMasraf, New frmTahsilatMakbuzlari}
-            Assert.Equal({False, False, True, False}, {"cmdYeni", "cmdDuzelt", "cmdSil", "cmdYazdir"}.Select(Function(s) Dugme(f, s).Enabled).ToArray())
-            f.Dispose()
-        Next
+        TestEnv.Drive(Sub()
+                          ProBAR_SoldaVel.LoadSettings()
+                          For Each f As Form In {New frmFaturalar, New frmIrsaliyeler, New frmSiparisler, New frmAmbarFisleri, New frmSayimlar, New frmMasraf, New frmTahsilatMakbuzlari}
+                              Assert.Equal({False, False, True, False}, {"cmdYeni", "cmdDuzelt", "cmdSil", "cmdYazdir"}.Select(Function(s) Dugme(f, s).Enabled).ToArray())
+                              f.Dispose()
+                          Next
+                      End Sub)
     End Sub
 
 End Class

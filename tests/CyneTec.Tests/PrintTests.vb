@@ -11,6 +11,7 @@ Public Class PrintTests
     Private Shared Function SeriBaski(ByVal sPort As String) As String
         If Not File.Exists(sPort & ".prn") Then Return ""
         SeriBaski = Text.Encoding.GetEncoding(28591).GetString(File.ReadAllBytes(sPort & ".prn"))
+        File.AppendAllText("/tmp/h15/prints.txt", sPort & ":" & vbLf & SeriBaski.Replace(vbCr, "<CR>").Replace(Chr(0), "<NUL>").Replace(Chr(12), "<FF>").Replace(Chr(27), "<ESC>") & vbLf & "=====" & vbLf)
         File.Delete(sPort & ".prn")
     End Function
 
@@ -29,7 +30,8 @@ Public Class PrintTests
 
     ' The text of each page (tab) of a preview.
     Private Shared Function Sayfalar(ByVal p As frmPrintPreview) As String()
-        Return p.TabControl1.TabPages.Cast(Of TabPage)().Select(Function(t) t.Controls.OfType(Of TextBox)().First().Text).ToArray()
+        Sayfalar = p.TabControl1.TabPages.Cast(Of TabPage)().Select(Function(t) t.Controls.OfType(Of TextBox)().First().Text).ToArray()
+        File.AppendAllText("/tmp/h15/pages.txt", String.Join(vbLf & "~~~~" & vbLf, Sayfalar).Replace(vbCr, "<CR>") & vbLf & "=====" & vbLf)
     End Function
 
     ' Job 57: the warehouse list of Stok Sorgu with a template of 4-line pages (page header and footer, ESC @

@@ -5,7 +5,7 @@ Imports System.Data.SqlServerCe
 
 Public Class SalesDocumentTests
 
-    Private Const BARKOD1 As String = "8690000000011", BARKOD2 As String = "8690000000028"
+    Private Const BARKOD1 As String = "8690000000011", BARKOD2 As String = "8690000000028", BARKOD3 As String = "8690000000035"
 
     ' A fresh program behind the licence, with what a download leaves: two warehouses, a customer (TL), two
     ' suppliers, two stock cards (wholesale tax 4 = %18) with barcodes, a USD price for S001 and a TL price for
@@ -18,9 +18,6 @@ Public Class SalesDocumentTests
         Assert.Empty(TestEnv.Messages)
     End Sub
 
-    Shared Sub T(s As String)
-        IO.File.AppendAllText("/tmp/h27.log", Now.ToString("HH:mm:ss ") & s & vbLf)
-    End Sub
     Private Shared Sub AnaVeri()
         ' The tables the download (frmGuncelle) creates through its table objects.
         CreateSystemTables()
@@ -44,7 +41,8 @@ Public Class SalesDocumentTests
             Dim c As New clsCARI_HESAPLAR(False) With {.cari_kod = s(0), .cari_unvan1 = s(1), .cari_satis_fk = 1}
             c.Insert_Local()
         Next
-        For Each s As String() In {New String() {"S001", "URUN 1", "T001", BARKOD1, "10", "1"}, New String() {"S002", "URUN 2", "T002", BARKOD2, "50", "0"}}
+        For Each s As String() In {New String() {"S001", "URUN 1", "T001", BARKOD1, "10", "1"}, New String() {"S002", "URUN 2", "T002", BARKOD2, "50", "0"},
+                                  New String() {"S003", "URUN 3", "", BARKOD3, "5", "0"}}
             Dim st As New clsSTOKLAR(False) With {.sto_kod = s(0), .sto_isim = s(1), .sto_sat_cari_kod = s(2), .sto_birim1_ad = "ADET",
                                                   .sto_birim1_katsayi = 1, .sto_toptan_vergi = 4, .sto_perakende_vergi = 4}
             st.Insert_Local()
@@ -53,10 +51,8 @@ Public Class SalesDocumentTests
             Dim f As New clsSTOK_SATIS_FIYAT_LISTELERI(False) With {.sfiyat_stokkod = s(0), .sfiyat_listesirano = 1, .sfiyat_fiyati = CDbl(s(4)), .sfiyat_doviz = CByte(s(5))}
             f.Insert_Local()
         Next
-        T("stok")
         Dim k As New clsKASALAR(False) With {.kas_kod = "K01", .kas_isim = "NAKIT", .kas_tip = 0}
         k.Insert_Local()
-        T("kasa")
         Yerel("DELETE FROM tbVergi")
         For i As Integer = 1 To 4
             Yerel("INSERT INTO tbVergi (vergino,yuzde,aciklama) VALUES(@p0,@p1,@p2)", i, {0, 1, 8, 18}(i - 1), "KDV %" & {0, 1, 8, 18}(i - 1))
@@ -68,7 +64,10 @@ Public Class SalesDocumentTests
             SaveSetting(s, "1")
         Next
         AktifDovizTuru = modDatabase.CalismaDovizTuru.Satis
-        glb_dep_RECno = 1
+        glb_dep_RECno = 1 : glb_dep_no = 1 : glb_Nakit_kas_kod = "K01"
+        For Each s As String In {"kisit_FaturaYazdirma", "kisit_IrsaliyeYazdirma", "kisit_SiparisYazdirma"}
+            SaveSetting(s, "0")
+        Next
         glb_CariIslemlerdeCariSor = 1
         glb_CalismaYili = Today.Year
         glb_FatGuncelSeriNo = "A" : glb_FatGuncelSira = 1
@@ -84,13 +83,12 @@ Public Class SalesDocumentTests
     End Sub
 
     Private Shared Function Yerel(ByVal sql As String, ByVal ParamArray values() As Object) As DataTable
-        Using cmd As New SqlCeCommand With {.CommandText = sql, .Connection = dbConnCE}
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            Yerel = New DataTable
-            If sql.StartsWith("SELECT") Then Yerel.Load(cmd.ExecuteReader()) Else cmd.ExecuteNonQuery()
-        End Using
+        Dim da As New SqlCeDataAdapter(sql, dbConnCE)
+        For i As Integer = 0 To values.Length - 1
+            da.SelectCommand.Parameters.AddWithValue("@p" & i, values(i))
+        Next
+        Yerel = New DataTable
+        If sql.StartsWith("SELECT") Then da.Fill(Yerel) Else da.SelectCommand.ExecuteNonQuery()
     End Function
 
     ' The rows of a local query as "a|b|c" lines.
@@ -140,23 +138,118 @@ Public Class SalesDocumentTests
         Return TestEnv.OnForm(Of frmFis)(Sub(f) f.cmdKaydet.PerformClick())
     End Function
 
-    ' Job 27: an open wholesale invoice for C001 (2 x S001 at 10 USD = 300 TL each, 18% tax), saved and read back.
-    <Fact>
-    Public Sub AcikSatisFaturasi()
-        T("start") : Hazirla()
-        T("hazir")
-        Dim eTip As typEvrakTuru = TipSec("NewFatura", typEvrakTuru.Fatura_AcikToptanSatis)
-        T("tip")
-        Dim fFis As frmFis = Nothing
+    ' Enters a document of type eTip on a new frmFis: the customer (if given), then barcode and quantity pairs,
+    ' Kaydet and Yes. Returns the form's Result.
+    Private Shared Function Gir(ByVal eTip As typEvrakTuru, ByVal sCari As String, ByVal ParamArray sSatirlar() As String) As MsgBoxResult
+        Dim oAdimlar As New List(Of TestEnv.DriveStep)
+        If sCari <> "" Then oAdimlar.Add(Cari(sCari))
+        For i As Integer = 0 To sSatirlar.Length - 1 Step 2
+            oAdimlar.Add(Okut(sSatirlar(i)))
+            oAdimlar.Add(Miktar(sSatirlar(i + 1)))
+        Next
+        oAdimlar.Add(Kaydet())
+        oAdimlar.Add(TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"))
         TestEnv.Drive(Sub()
-                          fFis = New frmFis
-                          T("fis")
-                          fFis.FormNew(eTip)
-                      End Sub, Cari("C001"), Okut(BARKOD1), Miktar("2"), Kaydet(),
-                      TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"),
-                      TestEnv.OnMessage("Fişi yazdırmak ister misiniz?", "No"))
-        Assert.Equal(MsgBoxResult.Ok, fFis.Result)
-        Assert.Equal("C001|A|1|63|0|600|108|708", Satirlar("SELECT cha_kod,cha_evrakno_seri,cha_evrakno_sira,cha_evrak_tip,cha_tpoz,cha_aratoplam,cha_vergi4,cha_meblag FROM CARI_HESAP_HAREKETLERI"))
+                          Dim f As New frmFis
+                          f.FormNew(eTip)
+                          Gir = f.Result
+                          f.Dispose()
+                      End Sub, oAdimlar.ToArray())
+        Assert.Empty(TestEnv.Messages.Where(Function(m) m.Contains("Hata")))
+    End Function
+
+    ' Opens a saved document with a FormEdit_* call and reads its lines (code|quantity) and grand total, then leaves.
+    Private Shared Function Oku(ByVal oYukle As Action(Of frmFis)) As String
+        TestEnv.Drive(Sub()
+                          Dim f As New frmFis
+                          oYukle(f)
+                          f.Dispose()
+                      End Sub,
+                      TestEnv.OnForm(Of frmFis)(Sub(f)
+                                                    Oku = String.Join(vbLf, f.lwList.Items.Cast(Of ListViewItem).Select(Function(x) x.SubItems(1).Text & "|" & x.SubItems(3).Text)) & vbLf & f.lblGenelToplam.Text
+                                                    f.cmdVazgec.PerformClick()
+                                                End Sub),
+                      TestEnv.OnMessage("Yaptığınız işlemler iptal edilecektir", "Yes"))
+    End Function
+
+    Private Shared Function Bakiyeler() As String
+        Return Satirlar("SELECT sto_kod,sto_dep_no,sto_miktar FROM STOKBAKIYE ORDER BY sto_kod,sto_dep_no") & vbLf & Satirlar("SELECT cari_kod,mIslemBakiye FROM CARI_HESAPLAR_BAKIYE")
+    End Function
+
+    Private Shared Function F2(ByVal d As Double) As String
+        Return Format(d, "#,##0.00")
+    End Function
+
+    ' Job 27: an open and a closed wholesale invoice for C001; S001 costs 10 USD = 300 TL at the rate 30, tax 4 is %18.
+    ' The open one debits the customer's balance and movements; the closed one is booked on the cash box K01.
+    <Fact>
+    Public Sub SatisFaturasiAcikVeKapali()
+        Hazirla()
+        Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("NewFatura", typEvrakTuru.Fatura_AcikToptanSatis), "C001", BARKOD1, "2"))
+        Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("NewFatura", typEvrakTuru.Fatura_KapaliToptanSatis), "C001", BARKOD1, "1"))
+        Assert.Equal("1|C001|A|1|63|0|0|600|108|708" & vbLf & "2|K01|A|2|63|0|1|300|54|354",
+                     Satirlar("SELECT cha_RECno,cha_kod,cha_evrakno_seri,cha_evrakno_sira,cha_evrak_tip,cha_normal_Iade,cha_tpoz,cha_aratoplam,cha_vergi4,cha_meblag FROM CARI_HESAP_HAREKETLERI ORDER BY cha_RECno"))
+        Assert.Equal("S001|C001|2|600|108|1|4|1" & vbLf & "S001|C001|1|300|54|1|4|2",
+                     Satirlar("SELECT sth_stok_kod,sth_cari_kodu,sth_miktar,sth_tutar,sth_vergi,sth_tip,sth_evraktip,sth_fat_recid_recno FROM STOK_HAREKETLERI ORDER BY sth_RECno"))
+        Assert.Equal("S001|1|47" & vbLf & "C001|708", Bakiyeler())
+        Assert.Equal("C001|708|1", Satirlar("SELECT car_kod,car_tutar,car_carhar_refid FROM CARI_HAREKETLER"))
+        Assert.Equal(3L, glb_FatGuncelSira)
+        Assert.Equal("S001|" & F2(2) & vbLf & F2(708), Oku(Sub(f) f.FormEdit_Fatura(1)))
+    End Sub
+
+    ' Job 28: "Fatura Açık İade Alış" takes goods back in (cha_evrak_tip 0, return, credit): 3.5 x S002 at 50 TL, the
+    ' quantity typed on frmInputPanel's number pad (issue 7); the stock rises, the customer's balance falls.
+    <Fact>
+    Public Sub IadeAlisFaturasi()
+        Hazirla()
+        Dim eTip As typEvrakTuru = TipSec("NewFatura", typEvrakTuru.Fatura_AcikToptanIadeAlis)
+        TestEnv.Drive(Sub()
+                          Dim f As New frmFis
+                          f.FormNew(eTip)
+                          Assert.Equal(MsgBoxResult.Ok, f.Result)
+                      End Sub, Cari("C001"), Okut(BARKOD2),
+                      TestEnv.OnForm(Of frmFisItem)(Sub(i)
+                                                        i.cmdMiktar.PerformClick()
+                                                        i.cmdKaydet.PerformClick()
+                                                    End Sub),
+                      TestEnv.OnForm(Of frmInputPanel)(Sub(p)
+                                                           For Each sTus As String In {"btn3", "btnVirgul", "btn5", "btnTamam"}
+                                                               CType(p.Controls.Find(sTus, True)(0), Button).PerformClick()
+                                                           Next
+                                                       End Sub),
+                      Kaydet(), TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"))
+        Assert.Equal("C001|AI|1|0|1|1|175|31.5|206.5", Satirlar("SELECT cha_kod,cha_evrakno_seri,cha_evrakno_sira,cha_evrak_tip,cha_tip,cha_normal_Iade,cha_aratoplam,cha_vergi4,cha_meblag FROM CARI_HESAP_HAREKETLERI"))
+        Assert.Equal("S002|3.5|0|1|3", Satirlar("SELECT sth_stok_kod,sth_miktar,sth_tip,sth_normal_iade,sth_evraktip FROM STOK_HAREKETLERI"))
+        Assert.Equal("S001|1|50" & vbLf & "S002|1|3.5" & vbLf & "C001|-206.5", Bakiyeler())
+        Assert.Equal(2L, glb_FatAlisGuncelSira)
+    End Sub
+
+    ' Job 29: the sales-return invoice is offered only by the shortcut list; Fatura_AcikToptanSatisIade books a return
+    ' on the sales side (cha_evrak_tip 63, return, debit) and takes the goods out of the warehouse.
+    <Fact>
+    Public Sub SatisIadeFaturasiKisayoldan()
+        Hazirla()
+        Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("SelectShortcut", typEvrakTuru.Fatura_AcikToptanSatisIade), "C001", BARKOD1, "1"))
+        Assert.Equal("C001|A|1|63|0|1|300|54|354", Satirlar("SELECT cha_kod,cha_evrakno_seri,cha_evrakno_sira,cha_evrak_tip,cha_tip,cha_normal_Iade,cha_aratoplam,cha_vergi4,cha_meblag FROM CARI_HESAP_HAREKETLERI"))
+        Assert.Equal("S001|1|1|1|4", Satirlar("SELECT sth_stok_kod,sth_miktar,sth_tip,sth_normal_iade,sth_evraktip FROM STOK_HAREKETLERI"))
+        Assert.Equal("S001|1|49" & vbLf & "C001|354", Bakiyeler())
+    End Sub
+
+    ' Job 30: sales, sales-return, purchase, consignment purchase and purchase-return waybills from "İrsaliyeler → Yeni".
+    ' Each numbers from its own series; consignment goes to KONSINYE_HAREKETLERI and leaves the stock balance alone.
+    <Fact>
+    Public Sub Irsaliyeler()
+        Hazirla()
+        For Each x As Object() In {New Object() {typEvrakTuru.Irsaliye_ToptanSatis, "C001", "2"}, New Object() {typEvrakTuru.Irsaliye_ToptanIadeAlis, "C001", "1"},
+                                   New Object() {typEvrakTuru.Irsaliye_ToptanAlis, "T001", "5"}, New Object() {typEvrakTuru.Irsaliye_KonsinyeAlis, "T001", "4"},
+                                   New Object() {typEvrakTuru.Irsaliye_ToptanIadeCikis, "T001", "1"}}
+            Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("NewIrsaliye", CType(x(0), typEvrakTuru)), CStr(x(1)), BARKOD1, CStr(x(2))))
+        Next
+        Assert.Equal("I|1|C001|2|1|1|0" & vbLf & "IG|1|C001|1|13|0|1" & vbLf & "IG|2|T001|5|13|0|0" & vbLf & "I|2|T001|1|1|1|1",
+                     Satirlar("SELECT sth_evrakno_seri,sth_evrakno_sira,sth_cari_kodu,sth_miktar,sth_evraktip,sth_tip,sth_normal_iade FROM STOK_HAREKETLERI ORDER BY sth_RECno"))
+        Assert.Equal("K|1|T001|S001|4|0", Satirlar("SELECT kon_evrakno_seri,kon_evrakno_sira,kon_cari_kod,kon_stok_kod,kon_miktar,kon_tip FROM KONSINYE_HAREKETLERI"))
+        Assert.Equal("S001|1|53" & vbLf & "C001|0", Bakiyeler())
+        Assert.Equal("S001|" & F2(2) & vbLf & F2(708), Oku(Sub(f) f.FormEdit_Irsaliye(1)))
     End Sub
 
 End Class

@@ -337,7 +337,333 @@ Public Class StockDocumentTests
                                                           Bas(f.cmdVazgec)
                                                       End Sub),
                       TestEnv.OnForm(Of frmUretimFisleri)(Sub(f) Bas(f.cmdKapat)))
-        Assert.Equal("K1,K2", sOkunan)
+        Assert.Equal("K2,K1", sOkunan) ' the newest line on top
+    End Sub
+
+    ' Job 36: a count of shelf R-07 in warehouse 2 (5 + 2 x S001) from frmSayimlar, with its checks (no line,
+    ' quantity not numeric, no warehouse), saved to SAYIM_SONUCLARI and read back by Düzelt.
+    <Fact>
+    Public Sub Sayim()
+        Hazirla()
+        Dim sOkunan As String = ""
+        Dim fMiktar As Func(Of String, TestEnv.DriveStep) = Function(m) TestEnv.OnForm(Of frmFisItemSayim)(Sub(i)
+                                                                                                               i.txtMiktar.Text = m
+                                                                                                               Bas(i.cmdKaydet)
+                                                                                                           End Sub)
+        Dim s As New List(Of TestEnv.DriveStep) From {TestEnv.OnForm(Of frmSayimlar)(Sub(f) Bas(f.cmdYeni))}
+        s.AddRange(Kaydet())
+        s.Add(TestEnv.OnForm(Of frmFis)(Sub(f) f.txtRafKodu.Text = "R-07"))
+        s.AddRange({Okut(BARKOD), fMiktar("beş"), fMiktar("5"), Okut(BARKOD), fMiktar("2")})
+        s.AddRange(Kaydet())
+        s.AddRange(Depo(Of frmFis)(Function(f) f.cmdCikisDepoSelect, 2))
+        s.AddRange(Kaydet())
+        s.Add(TestEnv.OnForm(Of frmSayimlar)(Sub(f)
+                                                 Sec(f.lwList, "1")
+                                                 Bas(f.cmdDuzelt)
+                                             End Sub))
+        s.Add(TestEnv.OnForm(Of frmFis)(Sub(f)
+                                            sOkunan = f.txtEvrakSira.Text & " " & f.txtRafKodu.Text & " " & f.txtCikisDepo.Text & " " & f.lwList.Items.Count
+                                            Bas(f.cmdVazgec)
+                                        End Sub))
+        s.Add(TestEnv.OnMessage("iptal edilecektir", "Yes"))
+        s.Add(TestEnv.OnForm(Of frmSayimlar)(Sub(f) Bas(f.cmdKapat)))
+        TestEnv.Drive(Sub()
+                          Using f As New frmSayimlar
+                              f.FormShow()
+                          End Using
+                      End Sub, s.ToArray())
+        Assert.Equal({"Kaydetmek istediğinizden emin misiniz?", "Hiç kayıt girilmemiş!", "Miktar sayısal bir ifade olmak zorundadır!", "Kaydetmek istediğinizden emin misiniz?",
+                      "Lütfen depo seçiniz!", "Kaydetmek istediğinizden emin misiniz?", "Yaptığınız işlemler iptal edilecektir. Fişten çıkmak istediğinizden emin misiniz?"}, TestEnv.Messages)
+        Assert.Equal("1|0|2|S001|R-07|5|1;1|1|2|S001|R-07|2|1", Satirlar("SELECT sym_evrakno,sym_satirno,sym_depono,sym_Stokkodu,sym_rafkodu,sym_miktar1,sym_birim_pntr FROM SAYIM_SONUCLARI ORDER BY sym_satirno"))
+        Assert.Equal("1 R-07 2-DEPO2 2", sOkunan)
+    End Sub
+
+    ' Job 37: an expense voucher from frmMasraf on cash box K01 with two expense accounts (12.50 and 30), the amount
+    ' checks of frmMasrafFisItem, saved as CARI_HESAP_HAREKETLERI type 37 and read back by Düzelt.
+    <Fact>
+    Public Sub Masraf()
+        Hazirla()
+        Dim k As New clsKASALAR(True) With {.kas_kod = "K01", .kas_isim = "NAKIT", .kas_tip = 0}
+        k.Insert_Local()
+        For Each h As String() In {New String() {"770.01", "KIRTASIYE"}, New String() {"770.02", "YAKIT"}}
+            Dim m As New clsMASRAF_HESAPLARI(True) With {.his_kod = h(0), .his_isim = h(1)}
+            m.Insert_Local()
+        Next
+        glb_MasrafGuncelSeriNo = "M"
+        Dim sAyrac As String = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
+        Dim sOkunan As String = ""
+        Dim s As New List(Of TestEnv.DriveStep) From {TestEnv.OnForm(Of frmMasraf)(Sub(f) Bas(f.cmdYeni))}
+        For Each h As String() In {New String() {"770.01", "12" & sAyrac & "50"}, New String() {"770.02", "30"}}
+            s.Add(TestEnv.OnForm(Of frmMasrafFis)(Sub(f) Bas(f.cmdEkle)))
+            s.Add(TestEnv.OnForm(Of frmHesapSelect)(Sub(f)
+                                                        f.txtKodIsim.Text = h(0)
+                                                        Bas(f.cmdListele)
+                                                        Sec(f.lwList, h(0), 1)
+                                                        Bas(f.cmdSec)
+                                                    End Sub))
+            For Each sTutar As String In {"on", "0", h(1)}
+                s.Add(TestEnv.OnForm(Of frmMasrafFisItem)(Sub(f)
+                                                              f.txtTutar.Text = sTutar
+                                                              Bas(f.cmdKaydet)
+                                                          End Sub))
+            Next
+        Next
+        s.Add(TestEnv.OnForm(Of frmMasrafFis)(Sub(f) Bas(f.cmdKaydet)))
+        s.Add(TestEnv.OnForm(Of frmMasraf)(Sub(f)
+                                               Sec(f.lwList, "M", 2)
+                                               Bas(f.cmdDuzelt)
+                                           End Sub))
+        s.Add(TestEnv.OnForm(Of frmMasrafFis)(Sub(f)
+                                                  sOkunan = f.txtEvrakSeri.Text & f.txtEvrakSira.Text & " " & f.lwList.Items.Count & " " & f.lblToplamTutar.Text
+                                                  Bas(f.cmdVazgec)
+                                              End Sub))
+        s.Add(TestEnv.OnForm(Of frmMasraf)(Sub(f) Bas(f.cmdKapat)))
+        TestEnv.Drive(Sub()
+                          Using f As New frmMasraf
+                              f.FormShow()
+                          End Using
+                      End Sub, s.ToArray())
+        Assert.Equal(2, TestEnv.Messages.Where(Function(m) m = "Tutar sayısal olmak zorunda!").Count)
+        Assert.Equal(2, TestEnv.Messages.Where(Function(m) m = "Tutar sıfırdan büyük bir değer olmak zorundadır!").Count)
+        Assert.Equal("37|1|4|5|K01|770.01|M|1|0|12.5;37|1|4|5|K01|770.02|M|1|1|30",
+                     Satirlar("SELECT cha_evrak_tip,cha_tip,cha_cari_cins,cha_kasa_hizmet,cha_kod,cha_kasa_hizkod,cha_evrakno_seri,cha_evrakno_sira,cha_satir_no,cha_meblag FROM CARI_HESAP_HAREKETLERI ORDER BY cha_satir_no").Replace(sAyrac, "."))
+        Assert.Equal("M1 2 " & Format(42.5, "#,##0.00"), sOkunan)
+        Assert.Equal(2, glb_MasrafGuncelSira)
+    End Sub
+
+    ' Job 38, new barcode and lot inside a transfer slip: an unknown EAN-8 is defined on S001 by frmBarkodTanimla
+    ' (checks: EAN-13 length, no stock, a barcode already defined) and the scan goes on; L001 is lot tracked, its
+    ' lot P24/7 is made in frmPartiLotItem (checks: no lot code, lot and quality values numeric, the same lot twice)
+    ' and chosen in frmPartiLotSelect. Both wait as new (bTransfer 2) for sending.
+    <Fact>
+    Public Sub YeniBarkodVePartiLot()
+        Hazirla()
+        Stok("L001", "BOYA", "8690000000035", 2)
+        glb_YeniBarkodTanimla = 1
+        glb_AmbarFisiGuncelSeriNo = "AF"
+        Dim fBarkod As Func(Of Integer, String, TestEnv.DriveStep) = Function(nTip, sBarkod) TestEnv.OnForm(Of frmBarkodTanimla)(Sub(f)
+                                                                                                                                   f.cboBarcodeType.SelectedIndex = nTip
+                                                                                                                                   f.txtBarcode.Text = sBarkod
+                                                                                                                                   Bas(f.cmdKaydet)
+                                                                                                                               End Sub)
+        Dim fStokS001 As TestEnv.DriveStep() = {TestEnv.OnForm(Of frmBarkodTanimla)(Sub(f) Bas(f.cmdStokSelect)),
+                                                TestEnv.OnForm(Of frmStokSelect2)(Sub(f)
+                                                                                      f.txtKodIsim.Text = "S001"
+                                                                                      Bas(f.cmdListele)
+                                                                                      Bas(f.cmdSec)
+                                                                                  End Sub)}
+        Dim fLot As Func(Of String, String, String, TestEnv.DriveStep) = Function(sParti, sLot, sKalite) TestEnv.OnForm(Of frmPartiLotItem)(Sub(f)
+                                                                                                                                               f.txtPartiKodu.Text = sParti
+                                                                                                                                               f.txtLotNo.Text = sLot
+                                                                                                                                               f.txtKaliteKontrolDegeri3.Text = sKalite
+                                                                                                                                               Bas(f.cmdKaydet)
+                                                                                                                                           End Sub)
+        Dim s As New List(Of TestEnv.DriveStep) From {TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) Bas(f.cmdYeni)), Tip(typEvrakTuru.AmbarFisi_DepolarArasiSevkFisi)}
+        s.AddRange(Depo(Of frmFis)(Function(f) f.cmdCikisDepoSelect, 1))
+        s.AddRange(Depo(Of frmFis)(Function(f) f.cmdGirisDepoSelect, 2))
+        s.AddRange({Okut("12345670"), TestEnv.OnMessage("Yeni barkod tanımlamak ister misiniz?", "Yes"), fBarkod(0, "12345670"), fBarkod(1, "12345670")})
+        s.AddRange(fStokS001)
+        s.AddRange({fBarkod(1, "12345670"), Miktar("2")})
+        s.AddRange({Okut("12345671"), TestEnv.OnMessage("Yeni barkod tanımlamak ister misiniz?", "Yes")})
+        s.AddRange(fStokS001)
+        s.AddRange({fBarkod(0, BARKOD), TestEnv.OnForm(Of frmBarkodTanimla)(Sub(f) Bas(f.cmdVazgec))})
+        s.AddRange({Okut("8690000000035"), TestEnv.OnForm(Of frmPartiLotSelect)(Sub(f) Bas(f.btnYeni)), fLot("", "0", "0"), fLot("P24", "x", "0"), fLot("P24", "7", "a"), fLot("P24", "7", "0"),
+                    TestEnv.OnForm(Of frmPartiLotSelect)(Sub(f) Bas(f.btnYeni)), fLot("P24", "7", "0"), TestEnv.OnForm(Of frmPartiLotItem)(Sub(f) Bas(f.cmdVazgec)),
+                    TestEnv.OnForm(Of frmPartiLotSelect)(Sub(f)
+                                                             Bas(f.btnBul)
+                                                             Bas(f.cmdSec)
+                                                         End Sub), Miktar("1")})
+        s.AddRange(Kaydet())
+        s.Add(TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) Bas(f.cmdKapat)))
+        TestEnv.Drive(Sub()
+                          Using f As New frmAmbarFisleri
+                              f.FormShow()
+                          End Using
+                      End Sub, s.ToArray())
+        Assert.Equal({"Barkod bulunamadı! Yeni barkod tanımlamak ister misiniz?", "EAN-13 te Barkod uzunluğu 13 karakter olmalı!", "Lütfen bir stok seçiniz!",
+                      "Barkod bulunamadı! Yeni barkod tanımlamak ister misiniz?", "Aynı barkod tanımından başka bir kayıt var!", "Lütfen Parti kodu giriniz!",
+                      "Lot No sayısal olmak zorunda!", "Kalite kontrol değeri 3 sayısal olmak zorunda!", "Aynı Parti-lot'tan var. Lütfen farklı Parti-lot giriniz!",
+                      "Kaydetmek istediğinizden emin misiniz?"}, TestEnv.Messages)
+        Assert.Equal("12345670|S001|1|1|2", Satirlar("SELECT bar_kodu,bar_stokkodu,bar_barkodtipi,bar_birimpntr,bTransfer FROM BARKOD_TANIMLARI WHERE bTransfer = 2"))
+        Assert.Equal("P24|7|L001|2", Satirlar("SELECT pl_partikodu,pl_lotno,pl_stokkodu,bTransfer FROM PARTILOT"))
+        Assert.Equal("S001|2||0;L001|1|P24|7", Satirlar("SELECT sth_stok_kod,sth_miktar,sth_parti_kodu,sth_lot_no FROM STOK_HAREKETLERI ORDER BY sth_satirno"))
+    End Sub
+
+    ' Job 38, the other line helpers: exchange rates entered in frmDovizKurlari (USD not numeric, then 30.5 from
+    ' the number pad) go to tbDOVIZ_KURLARI; the price of S001 is taken from the local price list, the online price
+    ' list is refused offline; "Stokları dosyaya yaz" writes the stock list and the slip follows each scan to its file.
+    <Fact>
+    Public Sub KurFiyatListesiVeDosya()
+        Hazirla()
+        glb_AmbarFisiGuncelSeriNo = "KF"
+        glb_bStokFiyatlariListedenSecilebilsin = 1
+        glb_bUrunOkuturkenFisBilgisiniDosyayaKaydet = 1
+        Dim sAyrac As String = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
+        Dim sFiyat As String = ""
+        Dim s As New List(Of TestEnv.DriveStep) From {TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) Bas(f.cmdYeni)), Tip(typEvrakTuru.AmbarFisi_DepolarArasiSevkFisi),
+            TestEnv.OnForm(Of frmFis)(Sub(f) Bas(f.cmdDovizKurlari)),
+            TestEnv.OnForm(Of frmDovizKurlari)(Sub(f)
+                                                   f.txtUSD.Text = "otuz" : f.txtEUR.Text = "33" : f.txtGBP.Text = "38" : f.txtJPY.Text = "1"
+                                                   Bas(f.cmdKaydet)
+                                               End Sub),
+            TestEnv.OnForm(Of frmDovizKurlari)(Sub(f) Bas(f.cmdUSD)),
+            TestEnv.OnForm(Of frmInputPanel)(Sub(f)
+                                                 f.txtValue.Text = "30" & sAyrac & "5"
+                                                 Bas(f.btnTamam)
+                                             End Sub),
+            TestEnv.OnForm(Of frmDovizKurlari)(Sub(f) Bas(f.cmdKaydet))}
+        s.AddRange(Depo(Of frmFis)(Function(f) f.cmdCikisDepoSelect, 1))
+        s.AddRange(Depo(Of frmFis)(Function(f) f.cmdGirisDepoSelect, 2))
+        s.AddRange({Okut(BARKOD), TestEnv.OnForm(Of frmFisItem)(Sub(f) Bas(f.cmdStokFiyatlari)),
+                    TestEnv.OnForm(Of frmStokSatisFiyatListeleri)(Sub(f)
+                                                                      Sec(f.lwList, "1")
+                                                                      Bas(f.btnTamam)
+                                                                  End Sub),
+                    TestEnv.OnForm(Of frmFisItem)(Sub(f)
+                                                      sFiyat = f.txtFiyat.Text
+                                                      Bas(f.btnFiyatListesi)
+                                                  End Sub), Miktar("2"), TestEnv.OnForm(Of frmFis)(Sub(f) Bas(f.btnStoklariDosyayaYaz))})
+        s.AddRange(Kaydet())
+        s.Add(TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) Bas(f.cmdKapat)))
+        TestEnv.Drive(Sub()
+                          Using f As New frmAmbarFisleri
+                              f.FormShow()
+                          End Using
+                      End Sub, s.ToArray())
+        Assert.Equal({"USD Kur sayısal değil!", "Stok fiyat listesi sadece online kullanımda gelir!", "1 stok \My Documents\Stoklar.txt dosyasına yazıldı.",
+                      "Kaydetmek istediğinizden emin misiniz?"}, TestEnv.Messages)
+        Assert.Equal("1|30.5;2|33;8|1;12|38", Satirlar("SELECT dov_no,dov_fiyat2 FROM tbDOVIZ_KURLARI ORDER BY dov_no").Replace(sAyrac, "."))
+        Assert.Equal(30.5, GetDovizKuru(1, modDatabase.CalismaDovizTuru.Satis))
+        Assert.Equal(12.5, CDbl(sFiyat))
+        Assert.Equal("S001|2|25", Satirlar("SELECT sth_stok_kod,sth_miktar,sth_tutar FROM STOK_HAREKETLERI"))
+        Assert.Equal("S001;VIDA;ADET", IO.File.ReadAllText("/My Documents/Stoklar.txt").Trim())
+        Assert.Equal("S001;VIDA;2; " & BARKOD, IO.File.ReadAllText("/My Documents/KF-1.txt").Trim())
+    End Sub
+
+    ' Job 39: a label job from Araçlar > Etiket: S001 looked up by barcode, its price from list 1, 3 copies, saved to
+    ' the local tbEtiketPrint (an empty one is refused). Yazdır, hidden in the designer (its handler is called),
+    ' writes the job straight into the server's tbEtiketPrint.
+    <Fact>
+    Public Sub EtiketBaskisi()
+        Hazirla()
+        Using erp As New SqlStandIn()
+            erp.Connect()
+            StopDBConn()
+            Dim fYazdir As Action(Of frmEtiketPrint) = Sub(f) GetType(frmEtiketPrint).GetMethod("cmdPrint_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {f.cmdPrint, EventArgs.Empty})
+            TestEnv.Drive(Sub()
+                              Using f As New frmEtiketler
+                                  f.FormShow()
+                              End Using
+                          End Sub,
+                          TestEnv.OnForm(Of frmEtiketler)(Sub(f) Bas(f.cmdYeni)),
+                          TestEnv.OnForm(Of frmEtiketPrint)(Sub(f) Bas(f.cmdKaydet)),
+                          TestEnv.OnForm(Of frmEtiketPrint)(Sub(f)
+                                                                f.txtBarkod.Text = BARKOD
+                                                                Bas(f.cmdBul)
+                                                                f.NumericUpDown1.Value = 3
+                                                                f.txtAciklama1.Text = "RAF 4"
+                                                                fYazdir(f)
+                                                                Bas(f.cmdKaydet)
+                                                            End Sub),
+                          TestEnv.OnForm(Of frmEtiketPrint)(Sub(f) Bas(f.cmdKapat), Function(f) f.txtStokKodu.Text = ""),
+                          TestEnv.OnForm(Of frmEtiketler)(Sub(f) Bas(f.cmdKapat)))
+            Assert.Equal({"Lütfen stok seçiniz!"}, TestEnv.Messages)
+            Dim sAyrac As String = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
+            Assert.Equal("S001|VIDA|12.5|" & BARKOD & "|RAF 4|3|0", Satirlar("SELECT sKod,sIsim,mFiyat1,sBarkod,sAciklama1,nPrintCount,bTransfer FROM tbEtiketPrint").Replace(sAyrac, "."))
+            Dim r As DataRow = erp.Query("SELECT sKod,mFiyat,sBarkod,nPrintCount,sAciklama1,bYazdirildi FROM tbEtiketPrint").Rows.Cast(Of DataRow).Single()
+            Assert.Equal({"S001", "12.5", BARKOD, "3", "RAF 4", "0"}, r.ItemArray.Select(Function(x) Convert.ToString(x, Globalization.CultureInfo.InvariantCulture)))
+        End Using
+    End Sub
+
+    ' Job 40: a collection receipt from frmTahsilatMakbuzlari for C001: cash 100 (once refused while no cash box is
+    ' set), a cheque of 250 and a note of 300 with due dates and a card payment of 50; the checks before a customer
+    ' and a line are chosen. Saved as CARI_HESAP_HAREKETLERI type 1 with ODEME_EMIRLERI, the balance down by 700;
+    ' read back by Düzelt; the same number again and a number that is not numeric are refused.
+    <Fact>
+    Public Sub TahsilatMakbuzu()
+        Hazirla()
+        Dim c As New clsCARI_HESAPLAR(True) With {.cari_kod = "C001", .cari_unvan1 = "ALICI AS"}
+        c.Insert_Local()
+        Using cmd As New SqlCeCommand With {.CommandText = "INSERT INTO CARI_HESAPLAR_BAKIYE (cari_kod,E,F,mIslemBakiye) VALUES('C001',1000,0,0)", .Connection = dbConnCE}
+            cmd.ExecuteNonQuery()
+        End Using
+        For Each k As Object() In {New Object() {"K01", 0}, New Object() {"CK01", 1}, New Object() {"SN01", 3}}
+            Dim x As New clsKASALAR(True) With {.kas_kod = k(0), .kas_isim = "KASA " & k(0), .kas_tip = k(1)}
+            x.Insert_Local()
+        Next
+        Dim b As New clsBANKALAR(True) With {.ban_kod = "B01", .ban_ismi = "BANKA"}
+        b.Insert_Local()
+        glb_Nakit_kas_kod = "" : glb_Cek_kas_kod = "CK01" : glb_Senet_kas_kod = "SN01" : glb_KrediKarti_kas_kod = "B01"
+        SaveSetting("glb_CekPortfoyNo", "MC-000001") : SaveSetting("glb_SenetPortfoyNo", "MS-000001") : SaveSetting("glb_KrediKartiPortfoyNo", "KK-000001")
+        glb_TahsilatMakbuzuSeri = "T"
+        Dim fSatir As Func(Of Integer, String, Integer, TestEnv.DriveStep()) = Function(nCins, sMeblag, nGun) {
+            TestEnv.OnForm(Of frmTahsilatMakbuzu)(Sub(f)
+                                                      f.cboCinsi.SelectedIndex = nCins
+                                                      Bas(f.cmdEkle)
+                                                  End Sub),
+            TestEnv.OnForm(Of frmTahsilatMakbuzuItem)(Sub(f)
+                                                          f.txtMeblag.Text = sMeblag
+                                                          f.dtpTarih.Value = Today.AddDays(nGun)
+                                                          If nCins = 1 Then f.txtCekNo.Text = "C-77" : f.txtBankaAdi.Text = "ZIRAAT"
+                                                          Bas(f.cmdTamam)
+                                                      End Sub)}
+        Dim fCari As TestEnv.DriveStep() = {TestEnv.OnForm(Of frmTahsilatMakbuzu)(Sub(f) Bas(f.cmdCariSelect)),
+                                            TestEnv.OnForm(Of frmCariHesapSelect)(Sub(f)
+                                                                                      f.txtCariKod.Text = "C001"
+                                                                                      Bas(f.cmdBul)
+                                                                                      Bas(f.cmdSec)
+                                                                                  End Sub)}
+        Dim sOkunan As String = ""
+        Dim s As New List(Of TestEnv.DriveStep) From {TestEnv.OnForm(Of frmTahsilatMakbuzlari)(Sub(f) Bas(f.cmdYeni)),
+                                                      TestEnv.OnForm(Of frmTahsilatMakbuzu)(Sub(f) Bas(f.cmdEkle)), TestEnv.OnForm(Of frmTahsilatMakbuzu)(Sub(f) Bas(f.cmdKaydet))}
+        s.AddRange(fCari)
+        s.Add(TestEnv.OnForm(Of frmTahsilatMakbuzu)(Sub(f) Bas(f.cmdEkle)))
+        s.Add(TestEnv.OnForm(Of frmTahsilatMakbuzu)(Sub(f) glb_Nakit_kas_kod = "K01"))
+        s.AddRange(fSatir(0, "yüz", 0))
+        s.Add(TestEnv.OnForm(Of frmTahsilatMakbuzuItem)(Sub(f)
+                                                            f.txtMeblag.Text = "100"
+                                                            Bas(f.cmdTamam)
+                                                        End Sub))
+        s.AddRange(fSatir(1, "250", 30)) : s.AddRange(fSatir(2, "300", 60)) : s.AddRange(fSatir(3, "50", 0))
+        s.AddRange({TestEnv.OnForm(Of frmTahsilatMakbuzu)(Sub(f) Bas(f.cmdKaydet)), TestEnv.OnMessage("Tahsilat fişini yazdırmak ister misiniz?", "No"),
+                    TestEnv.OnForm(Of frmTahsilatMakbuzlari)(Sub(f)
+                                                                 Sec(f.lwList, "T", 2)
+                                                                 Bas(f.cmdDuzelt)
+                                                             End Sub),
+                    TestEnv.OnForm(Of frmTahsilatMakbuzu)(Sub(f)
+                                                              sOkunan = f.txtEvrakSeri.Text & f.txtEvrakSira.Text & " " & f.lblCariKod.Text & " " & f.lwList.Items.Count & " " & f.lblToplamTutar.Text
+                                                              Bas(f.cmdVazgec)
+                                                          End Sub),
+                    TestEnv.OnForm(Of frmTahsilatMakbuzlari)(Sub(f) Bas(f.cmdYeni))})
+        s.AddRange(fCari)
+        s.AddRange(fSatir(0, "10", 0))
+        s.AddRange({TestEnv.OnForm(Of frmTahsilatMakbuzu)(Sub(f)
+                                                              f.txtEvrakSira.Text = "1"
+                                                              Bas(f.cmdKaydet)
+                                                          End Sub),
+                    TestEnv.OnForm(Of frmTahsilatMakbuzu)(Sub(f)
+                                                              f.txtEvrakSira.Text = "bir"
+                                                              Bas(f.cmdKaydet)
+                                                          End Sub),
+                    TestEnv.OnForm(Of frmTahsilatMakbuzu)(Sub(f) Bas(f.cmdVazgec)), TestEnv.OnForm(Of frmTahsilatMakbuzlari)(Sub(f) Bas(f.cmdKapat))})
+        TestEnv.Drive(Sub()
+                          Using f As New frmTahsilatMakbuzlari
+                              f.FormShow()
+                          End Using
+                      End Sub, s.ToArray())
+        Assert.Equal({"Lütfen bir cari hesap seçiniz!", "Hiç satır girilmemiş!", "Nakit kasası tanımlı değil. Tahsilat yapamazsınız. Yerel ayarlar bölümünden tanımlayabilirsiniz.",
+                      "Meblağ sayısal bir ifade olmak zorundadır!", "Tahsilat fişini yazdırmak ister misiniz?",
+                      "Aynı evrak seri numarasından başka kayıt var. Lütfen başka evrak seri veya sıra numarası kullanınız.", "Evrak sira sayısal bir ifade olmak zorundadır!"}, TestEnv.Messages)
+        Dim sVade As Func(Of Integer, String) = Function(n) Today.AddDays(n).ToString("yyyyMMdd")
+        Assert.Equal("1|1|0|C001|T|1|0|100|4|K01|;1|1|1|C001|T|1|1|250|4|CK01|MC-000001;1|1|2|C001|T|1|2|300|4|SN01|MS-000001;1|1|19|C001|T|1|3|50|2|B01|KK-000001",
+                     Satirlar("SELECT cha_evrak_tip,cha_tip,cha_cinsi,cha_kod,cha_evrakno_seri,cha_evrakno_sira,cha_satir_no,cha_meblag,cha_kasa_hizmet,cha_kasa_hizkod,cha_trefno FROM CARI_HESAP_HAREKETLERI ORDER BY cha_satir_no"))
+        Assert.Equal("0|MC-000001|C-77|ZIRAAT|250|CK01|0;1|MS-000001|||300|SN01|0;6|KK-000001|||50|B01|2",
+                     Satirlar("SELECT sck_tip,sck_refno,sck_no,sck_banka_adres1,sck_tutar,sck_nerede_cari_kodu,sck_sonpoz FROM ODEME_EMIRLERI ORDER BY sck_ilk_evrak_satir_no"))
+        Assert.Equal(sVade(30) & ";" & sVade(60), Satirlar("SELECT cha_vade FROM CARI_HESAP_HAREKETLERI WHERE cha_cinsi IN (1,2) ORDER BY cha_satir_no"))
+        Assert.Equal("-700", Satirlar("SELECT mIslemBakiye FROM CARI_HESAPLAR_BAKIYE WHERE cari_kod = 'C001'"))
+        Assert.Equal("MS-000001|300|300", Satirlar("SELECT sck_refno,sck_tutar,sck_kalan FROM tbSENETLER"))
+        Assert.Equal("T1 C001 4 " & Format(700, "#,##0.00"), sOkunan)
+        Assert.Equal(2, glb_TahsilatMakbuzuSira)
     End Sub
 
 End Class
