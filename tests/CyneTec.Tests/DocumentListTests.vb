@@ -210,6 +210,7 @@ Public Class DocumentListTests
                                      f.Close()
                                  End Sub)}
         oSteps.AddRange(answers)
+        IO.File.AppendAllText("/tmp/dl_trace.log", Now.ToString("HH:mm:ss ") & GetType(T).Name & vbLf) ' TEMP
         TestEnv.Drive(Sub()
                           Using f As Form = Activator.CreateInstance(Of T)()
                               CallByName(f, "FormShow", CallType.Method)
@@ -263,6 +264,7 @@ Public Class DocumentListTests
     Private Shared Function Giris(Of F As Form)(ByVal oKayit As List(Of String)) As TestEnv.DriveStep
         Return TestEnv.OnForm(Of F)(Sub(x)
                                        oKayit.Add(x.GetType().Name & "|" & Dugme(x, "cmdKaydet").Enabled)
+                                       IO.File.AppendAllText("/tmp/dl_trace.log", "  giris " & x.GetType().Name & vbLf) ' TEMP
                                        x.Close()
                                    End Sub)
     End Function
@@ -600,6 +602,7 @@ Public Class DocumentListTests
         Dim o As New List(Of String)
         Dim Tip As Func(Of TestEnv.DriveStep) = Function() TestEnv.OnForm(Of frmFisTipSelect)(Sub(t)
                                                                                                   t.twList.SelectedNode = t.twList.Nodes(0).Nodes(0)
+                                                                                                  IO.File.AppendAllText("/tmp/dl_trace.log", "  tip " & t.twList.SelectedNode.Text & vbLf) ' TEMP
                                                                                                   t.btnNext.PerformClick()
                                                                                               End Sub)
         Liste(Of frmFaturalar)(Sub(f) f.cmdYeni.PerformClick(), Tip(), Giris(Of frmFis)(o), Cik())

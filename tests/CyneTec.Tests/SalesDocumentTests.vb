@@ -181,13 +181,13 @@ Public Class SalesDocumentTests
     End Function
 
     ' Job 27: an open and a closed wholesale invoice for C001; S001 costs 10 USD = 300 TL at the rate 30, tax 4 is %18.
-    ' The open one debits the customer's balance and movements; the closed one is booked on the cash box K01.
+    ' The open one debits the customer's balance and movements; the closed one is booked on the cash box K01 (account kind 4, so its subtotal is the net total).
     <Fact>
     Public Sub SatisFaturasiAcikVeKapali()
         Hazirla()
         Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("NewFatura", typEvrakTuru.Fatura_AcikToptanSatis), "C001", BARKOD1, "2"))
         Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("NewFatura", typEvrakTuru.Fatura_KapaliToptanSatis), "C001", BARKOD1, "1"))
-        Assert.Equal("1|C001|A|1|63|0|0|600|108|708" & vbLf & "2|K01|A|2|63|0|1|300|54|354",
+        Assert.Equal("1|C001|A|1|63|0|0|600|108|708" & vbLf & "2|K01|A|2|63|0|1|354|54|354",
                      Satirlar("SELECT cha_RECno,cha_kod,cha_evrakno_seri,cha_evrakno_sira,cha_evrak_tip,cha_normal_Iade,cha_tpoz,cha_aratoplam,cha_vergi4,cha_meblag FROM CARI_HESAP_HAREKETLERI ORDER BY cha_RECno"))
         Assert.Equal("S001|C001|2|600|108|1|4|1" & vbLf & "S001|C001|1|300|54|1|4|2",
                      Satirlar("SELECT sth_stok_kod,sth_cari_kodu,sth_miktar,sth_tutar,sth_vergi,sth_tip,sth_evraktip,sth_fat_recid_recno FROM STOK_HAREKETLERI ORDER BY sth_RECno"))
@@ -250,6 +250,111 @@ Public Class SalesDocumentTests
         Assert.Equal("K|1|T001|S001|4|0", Satirlar("SELECT kon_evrakno_seri,kon_evrakno_sira,kon_cari_kod,kon_stok_kod,kon_miktar,kon_tip FROM KONSINYE_HAREKETLERI"))
         Assert.Equal("S001|1|53" & vbLf & "C001|0", Bakiyeler())
         Assert.Equal("S001|" & F2(2) & vbLf & F2(708), Oku(Sub(f) f.FormEdit_Irsaliye(1)))
+    End Sub
+
+    ' Job 31: bulk return waybill. Scanned items are grouped per supplier (sto_sat_cari_kod); an item without a supplier
+    ' is refused; Kaydet writes one purchase-return waybill per supplier, numbered on from the waybill series. A second
+    ' form shows the checks: row delete asks, the number must be numeric and must not be taken.
+    <Fact>
+    Public Sub TopluIadeIrsaliyesi()
+        Hazirla()
+        Assert.Equal(typEvrakTuru.Irsaliye_TopluIadeCikis, TipSec("NewIrsaliye", typEvrakTuru.Irsaliye_TopluIadeCikis))
+        Dim sOzet As String = Nothing
+        Dim oIade = Function(sBarkod As String) TestEnv.OnForm(Of frmTopluIadeIrsaliyesi)(Sub(f)
+                                                                                          f.txtBarkod.Text = sBarkod
+                                                                                          f.cmdBul.PerformClick()
+                                                                                      End Sub)
+        Dim oAc = Sub(eSonuc As DialogResult)
+                      Dim f As New frmTopluIadeIrsaliyesi
+                      f.FormNew()
+                      Assert.Equal(eSonuc, f.DialogResult)
+                      f.Dispose()
+                  End Sub
+        TestEnv.Drive(Sub() oAc(DialogResult.OK), oIade(BARKOD1), Miktar("2"), oIade(BARKOD2), Miktar("3"), oIade(BARKOD1), Miktar("1"), oIade(BARKOD3), Miktar("1"),
+                      TestEnv.OnForm(Of frmTopluIadeIrsaliyesi)(Sub(f)
+                                                                    f.cmdHazirla.PerformClick()
+                                                                    sOzet = f.txtOzet.Text
+                                                                    f.cmdKaydet.PerformClick()
+                                                                End Sub),
+                      TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"))
+        Assert.Equal({"'S003-URUN 3' stoğa ait tedarikçi tanımı bulunamadı!", "Kaydetmek istediğinizden emin misiniz?"}, TestEnv.Messages)
+        Assert.Equal("T001-TEDARIKCI 1   Miktar:3" & vbCrLf & "T002-TEDARIKCI 2   Miktar:3" & vbCrLf, sOzet)
+        Assert.Equal("I|1|T001|S001|3|1|1|1" & vbLf & "I|2|T002|S002|3|1|1|1",
+                     Satirlar("SELECT sth_evrakno_seri,sth_evrakno_sira,sth_cari_kodu,sth_stok_kod,sth_miktar,sth_evraktip,sth_tip,sth_normal_iade FROM STOK_HAREKETLERI ORDER BY sth_RECno"))
+        Assert.Equal("S001|1|47" & vbLf & "S002|1|-3" & vbLf & "C001|0", Bakiyeler())
+        Assert.Equal(3L, glb_IrsaliyeGuncelSira)
+
+        TestEnv.Drive(Sub() oAc(DialogResult.None), oIade(BARKOD2), Miktar("1"),
+                      TestEnv.OnForm(Of frmTopluIadeIrsaliyesi)(Sub(f)
+                                                                    f.lwList.Items(0).Focused = True
+                                                                    f.cmdCikar.PerformClick()
+                                                                    Assert.Equal(0, f.lwList.Items.Count)
+                                                                    For Each sSira As String In {"x", "2"}
+                                                                        f.txtEvrakSira.Text = sSira
+                                                                        f.cmdKaydet.PerformClick()
+                                                                    Next
+                                                                    f.cmdVazgec.PerformClick()
+                                                                End Sub),
+                      TestEnv.OnMessage("Satırı silmek istediğinizden emin misiniz?", "Yes"),
+                      TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"), TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"))
+        Assert.Equal({"Satırı silmek istediğinizden emin misiniz?", "Kaydetmek istediğinizden emin misiniz?", "Evrak Seri numararı sayısal bir ifade olmak zorunda!",
+                      "Kaydetmek istediğinizden emin misiniz?", "Aynı evrak seri ve sıra numarasından başka bir kayıt daha var!" & vbCrLf & "Evrak Seri:I  Sıra No:2"}, TestEnv.Messages)
+    End Sub
+
+    ' Job 32: received, given, proforma and export orders. Orders go to SIPARISLER (fileid 21) or PROFORMA_SIPARISLER
+    ' (fileid 22) and move neither stock nor customer balances; the export order carries no tax.
+    <Fact>
+    Public Sub Siparisler()
+        Hazirla()
+        For Each x As Object() In {New Object() {typEvrakTuru.Siparis_NormalAlinanSiparisFisi, "C001", BARKOD1, "2"}, New Object() {typEvrakTuru.Siparis_NormalMalKabulVerilenSiparisFisi, "T001", BARKOD1, "3"},
+                                   New Object() {typEvrakTuru.Siparis_ProformaMalKabulVerilenSiparisFisi, "T001", BARKOD2, "2"}, New Object() {typEvrakTuru.Siparis_IhracatAlinanSiparisFisi, "C001", BARKOD1, "1"}}
+            Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("NewSiparis", CType(x(0), typEvrakTuru)), CStr(x(1)), CStr(x(2)), CStr(x(3))))
+        Next
+        Assert.Equal("S|1|C001|S001|0|0|2|600|108|21" & vbLf & "SV|1|T001|S001|1|0|3|900|162|21" & vbLf & "SX|1|C001|S001|0|3|1|300|0|21",
+                     Satirlar("SELECT sip_evrakno_seri,sip_evrakno_sira,sip_musteri_kod,sip_stok_kod,sip_tip,sip_cins,sip_miktar,sip_tutar,sip_vergi,sip_fileid FROM SIPARISLER ORDER BY sip_RECno"))
+        Assert.Equal("P|1|T001|S002|1|2|2|100|18|22", Satirlar("SELECT pro_evrakno_seri,pro_evrakno_sira,pro_mustkodu,pro_stokkodu,pro_tipi,pro_cinsi,pro_miktar,pro_tutari,pro_vergi,pro_fileid FROM PROFORMA_SIPARISLER"))
+        Assert.Equal("S001|1|50" & vbLf & "C001|0", Bakiyeler())
+        Assert.Equal("S001|" & F2(2) & vbLf & F2(708), Oku(Sub(f) f.FormEdit_Siparis(1)))
+        Assert.Equal("S002|" & F2(2) & vbLf & F2(118), Oku(Sub(f) f.FormEdit_Proforma(1)))
+    End Sub
+
+    ' The input checks of document entry, on one sales invoice of the demo: saving with no line, a line before the
+    ' customer, a quantity that is not a number, a sixth line, a date outside the working year; then the save.
+    <Fact>
+    Public Sub GirisKontrolleri()
+        Hazirla()
+        glb_CariIslemlerdeCariSor = 0
+        glb_Demo = True
+        Dim oKaydet = TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes")
+        Dim oAdimlar As New List(Of TestEnv.DriveStep) From {Kaydet(), oKaydet, Okut(BARKOD1), TestEnv.OnForm(Of frmFis)(Sub(f) f.cmdCariSelect.PerformClick()), Cari("C001"),
+            Okut(BARKOD1), TestEnv.OnForm(Of frmFisItem)(Sub(i)
+                                                             i.txtMiktar.Text = "iki"
+                                                             i.cmdKaydet.PerformClick()
+                                                             i.txtMiktar.Text = "2"
+                                                             i.cmdKaydet.PerformClick()
+                                                         End Sub)}
+        For i As Integer = 2 To 5
+            oAdimlar.AddRange({Okut(BARKOD1), Miktar("1")})
+        Next
+        oAdimlar.AddRange({Okut(BARKOD1), TestEnv.OnForm(Of frmFis)(Sub(f)
+                                                                         f.dtTarih.Value = Today.AddYears(-1)
+                                                                         f.cmdKaydet.PerformClick()
+                                                                         f.dtTarih.Value = Today
+                                                                         f.cmdKaydet.PerformClick()
+                                                                     End Sub), TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"), TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes")})
+        Dim eSonuc As MsgBoxResult
+        TestEnv.Drive(Sub()
+                          Dim f As New frmFis
+                          f.FormNew(typEvrakTuru.Fatura_AcikToptanSatis)
+                          eSonuc = f.Result
+                      End Sub, oAdimlar.ToArray())
+        Assert.Equal({"Kaydetmek istediğinizden emin misiniz?", "Hiç kayıt girilmemiş!", "İlk Önce bir cari seçmelisiniz!", "Miktar sayısal bir ifade olmak zorundadır!",
+                      "Program DEMO olduğudan daha fazla ürün ekleyemezsiniz!", "Kaydetmek istediğinizden emin misiniz?",
+                      "Çalışma yılınız:" & Today.Year & vbCrLf & "İşlem yılınız:" & (Today.Year - 1) & vbCrLf & "Yıl çalışma yılı ile aynı olmak zorundadır!",
+                      "Kaydetmek istediğinizden emin misiniz?"}, TestEnv.Messages)
+        Assert.Equal(MsgBoxResult.Ok, eSonuc)
+        Assert.Equal("5|6|1800", Satirlar("SELECT COUNT(*),SUM(sth_miktar),SUM(sth_tutar) FROM STOK_HAREKETLERI"))
+        Assert.Equal("S001|1|44" & vbLf & "C001|2124", Bakiyeler())
     End Sub
 
 End Class

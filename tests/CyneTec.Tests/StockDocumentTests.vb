@@ -81,13 +81,17 @@ Public Class StockDocumentTests
                                                   End Sub)
     End Function
 
-    ' A warehouse by number on frmDepoSelect, opened by the button on top form T.
-    Private Shared Function Depo(Of T As Form)(ByVal dugme As Func(Of T, Button), ByVal nDepo As Integer) As TestEnv.DriveStep()
-        Return {TestEnv.OnForm(Of T)(Sub(f) Bas(dugme(f))),
-                TestEnv.OnForm(Of frmDepoSelect)(Sub(d)
-                                                     Sec(d.lwList, CStr(nDepo), 1)
-                                                     Bas(d.cmdSec)
-                                                 End Sub)}
+    ' Warehouse nDepo picked on frmDepoSelect.
+    Private Shared Function DepoSec(ByVal nDepo As Integer) As TestEnv.DriveStep
+        Return TestEnv.OnForm(Of frmDepoSelect)(Sub(d)
+                                                    Sec(d.lwList, CStr(nDepo), 1)
+                                                    Bas(d.cmdSec)
+                                                End Sub)
+    End Function
+
+    ' The out (or in) warehouse of the slip on frmFis.
+    Private Shared Function Depo(ByVal bGiris As Boolean, ByVal nDepo As Integer) As TestEnv.DriveStep()
+        Return {TestEnv.OnForm(Of frmFis)(Sub(f) Bas(If(bGiris, f.cmdGirisDepoSelect, f.cmdCikisDepoSelect))), DepoSec(nDepo)}
     End Function
 
     Private Shared Function Okut(ByVal sBarkod As String) As TestEnv.DriveStep
@@ -111,8 +115,8 @@ Public Class StockDocumentTests
     ' One warehouse slip of type eTip from Yeni on frmAmbarFisleri: out and in warehouse (0: none), 3 x S001.
     Private Shared Function AmbarFisi(ByVal eTip As typEvrakTuru, ByVal nCikis As Integer, ByVal nGiris As Integer) As IEnumerable(Of TestEnv.DriveStep)
         Dim s As New List(Of TestEnv.DriveStep) From {TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) Bas(f.cmdYeni)), Tip(eTip)}
-        If nCikis > 0 Then s.AddRange(Depo(Of frmFis)(Function(f) f.cmdCikisDepoSelect, nCikis))
-        If nGiris > 0 Then s.AddRange(Depo(Of frmFis)(Function(f) f.cmdGirisDepoSelect, nGiris))
+        If nCikis > 0 Then s.AddRange(Depo(False, nCikis))
+        If nGiris > 0 Then s.AddRange(Depo(True, nGiris))
         s.Add(Okut(BARKOD)) : s.Add(Miktar("3"))
         s.AddRange(Kaydet())
         Return s
@@ -166,15 +170,15 @@ Public Class StockDocumentTests
         TestEnv.BehindLicence(typUrun.DEMO, True)
         glb_BarkodVarsaDevam = 1
         Dim s As New List(Of TestEnv.DriveStep) From {TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) Bas(f.cmdYeni)), Tip(typEvrakTuru.AmbarFisi_DepolarArasiSevkFisi)}
-        s.AddRange(Depo(Of frmFis)(Function(f) f.cmdCikisDepoSelect, 1))
-        s.AddRange(Depo(Of frmFis)(Function(f) f.cmdGirisDepoSelect, 1))
+        s.AddRange(Depo(False, 1))
+        s.AddRange(Depo(True, 1))
         s.Add(Okut(BARKOD))
         s.AddRange(Kaydet())
-        s.AddRange(Depo(Of frmFis)(Function(f) f.cmdGirisDepoSelect, 2))
+        s.AddRange(Depo(True, 2))
         s.AddRange(Enumerable.Range(1, 6).Select(Function(i) Okut(BARKOD)))
-        s.AddRange(Depo(Of frmFis)(Function(f) f.cmdGirisDepoSelect, 1))
+        s.AddRange(Depo(True, 1))
         s.AddRange(Kaydet())
-        s.AddRange(Depo(Of frmFis)(Function(f) f.cmdGirisDepoSelect, 2))
+        s.AddRange(Depo(True, 2))
         s.Add(TestEnv.OnForm(Of frmFis)(Sub(f) f.dtTarih.Value = Today.AddYears(-1)))
         s.AddRange(Kaydet())
         s.Add(TestEnv.OnForm(Of frmFis)(Sub(f) Bas(f.cmdVazgec)))
@@ -213,10 +217,7 @@ Public Class StockDocumentTests
                           End Using
                       End Sub,
                       TestEnv.OnForm(fOlustur), TestEnv.OnForm(Of frmDepoSelect)(Sub(d) Bas(d.cmdVazgec)),
-                      TestEnv.OnForm(fOlustur), TestEnv.OnForm(Of frmDepoSelect)(Sub(d)
-                                                                                    Sec(d.lwList, "1", 1)
-                                                                                    Bas(d.cmdSec)
-                                                                                End Sub),
+                      TestEnv.OnForm(fOlustur), DepoSec(1),
                       TestEnv.OnForm(Of frmSevkedilecekAmbarFisleri)(Sub(f) Bas(f.cmdKapat)))
         Assert.Equal({"Depolar arası sevk fişi oluşturulamadı!", "Yeni bir depolar arası sipariş fişi oluşturuldu!"}, TestEnv.Messages)
         Assert.Equal("DS|7|0|S001|3|1|2|86", Satirlar("SELECT ssip_evrakno_seri,ssip_evrakno_sira,ssip_satirno,ssip_stok_kod,ssip_miktar,ssip_girdepo,ssip_cikdepo,ssip_fileid FROM DEPOLAR_ARASI_SIPARISLER"))
@@ -296,11 +297,7 @@ Public Class StockDocumentTests
                                                       End Sub),
                       TestEnv.OnForm(Of frmChoise)(Sub(f) Bas(f.btn1)),
                       TestEnv.OnForm(Of frmFisItemUretim)(Sub(f) Bas(f.cmdKaydet)),
-                      TestEnv.OnForm(Of frmFisItemUretim)(Sub(f) Bas(f.cmdDepoSelect)),
-                      TestEnv.OnForm(Of frmDepoSelect)(Sub(d)
-                                                           Sec(d.lwList, "2", 1)
-                                                           Bas(d.cmdSec)
-                                                       End Sub),
+                      TestEnv.OnForm(Of frmFisItemUretim)(Sub(f) Bas(f.cmdDepoSelect)), DepoSec(2),
                       TestEnv.OnForm(Of frmFisItemUretim)(Sub(f)
                                                               f.txtMiktar.Text = "üç"
                                                               Bas(f.cmdKaydet)
@@ -355,7 +352,7 @@ Public Class StockDocumentTests
         s.Add(TestEnv.OnForm(Of frmFis)(Sub(f) f.txtRafKodu.Text = "R-07"))
         s.AddRange({Okut(BARKOD), fMiktar("beş"), fMiktar("5"), Okut(BARKOD), fMiktar("2")})
         s.AddRange(Kaydet())
-        s.AddRange(Depo(Of frmFis)(Function(f) f.cmdCikisDepoSelect, 2))
+        s.AddRange(Depo(False, 2))
         s.AddRange(Kaydet())
         s.Add(TestEnv.OnForm(Of frmSayimlar)(Sub(f)
                                                  Sec(f.lwList, "1")
@@ -459,8 +456,8 @@ Public Class StockDocumentTests
                                                                                                                                                Bas(f.cmdKaydet)
                                                                                                                                            End Sub)
         Dim s As New List(Of TestEnv.DriveStep) From {TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) Bas(f.cmdYeni)), Tip(typEvrakTuru.AmbarFisi_DepolarArasiSevkFisi)}
-        s.AddRange(Depo(Of frmFis)(Function(f) f.cmdCikisDepoSelect, 1))
-        s.AddRange(Depo(Of frmFis)(Function(f) f.cmdGirisDepoSelect, 2))
+        s.AddRange(Depo(False, 1))
+        s.AddRange(Depo(True, 2))
         s.AddRange({Okut("12345670"), TestEnv.OnMessage("Yeni barkod tanımlamak ister misiniz?", "Yes"), fBarkod(0, "12345670"), fBarkod(1, "12345670")})
         s.AddRange(fStokS001)
         s.AddRange({fBarkod(1, "12345670"), Miktar("2")})
@@ -512,8 +509,8 @@ Public Class StockDocumentTests
                                                  Bas(f.btnTamam)
                                              End Sub),
             TestEnv.OnForm(Of frmDovizKurlari)(Sub(f) Bas(f.cmdKaydet))}
-        s.AddRange(Depo(Of frmFis)(Function(f) f.cmdCikisDepoSelect, 1))
-        s.AddRange(Depo(Of frmFis)(Function(f) f.cmdGirisDepoSelect, 2))
+        s.AddRange(Depo(False, 1))
+        s.AddRange(Depo(True, 2))
         s.AddRange({Okut(BARKOD), TestEnv.OnForm(Of frmFisItem)(Sub(f) Bas(f.cmdStokFiyatlari)),
                     TestEnv.OnForm(Of frmStokSatisFiyatListeleri)(Sub(f)
                                                                       Sec(f.lwList, "1")
