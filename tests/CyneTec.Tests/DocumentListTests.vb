@@ -595,10 +595,22 @@ Public Class DocumentListTests
         Assert.Equal({"frmFis|True", "frmFis|False", "frmFis|False", "frmFis|False", "frmFis|False", "frmFis|False", "frmMasrafFis|False", "frmTahsilatMakbuzu|False"}, o)
     End Sub
 
-    ' Yeni on each list opens its entry form, through the type choice where the list has several types.
+    ' Yeni on each list opens its entry form, through the type choice where the list has several types (the
+    ' customer is not asked first: glb_CariIslemlerdeCariSor = 0).
     <Fact>
     Public Sub YeniOpensTheEntryFormOfEachList()
         Hazirla()
+        Dim oW As New Threading.Thread(Sub() ' TEMP
+                                           For i As Integer = 1 To 30
+                                               Threading.Thread.Sleep(2000)
+                                               Try
+                                                   IO.File.AppendAllText("/tmp/dl_trace.log", "  w forms=" & String.Join(",", TestEnv.FormsSeen) & " msgs=" & String.Join(" | ", TestEnv.Messages) & " open=" & String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(x) x.GetType().Name & If(x.Visible, "+", "-"))) & vbLf)
+                                               Catch
+                                               End Try
+                                           Next
+                                       End Sub) With {.IsBackground = True}
+        oW.Start()
+        glb_CariIslemlerdeCariSor = 0
         Dim o As New List(Of String)
         Dim Tip As Func(Of TestEnv.DriveStep) = Function() TestEnv.OnForm(Of frmFisTipSelect)(Sub(t)
                                                                                                   t.twList.SelectedNode = t.twList.Nodes(0).Nodes(0)

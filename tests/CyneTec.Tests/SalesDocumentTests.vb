@@ -122,6 +122,7 @@ Public Class SalesDocumentTests
     ' Scans a barcode on frmFis; the line window that opens takes the quantity and Kaydet.
     Private Shared Function Okut(ByVal sBarkod As String) As TestEnv.DriveStep
         Return TestEnv.OnForm(Of frmFis)(Sub(f)
+                                             f.TabControl1.SelectedTab = f.TabPage2
                                              f.txtBarcode.Text = sBarkod
                                              f.cmdBul.PerformClick()
                                          End Sub)
@@ -155,7 +156,7 @@ Public Class SalesDocumentTests
                           Gir = f.Result
                           f.Dispose()
                       End Sub, oAdimlar.ToArray())
-        Assert.Empty(TestEnv.Messages.Where(Function(m) m.Contains("Hata")))
+        Assert.True(Gir = MsgBoxResult.Ok, String.Join(" | ", TestEnv.Messages))
     End Function
 
     ' Opens a saved document with a FormEdit_* call and reads its lines (code|quantity) and grand total, then leaves.
@@ -272,6 +273,7 @@ Public Class SalesDocumentTests
                   End Sub
         TestEnv.Drive(Sub() oAc(DialogResult.OK), oIade(BARKOD1), Miktar("2"), oIade(BARKOD2), Miktar("3"), oIade(BARKOD1), Miktar("1"), oIade(BARKOD3), Miktar("1"),
                       TestEnv.OnForm(Of frmTopluIadeIrsaliyesi)(Sub(f)
+                                                                    f.TabControl1.SelectedTab = f.TabPage2
                                                                     f.cmdHazirla.PerformClick()
                                                                     sOzet = f.txtOzet.Text
                                                                     f.cmdKaydet.PerformClick()
@@ -288,6 +290,7 @@ Public Class SalesDocumentTests
                       TestEnv.OnForm(Of frmTopluIadeIrsaliyesi)(Sub(f)
                                                                     f.lwList.Items(0).Focused = True
                                                                     f.cmdCikar.PerformClick()
+                                                                    f.TabControl1.SelectedTab = f.TabPage2
                                                                     Assert.Equal(0, f.lwList.Items.Count)
                                                                     For Each sSira As String In {"x", "2"}
                                                                         f.txtEvrakSira.Text = sSira
@@ -326,7 +329,10 @@ Public Class SalesDocumentTests
         glb_CariIslemlerdeCariSor = 0
         glb_Demo = True
         Dim oKaydet = TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes")
-        Dim oAdimlar As New List(Of TestEnv.DriveStep) From {Kaydet(), oKaydet, Okut(BARKOD1), TestEnv.OnForm(Of frmFis)(Sub(f) f.cmdCariSelect.PerformClick()), Cari("C001"),
+        Dim oAdimlar As New List(Of TestEnv.DriveStep) From {Kaydet(), oKaydet, Okut(BARKOD1), TestEnv.OnForm(Of frmFis)(Sub(f)
+                                                                                                                                       f.TabControl1.SelectedTab = f.TabPage1
+                                                                                                                                       f.cmdCariSelect.PerformClick()
+                                                                                                                                   End Sub), Cari("C001"),
             Okut(BARKOD1), TestEnv.OnForm(Of frmFisItem)(Sub(i)
                                                              i.txtMiktar.Text = "iki"
                                                              i.cmdKaydet.PerformClick()
