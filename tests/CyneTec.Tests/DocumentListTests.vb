@@ -5,12 +5,17 @@ Imports System.Data.SqlServerCe
 ' Jobs 41-49 (issue 15): the document lists - new, edit, delete, print, send one, send all, clear - against
 ' the SQL Server stand-in; and the print query of issue 8 (a saved invoice printed to a file).
 Public Class DocumentListTests
-    Implements IClassFixture(Of SqlStandIn)
+    Implements IClassFixture(Of SqlStandIn), IDisposable
 
     Private ReadOnly oSql As SqlStandIn
 
     Public Sub New(ByVal sql As SqlStandIn)
         oSql = sql
+    End Sub
+
+    ' Hazirla shortens the modal driver's wait (a list answers in seconds); the other test classes get it back.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        TestEnv.DriveTimeoutSeconds = 90
     End Sub
 
     Private Shared Function Local(ByVal sql As String, ByVal ParamArray values() As Object) As Object
@@ -35,7 +40,7 @@ Public Class DocumentListTests
     ' A fresh program behind the licence check, pointed at the ERP stand-in, with the local tables a full
     ' download with table information leaves (frmGuncelle makes them through the table classes); a customer, a
     ' stock card, two warehouses, a cash box and an expense account; printing to a file without preview, each
-    ' document print with its template.
+    ' document print with its template; warehouse slip printing allowed (kisit_StokFisYazdirma defaults to 0).
     Private Sub Hazirla()
         TestEnv.FreshProgram()
         TestEnv.DriveTimeoutSeconds = 10
@@ -210,7 +215,6 @@ Public Class DocumentListTests
                                      f.Close()
                                  End Sub)}
         oSteps.AddRange(answers)
-        IO.File.AppendAllText("/tmp/dl_trace.log", Now.ToString("HH:mm:ss ") & GetType(T).Name & vbLf) ' TEMP
         TestEnv.Drive(Sub()
                           Using f As Form = Activator.CreateInstance(Of T)()
                               CallByName(f, "FormShow", CallType.Method)
@@ -264,7 +268,6 @@ Public Class DocumentListTests
     Private Shared Function Giris(Of F As Form)(ByVal oKayit As List(Of String)) As TestEnv.DriveStep
         Return TestEnv.OnForm(Of F)(Sub(x)
                                        oKayit.Add(x.GetType().Name & "|" & Dugme(x, "cmdKaydet").Enabled)
-                                       IO.File.AppendAllText("/tmp/dl_trace.log", "  giris " & x.GetType().Name & vbLf) ' TEMP
                                        x.Close()
                                    End Sub)
     End Function
@@ -322,14 +325,16 @@ Public Class DocumentListTests
                      sBaski.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(s) s.TrimEnd()).ToArray())
     End Sub
 
-    ' Job 42: waybills and consignment waybills in one list; Yazdır prints a waybill, F.Gönder sends it,
-    ' Temizle takes it away, Gönder sends the consignment.
+    ' Job 42: waybills and consignment waybills in one list; Yazdır prints a waybill and a consignment waybill,
+    ' F.Gönder sends the waybill, Temizle takes it away, Gönder sends the consignment.
     <Fact>
     Public Sub IrsaliyelerPrintSendOneClearSendAll()
         Hazirla()
         StokSatiri(5, 1, 1, 0, "IR", 1) : Konsinye(6, "KN", 1)
-        Dim sBaski As String = "", sTek As String() = Nothing, sTemiz As String() = Nothing, sSon As String() = Nothing
+        Dim sBaski As String = "", sKonsinye As String = "", sTek As String() = Nothing, sTemiz As String() = Nothing, sSon As String() = Nothing
         Liste(Of frmIrsaliyeler)(Sub(f)
+                                     Bas(f.lwList, "6", f.cmdYazdir)
+                                     sKonsinye = SonBaski()
                                      Sec(f.lwList, "5")
                                      f.cmdYazdir.PerformClick()
                                      sBaski = SonBaski()
@@ -342,6 +347,7 @@ Public Class DocumentListTests
                                  End Sub, Temizle, TumFisler)
         Assert.Equal("", Hatalar())
         Assert.Contains(Satir("S001", 2, 100), sBaski)
+        Assert.Contains(Satir("S001", 3, 0), sKonsinye)
         Assert.Equal({"5|1", "6|0"}, sTek)
         Assert.Equal({"6|0"}, sTemiz)
         Assert.Equal({"6|1"}, sSon)
@@ -376,15 +382,17 @@ Public Class DocumentListTests
         Assert.Equal(2, Sunucu("SELECT * FROM SIPARISLER WHERE sip_evrakno_seri = 'SP' AND sip_miktar = 4"))
     End Sub
 
-    ' Job 44: a warehouse transfer slip and an inter-warehouse order; Yazdır prints the slip, F.Gönder sends
-    ' it, Temizle takes it away, Gönder sends the order.
+    ' Job 44: a warehouse transfer slip and an inter-warehouse order; Yazdır prints the slip, and the order
+    ' through the preview; F.Gönder sends the slip, Temizle takes it away, Gönder sends the order.
     <Fact>
     Public Sub AmbarFisleriPrintSendOneClearSendAll()
         Hazirla()
         StokSatiri(7, 2, 2, 6, "AF", 1) : DepolarArasiSiparis(8, "DS", 1)
-        Dim sDepo As String() = Nothing, sBaski As String = "", sTek As String() = Nothing, sTemiz As String() = Nothing, sSon As String() = Nothing
+        Dim sDepo As String() = Nothing, sBaski As String = "", sSiparis As String = "", sTek As String() = Nothing, sTemiz As String() = Nothing, sSon As String() = Nothing
         Liste(Of frmAmbarFisleri)(Sub(f)
                                       sDepo = {f.lwList.Items(0).SubItems(7).Text, f.lwList.Items(0).SubItems(8).Text}
+                                      Bas(f.lwList, "8", f.cmdYazdir)
+                                      sSiparis = SonBaski()
                                       Sec(f.lwList, "7")
                                       f.cmdYazdir.PerformClick()
                                       sBaski = SonBaski()
@@ -394,10 +402,11 @@ Public Class DocumentListTests
                                       sTemiz = Satirlar(f.lwList)
                                       f.cmdSisGonder.PerformClick()
                                       sSon = Satirlar(f.lwList)
-                                  End Sub, Temizle)
+                                  End Sub, Onizleme(), Temizle)
         Assert.Equal("", Hatalar())
         Assert.Equal({"Merkez", "Şube"}, sDepo)
         Assert.Contains(Satir("S001", 2, 100), sBaski)
+        Assert.Contains(Satir("S001", 5, 0), sSiparis)
         Assert.Equal({"7|1", "8|0"}, sTek)
         Assert.Equal({"8|0"}, sTemiz)
         Assert.Equal({"8|1"}, sSon)
@@ -596,37 +605,29 @@ Public Class DocumentListTests
     End Sub
 
     ' Yeni on each list opens its entry form, through the type choice where the list has several types (the
-    ' customer is not asked first: glb_CariIslemlerdeCariSor = 0).
+    ' customer is not asked first: glb_CariIslemlerdeCariSor = 0); no edition has the production slip types, so
+    ' the type choice refuses them.
     <Fact>
     Public Sub YeniOpensTheEntryFormOfEachList()
         Hazirla()
-        Dim oW As New Threading.Thread(Sub() ' TEMP
-                                           For i As Integer = 1 To 30
-                                               Threading.Thread.Sleep(2000)
-                                               Try
-                                                   IO.File.AppendAllText("/tmp/dl_trace.log", "  w forms=" & String.Join(",", TestEnv.FormsSeen) & " msgs=" & String.Join(" | ", TestEnv.Messages) & " open=" & String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(x) x.GetType().Name & If(x.Visible, "+", "-"))) & vbLf)
-                                               Catch
-                                               End Try
-                                           Next
-                                       End Sub) With {.IsBackground = True}
-        oW.Start()
         glb_CariIslemlerdeCariSor = 0
         Dim o As New List(Of String)
         Dim Tip As Func(Of TestEnv.DriveStep) = Function() TestEnv.OnForm(Of frmFisTipSelect)(Sub(t)
                                                                                                   t.twList.SelectedNode = t.twList.Nodes(0).Nodes(0)
-                                                                                                  IO.File.AppendAllText("/tmp/dl_trace.log", "  tip " & t.twList.SelectedNode.Text & vbLf) ' TEMP
                                                                                                   t.btnNext.PerformClick()
                                                                                               End Sub)
         Liste(Of frmFaturalar)(Sub(f) f.cmdYeni.PerformClick(), Tip(), Giris(Of frmFis)(o), Cik())
         Liste(Of frmIrsaliyeler)(Sub(f) f.cmdYeni.PerformClick(), Tip(), Giris(Of frmFis)(o), Cik())
         Liste(Of frmSiparisler)(Sub(f) f.cmdYeni.PerformClick(), Tip(), Giris(Of frmFis)(o), Cik())
         Liste(Of frmAmbarFisleri)(Sub(f) f.cmdYeni.PerformClick(), Tip(), Giris(Of frmFis)(o), Cik())
-        Liste(Of frmUretimFisleri)(Sub(f) f.cmdYeni.PerformClick(), Tip(), Giris(Of frmFisUretim)(o))
+        Liste(Of frmUretimFisleri)(Sub(f) f.cmdYeni.PerformClick(), Tip(), TestEnv.OnForm(Of frmFisTipSelect)(Sub(t) t.btnCancel.PerformClick()))
+        Dim sUretim As String = String.Join(" | ", TestEnv.Messages)
         Liste(Of frmSayimlar)(Sub(f) f.cmdYeni.PerformClick(), Giris(Of frmFis)(o), Cik())
         Liste(Of frmMasraf)(Sub(f) f.cmdYeni.PerformClick(), Giris(Of frmMasrafFis)(o))
         Liste(Of frmTahsilatMakbuzlari)(Sub(f) f.cmdYeni.PerformClick(), Giris(Of frmTahsilatMakbuzu)(o))
         Liste(Of frmEtiketler)(Sub(f) f.cmdYeni.PerformClick(), Giris(Of frmEtiketPrint)(o))
-        Assert.Equal({"frmFis", "frmFis", "frmFis", "frmFis", "frmFisUretim", "frmFis", "frmMasrafFis", "frmTahsilatMakbuzu", "frmEtiketPrint"},
+        Assert.Equal("Kullandığınız versiyon bu modülü desteklememektedir!", sUretim)
+        Assert.Equal({"frmFis", "frmFis", "frmFis", "frmFis", "frmFis", "frmMasrafFis", "frmTahsilatMakbuzu", "frmEtiketPrint"},
                      o.Select(Function(s) s.Split("|"c)(0)))
     End Sub
 

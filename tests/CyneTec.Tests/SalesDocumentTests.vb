@@ -101,7 +101,7 @@ Public Class SalesDocumentTests
         TestEnv.Drive(Sub()
                           Dim f As New frmFisTipSelect
                           CallByName(f, sAile, CallType.Method)
-                          Assert.Equal(MsgBoxResult.Ok, f.Result)
+                          Assert.True(f.Result = MsgBoxResult.Ok, eTip.ToString() & ": " & String.Join(" | ", TestEnv.Messages))
                           TipSec = f.EvrakTuru
                           f.Dispose()
                       End Sub,
@@ -286,12 +286,12 @@ Public Class SalesDocumentTests
         Assert.Equal("S001|1|47" & vbLf & "S002|1|-3" & vbLf & "C001|0", Bakiyeler())
         Assert.Equal(3L, glb_IrsaliyeGuncelSira)
 
-        TestEnv.Drive(Sub() oAc(DialogResult.None), oIade(BARKOD2), Miktar("1"),
+        TestEnv.Drive(Sub() oAc(DialogResult.Cancel), oIade(BARKOD2), Miktar("1"), oIade(BARKOD1), Miktar("1"),
                       TestEnv.OnForm(Of frmTopluIadeIrsaliyesi)(Sub(f)
                                                                     f.lwList.Items(0).Focused = True
                                                                     f.cmdCikar.PerformClick()
                                                                     f.TabControl1.SelectedTab = f.TabPage2
-                                                                    Assert.Equal(0, f.lwList.Items.Count)
+                                                                    Assert.Equal(1, f.lwList.Items.Count)
                                                                     For Each sSira As String In {"x", "2"}
                                                                         f.txtEvrakSira.Text = sSira
                                                                         f.cmdKaydet.PerformClick()
@@ -304,19 +304,33 @@ Public Class SalesDocumentTests
                       "Kaydetmek istediğinizden emin misiniz?", "Aynı evrak seri ve sıra numarasından başka bir kayıt daha var!" & vbCrLf & "Evrak Seri:I  Sıra No:2"}, TestEnv.Messages)
     End Sub
 
-    ' Job 32: received, given, proforma and export orders. Orders go to SIPARISLER (fileid 21) or PROFORMA_SIPARISLER
-    ' (fileid 22) and move neither stock nor customer balances; the export order carries no tax.
+    ' Job 32: orders from "Siparişler → Yeni". The received order goes to SIPARISLER (fileid 21), the proforma given
+    ' order to PROFORMA_SIPARISLER (fileid 22); neither moves stock or customer balances. The edition resource grants
+    ' no key for the normal given order (403) or the export order (404), so the chooser refuses both.
     <Fact>
     Public Sub Siparisler()
         Hazirla()
-        For Each x As Object() In {New Object() {typEvrakTuru.Siparis_NormalAlinanSiparisFisi, "C001", BARKOD1, "2"}, New Object() {typEvrakTuru.Siparis_NormalMalKabulVerilenSiparisFisi, "T001", BARKOD1, "3"},
-                                   New Object() {typEvrakTuru.Siparis_ProformaMalKabulVerilenSiparisFisi, "T001", BARKOD2, "2"}, New Object() {typEvrakTuru.Siparis_IhracatAlinanSiparisFisi, "C001", BARKOD1, "1"}}
-            Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("NewSiparis", CType(x(0), typEvrakTuru)), CStr(x(1)), CStr(x(2)), CStr(x(3))))
+        Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("NewSiparis", typEvrakTuru.Siparis_NormalAlinanSiparisFisi), "C001", BARKOD1, "2"))
+        Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("NewSiparis", typEvrakTuru.Siparis_ProformaMalKabulVerilenSiparisFisi), "T001", BARKOD2, "2"))
+        For Each eTip As typEvrakTuru In {typEvrakTuru.Siparis_NormalMalKabulVerilenSiparisFisi, typEvrakTuru.Siparis_IhracatAlinanSiparisFisi}
+            Dim eSonuc As MsgBoxResult
+            TestEnv.Drive(Sub()
+                              Dim f As New frmFisTipSelect
+                              f.NewSiparis()
+                              eSonuc = f.Result
+                          End Sub,
+                          TestEnv.OnForm(Of frmFisTipSelect)(Sub(f)
+                                                                 f.twList.SelectedNode = f.twList.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).First(Function(n) CInt(n.Tag) = eTip)
+                                                                 f.btnNext.PerformClick()
+                                                                 f.btnCancel.PerformClick()
+                                                             End Sub))
+            Assert.Equal(MsgBoxResult.Cancel, eSonuc)
+            Assert.Equal({"Kullandığınız versiyon bu modülü desteklememektedir!"}, TestEnv.Messages)
         Next
-        Assert.Equal("S|1|C001|S001|0|0|2|600|108|21" & vbLf & "SV|1|T001|S001|1|0|3|900|162|21" & vbLf & "SX|1|C001|S001|0|3|1|300|0|21",
-                     Satirlar("SELECT sip_evrakno_seri,sip_evrakno_sira,sip_musteri_kod,sip_stok_kod,sip_tip,sip_cins,sip_miktar,sip_tutar,sip_vergi,sip_fileid FROM SIPARISLER ORDER BY sip_RECno"))
+        Assert.Equal("S|1|C001|S001|0|0|2|600|108|21", Satirlar("SELECT sip_evrakno_seri,sip_evrakno_sira,sip_musteri_kod,sip_stok_kod,sip_tip,sip_cins,sip_miktar,sip_tutar,sip_vergi,sip_fileid FROM SIPARISLER"))
         Assert.Equal("P|1|T001|S002|1|2|2|100|18|22", Satirlar("SELECT pro_evrakno_seri,pro_evrakno_sira,pro_mustkodu,pro_stokkodu,pro_tipi,pro_cinsi,pro_miktar,pro_tutari,pro_vergi,pro_fileid FROM PROFORMA_SIPARISLER"))
         Assert.Equal("S001|1|50" & vbLf & "C001|0", Bakiyeler())
+        Assert.Equal({2L, 2L}, {glb_SiparisGuncelSira, glb_ProformaGuncelSira})
         Assert.Equal("S001|" & F2(2) & vbLf & F2(708), Oku(Sub(f) f.FormEdit_Siparis(1)))
         Assert.Equal("S002|" & F2(2) & vbLf & F2(118), Oku(Sub(f) f.FormEdit_Proforma(1)))
     End Sub
