@@ -38,10 +38,10 @@ Partial Public Class clsSIPARISLER
             CMD.CommandText = "SELECT MAX(sip_RECno) as MAXID FROM SIPARISLER WHERE 1=1 "
             DR = CMD.ExecuteReader
             If DR.Read Then
-                ' MAX over an empty table returns NULL. In that case neither statement runs,
-                ' because in a single-line If every statement after the colon belongs to Then, so
-                ' sip_RECno stays 0. Otherwise, for example, a stored maximum of 41 gives 42.
-                If IsDBNull(DR("MAXID")) = False Then sip_RECno = DR("MAXID") : sip_RECno = sip_RECno + 1
+                ' MAX over an empty table returns NULL, so the first line gets 1. Otherwise, for
+                ' example, a stored maximum of 41 gives 42.
+                If IsDBNull(DR("MAXID")) = False Then sip_RECno = DR("MAXID")
+                sip_RECno = sip_RECno + 1
             End If
             ' The reader is closed and cleared before the insert. The handler at err_ then skips
             ' it if a later step fails.

@@ -62,6 +62,7 @@ Namespace System.Data.SqlServerCe
                 s = "DROP INDEX """ & Unq(t(2)) & "_" & Unq(t(4)) & """"
             Else
                 If w0 = "DELETE" AndAlso w1 <> "FROM" Then t.Insert(1, "FROM")
+                If w0 = "SELECT" Then t = OrderByOutputColumn(t)
                 s = JoinTokens(Xl(t))
             End If
             SyncLock Cache
@@ -109,6 +110,29 @@ Namespace System.Data.SqlServerCe
                 sDecl &= " COLLATE " & Collation
             End If
             Return JoinTokens(Xl(t.GetRange(0, 1))) & " " & sDecl & If(o.Count > 0, " " & JoinTokens(Xl(o)), "")
+        End Function
+
+        ' ORDER BY x where the select list has t.x without an alias: SQL Server sorts by that output column, SQLite finds
+        ' x ambiguous when both tables have it, so it becomes t.x.
+        Private Function OrderByOutputColumn(ByVal t As List(Of String)) As List(Of String)
+            Dim d = 0, iFrom = -1, iBy = -1
+            For i = 0 To t.Count - 1
+                If t(i) = "(" Then d += 1
+                If t(i) = ")" Then d -= 1
+                If d = 0 AndAlso iFrom < 0 AndAlso U(t, i) = "FROM" Then iFrom = i
+                If d = 0 AndAlso U(t, i) = "ORDER" AndAlso U(t, i + 1) = "BY" Then iBy = i + 2
+            Next
+            If iFrom < 0 OrElse iBy < iFrom Then Return t
+            Dim o As New List(Of String)(t.GetRange(0, iBy))
+            For i = iBy To t.Count - 1
+                If (i = iBy OrElse t(i - 1) = ",") AndAlso Array.IndexOf({"", ",", "ASC", "DESC"}, U(t, i + 1)) >= 0 Then
+                    For k = 2 To iFrom - 1
+                        If t(k - 1) = "." AndAlso U(t, k) = U(t, i) AndAlso (k + 1 = iFrom OrElse t(k + 1) = ",") Then o.AddRange({t(k - 2), "."}) : Exit For
+                    Next
+                End If
+                o.Add(t(i))
+            Next
+            Return o
         End Function
 
         ' Expression-level rewrites, recursing into parentheses.

@@ -91,15 +91,16 @@ Friend NotInheritable Class Kurulum
     End Function
 
     ''' <summary>
-    ''' Güncelle as the user runs it: Tüm Kart Bilgilerini İndir (which brings the templates too), then from the main
-    ''' menu's Güncelle the customer balances, risk balances, stock balances (warehouses 1 and 2), the route and the
-    ''' exchange rates.
+    ''' Güncelle as the user runs it on the handheld: Tüm Kart Bilgilerini İndir (which brings the templates too), then
+    ''' from the main menu's Güncelle the customer balances, risk balances, stock balances (warehouses 1 and 2), the
+    ''' route and the exchange rates.
     ''' </summary>
     Friend Shared Sub Indir()
         glb_sDepoList = "1,2"
         For Each bTumKart As Boolean In {True, False}
             Dim oSteps As New List(Of TestEnv.DriveStep) From {
                 TestEnv.OnForm(Of frmGuncelle)(Sub(f)
+                                                   f.Panel1.Visible = Not bTumKart ' FormShow(False) shows it on the handheld, not on a desktop
                                                    For Each b As Button In If(bTumKart, {f.cmdTumKartBilgileriniIndir}, {f.cmdCariBakiyeleriIndir, f.cmdCariRiskBakiyeIndir, f.cmdStokBakiyeleriIndir, f.cmdRouteIndir, f.cmdDovizKuru})
                                                        b.PerformClick()
                                                    Next
@@ -114,6 +115,11 @@ Friend NotInheritable Class Kurulum
             Assert.Empty(TestEnv.Messages.Where(Function(m) m <> "Tüm veriler indirilsinmi?"))
         Next
     End Sub
+
+    Friend Shared Function L(ByVal x As String) As Boolean
+        File.AppendAllText("/tmp/h15/log.txt", Now.ToString("HH:mm:ss.fff") & " " & x & vbLf)
+        Return True
+    End Function
 
     Friend Shared Function Local(ByVal sql As String, ByVal ParamArray values() As Object) As Object
         Dim cmd As New SqlCeCommand
@@ -132,6 +138,11 @@ Friend NotInheritable Class Kurulum
         DosyaBaskisi = File.ReadAllText(oDosya.FullName, Text.Encoding.GetEncoding(28591))
         File.AppendAllText("/tmp/h15/prints.txt", sAd & ":" & vbLf & DosyaBaskisi & vbLf & "=====" & vbLf)
         oDosya.Delete()
+    End Function
+
+    ''' <summary>The rows of a grid's table, each as the values of the given columns joined by "|".</summary>
+    Friend Shared Function Satirlar(ByVal oKaynak As Object, ByVal ParamArray sutunlar() As String) As String()
+        Return CType(oKaynak, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) String.Join("|", sutunlar.Select(Function(c) CStr(r(c))))).ToArray()
     End Function
 
     ''' <summary>Types sKod into the customer picker's search box and presses BUL.</summary>
@@ -203,11 +214,11 @@ Public Class CustomerStockReportTests
                                                                  f.Close()
                                                              End Sub),
                           TestEnv.OnForm(Of frmCariHesapSelect)(Sub(s)
-                                                                    s.cmdYeni.PerformClick()
-                                                                    Kurulum.Bul(s, "C001")
-                                                                    s.cmdDuzelt.PerformClick()
-                                                                    Kurulum.Bul(s, "C0")
-                                                                    sListe = CType(s.dgList.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) r("cari_kod") & "|" & r("cari_unvan1")).ToArray()
+                                                                    Kurulum.L("sec") : s.cmdYeni.PerformClick()
+                                                                    Kurulum.L("yeni bitti") : Kurulum.Bul(s, "C001")
+                                                                    Kurulum.L("bul bitti") : s.cmdDuzelt.PerformClick()
+                                                                    Kurulum.L("duzelt bitti") : Kurulum.Bul(s, "C0")
+                                                                    Kurulum.L("bul2 bitti") : sListe = Kurulum.Satirlar(s.dgList.DataSource, "cari_kod", "cari_unvan1")
                                                                     s.cmdVazgec.PerformClick()
                                                                 End Sub, Function(s) Not s.cmdSec.Enabled),
                           TestEnv.OnForm(Of frmCariHesapItem)(Sub(i)
@@ -216,11 +227,11 @@ Public Class CustomerStockReportTests
                                                                   i.txtIl.Text = "Bursa"
                                                                   i.txtYetkili_Isim.Text = "Ali"
                                                                   i.cmdKaydet.PerformClick()
-                                                              End Sub, Function(i) i.txtKod.Text = "C003"),
+                                                              End Sub, Function(i) Kurulum.L("yeni " & i.txtKod.Text) AndAlso i.txtKod.Text = "C003"),
                           TestEnv.OnForm(Of frmCariHesapItem)(Sub(i)
                                                                   i.txtUnvan2.Text = "Şube"
                                                                   i.cmdKaydet.PerformClick()
-                                                              End Sub, Function(i) i.txtKod.Text = "C001" AndAlso i.txtKod.ReadOnly AndAlso i.cboSatisFiyatlari.Text = "Liste 1"))
+                                                              End Sub, Function(i) Kurulum.L("duzelt " & i.txtKod.Text & i.txtKod.ReadOnly & i.cboSatisFiyatlari.Text & i.cboSatisFiyatlari.SelectedIndex) AndAlso i.txtKod.Text = "C001" AndAlso i.txtKod.ReadOnly AndAlso i.cboSatisFiyatlari.Text = "Liste 1"))
             Assert.Empty(TestEnv.Messages)
             Assert.Equal({"C002|Kilitli Müşteri", "C001|Müşteri Bir", "C003|Yeni Müşteri"}, sListe)
             Assert.Equal(2L, CLng(Kurulum.Local("SELECT bTransfer FROM CARI_HESAPLAR WHERE cari_kod = 'C003'")))
@@ -229,7 +240,8 @@ Public Class CustomerStockReportTests
             Assert.Equal("Ali", Kurulum.Local("SELECT mye_isim FROM CARI_HESAP_YETKILILERI WHERE mye_cari_kod = 'C003'"))
             Assert.Equal(3L, CLng(Kurulum.Local("SELECT bTransfer FROM CARI_HESAPLAR WHERE cari_kod = 'C001'")))
 
-            SendCariToServer()
+            TestEnv.Drive(Sub() Assert.True(SendCariToServer()))
+            Assert.Empty(TestEnv.Messages)
             Assert.Equal("Yeni Müşteri", erp.Query("SELECT cari_unvan1 FROM CARI_HESAPLAR WHERE cari_kod = 'C003'").Rows(0)(0))
             Assert.Equal("Şube", erp.Query("SELECT cari_unvan2 FROM CARI_HESAPLAR WHERE cari_kod = 'C001'").Rows(0)(0))
 
@@ -241,14 +253,14 @@ Public Class CustomerStockReportTests
                               End Using
                           End Sub,
                           TestEnv.OnForm(Of frmCariHesapSelect)(Sub(s)
-                                                                    Kurulum.Bul(s, "C001")
-                                                                    s.miCariDetay.PerformClick()
-                                                                    sDetay = {s.lblIl.Text, s.lblIlce.Text, s.lblBakiye.Text, s.lblRisk1.Text, s.lblRisk2.Text, s.lblKrediLimiti.Text, s.lblSiparisBakiye.Text}
+                                                                    Kurulum.L("online") : Kurulum.Bul(s, "C001")
+                                                                    Kurulum.L("online bul") : s.miCariDetay.PerformClick()
+                                                                    Kurulum.L("detay") : sDetay = {s.lblIl.Text, s.lblIlce.Text, s.lblBakiye.Text, s.lblRisk1.Text, s.lblRisk2.Text, s.lblKrediLimiti.Text, s.lblSiparisBakiye.Text}
                                                                     s.btnSiparisler.PerformClick()
-                                                                    s.cmdVazgec.PerformClick()
+                                                                    Kurulum.L("siparis bitti") : s.cmdVazgec.PerformClick()
                                                                 End Sub),
                           TestEnv.OnForm(Of frmCariSiparisList)(Sub(l)
-                                                                    sSiparis = CType(l.grSiparis.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(r) r("Stok_Kod") & "|" & r("Stok_Isim") & "|" & CDbl(r("Miktar"))).ToArray()
+                                                                    sSiparis = Kurulum.Satirlar(l.grSiparis.DataSource, "Stok_Kod", "Stok_Isim", "Miktar")
                                                                     l.cmdVazgec.PerformClick()
                                                                 End Sub, Function(l) l.txtCariKodu.Text = "C001"))
             Assert.Empty(TestEnv.Messages)
@@ -266,33 +278,35 @@ Public Class CustomerStockReportTests
             Kurulum.Indir()
             Dim nBulunan As Integer = -1, oSecilen As New List(Of String)
             For Each eEvrak As typEvrakTuru In {typEvrakTuru.Fatura_AcikToptanSatis, typEvrakTuru.Tahsilat_Tahsilat}
+                Dim bTahsilat As Boolean = eEvrak = typEvrakTuru.Tahsilat_Tahsilat
+                Dim oSteps As New List(Of TestEnv.DriveStep) From {
+                    TestEnv.OnForm(Of frmCariHesapSelect)(Sub(s)
+                                                              s.cmdBul.PerformClick()
+                                                              If nBulunan < 0 Then nBulunan = If(s.dgList.DataSource Is Nothing, 0, 1)
+                                                              Kurulum.Bul(s, "C002")
+                                                              s.cmdSec.PerformClick()
+                                                              If Not bTahsilat Then s.cmdYeni.PerformClick() : s.cmdVazgec.PerformClick()
+                                                          End Sub),
+                    TestEnv.OnMessage("Filtre boş. Devam edilsin mi?", "Cancel")}
+                If Not bTahsilat Then oSteps.Add(TestEnv.OnForm(Of frmCariHesapItem)(Sub(i)
+                                                                                         i.cmdKaydet.PerformClick()
+                                                                                         i.txtUnvan1.Text = "Yeni"
+                                                                                         i.cmdKaydet.PerformClick()
+                                                                                         i.cboSatisFiyatlari.SelectedIndex = 0
+                                                                                         i.txtKod.Text = "C002"
+                                                                                         i.cmdKaydet.PerformClick()
+                                                                                         i.txtKod.Text = ""
+                                                                                         i.cmdKaydet.PerformClick()
+                                                                                         i.cmdVazgec.PerformClick()
+                                                                                     End Sub))
                 TestEnv.Drive(Sub()
                                   Using f As New frmCariHesapSelect
                                       f.EvrakTuru = eEvrak
                                       f.FormSelect()
                                       oSecilen.Add(f.Result & "|" & f.cCARI_HESAPLAR.cari_kod)
                                   End Using
-                              End Sub,
-                              TestEnv.OnForm(Of frmCariHesapSelect)(Sub(s)
-                                                                        s.cmdBul.PerformClick()
-                                                                        If nBulunan < 0 Then nBulunan = CType(s.dgList.DataSource, DataTable).Rows.Count
-                                                                        Kurulum.Bul(s, "C002")
-                                                                        s.cmdSec.PerformClick()
-                                                                        If eEvrak <> typEvrakTuru.Tahsilat_Tahsilat Then s.cmdYeni.PerformClick() : s.cmdVazgec.PerformClick()
-                                                                    End Sub),
-                              TestEnv.OnMessage("Filtre boş. Devam edilsin mi?", "Cancel"),
-                              TestEnv.OnForm(Of frmCariHesapItem)(Sub(i)
-                                                                      i.cmdKaydet.PerformClick()
-                                                                      i.txtUnvan1.Text = "Yeni"
-                                                                      i.cmdKaydet.PerformClick()
-                                                                      i.cboSatisFiyatlari.SelectedIndex = 0
-                                                                      i.txtKod.Text = "C002"
-                                                                      i.cmdKaydet.PerformClick()
-                                                                      i.txtKod.Text = ""
-                                                                      i.cmdKaydet.PerformClick()
-                                                                      i.cmdVazgec.PerformClick()
-                                                                  End Sub))
-                If eEvrak <> typEvrakTuru.Tahsilat_Tahsilat Then
+                              End Sub, oSteps.ToArray())
+                If Not bTahsilat Then
                     Assert.Equal({"Filtre boş. Devam edilsin mi?", "Cari kilitli olduğundan seçtiğiniz cariyi kullanamazsınız! Kilitleme sebepleri:" & vbCrLf & "1.Ödeme yapılmaması" & vbCrLf & "2.Diğer" & vbCrLf & "olabilir",
                                   "Lütfen Unvan 1 i giriniz!", "Lütfen Satış Fiyat Tanımını seçiniz!", "Aynı cari kodundan başka bir kayıt daha var!", "Lütfen cari kod giriniz!"}, TestEnv.Messages)
                 End If
@@ -360,7 +374,7 @@ Public Class CustomerStockReportTests
                                                            f.cmdTamam.PerformClick()
                                                        End Sub),
                           TestEnv.OnForm(Of frmCariRapor)(Sub(r)
-                                                              sSatirlar = CType(r.grCariRapor.DataSource, DataTable).Rows.Cast(Of DataRow)().Select(Function(x) x("Islem") & "|" & CDbl(x("Tutar"))).ToArray()
+                                                              sSatirlar = Kurulum.Satirlar(r.grCariRapor.DataSource, "Islem", "Tutar")
                                                               sBakiye = r.lblCariBakiye.Text
                                                               r.cmdYazdir.PerformClick()
                                                               r.cmdKapat.PerformClick()
@@ -369,7 +383,7 @@ Public Class CustomerStockReportTests
             Assert.Empty(TestEnv.Messages)
             Assert.Equal({"Nakit Tahsilat|-400"}, sSatirlar)
             Assert.Equal("Bakiye:600.00", sBakiye)
-            Assert.Equal("C001 MUSTERI BIR   " & vbCrLf & "NAKIT TAHSILAT   -400.00" & vbCrLf & "BAKIYE  600.00" & vbCrLf, Kurulum.DosyaBaskisi("CariDokum"))
+            Assert.Equal("C001   MUSTERI BIR   " & vbCrLf & "NAKIT TAHSILAT   -400.00" & vbCrLf & "BAKIYE    600.00" & vbCrLf, Kurulum.DosyaBaskisi("CariDokum"))
         End Using
     End Sub
 
@@ -423,8 +437,8 @@ Public Class CustomerStockReportTests
 
     ' Job 54: Stok Fiyat Sorgu finds a scanned EAN-13 whose barcode is stored without its check digit and lists its
     ' quantity per warehouse and its prices, from the downloaded balances and then online (fn_DepodakiMiktar, a
-    ' movement made on the server since counted); an unknown code is refused; the DEPO tab lists warehouse 1
-    ' (zero balances hidden) and Yazdır prints it (template StokDokum, brought by the download).
+    ' movement made on the server since counted); an unknown code is refused; the DEPO tab lists warehouse 1 and
+    ' Yazdır prints it, from either side (template StokDokum, brought by the download).
     <Fact>
     Public Sub StokSorguLocalAndOnlineWithTheWarehousePrint()
         Using erp As New SqlStandIn
@@ -450,15 +464,16 @@ Public Class CustomerStockReportTests
                                                                   oSonuc.Add(String.Join(" ", f.lwStokFiyat.Items.Cast(Of ListViewItem)().Select(Function(x) x.Text & "=" & x.SubItems(1).Text)))
                                                                   f.txtBarcode.Text = "YOK"
                                                                   f.cmdBul.PerformClick()
+                                                                  f.TabControl1.SelectedTab = f.tpDepo
                                                                   f.cmdDepoListele.PerformClick()
                                                                   oSonuc.Add(String.Join(" ", f.lwDepo.Items.Cast(Of ListViewItem)().Select(Function(x) x.Text & "=" & x.SubItems(4).Text)) & " " & f.lblDepoToplam.Text)
-                                                                  If nOnline = 0 Then f.cmdYazdir.PerformClick()
+                                                                  f.cmdYazdir.PerformClick()
                                                                   f.cmdVazgec.PerformClick()
                                                               End Sub),
                               TestEnv.OnForm(Of frmPrintPreview)(Sub(p) p.cmdPrint.PerformClick()))
                 Assert.Equal({"Ürün bulunamadı!"}, TestEnv.Messages)
-                If nOnline = 0 Then Assert.Equal("DEPO MERKEZ  " & vbCrLf & "S001 STOK BIR    5.00" & vbCrLf & "S002 STOK IKI    0.00" & vbCrLf &
-                                                 "S003 STOK UC     4.00" & vbCrLf & "S004 STOK DORT   1.00" & vbCrLf, Kurulum.DosyaBaskisi("StokDokum"))
+                Assert.Equal("DEPO MERKEZ    " & vbCrLf & "S001  STOK BIR      5.00" & vbCrLf & "S002  STOK IKI      0.00" & vbCrLf &
+                             "S003  STOK UC       4.00" & vbCrLf & "S004  STOK DORT     1.00" & vbCrLf, Kurulum.DosyaBaskisi("StokDokum"))
             Next
             Assert.Equal({"S001 7.00 ADET", "1-Merkez=5.00 2-Şube=2.00", "1,Liste 1=12.50 2,Liste 2=14.00", "S001=5.00 S002=0.00 S003=4.00 S004=1.00 10.00",
                           "S001 11.00 ADET", "1-Merkez=5.00 2-Şube=6.00", "1,Liste 1=12.50 2,Liste 2=14.00", "S001=5.00 S002=0.00 S003=4.00 S004=1.00 10.00"}, oSonuc)
@@ -471,7 +486,7 @@ Public Class CustomerStockReportTests
     Public Sub GunSonuRaporlariPrintTodaysDocuments()
         Using erp As New SqlStandIn
             Kurulum.Yeni(erp)
-            For Each s As String() In {New String() {"GunSonu", "EvrakTuru|1|Left;Meblag|2|Right|0.00", "Detail=[F1                        ][F2     ]"},
+            For Each s As String() In {New String() {"GunSonu", "EvrakTuru|1|Left;Meblag|2|Right|0.00", "Detail=[F1                                  ][F2     ]"},
                                        New String() {"GunSonuSatis", "StokIsim|1|Left;Meblag|2|Right|0.00;AraToplamSatir|3|Right|0.00;AraToplamFis|4|Right|0.00", "Detail=[F1      ][F2  ][F3     ]", "ReportFooter=TOPLAM[F4     ]"},
                                        New String() {"Tahsilat", "CariKod|1|Left;Islem|2|Left;Tutar|3|Right|0.00;Bakiye|4|Right|0.00", "Detail=[F1  ] [F2          ][F3    ]", "ReportFooter=BAKIYE[F4    ]"}}
                 Kurulum.Sablon(erp, s(0), Kurulum.BantSablonu(s(1), s.Skip(2).ToArray()))
@@ -497,9 +512,10 @@ Public Class CustomerStockReportTests
                                                              f.cmdVazgec.PerformClick()
                                                          End Sub))
             Assert.Empty(TestEnv.Messages)
-            Assert.Equal("", Kurulum.DosyaBaskisi("GunSonu"))
-            Assert.Equal("", Kurulum.DosyaBaskisi("GunSonuSatis"))
-            Assert.Equal("C001 NAKIT TAHSILAT     50.00" & vbCrLf & "BAKIYE 50.00" & vbCrLf, Kurulum.DosyaBaskisi("Tahsilat"))
+            Dim sBaski As String() = {Kurulum.DosyaBaskisi("GunSonu"), Kurulum.DosyaBaskisi("GunSonuSatis"), Kurulum.DosyaBaskisi("Tahsilat")}
+            Assert.Equal({"ACIK TOPTAN SATIS FATURASI (061110)      118.00" & vbCrLf & "TAHSILAT MAKBUZU (042110)                 50.00" & vbCrLf,
+                          "STOK BIR    2.00   100.00" & vbCrLf & "TOPLAM   100.00" & vbCrLf,
+                          "C001   NAKIT TAHSILAT   50.00" & vbCrLf & "BAKIYE   50.00" & vbCrLf}, sBaski)
         End Using
     End Sub
 

@@ -135,19 +135,29 @@ Public Class SalesDocumentTests
                                              End Sub)
     End Function
 
+    ' Types keys (btn0..btn9, btnVirgul, btnSil) on the frmInputPanel number pad and presses Tamam.
+    Private Shared Function Tus(ByVal ParamArray sTuslar() As String) As TestEnv.DriveStep
+        Return TestEnv.OnForm(Of frmInputPanel)(Sub(p)
+                                                    For Each sTus As String In sTuslar.Concat({"btnTamam"})
+                                                        CType(p.Controls.Find(sTus, True)(0), Button).PerformClick()
+                                                    Next
+                                                End Sub)
+    End Function
+
     Private Shared Function Kaydet() As TestEnv.DriveStep
         Return TestEnv.OnForm(Of frmFis)(Sub(f) f.cmdKaydet.PerformClick())
     End Function
 
-    ' Enters a document of type eTip on a new frmFis: the customer (if given), then barcode and quantity pairs,
-    ' Kaydet and Yes. Returns the form's Result.
-    Private Shared Function Gir(ByVal eTip As typEvrakTuru, ByVal sCari As String, ByVal ParamArray sSatirlar() As String) As MsgBoxResult
+    ' Enters a document of type eTip on a new frmFis: the customer (if given), barcode and quantity pairs, further
+    ' steps, Kaydet and Yes. Returns the form's Result.
+    Private Shared Function Gir(ByVal eTip As typEvrakTuru, ByVal sCari As String, ByVal sSatirlar() As String, ByVal ParamArray oEk() As TestEnv.DriveStep) As MsgBoxResult
         Dim oAdimlar As New List(Of TestEnv.DriveStep)
         If sCari <> "" Then oAdimlar.Add(Cari(sCari))
         For i As Integer = 0 To sSatirlar.Length - 1 Step 2
             oAdimlar.Add(Okut(sSatirlar(i)))
             oAdimlar.Add(Miktar(sSatirlar(i + 1)))
         Next
+        oAdimlar.AddRange(oEk)
         oAdimlar.Add(Kaydet())
         oAdimlar.Add(TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"))
         TestEnv.Drive(Sub()
@@ -171,6 +181,7 @@ Public Class SalesDocumentTests
                                                     f.cmdVazgec.PerformClick()
                                                 End Sub),
                       TestEnv.OnMessage("Yaptığınız işlemler iptal edilecektir", "Yes"))
+        Oku &= String.Concat(TestEnv.Messages.Skip(1).Select(Function(m) vbLf & m))
     End Function
 
     Private Shared Function Bakiyeler() As String
@@ -182,20 +193,71 @@ Public Class SalesDocumentTests
     End Function
 
     ' Job 27: an open and a closed wholesale invoice for C001; S001 costs 10 USD = 300 TL at the rate 30, tax 4 is %18.
-    ' The open one debits the customer's balance and movements; the closed one is booked on the cash box K01 (account kind 4, so its subtotal is the net total).
+    ' The open one has a 10% line discount (frmFisItem) and a 5% general discount 2 (frmFis), both typed on the number
+    ' pad, and debits the customer's balance and movements; the closed one is booked on the cash box K01 (account kind
+    ' 4, so its subtotal is the net total).
     <Fact>
     Public Sub SatisFaturasiAcikVeKapali()
         Hazirla()
-        Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("NewFatura", typEvrakTuru.Fatura_AcikToptanSatis), "C001", BARKOD1, "2"))
-        Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("NewFatura", typEvrakTuru.Fatura_KapaliToptanSatis), "C001", BARKOD1, "1"))
-        Assert.Equal("1|C001|A|1|63|0|0|600|108|708" & vbLf & "2|K01|A|2|63|0|1|354|54|354",
-                     Satirlar("SELECT cha_RECno,cha_kod,cha_evrakno_seri,cha_evrakno_sira,cha_evrak_tip,cha_normal_Iade,cha_tpoz,cha_aratoplam,cha_vergi4,cha_meblag FROM CARI_HESAP_HAREKETLERI ORDER BY cha_RECno"))
-        Assert.Equal("S001|C001|2|600|108|1|4|1" & vbLf & "S001|C001|1|300|54|1|4|2",
-                     Satirlar("SELECT sth_stok_kod,sth_cari_kodu,sth_miktar,sth_tutar,sth_vergi,sth_tip,sth_evraktip,sth_fat_recid_recno FROM STOK_HAREKETLERI ORDER BY sth_RECno"))
-        Assert.Equal("S001|1|47" & vbLf & "C001|708", Bakiyeler())
-        Assert.Equal("C001|708|1", Satirlar("SELECT car_kod,car_tutar,car_carhar_refid FROM CARI_HAREKETLER"))
+        Dim eTip As typEvrakTuru = TipSec("NewFatura", typEvrakTuru.Fatura_AcikToptanSatis)
+        TestEnv.Drive(Sub()
+                          Dim f As New frmFis
+                          f.FormNew(eTip)
+                          Assert.Equal(MsgBoxResult.Ok, f.Result)
+                      End Sub, Cari("C001"), Okut(BARKOD1),
+                      TestEnv.OnForm(Of frmFisItem)(Sub(i)
+                                                        i.txtMiktar.Text = "2"
+                                                        i.TabControl1.SelectedTab = i.TabPage2
+                                                        i.btnIskonto1.PerformClick()
+                                                        i.cmdKaydet.PerformClick()
+                                                    End Sub), Tus("btn1", "btn0"),
+                      TestEnv.OnForm(Of frmFis)(Sub(f)
+                                                    f.TabControl1.SelectedTab = f.TabPage4
+                                                    f.btnIskonto2.PerformClick()
+                                                    f.cmdKaydet.PerformClick()
+                                                End Sub), Tus("btn5"), TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"))
+        Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("NewFatura", typEvrakTuru.Fatura_KapaliToptanSatis), "C001", {BARKOD1, "1"}))
+        Assert.Equal("1|C001|A|1|63|0|0|600|60|27|92.34|605.34" & vbLf & "2|K01|A|2|63|0|1|354|0|0|54|354",
+                     Satirlar("SELECT cha_RECno,cha_kod,cha_evrakno_seri,cha_evrakno_sira,cha_evrak_tip,cha_normal_Iade,cha_tpoz,cha_aratoplam,cha_ft_iskonto1,cha_ft_iskonto2,cha_vergi4,cha_meblag FROM CARI_HESAP_HAREKETLERI ORDER BY cha_RECno"))
+        Assert.Equal("S001|C001|2|600|60|27|92.34|1|4|1" & vbLf & "S001|C001|1|300|0|0|54|1|4|2",
+                     Satirlar("SELECT sth_stok_kod,sth_cari_kodu,sth_miktar,sth_tutar,sth_iskonto1,sth_iskonto2,sth_vergi,sth_tip,sth_evraktip,sth_fat_recid_recno FROM STOK_HAREKETLERI ORDER BY sth_RECno"))
+        Assert.Equal("S001|1|47" & vbLf & "C001|605.34", Bakiyeler())
+        Assert.Equal("C001|605.34|1", Satirlar("SELECT car_kod,car_tutar,car_carhar_refid FROM CARI_HAREKETLER"))
         Assert.Equal(3L, glb_FatGuncelSira)
-        Assert.Equal("S001|" & F2(2) & vbLf & F2(708), Oku(Sub(f) f.FormEdit_Fatura(1)))
+        Assert.Equal("S001|" & F2(2) & vbLf & F2(605.34), Oku(Sub(f) f.FormEdit_Fatura(1)))
+    End Sub
+
+    ' Job 27's order option: a downloaded open order (bTransfer -1, 3 x S001 at 250) is picked with "Sipariş Seç"
+    ' (frmSiparisSelect2); the scanned 2 go onto the order line at the order's price; Kaydet warns that the order
+    ' stays open, and the save marks 2 as delivered.
+    <Fact>
+    Public Sub SiparistenFatura()
+        Hazirla()
+        Dim oSip As New clsSIPARISLER(True) With {.sip_RECno = 100, .sip_evrakno_seri = "WEB", .sip_evrakno_sira = 7, .sip_musteri_kod = "C001", .sip_stok_kod = "S001",
+            .sip_miktar = 3, .sip_b_fiyat = 250, .sip_tutar = 750, .sip_vergi_pntr = 4, .sip_vergi = 135, .sip_birim_pntr = 1, .sip_depono = 1, .sip_fileid = 21,
+            .sip_tarih = Today, .sip_teslim_tarih = Today, .sip_belge_tarih = Today, .bTransfer = -1}
+        TestEnv.Drive(Sub() Assert.True(oSip.Insert_Local()))
+        IO.File.AppendAllText("/tmp/h27.log", "ins " & String.Join("|", TestEnv.Messages) & vbLf)
+        glb_SiparisSecimi = 1 : glb_SipSevkOnlineSec = 0
+        Dim eTip As typEvrakTuru = TipSec("NewFatura", typEvrakTuru.Fatura_AcikToptanSatis)
+        TestEnv.Drive(Sub()
+                          Dim f As New frmFis
+                          f.FormNew(eTip)
+                          Assert.Equal(MsgBoxResult.Ok, f.Result)
+                      End Sub, Cari("C001"),
+                      TestEnv.OnForm(Of frmFis)(Sub(f)
+                                                    f.TabControl1.SelectedTab = f.TabPage2
+                                                    f.cmdSiparisSelect.PerformClick()
+                                                End Sub),
+                      TestEnv.OnForm(Of frmSiparisSelect2)(Sub(s)
+                                                               IO.File.AppendAllText("/tmp/h27.log", "sec " & s.grSiparis.VisibleRowCount & String.Join("|", TestEnv.Messages) & vbLf)
+                                                               s.cmdSec.PerformClick()
+                                                               IO.File.AppendAllText("/tmp/h27.log", "secildi " & vbLf)
+                                                           End Sub), Okut(BARKOD1), Miktar("2"), Kaydet(),
+                      TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"), TestEnv.OnMessage("Kapanmamis siparisler var", "OK"))
+        Assert.Equal("S001|2|500|90|100", Satirlar("SELECT sth_stok_kod,sth_miktar,sth_tutar,sth_vergi,sth_sip_recid_recno FROM STOK_HAREKETLERI"))
+        Assert.Equal("C001|500|90|590", Satirlar("SELECT cha_kod,cha_aratoplam,cha_vergi4,cha_meblag FROM CARI_HESAP_HAREKETLERI"))
+        Assert.Equal("100|3|2|-2", Satirlar("SELECT sip_RECno,sip_miktar,sip_teslim_miktar,bTransfer FROM SIPARISLER"))
     End Sub
 
     ' Job 28: "Fatura Açık İade Alış" takes goods back in (cha_evrak_tip 0, return, credit): 3.5 x S002 at 50 TL, the
@@ -213,11 +275,7 @@ Public Class SalesDocumentTests
                                                         i.cmdMiktar.PerformClick()
                                                         i.cmdKaydet.PerformClick()
                                                     End Sub),
-                      TestEnv.OnForm(Of frmInputPanel)(Sub(p)
-                                                           For Each sTus As String In {"btn3", "btnVirgul", "btn5", "btnTamam"}
-                                                               CType(p.Controls.Find(sTus, True)(0), Button).PerformClick()
-                                                           Next
-                                                       End Sub),
+                      Tus("btn3", "btnVirgul", "btn5"),
                       Kaydet(), TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"))
         Assert.Equal("C001|AI|1|0|1|1|175|31.5|206.5", Satirlar("SELECT cha_kod,cha_evrakno_seri,cha_evrakno_sira,cha_evrak_tip,cha_tip,cha_normal_Iade,cha_aratoplam,cha_vergi4,cha_meblag FROM CARI_HESAP_HAREKETLERI"))
         Assert.Equal("S002|3.5|0|1|3", Satirlar("SELECT sth_stok_kod,sth_miktar,sth_tip,sth_normal_iade,sth_evraktip FROM STOK_HAREKETLERI"))
@@ -230,26 +288,37 @@ Public Class SalesDocumentTests
     <Fact>
     Public Sub SatisIadeFaturasiKisayoldan()
         Hazirla()
-        Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("SelectShortcut", typEvrakTuru.Fatura_AcikToptanSatisIade), "C001", BARKOD1, "1"))
+        Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("SelectShortcut", typEvrakTuru.Fatura_AcikToptanSatisIade), "C001", {BARKOD1, "1"}))
         Assert.Equal("C001|A|1|63|0|1|300|54|354", Satirlar("SELECT cha_kod,cha_evrakno_seri,cha_evrakno_sira,cha_evrak_tip,cha_tip,cha_normal_Iade,cha_aratoplam,cha_vergi4,cha_meblag FROM CARI_HESAP_HAREKETLERI"))
         Assert.Equal("S001|1|1|1|4", Satirlar("SELECT sth_stok_kod,sth_miktar,sth_tip,sth_normal_iade,sth_evraktip FROM STOK_HAREKETLERI"))
         Assert.Equal("S001|1|49" & vbLf & "C001|354", Bakiyeler())
     End Sub
 
-    ' Job 30: sales, sales-return, purchase, consignment purchase and purchase-return waybills from "İrsaliyeler → Yeni".
-    ' Each numbers from its own series; consignment goes to KONSINYE_HAREKETLERI and leaves the stock balance alone.
+    ' Job 30: sales, sales-return, purchase (into DEPO2, picked with frmDepoSelect), consignment purchase and
+    ' purchase-return waybills from "İrsaliyeler → Yeni". Each numbers from its own series; consignment goes to
+    ' KONSINYE_HAREKETLERI and leaves the stock balance alone.
     <Fact>
     Public Sub Irsaliyeler()
         Hazirla()
+        Dim oDepo2 As TestEnv.DriveStep() = {TestEnv.OnForm(Of frmFis)(Sub(f)
+                                                                          f.TabControl1.SelectedTab = f.TabPage3
+                                                                          f.cmdCikisDepoSelect.PerformClick()
+                                                                      End Sub),
+                                            TestEnv.OnForm(Of frmDepoSelect)(Sub(d)
+                                                                                 d.lwList.Items(1).Focused = True
+                                                                                 d.cmdSec.PerformClick()
+                                                                             End Sub)}
         For Each x As Object() In {New Object() {typEvrakTuru.Irsaliye_ToptanSatis, "C001", "2"}, New Object() {typEvrakTuru.Irsaliye_ToptanIadeAlis, "C001", "1"},
                                    New Object() {typEvrakTuru.Irsaliye_ToptanAlis, "T001", "5"}, New Object() {typEvrakTuru.Irsaliye_KonsinyeAlis, "T001", "4"},
                                    New Object() {typEvrakTuru.Irsaliye_ToptanIadeCikis, "T001", "1"}}
-            Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("NewIrsaliye", CType(x(0), typEvrakTuru)), CStr(x(1)), BARKOD1, CStr(x(2))))
+            Dim eTip As typEvrakTuru = CType(x(0), typEvrakTuru)
+            Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("NewIrsaliye", eTip), CStr(x(1)), {BARKOD1, CStr(x(2))}, If(eTip = typEvrakTuru.Irsaliye_ToptanAlis, oDepo2, {})))
         Next
-        Assert.Equal("I|1|C001|2|1|1|0" & vbLf & "IG|1|C001|1|13|0|1" & vbLf & "IG|2|T001|5|13|0|0" & vbLf & "I|2|T001|1|1|1|1",
-                     Satirlar("SELECT sth_evrakno_seri,sth_evrakno_sira,sth_cari_kodu,sth_miktar,sth_evraktip,sth_tip,sth_normal_iade FROM STOK_HAREKETLERI ORDER BY sth_RECno"))
+        Assert.Equal("I|1|C001|1|2|600|108|1|1|0" & vbLf & "IG|1|C001|1|1|300|54|13|0|1" & vbLf & "IG|2|T001|2|5|1500|270|13|0|0" & vbLf & "I|2|T001|1|1|300|54|1|1|1",
+                     Satirlar("SELECT sth_evrakno_seri,sth_evrakno_sira,sth_cari_kodu,sth_cikis_depo_no,sth_miktar,sth_tutar,sth_vergi,sth_evraktip,sth_tip,sth_normal_iade FROM STOK_HAREKETLERI ORDER BY sth_RECno"))
         Assert.Equal("K|1|T001|S001|4|0", Satirlar("SELECT kon_evrakno_seri,kon_evrakno_sira,kon_cari_kod,kon_stok_kod,kon_miktar,kon_tip FROM KONSINYE_HAREKETLERI"))
-        Assert.Equal("S001|1|53" & vbLf & "C001|0", Bakiyeler())
+        Assert.Equal("S001|1|48" & vbLf & "S001|2|5" & vbLf & "C001|0", Bakiyeler())
+        Assert.Equal({3L, 3L, 2L}, {glb_IrsaliyeGuncelSira, glb_IrsaliyeGuncelSiraGiris, glb_KonsinyeGuncelSira})
         Assert.Equal("S001|" & F2(2) & vbLf & F2(708), Oku(Sub(f) f.FormEdit_Irsaliye(1)))
     End Sub
 
@@ -310,8 +379,8 @@ Public Class SalesDocumentTests
     <Fact>
     Public Sub Siparisler()
         Hazirla()
-        Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("NewSiparis", typEvrakTuru.Siparis_NormalAlinanSiparisFisi), "C001", BARKOD1, "2"))
-        Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("NewSiparis", typEvrakTuru.Siparis_ProformaMalKabulVerilenSiparisFisi), "T001", BARKOD2, "2"))
+        Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("NewSiparis", typEvrakTuru.Siparis_NormalAlinanSiparisFisi), "C001", {BARKOD1, "2"}))
+        Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("NewSiparis", typEvrakTuru.Siparis_ProformaMalKabulVerilenSiparisFisi), "T001", {BARKOD2, "2"}))
         For Each eTip As typEvrakTuru In {typEvrakTuru.Siparis_NormalMalKabulVerilenSiparisFisi, typEvrakTuru.Siparis_IhracatAlinanSiparisFisi}
             Dim eSonuc As MsgBoxResult
             TestEnv.Drive(Sub()
