@@ -240,8 +240,11 @@ Public Class CustomerStockReportTests
             Assert.Equal("Ali", Kurulum.Local("SELECT mye_isim FROM CARI_HESAP_YETKILILERI WHERE mye_cari_kod = 'C003'"))
             Assert.Equal(3L, CLng(Kurulum.Local("SELECT bTransfer FROM CARI_HESAPLAR WHERE cari_kod = 'C001'")))
 
-            TestEnv.Drive(Sub() Assert.True(SendCariToServer()))
+            Dim bGonderildi As Boolean
+            TestEnv.Drive(Sub() bGonderildi = SendCariToServer())
+            Kurulum.L(String.Join(" || ", TestEnv.Messages) & vbLf & erp.Log.ToString())
             Assert.Empty(TestEnv.Messages)
+            Assert.True(bGonderildi)
             Assert.Equal("Yeni Müşteri", erp.Query("SELECT cari_unvan1 FROM CARI_HESAPLAR WHERE cari_kod = 'C003'").Rows(0)(0))
             Assert.Equal("Şube", erp.Query("SELECT cari_unvan2 FROM CARI_HESAPLAR WHERE cari_kod = 'C001'").Rows(0)(0))
 

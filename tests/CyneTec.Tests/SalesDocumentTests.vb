@@ -8,11 +8,11 @@ Public Class SalesDocumentTests
     Private Const BARKOD1 As String = "8690000000011", BARKOD2 As String = "8690000000028", BARKOD3 As String = "8690000000035"
 
     ' A fresh program behind the licence, with what a download leaves: two warehouses, a customer (TL), two
-    ' suppliers, two stock cards (wholesale tax 4 = %18) with barcodes, a USD price for S001 and a TL price for
-    ' S002 on list 1, a USD rate of 30, a cash box, balances; and the balance updates switched on.
+    ' suppliers, three stock cards (wholesale tax 4 = %18; S003 without a supplier) with barcodes, a USD price for
+    ' S001 and TL prices on list 1, a USD rate of 30, a cash box, balances; the balance updates switched on, the
+    ' print questions off, a series per document type.
     Private Shared Sub Hazirla()
         TestEnv.FreshProgram()
-        TestEnv.DriveTimeoutSeconds = 20
         TestEnv.BehindLicence()
         TestEnv.Drive(AddressOf AnaVeri)
         Assert.Empty(TestEnv.Messages)
@@ -79,7 +79,6 @@ Public Class SalesDocumentTests
         glb_SiparisGuncelSeriNoGiris = "SV" : glb_SiparisGuncelSiraGiris = 1
         glb_SiparisIhracatGuncelSeriNo = "SX" : glb_SiparisIhracatGuncelSira = 1
         glb_ProformaGuncelSeriNo = "P" : glb_ProformaGuncelSira = 1
-        glb_VergiList.Clear()
     End Sub
 
     Private Shared Function Yerel(ByVal sql As String, ByVal ParamArray values() As Object) As DataTable
@@ -96,7 +95,13 @@ Public Class SalesDocumentTests
         Return String.Join(vbLf, Yerel(sql, values).Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray.Select(Function(x) Convert.ToString(x, Globalization.CultureInfo.InvariantCulture)))))
     End Function
 
-    ' The type chooser (family by name: NewFatura, NewIrsaliye, NewSiparis, SelectShortcut) picks eTip by its tree node.
+    ' Selects eTip's node in the type chooser and presses İleri.
+    Private Shared Sub Dugum(ByVal f As frmFisTipSelect, ByVal eTip As typEvrakTuru)
+        f.twList.SelectedNode = f.twList.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).First(Function(n) CInt(n.Tag) = eTip)
+        f.btnNext.PerformClick()
+    End Sub
+
+    ' The type chooser (family by name: NewFatura, NewIrsaliye, NewSiparis, SelectShortcut) picks eTip.
     Private Shared Function TipSec(ByVal sAile As String, ByVal eTip As typEvrakTuru) As typEvrakTuru
         TestEnv.Drive(Sub()
                           Dim f As New frmFisTipSelect
@@ -105,10 +110,7 @@ Public Class SalesDocumentTests
                           TipSec = f.EvrakTuru
                           f.Dispose()
                       End Sub,
-                      TestEnv.OnForm(Of frmFisTipSelect)(Sub(f)
-                                                             f.twList.SelectedNode = f.twList.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).First(Function(n) CInt(n.Tag) = eTip)
-                                                             f.btnNext.PerformClick()
-                                                         End Sub))
+                      TestEnv.OnForm(Of frmFisTipSelect)(Sub(f) Dugum(f, eTip)))
     End Function
 
     Private Shared Function Cari(ByVal sKod As String) As TestEnv.DriveStep
@@ -181,7 +183,7 @@ Public Class SalesDocumentTests
                                                     f.cmdVazgec.PerformClick()
                                                 End Sub),
                       TestEnv.OnMessage("Yaptığınız işlemler iptal edilecektir", "Yes"))
-        Oku &= String.Concat(TestEnv.Messages.Skip(1).Select(Function(m) vbLf & m))
+        Oku &= String.Concat(TestEnv.Messages.Where(Function(m) Not m.StartsWith("Yaptığınız")).Select(Function(m) vbLf & m))
     End Function
 
     Private Shared Function Bakiyeler() As String
@@ -227,17 +229,16 @@ Public Class SalesDocumentTests
         Assert.Equal("S001|" & F2(2) & vbLf & F2(605.34), Oku(Sub(f) f.FormEdit_Fatura(1)))
     End Sub
 
-    ' Job 27's order option: a downloaded open order (bTransfer -1, 3 x S001 at 250) is picked with "Sipariş Seç"
-    ' (frmSiparisSelect2); the scanned 2 go onto the order line at the order's price; Kaydet warns that the order
-    ' stays open, and the save marks 2 as delivered.
+    ' Job 27's order option (order selection on, offline): a downloaded open order (bTransfer -1, 3 x S001 at 250) is
+    ' picked with "Sipariş Seç" (frmSiparisSelect2); the scanned 2 go onto the order line at the order's price; Kaydet
+    ' warns that the order stays open, and the save marks 2 as delivered.
     <Fact>
     Public Sub SiparistenFatura()
         Hazirla()
         Dim oSip As New clsSIPARISLER(True) With {.sip_RECno = 100, .sip_evrakno_seri = "WEB", .sip_evrakno_sira = 7, .sip_musteri_kod = "C001", .sip_stok_kod = "S001",
             .sip_miktar = 3, .sip_b_fiyat = 250, .sip_tutar = 750, .sip_vergi_pntr = 4, .sip_vergi = 135, .sip_birim_pntr = 1, .sip_depono = 1, .sip_fileid = 21,
             .sip_tarih = Today, .sip_teslim_tarih = Today, .sip_belge_tarih = Today, .bTransfer = -1}
-        TestEnv.Drive(Sub() Assert.True(oSip.Insert_Local()))
-        IO.File.AppendAllText("/tmp/h27.log", "ins " & String.Join("|", TestEnv.Messages) & vbLf)
+        Assert.True(oSip.Insert_Local())
         glb_SiparisSecimi = 1 : glb_SipSevkOnlineSec = 0
         Dim eTip As typEvrakTuru = TipSec("NewFatura", typEvrakTuru.Fatura_AcikToptanSatis)
         TestEnv.Drive(Sub()
@@ -249,11 +250,7 @@ Public Class SalesDocumentTests
                                                     f.TabControl1.SelectedTab = f.TabPage2
                                                     f.cmdSiparisSelect.PerformClick()
                                                 End Sub),
-                      TestEnv.OnForm(Of frmSiparisSelect2)(Sub(s)
-                                                               IO.File.AppendAllText("/tmp/h27.log", "sec " & s.grSiparis.VisibleRowCount & String.Join("|", TestEnv.Messages) & vbLf)
-                                                               s.cmdSec.PerformClick()
-                                                               IO.File.AppendAllText("/tmp/h27.log", "secildi " & vbLf)
-                                                           End Sub), Okut(BARKOD1), Miktar("2"), Kaydet(),
+                      TestEnv.OnForm(Of frmSiparisSelect2)(Sub(s) s.cmdSec.PerformClick()), Okut(BARKOD1), Miktar("2"), Kaydet(),
                       TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"), TestEnv.OnMessage("Kapanmamis siparisler var", "OK"))
         Assert.Equal("S001|2|500|90|100", Satirlar("SELECT sth_stok_kod,sth_miktar,sth_tutar,sth_vergi,sth_sip_recid_recno FROM STOK_HAREKETLERI"))
         Assert.Equal("C001|500|90|590", Satirlar("SELECT cha_kod,cha_aratoplam,cha_vergi4,cha_meblag FROM CARI_HESAP_HAREKETLERI"))
@@ -389,8 +386,7 @@ Public Class SalesDocumentTests
                               eSonuc = f.Result
                           End Sub,
                           TestEnv.OnForm(Of frmFisTipSelect)(Sub(f)
-                                                                 f.twList.SelectedNode = f.twList.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).First(Function(n) CInt(n.Tag) = eTip)
-                                                                 f.btnNext.PerformClick()
+                                                                 Dugum(f, eTip)
                                                                  f.btnCancel.PerformClick()
                                                              End Sub))
             Assert.Equal(MsgBoxResult.Cancel, eSonuc)
@@ -411,8 +407,8 @@ Public Class SalesDocumentTests
         Hazirla()
         glb_CariIslemlerdeCariSor = 0
         glb_Demo = True
-        Dim oKaydet = TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes")
-        Dim oAdimlar As New List(Of TestEnv.DriveStep) From {Kaydet(), oKaydet, Okut(BARKOD1), TestEnv.OnForm(Of frmFis)(Sub(f)
+        Dim oEvet = Function() TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes")
+        Dim oAdimlar As New List(Of TestEnv.DriveStep) From {Kaydet(), oEvet(), Okut(BARKOD1), TestEnv.OnForm(Of frmFis)(Sub(f)
                                                                                                                                        f.TabControl1.SelectedTab = f.TabPage1
                                                                                                                                        f.cmdCariSelect.PerformClick()
                                                                                                                                    End Sub), Cari("C001"),
@@ -430,7 +426,7 @@ Public Class SalesDocumentTests
                                                                          f.cmdKaydet.PerformClick()
                                                                          f.dtTarih.Value = Today
                                                                          f.cmdKaydet.PerformClick()
-                                                                     End Sub), TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"), TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes")})
+                                                                     End Sub), oEvet(), oEvet()})
         Dim eSonuc As MsgBoxResult
         TestEnv.Drive(Sub()
                           Dim f As New frmFis
