@@ -462,6 +462,9 @@ hata:
             dtReader = .ExecuteReader
         End With
 
+        For k = 0 To col.Count - 1
+            col.Item(k).bEklendi = False
+        Next
         i = col.Count - 1
         Do While dtReader.Read
 
