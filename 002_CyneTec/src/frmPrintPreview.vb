@@ -951,7 +951,7 @@ handler:
                         End If
                         ' The header and the carried subtotal are added only when more body lines
                         ' follow, so a break on the last line does not open an empty page.
-                        If i <= UBound(Lines) Then
+                        If i < UBound(Lines) Then
                             nAdded = nAdded + 1
                             If sPageHead <> "" Then
 

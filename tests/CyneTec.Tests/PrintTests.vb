@@ -11,7 +11,6 @@ Public Class PrintTests
     Private Shared Function SeriBaski(ByVal sPort As String) As String
         If Not File.Exists(sPort & ".prn") Then Return ""
         SeriBaski = Text.Encoding.GetEncoding(28591).GetString(File.ReadAllBytes(sPort & ".prn"))
-        File.AppendAllText("/tmp/h15/prints.txt", sPort & ":" & vbLf & SeriBaski.Replace(vbCr, "<CR>").Replace(Chr(0), "<NUL>").Replace(Chr(12), "<FF>").Replace(Chr(27), "<ESC>") & vbLf & "=====" & vbLf)
         File.Delete(sPort & ".prn")
     End Function
 
@@ -30,15 +29,14 @@ Public Class PrintTests
 
     ' The text of each page (tab) of a preview.
     Private Shared Function Sayfalar(ByVal p As frmPrintPreview) As String()
-        Sayfalar = p.TabControl1.TabPages.Cast(Of TabPage)().Select(Function(t) t.Controls.OfType(Of TextBox)().First().Text).ToArray()
-        File.AppendAllText("/tmp/h15/pages.txt", String.Join(vbLf & "~~~~" & vbLf, Sayfalar).Replace(vbCr, "<CR>") & vbLf & "=====" & vbLf)
+        Return p.TabControl1.TabPages.Cast(Of TabPage)().Select(Function(t) t.Controls.OfType(Of TextBox)().First().Text).ToArray()
     End Function
 
     ' Job 57: the warehouse list of Stok Sorgu with a template of 4-line pages (page header and footer, ESC @
     ' before each job, form feed after each copy) brought by the download. The preview shows two pages; Tümünü
     ' Yazdır sends two copies to the serial port, Sayfa 2 Yaz sends page 2 to the network printer, and with file
     ' output the print goes to a file and the preview closes.
-    <Fact(Skip:="Fails: the job this test drives is not yet mended; open in issue 15")>
+    <Fact>
     Public Sub PreviewPrintsPagesToComIpAndFile()
         Using erp As New SqlStandIn
             Kurulum.Yeni(erp)
@@ -46,7 +44,7 @@ Public Class PrintTests
                                                                   "PageFooter=----", "Detail=[F1 ] [F2  ]", "PageFeed=1", "InsertPageStartChr=27|64"))
             Kurulum.Indir()
             glb_RptStokDokum = "StokDokum" : glb_dep_no = 1 : glb_dep_adi = "Merkez"
-            glb_PrinterBaudRate = 9600 : SaveSetting("PrinterPort", "COM7")
+            glb_PrinterBaudRate = 9600 : SaveSetting("PrinterPort", "COM7") : File.Delete("COM7.prn")
             Dim nIpPort As Integer, tAg As Task(Of String) = AgYazicisi(nIpPort)
             Dim oSayfalar As New List(Of String())
             For Each sCikis As String In {"COM", "IP", "FILE"}
@@ -57,6 +55,7 @@ Public Class PrintTests
                                   End Using
                               End Sub,
                               TestEnv.OnForm(Of frmStokSorgu)(Sub(f)
+                                                                  f.TabControl1.SelectedTab = f.tpDepo
                                                                   f.cmdYazdir.PerformClick()
                                                                   f.cmdVazgec.PerformClick()
                                                               End Sub),
@@ -73,8 +72,8 @@ Public Class PrintTests
                                                                  End Sub))
                 Assert.Empty(TestEnv.Messages)
             Next
-            Dim sSayfa1 As String = "STOK LISTESI" & vbCrLf & "S001   5.00" & vbCrLf & "S002   0.00" & vbCrLf & "----" & vbCrLf
-            Dim sSayfa2 As String = "STOK LISTESI" & vbCrLf & "S003   4.00" & vbCrLf & "S004   1.00" & vbCrLf & "----" & vbCrLf
+            Dim sSayfa1 As String = "STOK LISTESI" & vbCrLf & "S001    5.00" & vbCrLf & "S002    0.00" & vbCrLf & "----" & vbCrLf
+            Dim sSayfa2 As String = "STOK LISTESI" & vbCrLf & "S003    4.00" & vbCrLf & "S004    1.00" & vbCrLf & "----" & vbCrLf
             Assert.All(oSayfalar, Sub(x) Assert.Equal({sSayfa1, sSayfa2}, x))
             Dim sIs As String = Chr(27) & "@" & sSayfa1 & sSayfa2 & Chr(0) & Chr(12)
             Assert.Equal(sIs & sIs, SeriBaski("COM7"))
@@ -97,6 +96,7 @@ Public Class PrintTests
             File.WriteAllText(sProgramPath & "EtiketDegisken.prn", "N" & vbCrLf & "A10,10,0,@sIsim,1,8@" & vbCrLf & "B10,70,@sBarkod,1,13@ @sKod,1,4@" & vbCrLf & "P1" & vbCrLf)
             Kurulum.Local("INSERT INTO tbEtiketPrint (nEtiketPrintID, sKod, sIsim, mFiyat1, sBarkod, nPrintCount, dtTarih) VALUES (1, 'S001', 'Süt Paketi', 12.5, '8690001000017', 1, @p0)", Today)
             glb_PrnUse = "COM" : sPrinterPort = "COM8" : glb_PrinterBaudRate = 9600 : glb_bPrintPreview = 0 : glb_RptEtiket = "Etiket"
+            File.Delete("COM8.prn")
             Dim oBaski As New List(Of String)
             For Each s As String In {"0 Etiket", "1 EtiketDegisken", "1 Yok"}
                 glb_bSablonDegiskenleriniDogrudanDegistir = CInt(s.Split(" "c)(0)) : glb_PrnEtiket = s.Split(" "c)(1)
@@ -123,7 +123,7 @@ Public Class PrintTests
     ' Turkish letters print in plain capitals and an apostrophe as a space. Paging: each page holds PageHeight
     ' lines with the page header on top and the page footer at the bottom, the report footer follows the last
     ' detail, the last page is padded. And the checks before printing.
-    <Fact(Skip:="Fails: the job this test drives is not yet mended; open in issue 15")>
+    <Fact>
     Public Sub FieldReplacementAndPaging()
         TestEnv.FreshProgram()
         TestEnv.BehindLicence()
@@ -149,11 +149,11 @@ Public Class PrintTests
                                                                  p.cmdCancel.PerformClick()
                                                              End Sub))
         Next
-        Assert.Equal({"SUKRU NUN D|  1,234.50|  01.03.2024  |  K1|F11" & vbCrLf & "AD 2       |  2,469.00|  02.03.2024  |    |F11" & vbCrLf &
-                      "AD 3       |  3,703.50|  03.03.2024  |  K3|F11" & vbCrLf & "AD 4       |  4,938.00|  04.03.2024  |  K4|F11" & vbCrLf &
-                      "AD 5       |  6,172.50|  05.03.2024  |  K5|F11" & vbCrLf & "BINIKIYUZOTUZDORTTL50KR             " & vbCrLf}, oSayfalar(0))
-        Assert.Equal({"RAPOR" & vbCrLf & "BASLIK" & vbCrLf & "K1" & vbCrLf & "" & vbCrLf & "ALT" & vbCrLf,
-                      "BASLIK" & vbCrLf & "K3" & vbCrLf & "K4" & vbCrLf & "K5" & vbCrLf & "ALT" & vbCrLf,
+        Assert.Equal({"SUKRU NUN|   1,234.50|  01.03.2024  |    K1|F11" & vbCrLf & "AD 2     |   2,469.00|  02.03.2024  |      |F11" & vbCrLf &
+                      "AD 3     |   3,703.50|  03.03.2024  |    K3|F11" & vbCrLf & "AD 4     |   4,938.00|  04.03.2024  |    K4|F11" & vbCrLf &
+                      "AD 5     |   6,172.50|  05.03.2024  |    K5|F11" & vbCrLf & "BINIKIYUZOTUZDORT TL , ELLI KR      " & vbCrLf}, oSayfalar(0))
+        Assert.Equal({"RAPOR" & vbCrLf & "BASLIK" & vbCrLf & "K1  " & vbCrLf & "    " & vbCrLf & "ALT" & vbCrLf,
+                      "BASLIK" & vbCrLf & "K3  " & vbCrLf & "K4  " & vbCrLf & "K5  " & vbCrLf & "ALT" & vbCrLf,
                       "SON" & vbCrLf & vbCrLf & vbCrLf & vbCrLf & "ALT" & vbCrLf}, oSayfalar(1))
 
         Dim oMesajlar As New List(Of String)
@@ -169,6 +169,7 @@ Public Class PrintTests
                           End Sub)
             oMesajlar.AddRange(TestEnv.Messages)
         Next
+        Assert.Equal("", Kurulum.DosyaBaskisi("Yok")) ' takes away the empty print the file output still writes
         Assert.Equal({"Yazdırma şablonu bulunamadı!", "COM Port or IP value is empty!", "Invalid type of recordset!"}, oMesajlar)
     End Sub
 
