@@ -3,11 +3,11 @@
 Namespace DetectPlatform
     Public NotInheritable Class Platform
         ''' <summary>
-        ''' True on any platform other than Windows CE.
+        ''' True only on desktop Windows (Windows NT); False on the Windows CE handheld and elsewhere.
         ''' </summary>
         Public Shared ReadOnly Property IsDesktopWindows() As Boolean
             Get
-                Return Environment.OSVersion.Platform <> PlatformID.WinCE
+                Return Environment.OSVersion.Platform = PlatformID.Win32NT
             End Get
         End Property
     End Class

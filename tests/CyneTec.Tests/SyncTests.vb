@@ -122,8 +122,6 @@ Public Class SyncTests
         glb_CariTemsilciKodu = "T1" : glb_CariSevkiyatTemsilciKodu = "T1"
         Dim oSteps As New List(Of TestEnv.DriveStep) From {
             TestEnv.OnForm(Of frmGuncelle)(Sub(f)
-                                               ' FormShow hides the step list on a desktop (DetectPlatform); the handheld shows it.
-                                               f.Panel1.Visible = True : f.cmdSeciliOlanlariIndir.Visible = True
                                                action(f)
                                                f.cmdKapat.PerformClick()
                                            End Sub)}
