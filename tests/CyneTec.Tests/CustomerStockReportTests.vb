@@ -60,7 +60,7 @@ Friend NotInheritable Class Kurulum
     ''' </summary>
     Friend Shared Sub Sablon(ByVal erp As SqlStandIn, ByVal sAd As String, ByVal bSablon As Byte())
         erp.Exec("INSERT INTO tbPrb_MobileReport (sName, sData, dteEditDate) VALUES (@p0, @p1, GETDATE())", sAd, bSablon)
-        Local("INSERT INTO tbPrintDesigns (prn_RECno, prn_lastup_date, prn_ana_evrak_turu, prn_dizayn_adi) VALUES (0, @p0, 0, @p1)", New Date(2000, 1, 1), sAd)
+        TestEnv.Local("INSERT INTO tbPrintDesigns (prn_RECno, prn_lastup_date, prn_ana_evrak_turu, prn_dizayn_adi) VALUES (0, @p0, 0, @p1)", New Date(2000, 1, 1), sAd)
     End Sub
 
     ''' <summary>
@@ -116,15 +116,6 @@ Friend NotInheritable Class Kurulum
         Next
     End Sub
 
-    Friend Shared Function Local(ByVal sql As String, ByVal ParamArray values() As Object) As Object
-        Dim cmd As New SqlCeCommand
-        cmd.Connection = dbConnCE
-        cmd.CommandText = sql
-        For i As Integer = 0 To values.Length - 1
-            cmd.Parameters.AddWithValue("@p" & i, values(i))
-        Next
-        Return cmd.ExecuteScalar()
-    End Function
 
     ''' <summary>The text of the last print of template sAd to a file (PrnUse FILE), which is then removed.</summary>
     Friend Shared Function DosyaBaskisi(ByVal sAd As String) As String
@@ -228,11 +219,11 @@ Public Class CustomerStockReportTests
                                                               End Sub, Function(i) i.txtKod.Text = "C001" AndAlso i.txtKod.ReadOnly AndAlso i.cboSatisFiyatlari.Text = "Liste 1"))
             Assert.Empty(TestEnv.Messages)
             Assert.Equal({"C002|Kilitli Müşteri", "C001|Müşteri Bir", "C003|Yeni Müşteri"}, sListe)
-            Assert.Equal(2L, CLng(Kurulum.Local("SELECT bTransfer FROM CARI_HESAPLAR WHERE cari_kod = 'C003'")))
-            Assert.Equal(2L, CLng(Kurulum.Local("SELECT cari_satis_fk FROM CARI_HESAPLAR WHERE cari_kod = 'C003'")))
-            Assert.Equal("Bursa", Kurulum.Local("SELECT adr_il FROM CARI_HESAP_ADRESLERI WHERE adr_cari_kod = 'C003' AND adr_adres_no = 1"))
-            Assert.Equal("Ali", Kurulum.Local("SELECT mye_isim FROM CARI_HESAP_YETKILILERI WHERE mye_cari_kod = 'C003'"))
-            Assert.Equal(3L, CLng(Kurulum.Local("SELECT bTransfer FROM CARI_HESAPLAR WHERE cari_kod = 'C001'")))
+            Assert.Equal(2L, CLng(TestEnv.Local("SELECT bTransfer FROM CARI_HESAPLAR WHERE cari_kod = 'C003'")))
+            Assert.Equal(2L, CLng(TestEnv.Local("SELECT cari_satis_fk FROM CARI_HESAPLAR WHERE cari_kod = 'C003'")))
+            Assert.Equal("Bursa", TestEnv.Local("SELECT adr_il FROM CARI_HESAP_ADRESLERI WHERE adr_cari_kod = 'C003' AND adr_adres_no = 1"))
+            Assert.Equal("Ali", TestEnv.Local("SELECT mye_isim FROM CARI_HESAP_YETKILILERI WHERE mye_cari_kod = 'C003'"))
+            Assert.Equal(3L, CLng(TestEnv.Local("SELECT bTransfer FROM CARI_HESAPLAR WHERE cari_kod = 'C001'")))
 
             Dim bGonderildi As Boolean
             TestEnv.Drive(Sub() bGonderildi = SendCariToServer())
@@ -309,7 +300,7 @@ Public Class CustomerStockReportTests
             Next
             Assert.False(bListelendi)
             Assert.Equal({"2|C002", "1|C002"}, oSecilen)
-            Assert.Equal(2, CInt(Kurulum.Local("SELECT COUNT(*) FROM CARI_HESAPLAR")))
+            Assert.Equal(2, CInt(TestEnv.Local("SELECT COUNT(*) FROM CARI_HESAPLAR")))
         End Using
     End Sub
 
@@ -322,7 +313,7 @@ Public Class CustomerStockReportTests
         Using erp As New SqlStandIn
             Kurulum.Yeni(erp)
             Kurulum.Indir()
-            Kurulum.Local("UPDATE CARI_HESAPLAR_BAKIYE SET mIslemBakiye = mIslemBakiye + 118 WHERE cari_kod = 'C001'")
+            TestEnv.Local("UPDATE CARI_HESAPLAR_BAKIYE SET mIslemBakiye = mIslemBakiye + 118 WHERE cari_kod = 'C001'")
             Dim oSonuc As New List(Of String)
             For Each nOnline As Integer In {1, 0}
                 glb_OnlineCariKart = nOnline
@@ -424,7 +415,7 @@ Public Class CustomerStockReportTests
             Assert.Equal(Color.Blue, oRenk)
             Assert.Equal("C001", sCari)
             Assert.Equal({True, False}, bBanner)
-            Assert.Equal(1L, CLng(Kurulum.Local("SELECT zyrt_tamamlandi_fl FROM ZIYARET_HAREKETLERI WHERE bTransfer = 0")))
+            Assert.Equal(1L, CLng(TestEnv.Local("SELECT zyrt_tamamlandi_fl FROM ZIYARET_HAREKETLERI WHERE bTransfer = 0")))
             Assert.True(SendToServer_Route())
             Dim t As DataTable = erp.Query("SELECT zyrt_tamamlandi_fl, zyrt_Aciklama, zyrt_bas_zamani, zyrt_bit_zamani FROM ZIYARET_HAREKETLERI")
             Assert.Equal({"1", "Sipariş alındı", CStr(Today), CStr(Today)}, {CStr(t.Rows(0)(0)), CStr(t.Rows(0)(1)), CStr(CDate(t.Rows(0)(2)).Date), CStr(CDate(t.Rows(0)(3)).Date)})
@@ -490,11 +481,11 @@ Public Class CustomerStockReportTests
             Kurulum.Indir()
             glb_RptGunSonu = "GunSonu" : glb_RptGunSonuSatis = "GunSonuSatis" : glb_RptCariDokumTahsilat = "GunSonuTahsilat" : glb_bPrintPreview = 0
             ' An open wholesale invoice (2 x S001, 100 + 18 tax) and a cash collection of 50, as the entry forms save them.
-            Kurulum.Local("INSERT INTO CARI_HESAP_HAREKETLERI (cha_RECno, cha_tarihi, cha_tip, cha_cinsi, cha_normal_Iade, cha_evrak_tip, cha_satir_no, cha_evrakno_seri, cha_evrakno_sira, " &
+            TestEnv.Local("INSERT INTO CARI_HESAP_HAREKETLERI (cha_RECno, cha_tarihi, cha_tip, cha_cinsi, cha_normal_Iade, cha_evrak_tip, cha_satir_no, cha_evrakno_seri, cha_evrakno_sira, " &
                           "cha_cari_cins, cha_kod, cha_ciro_cari_kodu, cha_meblag, cha_tpoz, bTransfer) VALUES (1, @p0, 0, 6, 0, 63, 0, 'FA', 1, 0, 'C001', 'C001', 118, 0, 0)", Now)
-            Kurulum.Local("INSERT INTO STOK_HAREKETLERI (sth_RECno, sth_tarih, sth_tip, sth_cins, sth_normal_iade, sth_evraktip, sth_satirno, sth_evrakno_seri, sth_evrakno_sira, sth_cari_kodu, " &
+            TestEnv.Local("INSERT INTO STOK_HAREKETLERI (sth_RECno, sth_tarih, sth_tip, sth_cins, sth_normal_iade, sth_evraktip, sth_satirno, sth_evrakno_seri, sth_evrakno_sira, sth_cari_kodu, " &
                           "sth_stok_kod, sth_miktar, sth_tutar, sth_vergi, sth_cikis_depo_no, sth_giris_depo_no, sth_fat_recid_recno, bTransfer) VALUES (1, @p0, 1, 0, 0, 4, 0, 'FA', 1, 'C001', 'S001', 2, 100, 18, 1, 1, 1, 0)", Now)
-            Kurulum.Local("INSERT INTO CARI_HESAP_HAREKETLERI (cha_RECno, cha_tarihi, cha_tip, cha_cinsi, cha_normal_Iade, cha_evrak_tip, cha_satir_no, cha_evrakno_seri, cha_evrakno_sira, " &
+            TestEnv.Local("INSERT INTO CARI_HESAP_HAREKETLERI (cha_RECno, cha_tarihi, cha_tip, cha_cinsi, cha_normal_Iade, cha_evrak_tip, cha_satir_no, cha_evrakno_seri, cha_evrakno_sira, " &
                           "cha_cari_cins, cha_kod, cha_meblag, bTransfer) VALUES (2, @p0, 1, 0, 0, 1, 0, 'TA', 1, 0, 'C001', 50, 0)", Now)
             TestEnv.Drive(Sub()
                               Using f As New frmRaporlar

@@ -18,19 +18,10 @@ Public Class DocumentListTests
         TestEnv.DriveTimeoutSeconds = 90
     End Sub
 
-    Private Shared Function Local(ByVal sql As String, ByVal ParamArray values() As Object) As Object
-        Dim cmd As New SqlCeCommand
-        cmd.Connection = dbConnCE
-        cmd.CommandText = sql
-        For i As Integer = 0 To values.Length - 1
-            cmd.Parameters.AddWithValue("@p" & i, values(i))
-        Next
-        Return cmd.ExecuteScalar()
-    End Function
 
     ' INSERT INTO sTable (sCols) VALUES (@p0, @p1, ...).
     Private Shared Sub Ekle(ByVal sTable As String, ByVal sCols As String, ByVal ParamArray values() As Object)
-        Local("INSERT INTO " & sTable & " (" & sCols & ") VALUES (" & String.Join(",", values.Select(Function(v, i) "@p" & i)) & ")", values)
+        TestEnv.Local("INSERT INTO " & sTable & " (" & sCols & ") VALUES (" & String.Join(",", values.Select(Function(v, i) "@p" & i)) & ")", values)
     End Sub
 
     Private Function Sunucu(ByVal sql As String) As Integer
@@ -48,18 +39,7 @@ Public Class DocumentListTests
         Assert.True(oSql.Connect())
         TestEnv.Drive(Sub()
                           Assert.True(DownloadTableInformations(True))
-                          Dim o As Object() = {New clsCARI_HESAPLAR(, True), New clsCARI_HESAP_ADRESLERI(False, True), New clsCARI_HESAP_YETKILILERI(False, True),
-                              New clsCARI_HESAP_BOLGELERI(False, True), New clsCARI_HESAP_GRUPLARI(False, True), New clsDEPOLAR(False, True), New clsETIKETBAS(False, True),
-                              New clsCARI_PERSONEL_TANIMLARI(False, True), New clsSIPARISLER(False, True), New clsURUN_RECETELERI(, True), New clsSTOKLAR(False, True),
-                              New clsSTOK_KATEGORILERI(False, True), New clsSTOK_ANA_GRUPLARI(False, True), New clsSTOK_ALT_GRUPLARI(False, True),
-                              New clsSTOK_BEDEN_TANIMLARI(False, True), New clsSTOK_RENK_TANIMLARI(False, True), New clsBARKOD_TANIMLARI(False, True), New clsPROJELER(False, True),
-                              New clsSORUMLULUK_MERKEZLERI(False, True), New clsKASALAR(False, True), New clsBANKALAR(False, True), New clsPARTILOT(False, True),
-                              New clsSTOK_SATIS_FIYAT_LISTE_TANIMLARI(False, True), New clsSATIS_SARTLARI(False, True), New clsKONSINYE_HAREKETLERI(False, True),
-                              New clsZIYARET_HAREKETLERI, New clsSTOK_SATIS_FIYAT_LISTELERI, New clsPROMOSYON_TANIMLARI, New clsSTOK_CARI_ISKONTO_TANIMLARI, New clsHIZMET_HESAPLARI,
-                              New clsTESLIM_TURLERI, New clsDOVIZ_KURLARI, New clsODEME_PLANLARI, New clsMASRAF_HESAPLARI, New clsVERI_TABANLARI, New clsISEMIRLERI,
-                              New clsCARI_HESAP_HAREKETLERI(, , "CARI_HESAP_HAREKETLERI"), New clsSTOK_HAREKETLERI(, , "STOK_HAREKETLERI"), New clsBEDEN_HAREKETLERI(, , "BEDEN_HAREKETLERI"),
-                              New clsSAYIM_SONUCLARI, New clsDEPOLAR_ARASI_SIPARISLER, New clsEVRAK_ACIKLAMALARI, New clsPROFORMA_SIPARISLER, New clsODEME_EMIRLERI,
-                              New clsIHRACAT_DOSYALARI, New clsEtiketPrint}
+                          TestEnv.DownloadTables(True)
                       End Sub)
         Assert.Equal("", String.Join(" | ", TestEnv.Messages))
         StopDBConn()
@@ -123,7 +103,7 @@ Public Class DocumentListTests
         End With
         StokSatiri(nRECno * 10, 4, 1, 0, sSeri, nSira, bTransfer, nRECno)
         Ekle("CARI_HAREKETLER", "car_kod,car_tutar,car_serino,car_sirano,car_carhar_refid", "C001", 118, sSeri, nSira, nRECno)
-        Local("UPDATE CARI_HESAPLAR_BAKIYE SET mIslemBakiye = mIslemBakiye + 118 WHERE cari_kod = 'C001'")
+        TestEnv.Local("UPDATE CARI_HESAPLAR_BAKIYE SET mIslemBakiye = mIslemBakiye + 118 WHERE cari_kod = 'C001'")
     End Sub
 
     ' A stock line (2 x S001 for 100 + 18 tax, warehouse 1 -> 2) with the stock balance moved as the entry
@@ -194,7 +174,7 @@ Public Class DocumentListTests
             .Insert_Local()
         End With
         Ekle("CARI_HAREKETLER", "car_kod,car_tutar,car_serino,car_sirano,car_carhar_refid", "C001", -50, sSeri, nSira, nRECno)
-        Local("UPDATE CARI_HESAPLAR_BAKIYE SET mIslemBakiye = mIslemBakiye - 50 WHERE cari_kod = 'C001'")
+        TestEnv.Local("UPDATE CARI_HESAPLAR_BAKIYE SET mIslemBakiye = mIslemBakiye - 50 WHERE cari_kod = 'C001'")
     End Sub
 
     Private Shared Sub Etiket(ByVal nID As Long, ByVal sBarkod As String)
@@ -313,7 +293,7 @@ Public Class DocumentListTests
         Hazirla()
         Fatura(1, "FP", 7)
         StokSatiri(11, 4, 1, 0, "FP", 7, 0, 1)
-        Local("UPDATE STOK_HAREKETLERI SET sth_satirno = 1, sth_miktar = 1, sth_tutar = 40, sth_iskonto1 = 10, sth_vergi = 5.4 WHERE sth_RECno = 11")
+        TestEnv.Local("UPDATE STOK_HAREKETLERI SET sth_satirno = 1, sth_miktar = 1, sth_tutar = 40, sth_iskonto1 = 10, sth_vergi = 5.4 WHERE sth_RECno = 11")
         Dim sBaski As String = ""
         Liste(Of frmFaturalar)(Sub(f)
                                    Sec(f.lwList, "1")
@@ -560,7 +540,7 @@ Public Class DocumentListTests
         Hazirla()
         Siparis(900, "SS", 1, -1)
         Fatura(1, "FS", 1)
-        Local("UPDATE STOK_HAREKETLERI SET sth_sip_recid_recno = 900 WHERE sth_RECno = 10")
+        TestEnv.Local("UPDATE STOK_HAREKETLERI SET sth_sip_recid_recno = 900 WHERE sth_RECno = 10")
         Tahsilat(2, "TF", 1)
         Ekle("tbFATURA_TAHSILAT_BAGLANTISI", "Fatura_RecNo,Tahsilat_RecNo,Tahsilat_EvrakSeri,Tahsilat_EvrakSira", 1, 2, "TF", 1)
         Fatura(3, "FS", 2, 1)
@@ -574,11 +554,11 @@ Public Class DocumentListTests
         Liste(Of frmAmbarFisleri)(Sub(f) Bas(f.lwList, "7", f.cmdSil), Evet())
         Liste(Of frmTahsilatMakbuzlari)(Sub(f) Bas(f.lwList, "1", f.cmdSil), TestEnv.OnMessage("evrağı silmek istediğinizden emin misiniz?", "Yes"))
         Assert.Equal("", Hatalar())
-        Assert.Equal(118, CDbl(Local("SELECT mIslemBakiye FROM CARI_HESAPLAR_BAKIYE WHERE cari_kod = 'C001'")))
-        Assert.Equal(3, CInt(Local("SELECT car_carhar_refid FROM CARI_HAREKETLER")))
-        Assert.Equal({0.0, 0.0}, {CDbl(Local("SELECT sto_miktar FROM STOKBAKIYE WHERE sto_dep_no = 1")), CDbl(Local("SELECT sto_miktar FROM STOKBAKIYE WHERE sto_dep_no = 2"))})
-        Assert.Equal(0, CDbl(Local("SELECT sip_teslim_miktar FROM SIPARISLER WHERE sip_RECno = 900")))
-        Assert.Equal({0, 0}, {CInt(Local("SELECT COUNT(*) FROM CARI_HESAP_HAREKETLERI")), CInt(Local("SELECT COUNT(*) FROM STOK_HAREKETLERI"))})
+        Assert.Equal(118, CDbl(TestEnv.Local("SELECT mIslemBakiye FROM CARI_HESAPLAR_BAKIYE WHERE cari_kod = 'C001'")))
+        Assert.Equal(3, CInt(TestEnv.Local("SELECT car_carhar_refid FROM CARI_HAREKETLER")))
+        Assert.Equal({0.0, 0.0}, {CDbl(TestEnv.Local("SELECT sto_miktar FROM STOKBAKIYE WHERE sto_dep_no = 1")), CDbl(TestEnv.Local("SELECT sto_miktar FROM STOKBAKIYE WHERE sto_dep_no = 2"))})
+        Assert.Equal(0, CDbl(TestEnv.Local("SELECT sip_teslim_miktar FROM SIPARISLER WHERE sip_RECno = 900")))
+        Assert.Equal({0, 0}, {CInt(TestEnv.Local("SELECT COUNT(*) FROM CARI_HESAP_HAREKETLERI")), CInt(TestEnv.Local("SELECT COUNT(*) FROM STOK_HAREKETLERI"))})
     End Sub
 
     ' Düzelt opens the entry form of the focused document; a sent one opens with Kaydet disabled.
@@ -588,8 +568,8 @@ Public Class DocumentListTests
         Fatura(1, "FD", 1) : Fatura(2, "FD", 2, 1)
         StokSatiri(5, 1, 1, 0, "ID", 1, 1) : StokSatiri(7, 2, 2, 6, "AD", 1, 1) : Siparis(3, "SD", 1, 1)
         Masraf(11, "MD", 1) : Tahsilat(21, "TD", 1) : Sayim(31, 601)
-        Local("UPDATE CARI_HESAP_HAREKETLERI SET bTransfer = 1 WHERE cha_RECno > 10")
-        Local("UPDATE SAYIM_SONUCLARI SET bTransfer = 1")
+        TestEnv.Local("UPDATE CARI_HESAP_HAREKETLERI SET bTransfer = 1 WHERE cha_RECno > 10")
+        TestEnv.Local("UPDATE SAYIM_SONUCLARI SET bTransfer = 1")
         Dim o As New List(Of String)
         Liste(Of frmFaturalar)(Sub(f)
                                    Bas(f.lwList, "1", f.cmdDuzelt)

@@ -94,7 +94,7 @@ Public Class PrintTests
             Kurulum.Indir()
             File.WriteAllText(sProgramPath & "Etiket.prn", "N" & vbCrLf & "A10,10,0,[F1      ]" & vbCrLf & "A10,40,0,[F2   ] TL" & vbCrLf & "B10,70,[F3          ]" & vbCrLf & "P1" & vbCrLf)
             File.WriteAllText(sProgramPath & "EtiketDegisken.prn", "N" & vbCrLf & "A10,10,0,@sIsim,1,8@" & vbCrLf & "B10,70,@sBarkod,1,13@ @sKod,1,4@" & vbCrLf & "P1" & vbCrLf)
-            Kurulum.Local("INSERT INTO tbEtiketPrint (nEtiketPrintID, sKod, sIsim, mFiyat1, sBarkod, nPrintCount, dtTarih) VALUES (1, 'S001', 'Süt Paketi', 12.5, '8690001000017', 1, @p0)", Today)
+            TestEnv.Local("INSERT INTO tbEtiketPrint (nEtiketPrintID, sKod, sIsim, mFiyat1, sBarkod, nPrintCount, dtTarih) VALUES (1, 'S001', 'Süt Paketi', 12.5, '8690001000017', 1, @p0)", Today)
             glb_PrnUse = "COM" : sPrinterPort = "COM8" : glb_PrinterBaudRate = 9600 : glb_bPrintPreview = 0 : glb_RptEtiket = "Etiket"
             File.Delete("COM8.prn")
             Dim oBaski As New List(Of String)
@@ -127,9 +127,9 @@ Public Class PrintTests
     Public Sub FieldReplacementAndPaging()
         TestEnv.FreshProgram()
         TestEnv.BehindLicence()
-        Kurulum.Local("CREATE TABLE tmpDeneme (MID INT IDENTITY(1,1), Ad nVARCHAR(50), Tutar FLOAT, Tarih DATETIME, Kod nVARCHAR(10))")
+        TestEnv.Local("CREATE TABLE tmpDeneme (MID INT IDENTITY(1,1), Ad nVARCHAR(50), Tutar FLOAT, Tarih DATETIME, Kod nVARCHAR(10))")
         For i As Integer = 1 To 5
-            Kurulum.Local("INSERT INTO tmpDeneme (Ad, Tutar, Tarih, Kod) VALUES (@p0, @p1, @p2, @p3)", If(i = 1, "Şükrü'nün Dükkânı", "Ad " & i), 1234.5 * i, New Date(2024, 3, i), If(i = 2, DBNull.Value, CObj("K" & i)))
+            TestEnv.Local("INSERT INTO tmpDeneme (Ad, Tutar, Tarih, Kod) VALUES (@p0, @p1, @p2, @p3)", If(i = 1, "Şükrü'nün Dükkânı", "Ad " & i), 1234.5 * i, New Date(2024, 3, i), If(i = 2, DBNull.Value, CObj("K" & i)))
         Next
         File.WriteAllBytes(sProgramPath & "Alanlar.xml", Kurulum.BantSablonu("Ad|1|Left;Tutar|2|Right|#,##0.00;Tarih|3|Center|dd.MM.yyyy;Kod|11|Right;Tutar|4|Left|NUMBER2WORD",
                                                                                "Detail=[F1     ]|[F2       ]|[F3          ]|[F11 ]|F11", "ReportFooter=[F4                                ]"))

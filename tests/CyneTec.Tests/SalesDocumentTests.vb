@@ -21,18 +21,7 @@ Public Class SalesDocumentTests
     Private Shared Sub AnaVeri()
         ' The tables the download (frmGuncelle) creates through its table objects.
         CreateSystemTables()
-        Dim oTablolar As Object() = {New clsCARI_HESAPLAR(, False), New clsCARI_HESAP_ADRESLERI(False, False), New clsCARI_HESAP_YETKILILERI(False, False),
-            New clsCARI_HESAP_BOLGELERI(False, False), New clsCARI_HESAP_GRUPLARI(False, False), New clsDEPOLAR(False, False), New clsETIKETBAS(False, False),
-            New clsCARI_PERSONEL_TANIMLARI(False, False), New clsSIPARISLER(False, False), New clsURUN_RECETELERI(, False), New clsSTOKLAR(False, False),
-            New clsSTOK_KATEGORILERI(False, False), New clsSTOK_ANA_GRUPLARI(False, False), New clsSTOK_ALT_GRUPLARI(False, False),
-            New clsSTOK_BEDEN_TANIMLARI(False, False), New clsSTOK_RENK_TANIMLARI(False, False), New clsBARKOD_TANIMLARI(False, False), New clsPROJELER(False, False),
-            New clsSORUMLULUK_MERKEZLERI(False, False), New clsKASALAR(False, False), New clsBANKALAR(False, False), New clsPARTILOT(False, False),
-            New clsSTOK_SATIS_FIYAT_LISTE_TANIMLARI(False, False), New clsSATIS_SARTLARI(False, False), New clsKONSINYE_HAREKETLERI(False, False),
-            New clsZIYARET_HAREKETLERI, New clsSTOK_SATIS_FIYAT_LISTELERI, New clsPROMOSYON_TANIMLARI, New clsSTOK_CARI_ISKONTO_TANIMLARI, New clsHIZMET_HESAPLARI,
-            New clsTESLIM_TURLERI, New clsDOVIZ_KURLARI, New clsODEME_PLANLARI, New clsMASRAF_HESAPLARI, New clsVERI_TABANLARI, New clsISEMIRLERI,
-            New clsCARI_HESAP_HAREKETLERI(, , "CARI_HESAP_HAREKETLERI"), New clsSTOK_HAREKETLERI(, , "STOK_HAREKETLERI"), New clsBEDEN_HAREKETLERI(, , "BEDEN_HAREKETLERI"),
-            New clsSAYIM_SONUCLARI, New clsDEPOLAR_ARASI_SIPARISLER, New clsEVRAK_ACIKLAMALARI, New clsPROFORMA_SIPARISLER, New clsODEME_EMIRLERI,
-            New clsIHRACAT_DOSYALARI, New clsEtiketPrint}
+        TestEnv.DownloadTables()
         For i As Integer = 1 To 2
             Dim d As New clsDEPOLAR(False) With {.dep_no = i, .dep_adi = "DEPO" & i}
             d.Insert_Local()

@@ -14,16 +14,7 @@ Public Class StockDocumentTests
         TestEnv.FreshProgram()
         TestEnv.BehindLicence(typUrun.FULL)
         CreateSystemTables()
-        Dim o As Object
-        o = New clsCARI_HESAPLAR(, False) : o = New clsCARI_HESAP_ADRESLERI(False) : o = New clsCARI_PERSONEL_TANIMLARI(False) : o = New clsDEPOLAR(False)
-        o = New clsSIPARISLER(False) : o = New clsURUN_RECETELERI(, False) : o = New clsSTOKLAR(False) : o = New clsSTOK_KATEGORILERI(False)
-        o = New clsSTOK_ANA_GRUPLARI(False) : o = New clsSTOK_ALT_GRUPLARI(False) : o = New clsSTOK_BEDEN_TANIMLARI(False) : o = New clsSTOK_RENK_TANIMLARI(False)
-        o = New clsBARKOD_TANIMLARI(False) : o = New clsPROJELER(False) : o = New clsSORUMLULUK_MERKEZLERI(False) : o = New clsKASALAR(False)
-        o = New clsBANKALAR(False) : o = New clsPARTILOT(False) : o = New clsSTOK_SATIS_FIYAT_LISTE_TANIMLARI(False) : o = New clsSATIS_SARTLARI(False)
-        o = New clsSTOK_SATIS_FIYAT_LISTELERI : o = New clsPROMOSYON_TANIMLARI : o = New clsSTOK_CARI_ISKONTO_TANIMLARI : o = New clsDOVIZ_KURLARI
-        o = New clsODEME_PLANLARI : o = New clsMASRAF_HESAPLARI : o = New clsISEMIRLERI : o = New clsSAYIM_SONUCLARI : o = New clsDEPOLAR_ARASI_SIPARISLER
-        o = New clsEVRAK_ACIKLAMALARI : o = New clsODEME_EMIRLERI : o = New clsEtiketPrint : o = New clsTESLIM_TURLERI : o = New clsHIZMET_HESAPLARI
-        o = New clsCARI_HESAP_HAREKETLERI(, , "CARI_HESAP_HAREKETLERI") : o = New clsSTOK_HAREKETLERI(, , "STOK_HAREKETLERI") : o = New clsBEDEN_HAREKETLERI(, , "BEDEN_HAREKETLERI")
+        TestEnv.DownloadTables()
         For i As Integer = 1 To 2
             Dim d As New clsDEPOLAR(True) With {.dep_no = i, .dep_adi = "DEPO" & i}
             d.Insert_Local()

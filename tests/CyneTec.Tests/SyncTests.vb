@@ -42,15 +42,6 @@ Public Class SyncTests
 
     Private Shared ReadOnly Sablon As Byte() = Text.Encoding.UTF8.GetBytes("<Rapor/>")
 
-    Private Shared Function Local(ByVal sql As String, ByVal ParamArray values() As Object) As Object
-        Dim cmd As New SqlCeCommand
-        cmd.Connection = dbConnCE
-        cmd.CommandText = sql
-        For i As Integer = 0 To values.Length - 1
-            cmd.Parameters.AddWithValue("@p" & i, values(i))
-        Next
-        Return cmd.ExecuteScalar()
-    End Function
 
     ' A fresh program behind the licence check, pointed at erp holding the ERP cards; the template "Fatura" is
     ' chosen for invoices as frmPrintDesigners leaves it.
@@ -59,7 +50,7 @@ Public Class SyncTests
         TestEnv.BehindLicence()
         erp.Exec(ErpKartlar, Sablon)
         Assert.True(erp.Connect())
-        Local("INSERT INTO tbPrintDesigns (prn_RECno, prn_lastup_date, prn_ana_evrak_turu, prn_dizayn_adi) VALUES (0, @p0, 1, 'Fatura')", New Date(2000, 1, 1))
+        TestEnv.Local("INSERT INTO tbPrintDesigns (prn_RECno, prn_lastup_date, prn_ana_evrak_turu, prn_dizayn_adi) VALUES (0, @p0, 1, 'Fatura')", New Date(2000, 1, 1))
     End Sub
 
     ' Tüm Kart Bilgilerini İndir on frmGuncelle (as frmRegister opens it), answered Yes; more answers in extra.
@@ -96,22 +87,22 @@ Public Class SyncTests
                                                       End Sub, Function(f) f.txtState.Text.Contains("STOKLAR indiriliyor")))
             Assert.Contains("İşlem devam ediyor çıkamazsınız!", TestEnv.Messages)
             Assert.Equal("8", GetSetting("DownServerTumKart", ""))
-            Assert.InRange(CInt(Local("SELECT COUNT(*) FROM STOKLAR")), 1, 300)
-            Assert.Equal(0, CInt(Local("SELECT COUNT(*) FROM PARTILOT")))
+            Assert.InRange(CInt(TestEnv.Local("SELECT COUNT(*) FROM STOKLAR")), 1, 300)
+            Assert.Equal(0, CInt(TestEnv.Local("SELECT COUNT(*) FROM PARTILOT")))
 
             TumKartlar(TestEnv.OnMessage("Bir önceki güncelleme işlemi yarıda kesilmiş. Adım No: 8.", "Yes"))
             Assert.Equal({"Tüm veriler indirilsinmi?", "Bir önceki güncelleme işlemi yarıda kesilmiş. Adım No: 8." & vbCrLf & "Kaldığı yerden devam etmek ister misiniz?"}, TestEnv.Messages)
             Assert.Equal("", GetSetting("DownServerTumKart", "x"))
-            Assert.Equal("301 301", Local("SELECT COUNT(*) FROM STOKLAR") & " " & Local("SELECT COUNT(DISTINCT sto_kod) FROM STOKLAR"))
-            Assert.Equal("Müşteri Bir", Local("SELECT cari_unvan1 FROM CARI_HESAPLAR WHERE cari_kod = 'C001'"))
-            Assert.Equal("Ankara", Local("SELECT adr_il FROM CARI_HESAP_ADRESLERI WHERE adr_cari_kod = 'C001'"))
-            Assert.Equal("S001", Local("SELECT bar_stokkodu FROM BARKOD_TANIMLARI WHERE bar_kodu = '8690001'"))
-            Assert.Equal(12.5, CDbl(Local("SELECT sfiyat_fiyati FROM STOK_SATIS_FIYAT_LISTELERI WHERE sfiyat_stokkod = 'S001'")))
-            Assert.Equal(2, CInt(Local("SELECT COUNT(*) FROM DEPOLAR")))
-            Assert.Equal("Kasa 1", Local("SELECT kas_isim FROM KASALAR WHERE kas_kod = 'K01'"))
-            Assert.Equal(1, CInt(Local("SELECT COUNT(*) FROM PARTILOT")))
+            Assert.Equal("301 301", TestEnv.Local("SELECT COUNT(*) FROM STOKLAR") & " " & TestEnv.Local("SELECT COUNT(DISTINCT sto_kod) FROM STOKLAR"))
+            Assert.Equal("Müşteri Bir", TestEnv.Local("SELECT cari_unvan1 FROM CARI_HESAPLAR WHERE cari_kod = 'C001'"))
+            Assert.Equal("Ankara", TestEnv.Local("SELECT adr_il FROM CARI_HESAP_ADRESLERI WHERE adr_cari_kod = 'C001'"))
+            Assert.Equal("S001", TestEnv.Local("SELECT bar_stokkodu FROM BARKOD_TANIMLARI WHERE bar_kodu = '8690001'"))
+            Assert.Equal(12.5, CDbl(TestEnv.Local("SELECT sfiyat_fiyati FROM STOK_SATIS_FIYAT_LISTELERI WHERE sfiyat_stokkod = 'S001'")))
+            Assert.Equal(2, CInt(TestEnv.Local("SELECT COUNT(*) FROM DEPOLAR")))
+            Assert.Equal("Kasa 1", TestEnv.Local("SELECT kas_isim FROM KASALAR WHERE kas_kod = 'K01'"))
+            Assert.Equal(1, CInt(TestEnv.Local("SELECT COUNT(*) FROM PARTILOT")))
             Assert.Equal("<Rapor/>", File.ReadAllText(sProgramPath & "Fatura.xml"))
-            Assert.Equal(Today, CDate(Local("SELECT prn_lastup_date FROM tbPrintDesigns WHERE prn_dizayn_adi = 'Fatura'")).Date)
+            Assert.Equal(Today, CDate(TestEnv.Local("SELECT prn_lastup_date FROM tbPrintDesigns WHERE prn_dizayn_adi = 'Fatura'")).Date)
             Assert.Equal(Today, CDate(GetSetting("glb_dtLastProseedDBServisDate", ""))) ' step 37 compacted (no compaction day yet)
         End Using
     End Sub
@@ -153,19 +144,19 @@ Public Class SyncTests
                      TestEnv.OnMessage("Indirilecek toplam kayıt:1", "Yes"), TestEnv.OnMessage("Indirilecek toplam kayıt:1", "Yes"),
                      TestEnv.OnMessage("Indirilecek toplam kayıt:1", "Yes"))
             Assert.Equal(3, TestEnv.Messages.Count)
-            Assert.Equal("Müşteri Bir A.Ş.", Local("SELECT cari_unvan1 FROM CARI_HESAPLAR WHERE cari_kod = 'C001'"))
-            Assert.Equal("Stok İki", Local("SELECT sto_isim FROM STOKLAR WHERE sto_kod = 'S002'"))
-            Assert.Equal(70, CDbl(Local("SELECT A FROM CARI_HESAPLAR_BAKIYE WHERE cari_kod = 'C001'")))
-            Assert.Equal(40, CDbl(Local("SELECT risk_bakiye2 FROM CARI_HESAPLAR_RISK_BAKIYE WHERE cari_kod = 'C001'")))
-            Assert.Equal(70, CDbl(Local("SELECT SUM(car_tutar) FROM CARI_HAREKETLER WHERE car_kod = 'C001'")))
-            Assert.Equal(7, CDbl(Local("SELECT sto_miktar FROM STOKBAKIYE WHERE sto_kod = 'S001' AND sto_dep_no = 1")))
-            Assert.Equal(30.5, CDbl(Local("SELECT MAX(dov_fiyat1) FROM tbDOVIZ_KURLARI")))
-            Assert.Equal("C001", Local("SELECT sCariKod FROM tbRoot WHERE sPersonelKod = 'T1'"))
-            Assert.Equal(2, CInt(Local("SELECT COUNT(*) FROM SIPARISLER WHERE bTransfer = -1")))
-            Assert.Equal(4, CDbl(Local("SELECT ssip_miktar FROM DEPOLAR_ARASI_SIPARISLER WHERE bTransfer = -1")))
-            Assert.Equal(-1, CInt(Local("SELECT bTransfer FROM ZIYARET_HAREKETLERI WHERE zyrt_CariKodu = 'C001'")))
-            Assert.Equal(2, CDbl(Local("SELECT sdp_min_stok FROM STOK_DEPO_DETAYLARI WHERE sdp_depo_kod = 'S001'")))
-            Assert.Equal(11, CDbl(Local("SELECT sat_brut_fiyat FROM SATIS_SARTLARI WHERE sat_cari_kod = 'C001'")))
+            Assert.Equal("Müşteri Bir A.Ş.", TestEnv.Local("SELECT cari_unvan1 FROM CARI_HESAPLAR WHERE cari_kod = 'C001'"))
+            Assert.Equal("Stok İki", TestEnv.Local("SELECT sto_isim FROM STOKLAR WHERE sto_kod = 'S002'"))
+            Assert.Equal(70, CDbl(TestEnv.Local("SELECT A FROM CARI_HESAPLAR_BAKIYE WHERE cari_kod = 'C001'")))
+            Assert.Equal(40, CDbl(TestEnv.Local("SELECT risk_bakiye2 FROM CARI_HESAPLAR_RISK_BAKIYE WHERE cari_kod = 'C001'")))
+            Assert.Equal(70, CDbl(TestEnv.Local("SELECT SUM(car_tutar) FROM CARI_HAREKETLER WHERE car_kod = 'C001'")))
+            Assert.Equal(7, CDbl(TestEnv.Local("SELECT sto_miktar FROM STOKBAKIYE WHERE sto_kod = 'S001' AND sto_dep_no = 1")))
+            Assert.Equal(30.5, CDbl(TestEnv.Local("SELECT MAX(dov_fiyat1) FROM tbDOVIZ_KURLARI")))
+            Assert.Equal("C001", TestEnv.Local("SELECT sCariKod FROM tbRoot WHERE sPersonelKod = 'T1'"))
+            Assert.Equal(2, CInt(TestEnv.Local("SELECT COUNT(*) FROM SIPARISLER WHERE bTransfer = -1")))
+            Assert.Equal(4, CDbl(TestEnv.Local("SELECT ssip_miktar FROM DEPOLAR_ARASI_SIPARISLER WHERE bTransfer = -1")))
+            Assert.Equal(-1, CInt(TestEnv.Local("SELECT bTransfer FROM ZIYARET_HAREKETLERI WHERE zyrt_CariKodu = 'C001'")))
+            Assert.Equal(2, CDbl(TestEnv.Local("SELECT sdp_min_stok FROM STOK_DEPO_DETAYLARI WHERE sdp_depo_kod = 'S001'")))
+            Assert.Equal(11, CDbl(TestEnv.Local("SELECT sat_brut_fiyat FROM SATIS_SARTLARI WHERE sat_cari_kod = 'C001'")))
             Assert.Equal("1", GetSetting("frmGuncelle.RouteIndir", ""))
         End Using
     End Sub
@@ -205,9 +196,9 @@ Public Class SyncTests
                           "Stok bakiyeleri indirilemedi! Diğer adımlara devam etmek istiyor musunuz?",
                           "Günderilmemiş Route bilgileri var. Önce gönderim yapmalısınız!",
                           "Route indirilemedi! Diğer adımlara devam etmek istiyor musunuz?"}, TestEnv.Messages)
-            Assert.Equal(0, CInt(Local("SELECT COUNT(*) FROM CARI_HESAPLAR_BAKIYE")))
-            Assert.Equal(0, CInt(Local("SELECT COUNT(*) FROM STOKBAKIYE")))
-            Assert.Equal(0, CInt(Local("SELECT COUNT(*) FROM STOK_DEPO_DETAYLARI")))
+            Assert.Equal(0, CInt(TestEnv.Local("SELECT COUNT(*) FROM CARI_HESAPLAR_BAKIYE")))
+            Assert.Equal(0, CInt(TestEnv.Local("SELECT COUNT(*) FROM STOKBAKIYE")))
+            Assert.Equal(0, CInt(TestEnv.Local("SELECT COUNT(*) FROM STOK_DEPO_DETAYLARI")))
         End Using
     End Sub
 
@@ -231,9 +222,9 @@ Public Class SyncTests
         Stok(1, "I", 0, 0) : Stok(2, "A", 0, 0)
         Guncelle(Sub(f)
                      f.btnSipSevkSil.PerformClick() : f.btnVerilenSiparisSil.PerformClick() : f.btnDepolarArasiSiparisSil.PerformClick()
-                     Local("UPDATE CARI_HESAP_HAREKETLERI SET bTransfer = 1")
+                     TestEnv.Local("UPDATE CARI_HESAP_HAREKETLERI SET bTransfer = 1")
                      f.btnSipSevkSil.PerformClick()
-                     Local("UPDATE STOK_HAREKETLERI SET bTransfer = 1")
+                     TestEnv.Local("UPDATE STOK_HAREKETLERI SET bTransfer = 1")
                      f.btnSipSevkSil.PerformClick() : f.btnVerilenSiparisSil.PerformClick() : f.btnDepolarArasiSiparisSil.PerformClick()
                  End Sub)
         Assert.Equal({"Siparişten sevk fişlerini silebilmeniz için öncelikte FATURALARI göndermeniz gerekiyor!",
@@ -242,8 +233,8 @@ Public Class SyncTests
                       "Siparişten sevk fişlerini silebilmeniz için öncelikte İRSALİYELERİ göndermeniz gerekiyor!",
                       "Sipariş sevk silme işlemi tamamlandı!", "Mal kabul verilen sipariş silme işlemi tamamlandı!",
                       "Depolar arası sipariş silme işlemi tamamlandı!"}, TestEnv.Messages)
-        Assert.Equal("1 0", Local("SELECT COUNT(*) FROM SIPARISLER") & " " & Local("SELECT bTransfer FROM SIPARISLER"))
-        Assert.Equal(0, CInt(Local("SELECT COUNT(*) FROM DEPOLAR_ARASI_SIPARISLER")))
+        Assert.Equal("1 0", TestEnv.Local("SELECT COUNT(*) FROM SIPARISLER") & " " & TestEnv.Local("SELECT bTransfer FROM SIPARISLER"))
+        Assert.Equal(0, CInt(TestEnv.Local("SELECT COUNT(*) FROM DEPOLAR_ARASI_SIPARISLER")))
     End Sub
 
     ' Job 23: Database Optimize - Başla compacts the local database in place and records the day; the tick is
@@ -294,7 +285,7 @@ Public Class SyncTests
     Private Shared Sub Belgeler(ByVal nTransfer As Integer)
         Dim nFatura As Long = Cari(0, 63, "F", 1, nTransfer)
         Stok(4, "F", nFatura, nTransfer)
-        Local("INSERT INTO tbFATURA_TAHSILAT_BAGLANTISI (Fatura_RecNo, Tahsilat_RecNo, Tahsilat_EvrakSeri, Tahsilat_EvrakSira) VALUES (@p0, @p1, 'T', 1)", nFatura, Cari(1, 1, "T", 1, nTransfer))
+        TestEnv.Local("INSERT INTO tbFATURA_TAHSILAT_BAGLANTISI (Fatura_RecNo, Tahsilat_RecNo, Tahsilat_EvrakSeri, Tahsilat_EvrakSira) VALUES (@p0, @p1, 'T', 1)", nFatura, Cari(1, 1, "T", 1, nTransfer))
         Cari(1, 1, "T", 2, nTransfer)
         Dim sck As New clsODEME_EMIRLERI(False)
         sck.sck_tip = 0 : sck.sck_refno = "CK9" : sck.sck_tutar = 25 : sck.sck_vade = Today : sck.sck_sahip_cari_kodu = "C001"
@@ -355,7 +346,7 @@ Public Class SyncTests
             Dim oCari As New clsCARI_HESAPLAR(False)
             oCari.cari_kod = "C002" : oCari.cari_unvan1 = "Yeni Müşteri" : oCari.cari_fatura_adres_no = 1 : oCari.bTransfer = 2
             oCari.Insert_Local()
-            Local("INSERT INTO CARI_HESAP_ADRESLERI (adr_RECno, adr_cari_kod, adr_adres_no, adr_il, bTransfer) VALUES (99, 'C002', 1, 'İzmir', 2)")
+            TestEnv.Local("INSERT INTO CARI_HESAP_ADRESLERI (adr_RECno, adr_cari_kod, adr_adres_no, adr_il, bTransfer) VALUES (99, 'C002', 1, 'İzmir', 2)")
             Dim lot As New clsPARTILOT(False)
             lot.pl_partikodu = "P1" : lot.pl_lotno = 1 : lot.pl_stokkodu = "S001" : lot.bTransfer = 2
             lot.Insert_Local()
@@ -365,7 +356,7 @@ Public Class SyncTests
             Cari(0, 63, "F", 2, 0)
             Araclar(Sub(f) TestEnv.Press(f.btnTumunuGonder), TestEnv.OnMessage("sırasında hata oluştu! Gönderime devam etmek istiyor musunuz?", "Yes"))
             Assert.Equal({"Aynı evrak seri ve sıra numarasından başka bir kayıt daha var!" & vbCrLf & "Evrak Seri:F  Sıra No:2" & vbCrLf & "Son ervak Sıra No:2",
-                          "'cha_RECno:" & Local("SELECT cha_RECno FROM CARI_HESAP_HAREKETLERI WHERE cha_evrakno_sira = 2 AND cha_evrakno_seri = 'F'") & "' sırasında hata oluştu! Gönderime devam etmek istiyor musunuz?"}, TestEnv.Messages)
+                          "'cha_RECno:" & TestEnv.Local("SELECT cha_RECno FROM CARI_HESAP_HAREKETLERI WHERE cha_evrakno_sira = 2 AND cha_evrakno_seri = 'F'") & "' sırasında hata oluştu! Gönderime devam etmek istiyor musunuz?"}, TestEnv.Messages)
             Assert.Equal("İzmir", erp.Query("SELECT adr_il FROM CARI_HESAP_ADRESLERI WHERE adr_cari_kod = 'C003'").Rows(0)(0))
             Assert.Equal("Yeni Müşteri", erp.Query("SELECT cari_unvan1 FROM CARI_HESAPLAR WHERE cari_kod = 'C003'").Rows(0)(0))
             Assert.Equal(2, CInt(erp.Query("SELECT pl_lotno FROM PARTILOT WHERE pl_RECno = 2").Rows(0)(0)))
@@ -379,11 +370,11 @@ Public Class SyncTests
                                           "SAYIM_SONUCLARI WHERE sym_Stokkodu = 'S001'", "ZIYARET_HAREKETLERI WHERE zyrt_tamamlandi_fl = 1"}
                 Assert.True(erp.Query("SELECT COUNT(*) FROM " & sSorgu).Rows(0)(0) = If(sSorgu.Contains("'T'"), 2, 1), sSorgu)
             Next
-            Assert.Equal("C003", Local("SELECT cari_kod FROM CARI_HESAPLAR WHERE cari_unvan1 = 'Yeni Müşteri' AND bTransfer = 0"))
-            Assert.Equal(1, CInt(Local("SELECT bTransfer FROM BARKOD_TANIMLARI WHERE bar_kodu = '8690002'")))
-            Assert.Equal(1, CInt(Local("SELECT COUNT(*) FROM CARI_HESAP_HAREKETLERI WHERE bTransfer = 0")))
+            Assert.Equal("C003", TestEnv.Local("SELECT cari_kod FROM CARI_HESAPLAR WHERE cari_unvan1 = 'Yeni Müşteri' AND bTransfer = 0"))
+            Assert.Equal(1, CInt(TestEnv.Local("SELECT bTransfer FROM BARKOD_TANIMLARI WHERE bar_kodu = '8690002'")))
+            Assert.Equal(1, CInt(TestEnv.Local("SELECT COUNT(*) FROM CARI_HESAP_HAREKETLERI WHERE bTransfer = 0")))
             For Each sTablo As String In {"STOK_HAREKETLERI WHERE sth_evraktip <> 4", "SIPARISLER", "PROFORMA_SIPARISLER", "DEPOLAR_ARASI_SIPARISLER", "SAYIM_SONUCLARI", "ZIYARET_HAREKETLERI"}
-                Assert.True(CInt(Local("SELECT COUNT(*) FROM " & sTablo & If(sTablo.Contains("WHERE"), " AND", " WHERE") & " bTransfer <> 1")) = 0, sTablo)
+                Assert.True(CInt(TestEnv.Local("SELECT COUNT(*) FROM " & sTablo & If(sTablo.Contains("WHERE"), " AND", " WHERE") & " bTransfer <> 1")) = 0, sTablo)
             Next
         End Using
     End Sub
@@ -400,10 +391,10 @@ Public Class SyncTests
         Stok(4, "G", nFatura, 0)
         Araclar(Sub(f) TestEnv.Press(f.btnTumunuTemizle))
         Assert.Empty(TestEnv.Messages)
-        Assert.Equal("1 G", Local("SELECT COUNT(*) FROM CARI_HESAP_HAREKETLERI") & " " & Local("SELECT cha_evrakno_seri FROM CARI_HESAP_HAREKETLERI"))
-        Assert.Equal("1 G", Local("SELECT COUNT(*) FROM STOK_HAREKETLERI") & " " & Local("SELECT sth_evrakno_seri FROM STOK_HAREKETLERI"))
+        Assert.Equal("1 G", TestEnv.Local("SELECT COUNT(*) FROM CARI_HESAP_HAREKETLERI") & " " & TestEnv.Local("SELECT cha_evrakno_seri FROM CARI_HESAP_HAREKETLERI"))
+        Assert.Equal("1 G", TestEnv.Local("SELECT COUNT(*) FROM STOK_HAREKETLERI") & " " & TestEnv.Local("SELECT sth_evrakno_seri FROM STOK_HAREKETLERI"))
         For Each sTablo As String In {"ODEME_EMIRLERI", "SIPARISLER", "PROFORMA_SIPARISLER", "DEPOLAR_ARASI_SIPARISLER", "SAYIM_SONUCLARI"}
-            Assert.True(CInt(Local("SELECT COUNT(*) FROM " & sTablo)) = 0, sTablo)
+            Assert.True(CInt(TestEnv.Local("SELECT COUNT(*) FROM " & sTablo)) = 0, sTablo)
         Next
     End Sub
 
@@ -419,11 +410,11 @@ Public Class SyncTests
             SaveSetting("frmGuncelle.RootIndir", "1") : SaveSetting("frmGuncelle.RouteIndir", "1")
             Guncelle(Sub(f) f.cmdSeciliOlanlariIndir.PerformClick())
             Dim zyrt As New clsZIYARET_HAREKETLERI(True)
-            zyrt.zyrt_RECno = CLng(Local("SELECT zyrt_RECno FROM ZIYARET_HAREKETLERI WHERE zyrt_CariKodu = 'C001'"))
+            zyrt.zyrt_RECno = CLng(TestEnv.Local("SELECT zyrt_RECno FROM ZIYARET_HAREKETLERI WHERE zyrt_CariKodu = 'C001'"))
             Assert.True(zyrt.Select_Local())
             zyrt.zyrt_tamamlandi_fl = 1 : zyrt.zyrt_Aciklama = "Görüşüldü" : zyrt.bTransfer = 0
             zyrt.Update_Local()
-            Local("UPDATE tbRoot SET dtIslemZamani = GETDATE(), bGorevTamam = 1 WHERE sPersonelKod = 'T1'")
+            TestEnv.Local("UPDATE tbRoot SET dtIslemZamani = GETDATE(), bGorevTamam = 1 WHERE sPersonelKod = 'T1'")
             TestEnv.Drive(Sub()
                               Assert.True(SendToServer_Route())
                               Assert.True(SendToServer_Root())
@@ -432,8 +423,8 @@ Public Class SyncTests
             Dim dt As DataTable = erp.Query("SELECT zyrt_tamamlandi_fl, zyrt_Aciklama FROM ZIYARET_HAREKETLERI")
             Assert.Equal("1 Görüşüldü", dt.Rows(0)(0) & " " & dt.Rows(0)(1))
             Assert.Equal(1, CInt(erp.Query("SELECT bGorevTamam FROM tbRoot WHERE sPersonelKod = 'T1'").Rows(0)(0)))
-            Assert.Equal(1, CInt(Local("SELECT bTransfer FROM ZIYARET_HAREKETLERI")))
-            Assert.Equal(1, CInt(Local("SELECT bTransfer FROM tbRoot")))
+            Assert.Equal(1, CInt(TestEnv.Local("SELECT bTransfer FROM ZIYARET_HAREKETLERI")))
+            Assert.Equal(1, CInt(TestEnv.Local("SELECT bTransfer FROM tbRoot")))
         End Using
     End Sub
 

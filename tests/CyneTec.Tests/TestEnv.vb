@@ -82,6 +82,36 @@ Public NotInheritable Class TestEnv
         glb_RunCount = 1
     End Sub
 
+    ''' <summary>
+    ''' The local tables a download leaves (frmGuncelle makes them through the table classes); with b each class
+    ''' takes the server's column list first.
+    ''' </summary>
+    Public Shared Sub DownloadTables(Optional ByVal b As Boolean = False)
+        Dim o As Object() = {New clsCARI_HESAPLAR(, b), New clsCARI_HESAP_ADRESLERI(False, b), New clsCARI_HESAP_YETKILILERI(False, b),
+            New clsCARI_HESAP_BOLGELERI(False, b), New clsCARI_HESAP_GRUPLARI(False, b), New clsDEPOLAR(False, b), New clsETIKETBAS(False, b),
+            New clsCARI_PERSONEL_TANIMLARI(False, b), New clsSIPARISLER(False, b), New clsURUN_RECETELERI(, b), New clsSTOKLAR(False, b),
+            New clsSTOK_KATEGORILERI(False, b), New clsSTOK_ANA_GRUPLARI(False, b), New clsSTOK_ALT_GRUPLARI(False, b),
+            New clsSTOK_BEDEN_TANIMLARI(False, b), New clsSTOK_RENK_TANIMLARI(False, b), New clsBARKOD_TANIMLARI(False, b), New clsPROJELER(False, b),
+            New clsSORUMLULUK_MERKEZLERI(False, b), New clsKASALAR(False, b), New clsBANKALAR(False, b), New clsPARTILOT(False, b),
+            New clsSTOK_SATIS_FIYAT_LISTE_TANIMLARI(False, b), New clsSATIS_SARTLARI(False, b), New clsKONSINYE_HAREKETLERI(False, b),
+            New clsZIYARET_HAREKETLERI, New clsSTOK_SATIS_FIYAT_LISTELERI, New clsPROMOSYON_TANIMLARI, New clsSTOK_CARI_ISKONTO_TANIMLARI, New clsHIZMET_HESAPLARI,
+            New clsTESLIM_TURLERI, New clsDOVIZ_KURLARI, New clsODEME_PLANLARI, New clsMASRAF_HESAPLARI, New clsVERI_TABANLARI, New clsISEMIRLERI,
+            New clsCARI_HESAP_HAREKETLERI(, , "CARI_HESAP_HAREKETLERI"), New clsSTOK_HAREKETLERI(, , "STOK_HAREKETLERI"), New clsBEDEN_HAREKETLERI(, , "BEDEN_HAREKETLERI"),
+            New clsSAYIM_SONUCLARI, New clsDEPOLAR_ARASI_SIPARISLER, New clsEVRAK_ACIKLAMALARI, New clsPROFORMA_SIPARISLER, New clsODEME_EMIRLERI,
+            New clsIHRACAT_DOSYALARI, New clsEtiketPrint}
+    End Sub
+
+    ''' <summary>Runs sql on the local database with values as @p0, @p1, ...; returns the first column of the first row.</summary>
+    Public Shared Function Local(ByVal sql As String, ByVal ParamArray values() As Object) As Object
+        Dim cmd As New System.Data.SqlServerCe.SqlCeCommand
+        cmd.Connection = dbConnCE
+        cmd.CommandText = sql
+        For i As Integer = 0 To values.Length - 1
+            cmd.Parameters.AddWithValue("@p" & i, values(i))
+        Next
+        Return cmd.ExecuteScalar()
+    End Function
+
     Private Shared sTempRoot As String
 
     Public Shared Function NewTempFolder() As String
