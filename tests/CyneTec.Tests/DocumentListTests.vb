@@ -207,6 +207,19 @@ Public Class DocumentListTests
         Return lw.Items.Cast(Of ListViewItem)().Select(Function(x) x.Text & "|" & x.SubItems(1).Text).ToArray()
     End Function
 
+    ' Presses F.Gönder on the row sID, then Temizle, then Gönder; the list's rows after each, "ID|G" joined by ","
+    ' and the three lists by " / ".
+    Private Shared Function GonderTemizleGonder(ByVal f As Form, ByVal sID As String) As String
+        Dim lw As ListView = CType(f.Controls.Find("lwList", True)(0), ListView)
+        Dim oListeler As New List(Of String)
+        Sec(lw, sID)
+        For Each sDugme As String In {"cmdFisSisGonder", "cmdTemizle", "cmdSisGonder"}
+            Dugme(f, sDugme).PerformClick()
+            oListeler.Add(String.Join(",", Satirlar(lw)))
+        Next
+        Return String.Join(" / ", oListeler)
+    End Function
+
     Private Shared Sub Sec(ByVal lw As ListView, ByVal sID As String)
         lw.FocusedItem = lw.Items.Cast(Of ListViewItem)().First(Function(x) x.Text = sID)
     End Sub
@@ -266,22 +279,14 @@ Public Class DocumentListTests
     Public Sub FaturalarSendOneClearSendAll()
         Hazirla()
         Fatura(1, "FA", 1) : Fatura(2, "FA", 2)
-        Dim sSatir As String() = Nothing, sTek As String() = Nothing, sTemiz As String() = Nothing, sSon As String() = Nothing
+        Dim sSatir As String() = Nothing, sGonder As String = ""
         Liste(Of frmFaturalar)(Sub(f)
                                    sSatir = {f.lwList.Items(0).SubItems(6).Text, f.lwList.Items(0).SubItems(7).Text}
-                                   Sec(f.lwList, "1")
-                                   f.cmdFisSisGonder.PerformClick()
-                                   sTek = Satirlar(f.lwList)
-                                   f.cmdTemizle.PerformClick()
-                                   sTemiz = Satirlar(f.lwList)
-                                   f.cmdSisGonder.PerformClick()
-                                   sSon = Satirlar(f.lwList)
+                                   sGonder = GonderTemizleGonder(f, "1")
                                End Sub, Temizle)
         Assert.Equal("", Hatalar())
         Assert.Equal({"C001-Müşteri Bir", "118.00"}, sSatir)
-        Assert.Equal({"1|1", "2|0"}, sTek)
-        Assert.Equal({"2|0"}, sTemiz)
-        Assert.Equal({"2|1"}, sSon)
+        Assert.Equal("1|1,2|0 / 2|0 / 2|1", sGonder)
         Assert.Equal(2, Sunucu("SELECT * FROM CARI_HESAP_HAREKETLERI WHERE cha_evrakno_seri = 'FA' AND cha_evrak_tip = 63 AND cha_meblag = 118"))
         Assert.Equal(2, Sunucu("SELECT * FROM STOK_HAREKETLERI WHERE sth_evrakno_seri = 'FA' AND sth_stok_kod = 'S001' AND sth_miktar = 2"))
     End Sub
@@ -311,26 +316,19 @@ Public Class DocumentListTests
     Public Sub IrsaliyelerPrintSendOneClearSendAll()
         Hazirla()
         StokSatiri(5, 1, 1, 0, "IR", 1) : Konsinye(6, "KN", 1)
-        Dim sBaski As String = "", sKonsinye As String = "", sTek As String() = Nothing, sTemiz As String() = Nothing, sSon As String() = Nothing
+        Dim sBaski As String = "", sKonsinye As String = "", sGonder As String = ""
         Liste(Of frmIrsaliyeler)(Sub(f)
                                      Bas(f.lwList, "6", f.cmdYazdir)
                                      sKonsinye = SonBaski()
                                      Sec(f.lwList, "5")
                                      f.cmdYazdir.PerformClick()
                                      sBaski = SonBaski()
-                                     f.cmdFisSisGonder.PerformClick()
-                                     sTek = Satirlar(f.lwList)
-                                     f.cmdTemizle.PerformClick()
-                                     sTemiz = Satirlar(f.lwList)
-                                     f.cmdSisGonder.PerformClick()
-                                     sSon = Satirlar(f.lwList)
+                                     sGonder = GonderTemizleGonder(f, "5")
                                  End Sub, Temizle, TumFisler)
         Assert.Equal("", Hatalar())
         Assert.Contains(Satir("S001", 2, 100), sBaski)
         Assert.Contains(Satir("S001", 3, 0), sKonsinye)
-        Assert.Equal({"5|1", "6|0"}, sTek)
-        Assert.Equal({"6|0"}, sTemiz)
-        Assert.Equal({"6|1"}, sSon)
+        Assert.Equal("5|1,6|0 / 6|0 / 6|1", sGonder)
         Assert.Equal(1, Sunucu("SELECT * FROM STOK_HAREKETLERI WHERE sth_evrakno_seri = 'IR' AND sth_evraktip = 1"))
         Assert.Equal(1, Sunucu("SELECT * FROM KONSINYE_HAREKETLERI WHERE kon_evrakno_seri = 'KN' AND kon_miktar = 3"))
     End Sub
@@ -341,24 +339,17 @@ Public Class DocumentListTests
     Public Sub SiparislerPrintSendOneClearSendAll()
         Hazirla()
         Siparis(3, "SP", 1) : Siparis(4, "SP", 2)
-        Dim sBaski As String = "", sTek As String() = Nothing, sTemiz As String() = Nothing, sSon As String() = Nothing
+        Dim sBaski As String = "", sGonder As String = ""
         Liste(Of frmSiparisler)(Sub(f)
                                     Sec(f.lwList, "3")
                                     f.cmdYazdir.PerformClick()
                                     sBaski = SonBaski()
-                                    f.cmdFisSisGonder.PerformClick()
-                                    sTek = Satirlar(f.lwList)
-                                    f.cmdTemizle.PerformClick()
-                                    sTemiz = Satirlar(f.lwList)
-                                    f.cmdSisGonder.PerformClick()
-                                    sSon = Satirlar(f.lwList)
+                                    sGonder = GonderTemizleGonder(f, "3")
                                 End Sub, Temizle, TumFisler)
         Assert.Equal("", Hatalar())
         Assert.StartsWith(Baslik("SP", 1), sBaski)
         Assert.Contains(Satir("S001", 4, 100), sBaski)
-        Assert.Equal({"3|1", "4|0"}, sTek)
-        Assert.Equal({"4|0"}, sTemiz)
-        Assert.Equal({"4|1"}, sSon)
+        Assert.Equal("3|1,4|0 / 4|0 / 4|1", sGonder)
         Assert.Equal(2, Sunucu("SELECT * FROM SIPARISLER WHERE sip_evrakno_seri = 'SP' AND sip_miktar = 4"))
     End Sub
 
@@ -368,7 +359,7 @@ Public Class DocumentListTests
     Public Sub AmbarFisleriPrintSendOneClearSendAll()
         Hazirla()
         StokSatiri(7, 2, 2, 6, "AF", 1) : DepolarArasiSiparis(8, "DS", 1)
-        Dim sDepo As String() = Nothing, sBaski As String = "", sSiparis As String = "", sTek As String() = Nothing, sTemiz As String() = Nothing, sSon As String() = Nothing
+        Dim sDepo As String() = Nothing, sBaski As String = "", sSiparis As String = "", sGonder As String = ""
         Liste(Of frmAmbarFisleri)(Sub(f)
                                       sDepo = {f.lwList.Items(0).SubItems(7).Text, f.lwList.Items(0).SubItems(8).Text}
                                       Bas(f.lwList, "8", f.cmdYazdir)
@@ -376,20 +367,13 @@ Public Class DocumentListTests
                                       Sec(f.lwList, "7")
                                       f.cmdYazdir.PerformClick()
                                       sBaski = SonBaski()
-                                      f.cmdFisSisGonder.PerformClick()
-                                      sTek = Satirlar(f.lwList)
-                                      f.cmdTemizle.PerformClick()
-                                      sTemiz = Satirlar(f.lwList)
-                                      f.cmdSisGonder.PerformClick()
-                                      sSon = Satirlar(f.lwList)
+                                      sGonder = GonderTemizleGonder(f, "7")
                                   End Sub, Onizleme(), Temizle)
         Assert.Equal("", Hatalar())
         Assert.Equal({"Merkez", "Şube"}, sDepo)
         Assert.Contains(Satir("S001", 2, 100), sBaski)
         Assert.Contains(Satir("S001", 5, 0), sSiparis)
-        Assert.Equal({"7|1", "8|0"}, sTek)
-        Assert.Equal({"8|0"}, sTemiz)
-        Assert.Equal({"8|1"}, sSon)
+        Assert.Equal("7|1,8|0 / 8|0 / 8|1", sGonder)
         Assert.Equal(1, Sunucu("SELECT * FROM STOK_HAREKETLERI WHERE sth_evrakno_seri = 'AF' AND sth_evraktip = 2 AND sth_giris_depo_no = 2"))
         Assert.Equal(1, Sunucu("SELECT * FROM DEPOLAR_ARASI_SIPARISLER WHERE ssip_evrakno_seri = 'DS' AND ssip_miktar = 5"))
     End Sub
@@ -423,22 +407,14 @@ Public Class DocumentListTests
     Public Sub SayimlarSendOneClearSendAll()
         Hazirla()
         Sayim(1, 501) : Sayim(2, 502)
-        Dim sSatir As String() = Nothing, sTek As String() = Nothing, sTemiz As String() = Nothing, sSon As String() = Nothing
+        Dim sSatir As String() = Nothing, sGonder As String = ""
         Liste(Of frmSayimlar)(Sub(f)
                                   sSatir = {f.lwList.Items(0).SubItems(4).Text, f.lwList.Items(0).SubItems(5).Text}
-                                  Sec(f.lwList, "501")
-                                  f.cmdFisSisGonder.PerformClick()
-                                  sTek = Satirlar(f.lwList)
-                                  f.cmdTemizle.PerformClick()
-                                  sTemiz = Satirlar(f.lwList)
-                                  f.cmdSisGonder.PerformClick()
-                                  sSon = Satirlar(f.lwList)
+                                  sGonder = GonderTemizleGonder(f, "501")
                               End Sub, Temizle, TumFisler)
         Assert.Equal("", Hatalar())
         Assert.Equal({"1-Merkez", "7.00"}, sSatir)
-        Assert.Equal({"501|1", "502|0"}, sTek)
-        Assert.Equal({"502|0"}, sTemiz)
-        Assert.Equal({"502|1"}, sSon)
+        Assert.Equal("501|1,502|0 / 502|0 / 502|1", sGonder)
         Assert.Equal(2, Sunucu("SELECT * FROM SAYIM_SONUCLARI WHERE sym_Stokkodu = 'S001' AND sym_miktar1 = 7"))
     End Sub
 
@@ -448,26 +424,19 @@ Public Class DocumentListTests
     Public Sub MasrafPrintSendOneClearSendAll()
         Hazirla()
         Masraf(1, "MS", 1) : Masraf(3, "MS", 2)
-        Dim sToplam As String = "", sBaski As String = "", sTek As String() = Nothing, sTemiz As String() = Nothing, sSon As String() = Nothing
+        Dim sToplam As String = "", sBaski As String = "", sGonder As String = ""
         Liste(Of frmMasraf)(Sub(f)
                                 sToplam = f.lwList.Items(0).SubItems(6).Text
                                 Sec(f.lwList, "1")
                                 f.cmdYazdir.PerformClick()
                                 sBaski = SonBaski()
-                                f.cmdFisSisGonder.PerformClick()
-                                sTek = Satirlar(f.lwList)
-                                f.cmdTemizle.PerformClick()
-                                sTemiz = Satirlar(f.lwList)
-                                f.cmdSisGonder.PerformClick()
-                                sSon = Satirlar(f.lwList)
+                                sGonder = GonderTemizleGonder(f, "1")
                             End Sub, Onizleme(), Temizle, TumFisler)
         Assert.Equal("", Hatalar())
         Assert.Equal("50.00", sToplam)
         Assert.Contains(Satir("M01", 0, 30), sBaski)
         Assert.Contains(Net(50), sBaski)
-        Assert.Equal({"1|1", "3|0"}, sTek)
-        Assert.Equal({"3|0"}, sTemiz)
-        Assert.Equal({"3|1"}, sSon)
+        Assert.Equal("1|1,3|0 / 3|0 / 3|1", sGonder)
         Assert.Equal(4, Sunucu("SELECT * FROM CARI_HESAP_HAREKETLERI WHERE cha_evrakno_seri = 'MS' AND cha_evrak_tip = 37 AND cha_kasa_hizkod = 'M01'"))
     End Sub
 
