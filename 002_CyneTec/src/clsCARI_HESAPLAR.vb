@@ -458,7 +458,7 @@ L0:
 
     Sub DropTable()
         If dbConnCE.State <> ConnectionState.Open Then Exit Sub
-        If TableExists() = False Then Exit Sub
+        If TableExists(pTABLENAME) = False Then Exit Sub
         Dim sysCmd As New SqlCeCommand
         With sysCmd
             .Connection = dbConnCE
@@ -467,21 +467,6 @@ L0:
             .Dispose()
         End With
     End Sub
-
-    Private Function TableExists() As Boolean
-        Dim sysCmd As New SqlCeCommand
-        Dim reader As SqlCeDataReader
-        With sysCmd
-            .Connection = dbConnCE
-            .CommandText = "SELECT * FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = @name"
-            .Parameters.AddWithValue("@name", pTABLENAME)
-            reader = .ExecuteReader
-            TableExists = reader.Read
-            reader.Close()
-            reader.Dispose()
-            .Dispose()
-        End With
-    End Function
 
 
 #Region "CODE OBJECTS"
@@ -495,7 +480,7 @@ L0:
 
         'Tablo yoksa - yarat - varsa bisey yapma olduğu gibi kalsın.
         If dbConnCE.State <> ConnectionState.Open Then Exit Sub
-        Dim bExists As Boolean = TableExists()
+        Dim bExists As Boolean = TableExists(pTABLENAME)
 
         If bDownloadSysObjects = True Then DownloadSysObjects()
 

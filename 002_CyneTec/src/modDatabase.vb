@@ -272,6 +272,22 @@ L0:
         End Select
     End Sub
 
+    ''' <summary>True when the local database holds a table named sTableName.</summary>
+    Public Function TableExists(ByVal sTableName As String) As Boolean
+        Dim sysCmd As New SqlServerCe.SqlCeCommand
+        Dim reader As SqlServerCe.SqlCeDataReader
+        With sysCmd
+            .Connection = dbConnCE
+            .CommandText = "SELECT * FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = @name"
+            .Parameters.AddWithValue("@name", sTableName)
+            reader = .ExecuteReader
+            TableExists = reader.Read
+            reader.Close()
+            reader.Dispose()
+            .Dispose()
+        End With
+    End Function
+
     ''' <summary>
     ''' Copies CARI_HESAPLAR into tbCari. An empty local table gets a full reload; otherwise only
     ''' rows stamped at or after the newest local cari_lastup_date are copied. Returns False,

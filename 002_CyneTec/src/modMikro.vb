@@ -2215,16 +2215,10 @@ L0:
     ''' </summary>
     Private Function CreatePrintTable(ByVal tmpTable As String) As Boolean
         On Error GoTo L0
-        Dim sqlv As New SqlCeCommand, rd As SqlCeDataReader, bFound As Boolean, i As Integer
+        Dim sqlv As New SqlCeCommand, i As Integer
         Dim sCols As String = ""
         sqlv.Connection = dbConnCE
-        sqlv.CommandText = "SELECT * FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_NAME = @TABLE_NAME"
-        sqlv.Parameters.AddWithValue("@TABLE_NAME", tmpTable)
-        rd = sqlv.ExecuteReader()
-        bFound = rd.Read()
-        rd.Close()
-        sqlv.Parameters.Clear()
-        If bFound Then
+        If TableExists(tmpTable) Then
             sqlv.CommandText = "DROP TABLE " & tmpTable
             sqlv.ExecuteNonQuery()
         End If
