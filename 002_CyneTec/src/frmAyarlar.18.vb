@@ -97,6 +97,12 @@ Partial Public Class frmAyarlar
             txtRptMasraf.Text = .ReportName
         End With
     End Sub
+    Private Sub cmdRptUretimFisi_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRptUretimFisi.Click
+        With New frmPrintDesigners
+            .FormShow(typAnaEvrakTuru.UretimFisi)
+            txtRptUretimFisi.Text = .ReportName
+        End With
+    End Sub
 
     Private Sub cmdPRNTest2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPRNTest2.Click
         On Error GoTo Hata

@@ -223,7 +223,7 @@ Public Class SettingsTests
         Assert.Equal("", GetSetting("DBServerName"))
     End Sub
 
-    ' Job 14, issue 7 (a template chosen through frmPrintDesigners) and issue 8 (SetProperty): Kaydet refuses a port
+    ' Job 14, issue 7 (a template chosen through frmPrintDesigners; issue 18, the production one) and issue 8 (SetProperty): Kaydet refuses a port
     ' and working years that are not numbers or outside 2010..2050, then saves every tab; after a restart each value
     ' is back in its variable, and Ayarlar shows it again.
     <Fact>
@@ -245,6 +245,7 @@ Public Class SettingsTests
                       f.optPrnUseIPPrinter.Checked = True
                       f.txtPrinterIP.Text = "127.0.0.1" : f.txtPrinterIPPort.Text = "9101"
                       Tikla(f.cmdRptFatura)
+                      Tikla(f.cmdRptUretimFisi)
                       f.chkRptGunSonuSorulsun.Checked = True
                       f.rbDBServisHaftadaBirYapilsin.Checked = True
                       f.TreeView1.SelectedNode = f.TreeView1.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).First(Function(n) CStr(n.Tag) = "kisit_YerelAyarlarGiris")
@@ -257,18 +258,23 @@ Public Class SettingsTests
                                                            nListe = p.lstDizayn.Items.Count
                                                            p.lstDizayn.SelectedIndex = 0
                                                            p.btnTamam.PerformClick()
+                                                       End Sub),
+                  TestEnv.OnForm(Of frmPrintDesigners)(Sub(p)
+                                                           p.txtDizaynAdi.Text = "URETIM-80"
+                                                           p.btnTamam.PerformClick()
                                                        End Sub))
         Assert.Equal({"Port numarası sayısal bir ifade olmak zorundadır!", "Çalışma yılı sayısal olmak zorundadır!",
                       "Çalışma yılı güncel bir tarihe ait olmalı!", "Çalışma yılı güncel bir tarihe ait olmalı!"}, TestEnv.Messages)
         Assert.Equal(1, nListe)
+        Assert.Equal(1, TestEnv.Local("SELECT COUNT(*) FROM tbPrintDesigns WHERE prn_ana_evrak_turu = @p0 AND prn_dizayn_adi = 'URETIM-80'", CInt(typAnaEvrakTuru.UretimFisi)))
 
         Restart()
         Assert.Equal({"127.0.0.1", "1500", "2050", "1", "1", "1", "1", "IP", "127.0.0.1", "9101", "FATURA-A5", "1",
-                      "rbDBServisHaftadaBirYapilsin", "0", "100", "100zzzzzzzz", "4321"},
+                      "rbDBServisHaftadaBirYapilsin", "0", "100", "100zzzzzzzz", "4321", "URETIM-80"},
                      {sServer, nDBPortNo, glb_CalismaYili, glb_FiyatBlok, glb_OnlineCariKart, glb_GruplaSiparis, glb_bSiparisDisiUrunlerGruplanmasin,
                       glb_PrnUse, glb_PrinterIP, glb_PrinterIPPortNo, glb_RptFatura, glb_bRptGunSonuDokumSorulsun,
                       glb_sDBServisIslemiYapilmaSikligi, kisit_YerelAyarlarGiris, glb_StartKasaKod, glb_EndKasaKod,
-                      GetSetting("AyarlarGirisParolasi")}.Select(Function(x) CStr(x)))
+                      GetSetting("AyarlarGirisParolasi"), glb_RptUretimFisi}.Select(Function(x) CStr(x)))
         Dim s As String() = Nothing
         OnAyarlar(Sub(f)
                       s = {f.txtPort.Text, f.txtCalisYili.Text, f.txtRptFatura.Text, f.optPrnUseIPPrinter.Checked, f.chkRptGunSonuSorulsun.Checked,
