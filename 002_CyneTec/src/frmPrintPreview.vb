@@ -1620,9 +1620,9 @@ handler:
     End Function
 
     ''' <summary>
-    ''' Load runs inside ShowDialog, after the FormPrint overloads have set cboCOMPORT.Text, so in
-    ''' preview the saved PrinterPort setting replaces that value. The delay choice is saved only by
-    ''' Cancel.
+    ''' Load runs inside ShowDialog, after PrintTest or the FormPrint overloads have set
+    ''' cboCOMPORT.Text; the saved PrinterPort setting fills it only where none was set. The delay
+    ''' choice is saved only by Cancel.
     ''' </summary>
     Private Sub frmPrintPreview_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If GetSetting("chkPrintDelay", "") = "1" Then
@@ -1630,7 +1630,7 @@ handler:
         Else
             chkPrintDelay.Checked = False
         End If
-        cboCOMPORT.Text = GetSetting("PrinterPort", "")
+        If cboCOMPORT.Text = "" Then cboCOMPORT.Text = GetSetting("PrinterPort", "")
     End Sub
     ''' <summary>
     ''' The entries are "ip,port" and the first one is selected. PrintTextPage splits this exact

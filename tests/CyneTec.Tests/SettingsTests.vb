@@ -284,11 +284,11 @@ Public Class SettingsTests
         Assert.Equal({"1500", "2050", "FATURA-A5", "True", "True", "True", "[H] Yerel Ayarlara Girebilsin"}, s)
     End Sub
 
-    ' Job 15: the test page to the serial stand-in (the saved port, COM4), to a network printer on 127.0.0.1 and to
-    ' the file; a baud rate, a printer address and a printer port that are refused.
+    ' Job 15: the test page to the serial stand-in (the chosen port COM2, not the saved COM4), to a network
+    ' printer on 127.0.0.1 and to the file; a baud rate, a printer address and a printer port that are refused.
     <Fact>
     Public Sub PrinterTestPageGoesToTheSerialPortTheNetworkAndAFile()
-        Dim sCom As String = Path.Combine(Environment.CurrentDirectory, "COM4.prn")
+        Dim sCom As String = Path.Combine(Environment.CurrentDirectory, "COM2.prn")
         Dim sDosya As String = "/My Documents/PelleTor Print/TESTPAGE.txt"
         File.Delete(sCom)
         If File.Exists(sDosya) Then File.Delete(sDosya)
@@ -305,7 +305,7 @@ Public Class SettingsTests
                                                                                                               End Sub)
         Try
             OnAyarlar(Sub(f)
-                          f.optPrnUseComPort.Checked = True
+                          f.optPrnUseComPort.Checked = True : f.cboCOMPORT.Text = "COM2"
                           For Each sHiz As String In {"hizli", "9600"}
                               f.cboBaudRate.Text = sHiz
                               Tikla(f.cmdPRNTest2)
