@@ -2623,7 +2623,7 @@ L0:
                CommaToPoint(mBakiye) & " AS Bakiye FROM CARI_HESAP_HAREKETLERI H WITH (NOLOCK)" & _
                " LEFT OUTER JOIN CARI_HESAPLAR K WITH (NOLOCK) ON K.cari_kod = H.cha_kod" & _
                " LEFT OUTER JOIN CARI_PERSONEL_TANIMLARI P WITH (NOLOCK) ON P.cari_per_kod = H.cha_satici_kodu" & _
-               " WHERE (H.cha_cari_cins = 0) AND (H.cha_kod = '" & Replace(sCariKod & "", "'", "''") & "') " & sFilter & " ORDER BY H.cha_tarihi"
+               " WHERE (H.cha_cari_cins = 0) AND (H.cha_kod = '" & Replace(sCariKod & "", "'", "''") & "') " & Replace(sFilter, "car_tarih", "H.cha_tarihi") & " ORDER BY H.cha_tarihi"
         Exit Function
 L0:
         If Not rd Is Nothing Then rd.Close()

@@ -334,8 +334,9 @@ Public Class CustomerStockReportTests
         End Using
     End Sub
 
-    ' Job 52: Rapor on a customer asks the date range, shows the movements from that date with the balance, and
-    ' Yazdır previews the statement (template CariDokum, brought by the download) and prints it.
+    ' Job 52: Rapor on a customer asks the date range, shows the movements in it with the balance (offline, from the
+    ' movements downloaded, none here), and Yazdır previews the server's statement of the range (template CariDokum,
+    ' brought by the download) and prints it, online or not.
     <Fact>
     Public Sub CariRaporShowsTheRangeAndPrintsTheStatement()
         Using erp As New SqlStandIn
@@ -343,34 +344,37 @@ Public Class CustomerStockReportTests
             Kurulum.Sablon(erp, "CariDokum", Kurulum.BantSablonu("CariKod|1|Left;CariUnvan1|2|Left;Islem|3|Left;Tutar|4|Right|#,##0.00;Bakiye|5|Right|#,##0.00",
                                                                   "ReportHeader=[F1  ] [F2          ]", "Detail=[F3          ][F4      ]", "ReportFooter=BAKIYE[F5      ]"))
             Kurulum.Indir()
-            glb_RptCariDokum = "CariDokum" : glb_OnlineCariKart = 1
-            Dim sSatirlar As String() = Nothing, sBakiye As String = ""
-            TestEnv.Drive(Sub()
-                              Using f As New frmCariHesapSelect
-                                  f.FormSelect()
-                              End Using
-                          End Sub,
-                          TestEnv.OnForm(Of frmCariHesapSelect)(Sub(s)
-                                                                    Kurulum.Bul(s, "C001")
-                                                                    s.cmdRapor.PerformClick()
-                                                                    s.cmdVazgec.PerformClick()
-                                                                End Sub),
-                          TestEnv.OnForm(Of frmFilter)(Sub(f)
-                                                           f.chkBaslama.Checked = True
-                                                           f.dtTarihBaslama.Value = Today.AddDays(-7)
-                                                           f.cmdTamam.PerformClick()
-                                                       End Sub),
-                          TestEnv.OnForm(Of frmCariRapor)(Sub(r)
-                                                              sSatirlar = Kurulum.Satirlar(r.grCariRapor.DataSource, "Islem", "Tutar")
-                                                              sBakiye = r.lblCariBakiye.Text
-                                                              r.cmdYazdir.PerformClick()
-                                                              r.cmdKapat.PerformClick()
-                                                          End Sub),
-                          TestEnv.OnForm(Of frmPrintPreview)(Sub(p) p.cmdPrint.PerformClick()))
-            Assert.Empty(TestEnv.Messages)
-            Assert.Equal({"Nakit Tahsilat|-400"}, sSatirlar)
-            Assert.Equal("Bakiye:600.00", sBakiye)
-            Assert.Equal("C001   MUSTERI BIR   " & vbCrLf & "NAKIT TAHSILAT   -400.00" & vbCrLf & "BAKIYE    600.00" & vbCrLf, Kurulum.DosyaBaskisi("CariDokum"))
+            glb_RptCariDokum = "CariDokum"
+            Dim oSonuc As New List(Of String)
+            For Each nOnline As Integer In {1, 0}
+                glb_OnlineCariKart = nOnline
+                TestEnv.Drive(Sub()
+                                  Using f As New frmCariHesapSelect
+                                      f.FormSelect()
+                                  End Using
+                              End Sub,
+                              TestEnv.OnForm(Of frmCariHesapSelect)(Sub(s)
+                                                                        Kurulum.Bul(s, "C001")
+                                                                        s.cmdRapor.PerformClick()
+                                                                        s.cmdVazgec.PerformClick()
+                                                                    End Sub),
+                              TestEnv.OnForm(Of frmFilter)(Sub(f)
+                                                               f.chkBaslama.Checked = True
+                                                               f.dtTarihBaslama.Value = Today.AddDays(-7)
+                                                               f.chkBitis.Checked = True
+                                                               f.dtTarihBitis.Value = Today
+                                                               f.cmdTamam.PerformClick()
+                                                           End Sub),
+                              TestEnv.OnForm(Of frmCariRapor)(Sub(r)
+                                                                  oSonuc.Add(String.Join(",", Kurulum.Satirlar(r.grCariRapor.DataSource, "Islem", "Tutar")) & " " & r.lblCariBakiye.Text)
+                                                                  r.cmdYazdir.PerformClick()
+                                                                  r.cmdKapat.PerformClick()
+                                                              End Sub),
+                              TestEnv.OnForm(Of frmPrintPreview)(Sub(p) p.cmdPrint.PerformClick()))
+                Assert.Empty(TestEnv.Messages)
+                Assert.Equal("C001   MUSTERI BIR   " & vbCrLf & "NAKIT TAHSILAT   -400.00" & vbCrLf & "BAKIYE    600.00" & vbCrLf, Kurulum.DosyaBaskisi("CariDokum"))
+            Next
+            Assert.Equal({"Nakit Tahsilat|-400 Bakiye:600.00", " Bakiye:0.00"}, oSonuc)
         End Using
     End Sub
 
