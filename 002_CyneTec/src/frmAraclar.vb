@@ -35,7 +35,7 @@ Public Class frmAraclar
         ' Lets the overlay paint before the sends block the UI thread.
         Application.DoEvents()
         Dim b_Connection_Started As Boolean = False
-        ' The flag records whether this call opened the connection, so the error path closes only
+        ' The flag records whether this call opened the connection, so both paths close only
         ' a connection it started itself.
         If dbConn.State <> ConnectionState.Open Then
             If StartDBConn() = False Then
@@ -63,6 +63,7 @@ Public Class frmAraclar
         End If
         frmSayimlar.SendSayimToServer()
         frmTahsilatMakbuzlari.SendTahsilatMakbuzlariToServer()
+        If b_Connection_Started Then StopDBConn()
         lblWait.Text = vbCrLf & vbCrLf + vbCrLf & "Gönderilme işlemi başarıyla tamamlandı."
         Timer1.Enabled = True
         ' Pumps messages until Timer1 ticks once, about 1000 ms, so the result text stays readable

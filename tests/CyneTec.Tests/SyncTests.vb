@@ -376,6 +376,11 @@ Public Class SyncTests
             For Each sTablo As String In {"STOK_HAREKETLERI WHERE sth_evraktip <> 4", "SIPARISLER", "PROFORMA_SIPARISLER", "DEPOLAR_ARASI_SIPARISLER", "SAYIM_SONUCLARI", "ZIYARET_HAREKETLERI"}
                 Assert.True(CInt(TestEnv.Local("SELECT COUNT(*) FROM " & sTablo & If(sTablo.Contains("WHERE"), " AND", " WHERE") & " bTransfer <> 1")) = 0, sTablo)
             Next
+            ' F/2 set aside, the server gone (a dead port): the next Gönder finds no connection left open and says so.
+            TestEnv.Local("UPDATE CARI_HESAP_HAREKETLERI SET bTransfer = 1")
+            nDBPortNo = TestEnv.FreePort()
+            Araclar(Sub(f) TestEnv.Press(f.btnTumunuGonder))
+            Assert.Equal({"Uzak sunucu bağlantısı yapılamadı!"}, TestEnv.Messages)
         End Using
     End Sub
 
