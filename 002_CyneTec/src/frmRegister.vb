@@ -225,6 +225,7 @@ again:
                     GoTo AlternatifKodayap2
                 End If
             Else
+                wResp.Close()
                 GoTo AlternatifKodayap2
             End If
 
@@ -422,6 +423,7 @@ again:
                     GoTo AlternatifKodayap2
                 End If
             End If
+            wResp.Close()
 
         Else
 

@@ -54,8 +54,13 @@ Public Class RegisterTests
 
     <Fact>
     Public Sub TheUpgradeIsRefusedAndTheProgramStays()
-        OnRegister(Sub(f) f.cmdProgramUpgrade.PerformClick())
-        Assert.Equal({"Kayıt sunucusu isteği reddetti: anahtar veya demo verilmez."}, TestEnv.Messages)
+        ' Pressed twice: the second press must get the refusal too, not wait for a connection the first left open.
+        Net.WebRequest.RegisterPrefix("http://127.0.0.1:" & oLisans.Port & "/", New KisaBekleme)
+        OnRegister(Sub(f)
+                       f.cmdProgramUpgrade.PerformClick()
+                       f.cmdProgramUpgrade.PerformClick()
+                   End Sub)
+        Assert.Equal({"Kayıt sunucusu isteği reddetti: anahtar veya demo verilmez.", "Kayıt sunucusu isteği reddetti: anahtar veya demo verilmez."}, TestEnv.Messages)
         Assert.Contains("GET /register/versionupdate?key=DEMO&", oLisans.Log.ToString())
         ' The update list offers no version above this one, so nothing is fetched or renamed.
         TestEnv.Drive(Sub() Assert.False(UpgradeKontrol()))

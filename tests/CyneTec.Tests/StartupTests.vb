@@ -51,6 +51,7 @@ Public Class StartupTests
     Public Sub RegisteringDemoShowsTheRefusal()
         Dim sProgram As String = TestEnv.FreshProgram()
         oLisans.Use()
+        Net.WebRequest.RegisterPrefix("http://127.0.0.1:" & oLisans.Port & "/", New KisaBekleme)
         Dim sDurum As String = Nothing
         TestEnv.Drive(Sub()
                           Dim f As New frmRegister
@@ -64,6 +65,9 @@ Public Class StartupTests
                                                          Assert.Equal("DEMO", f.txtKey.Text)
                                                          f.cmdRegister.PerformClick()
                                                          sDurum = f.txtMSG.Text
+                                                         f.txtMSG.Text = "" ' a second press in the same run refuses again
+                                                         f.cmdRegister.PerformClick()
+                                                         Assert.Equal(sDurum, f.txtMSG.Text)
                                                          f.cmdKapat.PerformClick()
                                                      End Sub))
         Assert.Equal("Kayıt sunucusu isteği reddetti: anahtar veya demo verilmez.", sDurum)
@@ -94,5 +98,16 @@ Public Class StartupTests
         Assert.False(bEnabled)
         Assert.DoesNotContain("ABCDE-FGHIJ", oLisans.Log.ToString())
     End Sub
+
+End Class
+
+' Requests to a stand-in give up after 5 s instead of 100 s: a press that waits for a free connection fails quickly.
+Public Class KisaBekleme
+    Implements Net.IWebRequestCreate
+
+    Public Function Create(ByVal uri As Uri) As Net.WebRequest Implements Net.IWebRequestCreate.Create
+        Create = Net.WebRequest.CreateDefault(uri)
+        Create.Timeout = 5000
+    End Function
 
 End Class
