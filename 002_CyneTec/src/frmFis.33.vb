@@ -53,6 +53,9 @@ Partial Public Class frmFis
 
         dgList.TableStyles.Add(DataGridColumnsFormat("STOKLAR", gridformat))
         dgList.RowHeadersVisible = False
+        ' Bound from the start, because Mono's grid needs a list when the focus leaves it before the
+        ' first search. An empty ArrayList shows no new-row line; the search then binds dt.
+        dgList.DataSource = New ArrayList
 
         Exit Sub
 hata:

@@ -419,6 +419,9 @@ HataVar:
         dgList.TableStyles.Add(DataGridColumnsFormat("STOKLAR", arrColumns))
 
         dgList.RowHeadersVisible = False
+        ' Bound from the start, because Mono's grid needs a list when the focus leaves it before the
+        ' first search. An empty ArrayList shows no new-row line; the search then binds dt.
+        dgList.DataSource = New ArrayList
 
         Exit Sub
 HataVar:

@@ -269,7 +269,7 @@ Public Class CustomerStockReportTests
                 Dim oSteps As New List(Of TestEnv.DriveStep) From {
                     TestEnv.OnForm(Of frmCariHesapSelect)(Sub(s)
                                                               s.cmdBul.PerformClick()
-                                                              If Not bTahsilat Then bListelendi = s.dgList.DataSource IsNot Nothing
+                                                              If Not bTahsilat Then bListelendi = TypeOf s.dgList.DataSource Is DataTable
                                                               Kurulum.Bul(s, "C002")
                                                               s.cmdSec.PerformClick()
                                                               If Not bTahsilat Then s.cmdYeni.PerformClick() : s.cmdVazgec.PerformClick()

@@ -389,6 +389,47 @@ Public Class SalesDocumentTests
         Assert.Equal("S002|" & F2(2) & vbLf & F2(118), Oku(Sub(f) f.FormEdit_Proforma(1)))
     End Sub
 
+    ' Issue 19: the customer picker, the document's "Liste" tab and the stock picker of "(+)" open with an empty grid; a
+    ' tap on it and then on the search box (the focus leaves the grid), and Seç before Listele, raise no error; the
+    ' searches and the line still work.
+    <Fact>
+    Public Sub SecicilerBosListedenAyrilir()
+        Hazirla()
+        Dim sHata As String = ""
+        Dim oAyril = Sub(f As Form, oListe As Control, oKutu As Control)
+                         Try
+                             f.ActiveControl = oListe
+                             GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oListe, {EventArgs.Empty})
+                             f.ActiveControl = oKutu
+                         Catch ex As Exception
+                             sHata &= f.Name & ": " & ex.ToString() & vbLf
+                         End Try
+                     End Sub
+        Gir(typEvrakTuru.Fatura_AcikToptanSatis, "", {},
+            TestEnv.OnForm(Of frmCariHesapSelect)(Sub(c)
+                                                      oAyril(c, c.dgList, c.txtCariKod)
+                                                      c.txtCariKod.Text = "C001"
+                                                      c.cmdBul.PerformClick()
+                                                      c.cmdSec.PerformClick()
+                                                  End Sub),
+            TestEnv.OnForm(Of frmFis)(Sub(f)
+                                          f.TabControl1.SelectedTab = f.TabPage7
+                                          oAyril(f, f.dgList, f.txtKodIsim)
+                                          f.TabControl1.SelectedTab = f.TabPage2
+                                          f.cmdEkle.PerformClick()
+                                      End Sub),
+            TestEnv.OnForm(Of frmStokSelect2)(Sub(s)
+                                                  oAyril(s, s.dgList, s.txtKodIsim)
+                                                  s.cmdSec.PerformClick()
+                                                  s.txtKodIsim.Text = "S002"
+                                                  s.cmdListele.PerformClick()
+                                                  s.cmdSec.PerformClick()
+                                              End Sub), Miktar("2"))
+        Assert.True(sHata = "", sHata)
+        Assert.Equal({"Kaydetmek istediğinizden emin misiniz?"}, TestEnv.Messages)
+        Assert.Equal("C001|S002|2", Satirlar("SELECT sth_cari_kodu,sth_stok_kod,sth_miktar FROM STOK_HAREKETLERI"))
+    End Sub
+
     ' The input checks of document entry, on one sales invoice of the demo: saving with no line, a line before the
     ' customer, a quantity that is not a number, a sixth line, a date outside the working year; then the save.
     <Fact>
