@@ -53,8 +53,7 @@ Partial Public Class frmFis
 
         dgList.TableStyles.Add(DataGridColumnsFormat("STOKLAR", gridformat))
         dgList.RowHeadersVisible = False
-        ' Bound from the start, because Mono's grid needs a list when the focus leaves it before the
-        ' first search. An empty ArrayList shows no new-row line; the search then binds dt.
+        ' An empty list until the search binds dt: Mono's grid needs one when the focus leaves it.
         dgList.DataSource = New ArrayList
 
         Exit Sub
