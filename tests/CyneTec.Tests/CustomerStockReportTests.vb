@@ -136,6 +136,18 @@ Friend NotInheritable Class Kurulum
         f.cmdBul.PerformClick()
     End Sub
 
+    ''' <summary>Opens the customer picker as Cari İşlemler does (FormSelect), finds C001 and runs action on it; then steps.</summary>
+    Friend Shared Sub C001Secicide(ByVal action As Action(Of frmCariHesapSelect), ByVal ParamArray steps() As TestEnv.DriveStep)
+        TestEnv.Drive(Sub()
+                          Using f As New frmCariHesapSelect
+                              f.FormSelect()
+                          End Using
+                      End Sub, {TestEnv.OnForm(Of frmCariHesapSelect)(Sub(s)
+                                                                          Bul(s, "C001")
+                                                                          action(s)
+                                                                      End Sub)}.Concat(steps).ToArray())
+    End Sub
+
 End Class
 
 ' Jobs 50-56 (issue 15): Cari İşlemler, customer cards, the statement, visits, the stock query, the day-end reports
@@ -234,22 +246,16 @@ Public Class CustomerStockReportTests
 
             glb_OnlineCariKart = 1 : glb_SipSevkOnlineSec = 1
             Dim sDetay As String() = Nothing, sSiparis As String() = Nothing
-            TestEnv.Drive(Sub()
-                              Using f As New frmCariHesapSelect
-                                  f.FormSelect()
-                              End Using
-                          End Sub,
-                          TestEnv.OnForm(Of frmCariHesapSelect)(Sub(s)
-                                                                    Kurulum.Bul(s, "C001")
-                                                                    s.miCariDetay.PerformClick()
-                                                                    sDetay = {s.lblIl.Text, s.lblIlce.Text, s.lblBakiye.Text, s.lblRisk1.Text, s.lblRisk2.Text, s.lblKrediLimiti.Text, s.lblSiparisBakiye.Text}
-                                                                    s.btnSiparisler.PerformClick()
-                                                                    s.cmdVazgec.PerformClick()
-                                                                End Sub),
-                          TestEnv.OnForm(Of frmCariSiparisList)(Sub(l)
-                                                                    sSiparis = Kurulum.Satirlar(l.grSiparis.DataSource, "Stok_Kod", "Stok_Isim", "Miktar")
-                                                                    l.cmdVazgec.PerformClick()
-                                                                End Sub, Function(l) l.txtCariKodu.Text = "C001"))
+            Kurulum.C001Secicide(Sub(s)
+                                     s.miCariDetay.PerformClick()
+                                     sDetay = {s.lblIl.Text, s.lblIlce.Text, s.lblBakiye.Text, s.lblRisk1.Text, s.lblRisk2.Text, s.lblKrediLimiti.Text, s.lblSiparisBakiye.Text}
+                                     s.btnSiparisler.PerformClick()
+                                     s.cmdVazgec.PerformClick()
+                                 End Sub,
+                                 TestEnv.OnForm(Of frmCariSiparisList)(Sub(l)
+                                                                           sSiparis = Kurulum.Satirlar(l.grSiparis.DataSource, "Stok_Kod", "Stok_Isim", "Miktar")
+                                                                           l.cmdVazgec.PerformClick()
+                                                                       End Sub, Function(l) l.txtCariKodu.Text = "C001"))
             Assert.Empty(TestEnv.Messages)
             Assert.Equal({"Ankara", "Çankaya", "600.00", "200.00", "200.00", "5,000.00", "147.50"}, sDetay)
             Assert.Equal({"S001|Stok Bir|6"}, sSiparis)
@@ -317,17 +323,11 @@ Public Class CustomerStockReportTests
             Dim oSonuc As New List(Of String)
             For Each nOnline As Integer In {1, 0}
                 glb_OnlineCariKart = nOnline
-                TestEnv.Drive(Sub()
-                                  Using f As New frmCariHesapSelect
-                                      f.FormSelect()
-                                  End Using
-                              End Sub,
-                              TestEnv.OnForm(Of frmCariHesapSelect)(Sub(s)
-                                                                        Kurulum.Bul(s, "C001")
-                                                                        s.miCariDetay.PerformClick()
-                                                                        oSonuc.Add(String.Join(" ", s.lblBakiye.Text, s.lblRisk1.Text, s.lblRisk2.Text, s.lblKrediLimiti.Text, s.lblSiparisBakiye.Text))
-                                                                        s.cmdVazgec.PerformClick()
-                                                                    End Sub))
+                Kurulum.C001Secicide(Sub(s)
+                                         s.miCariDetay.PerformClick()
+                                         oSonuc.Add(String.Join(" ", s.lblBakiye.Text, s.lblRisk1.Text, s.lblRisk2.Text, s.lblKrediLimiti.Text, s.lblSiparisBakiye.Text))
+                                         s.cmdVazgec.PerformClick()
+                                     End Sub)
             Next
             Assert.Empty(TestEnv.Messages)
             Assert.Equal({"600.00 200.00 200.00 5,000.00 147.50", "718.00 200.00 200.00 5,000.00 0.00"}, oSonuc)
@@ -348,29 +348,23 @@ Public Class CustomerStockReportTests
             Dim oSonuc As New List(Of String)
             For Each nOnline As Integer In {1, 0}
                 glb_OnlineCariKart = nOnline
-                TestEnv.Drive(Sub()
-                                  Using f As New frmCariHesapSelect
-                                      f.FormSelect()
-                                  End Using
-                              End Sub,
-                              TestEnv.OnForm(Of frmCariHesapSelect)(Sub(s)
-                                                                        Kurulum.Bul(s, "C001")
-                                                                        s.cmdRapor.PerformClick()
-                                                                        s.cmdVazgec.PerformClick()
-                                                                    End Sub),
-                              TestEnv.OnForm(Of frmFilter)(Sub(f)
-                                                               f.chkBaslama.Checked = True
-                                                               f.dtTarihBaslama.Value = Today.AddDays(-7)
-                                                               f.chkBitis.Checked = True
-                                                               f.dtTarihBitis.Value = Today
-                                                               f.cmdTamam.PerformClick()
-                                                           End Sub),
-                              TestEnv.OnForm(Of frmCariRapor)(Sub(r)
-                                                                  oSonuc.Add(String.Join(",", Kurulum.Satirlar(r.grCariRapor.DataSource, "Islem", "Tutar")) & " " & r.lblCariBakiye.Text)
-                                                                  r.cmdYazdir.PerformClick()
-                                                                  r.cmdKapat.PerformClick()
-                                                              End Sub),
-                              TestEnv.OnForm(Of frmPrintPreview)(Sub(p) p.cmdPrint.PerformClick()))
+                Kurulum.C001Secicide(Sub(s)
+                                         s.cmdRapor.PerformClick()
+                                         s.cmdVazgec.PerformClick()
+                                     End Sub,
+                                     TestEnv.OnForm(Of frmFilter)(Sub(f)
+                                                                      f.chkBaslama.Checked = True
+                                                                      f.dtTarihBaslama.Value = Today.AddDays(-7)
+                                                                      f.chkBitis.Checked = True
+                                                                      f.dtTarihBitis.Value = Today
+                                                                      f.cmdTamam.PerformClick()
+                                                                  End Sub),
+                                     TestEnv.OnForm(Of frmCariRapor)(Sub(r)
+                                                                         oSonuc.Add(String.Join(",", Kurulum.Satirlar(r.grCariRapor.DataSource, "Islem", "Tutar")) & " " & r.lblCariBakiye.Text)
+                                                                         r.cmdYazdir.PerformClick()
+                                                                         r.cmdKapat.PerformClick()
+                                                                     End Sub),
+                                     TestEnv.OnForm(Of frmPrintPreview)(Sub(p) p.cmdPrint.PerformClick()))
                 Assert.Empty(TestEnv.Messages)
                 Assert.Equal("C001   MUSTERI BIR   " & vbCrLf & "NAKIT TAHSILAT   -400.00" & vbCrLf & "BAKIYE    600.00" & vbCrLf, Kurulum.DosyaBaskisi("CariDokum"))
             Next
