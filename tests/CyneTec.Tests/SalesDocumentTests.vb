@@ -191,22 +191,17 @@ Public Class SalesDocumentTests
     Public Sub SatisFaturasiAcikVeKapali()
         Hazirla()
         Dim eTip As typEvrakTuru = TipSec("NewFatura", typEvrakTuru.Fatura_AcikToptanSatis)
-        TestEnv.Drive(Sub()
-                          Dim f As New frmFis
-                          f.FormNew(eTip)
-                          Assert.Equal(MsgBoxResult.Ok, f.Result)
-                      End Sub, Cari("C001"), Okut(BARKOD1),
-                      TestEnv.OnForm(Of frmFisItem)(Sub(i)
-                                                        i.txtMiktar.Text = "2"
-                                                        i.TabControl1.SelectedTab = i.TabPage2
-                                                        i.btnIskonto1.PerformClick()
-                                                        i.cmdKaydet.PerformClick()
-                                                    End Sub), Tus("btn1", "btn0"),
-                      TestEnv.OnForm(Of frmFis)(Sub(f)
-                                                    f.TabControl1.SelectedTab = f.TabPage4
-                                                    f.btnIskonto2.PerformClick()
-                                                    f.cmdKaydet.PerformClick()
-                                                End Sub), Tus("btn5"), TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"))
+        Gir(eTip, "C001", {}, Okut(BARKOD1),
+            TestEnv.OnForm(Of frmFisItem)(Sub(i)
+                                              i.txtMiktar.Text = "2"
+                                              i.TabControl1.SelectedTab = i.TabPage2
+                                              i.btnIskonto1.PerformClick()
+                                              i.cmdKaydet.PerformClick()
+                                          End Sub), Tus("btn1", "btn0"),
+            TestEnv.OnForm(Of frmFis)(Sub(f)
+                                          f.TabControl1.SelectedTab = f.TabPage4
+                                          f.btnIskonto2.PerformClick()
+                                      End Sub), Tus("btn5"))
         Assert.Equal(MsgBoxResult.Ok, Gir(TipSec("NewFatura", typEvrakTuru.Fatura_KapaliToptanSatis), "C001", {BARKOD1, "1"}))
         Assert.Equal("1|C001|A|1|63|0|0|600|60|27|92.34|605.34" & vbLf & "2|K01|A|2|63|0|1|354|0|0|54|354",
                      Satirlar("SELECT cha_RECno,cha_kod,cha_evrakno_seri,cha_evrakno_sira,cha_evrak_tip,cha_normal_Iade,cha_tpoz,cha_aratoplam,cha_ft_iskonto1,cha_ft_iskonto2,cha_vergi4,cha_meblag FROM CARI_HESAP_HAREKETLERI ORDER BY cha_RECno"))
@@ -230,17 +225,13 @@ Public Class SalesDocumentTests
         Assert.True(oSip.Insert_Local())
         glb_SiparisSecimi = 1 : glb_SipSevkOnlineSec = 0
         Dim eTip As typEvrakTuru = TipSec("NewFatura", typEvrakTuru.Fatura_AcikToptanSatis)
-        TestEnv.Drive(Sub()
-                          Dim f As New frmFis
-                          f.FormNew(eTip)
-                          Assert.Equal(MsgBoxResult.Ok, f.Result)
-                      End Sub, Cari("C001"),
-                      TestEnv.OnForm(Of frmFis)(Sub(f)
-                                                    f.TabControl1.SelectedTab = f.TabPage2
-                                                    f.cmdSiparisSelect.PerformClick()
-                                                End Sub),
-                      TestEnv.OnForm(Of frmSiparisSelect2)(Sub(s) s.cmdSec.PerformClick()), Okut(BARKOD1), Miktar("2"), Kaydet(),
-                      TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"), TestEnv.OnMessage("Kapanmamis siparisler var", "OK"))
+        Gir(eTip, "C001", {},
+            TestEnv.OnForm(Of frmFis)(Sub(f)
+                                          f.TabControl1.SelectedTab = f.TabPage2
+                                          f.cmdSiparisSelect.PerformClick()
+                                      End Sub),
+            TestEnv.OnForm(Of frmSiparisSelect2)(Sub(s) s.cmdSec.PerformClick()), Okut(BARKOD1), Miktar("2"),
+            TestEnv.OnMessage("Kapanmamis siparisler var", "OK"))
         Assert.Equal("S001|2|500|90|100", Satirlar("SELECT sth_stok_kod,sth_miktar,sth_tutar,sth_vergi,sth_sip_recid_recno FROM STOK_HAREKETLERI"))
         Assert.Equal("C001|500|90|590", Satirlar("SELECT cha_kod,cha_aratoplam,cha_vergi4,cha_meblag FROM CARI_HESAP_HAREKETLERI"))
         Assert.Equal("100|3|2|-2", Satirlar("SELECT sip_RECno,sip_miktar,sip_teslim_miktar,bTransfer FROM SIPARISLER"))
@@ -252,17 +243,12 @@ Public Class SalesDocumentTests
     Public Sub IadeAlisFaturasi()
         Hazirla()
         Dim eTip As typEvrakTuru = TipSec("NewFatura", typEvrakTuru.Fatura_AcikToptanIadeAlis)
-        TestEnv.Drive(Sub()
-                          Dim f As New frmFis
-                          f.FormNew(eTip)
-                          Assert.Equal(MsgBoxResult.Ok, f.Result)
-                      End Sub, Cari("C001"), Okut(BARKOD2),
-                      TestEnv.OnForm(Of frmFisItem)(Sub(i)
-                                                        i.cmdMiktar.PerformClick()
-                                                        i.cmdKaydet.PerformClick()
-                                                    End Sub),
-                      Tus("btn3", "btnVirgul", "btn5"),
-                      Kaydet(), TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"))
+        Gir(eTip, "C001", {}, Okut(BARKOD2),
+            TestEnv.OnForm(Of frmFisItem)(Sub(i)
+                                              i.cmdMiktar.PerformClick()
+                                              i.cmdKaydet.PerformClick()
+                                          End Sub),
+            Tus("btn3", "btnVirgul", "btn5"))
         Assert.Equal("C001|AI|1|0|1|1|175|31.5|206.5", Satirlar("SELECT cha_kod,cha_evrakno_seri,cha_evrakno_sira,cha_evrak_tip,cha_tip,cha_normal_Iade,cha_aratoplam,cha_vergi4,cha_meblag FROM CARI_HESAP_HAREKETLERI"))
         Assert.Equal("S002|3.5|0|1|3", Satirlar("SELECT sth_stok_kod,sth_miktar,sth_tip,sth_normal_iade,sth_evraktip FROM STOK_HAREKETLERI"))
         Assert.Equal("S001|1|50" & vbLf & "S002|1|3.5" & vbLf & "C001|-206.5", Bakiyeler())
