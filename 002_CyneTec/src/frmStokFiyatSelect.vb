@@ -89,6 +89,12 @@ Partial Public Class frmStokFiyatSelect
 
         dgList.TableStyles.Add(DataGridColumnsFormat(dt.TableName, arrColumns))
         dgList.RowHeadersVisible = False
+        ' Display-only, with no new-row ("*") line. Without AllowNew = False, Mono's grid still tries
+        ' to edit a row when it gets the focus, and with an empty dt there is none (IndexOutOfRange).
+        dgList.ReadOnly = True
+        dt.DefaultView.AllowNew = False
+        ' An empty list until RefreshList binds dt: Mono's grid needs one when the focus leaves it.
+        dgList.DataSource = New ArrayList
         Exit Sub
 hata:
         MsgBox("HATA: Initialize_DataGrid" & Err.Number & " - " & Err.Description)
