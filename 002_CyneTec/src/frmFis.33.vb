@@ -53,6 +53,7 @@ Partial Public Class frmFis
 
         dgList.TableStyles.Add(DataGridColumnsFormat("STOKLAR", gridformat))
         dgList.RowHeadersVisible = False
+        dgList.ReadOnly = True
         ' An empty list until the search binds dt: Mono's grid needs one when the focus leaves it.
         dgList.DataSource = New ArrayList
 

@@ -135,6 +135,7 @@ Partial Public Class frmSiparisSelect2
         Me.grSiparis.BackgroundColor = System.Drawing.Color.FromArgb(CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer), CType(CType(128, Byte), Integer))
         Me.grSiparis.Location = New System.Drawing.Point(3, 30)
         Me.grSiparis.Name = "grSiparis"
+        Me.grSiparis.ReadOnly = True
         Me.grSiparis.Size = New System.Drawing.Size(228, 160)
         Me.grSiparis.TabIndex = 0
         '
