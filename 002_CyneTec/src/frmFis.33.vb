@@ -54,6 +54,8 @@ Partial Public Class frmFis
         dgList.TableStyles.Add(DataGridColumnsFormat("STOKLAR", gridformat))
         dgList.RowHeadersVisible = False
         dgList.ReadOnly = True
+        ' No new row either: Mono's read-only grid fails when an empty list that allows one gets the focus.
+        dt.DefaultView.AllowNew = False
         ' An empty list until the search binds dt: Mono's grid needs one when the focus leaves it.
         dgList.DataSource = New ArrayList
 

@@ -15,6 +15,8 @@ Partial Public Class frmSiparisSelect2
         Dim bRemote As Boolean
 
         Dim dtSiparisList As New DataTable
+        ' No new row: Mono's read-only grSiparis fails when an empty list that allows one gets the focus.
+        dtSiparisList.DefaultView.AllowNew = False
 
         Dim ceCmd As SqlCeCommand
         Dim cmd As SqlCommand

@@ -377,7 +377,7 @@ Public Class SalesDocumentTests
 
     ' Issue 19: the customer picker, the document's "Liste" tab and the stock picker of "(+)" open with an empty grid; a
     ' tap on it and then on the search box (the focus leaves the grid), and Seç before Listele, raise no error; the
-    ' searches and the line still work; a search in "Liste" that finds nothing, then a double tap, raises nothing (issue 22).
+    ' searches and the line still work; a search in "Liste" that finds nothing, then a tap and a double tap, raise nothing (issue 22).
     <Fact>
     Public Sub SecicilerBosListedenAyrilir()
         Hazirla()
@@ -402,6 +402,7 @@ Public Class SalesDocumentTests
                                           f.TabControl1.SelectedTab = f.TabPage7
                                           oAyril(f, f.dgList, f.txtKodIsim)
                                           f.txtKodIsim.Text = "YOK" : f.cmdListele.PerformClick()
+                                          oAyril(f, f.dgList, f.txtKodIsim)
                                           GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.dgList, {EventArgs.Empty})
                                           f.TabControl1.SelectedTab = f.TabPage2
                                           f.cmdEkle.PerformClick()
