@@ -159,6 +159,7 @@ Public Class frmCariHesapSelect
 
         dgList.TableStyles.Add(DataGridColumnsFormat(dt.TableName, fColumns))
         dgList.RowHeadersVisible = False
+        dgList.ReadOnly = True
         ' An empty list until the search binds dt: Mono's grid needs one when the focus leaves it.
         dgList.DataSource = New ArrayList
 
@@ -425,6 +426,8 @@ flag1:
                 GoTo flag1
             End If
         End If
+        ' Mono's read-only grid misses the first row added to a list it showed empty: bind afresh.
+        dgList.DataSource = Nothing
         dgList.DataSource = dt
 
         Exit Sub

@@ -419,6 +419,7 @@ HataVar:
         dgList.TableStyles.Add(DataGridColumnsFormat("STOKLAR", arrColumns))
 
         dgList.RowHeadersVisible = False
+        dgList.ReadOnly = True
         ' An empty list until the search binds dt: Mono's grid needs one when the focus leaves it.
         dgList.DataSource = New ArrayList
 
@@ -586,6 +587,8 @@ TekrarGit:
             End If
         End If
 
+        ' Mono's read-only grid misses the first row added to a list it showed empty: bind afresh.
+        dgList.DataSource = Nothing
         dgList.DataSource = dt
 
         Exit Sub

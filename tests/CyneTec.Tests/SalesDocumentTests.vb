@@ -377,7 +377,9 @@ Public Class SalesDocumentTests
 
     ' Issue 19: the customer picker, the document's "Liste" tab and the stock picker of "(+)" open with an empty grid; a
     ' tap on it and then on the search box (the focus leaves the grid), and Seç before Listele, raise no error; the
-    ' searches and the line still work; a search in "Liste" that finds nothing, then a tap and a double tap, raise nothing (issue 22).
+    ' searches and the line still work. Issue 22: the grids show no append line: a search that finds nothing, then a tap,
+    ' a double tap or Seç, picks nothing and raises nothing; the next search lists its rows, and Enter on a customer code
+    ' that finds one customer picks it.
     <Fact>
     Public Sub SecicilerBosListedenAyrilir()
         Hazirla()
@@ -394,9 +396,11 @@ Public Class SalesDocumentTests
         Gir(typEvrakTuru.Fatura_AcikToptanSatis, "", {},
             TestEnv.OnForm(Of frmCariHesapSelect)(Sub(c)
                                                       oAyril(c, c.dgList, c.txtCariKod)
-                                                      c.txtCariKod.Text = "C001"
-                                                      c.cmdBul.PerformClick()
-                                                      c.cmdSec.PerformClick()
+                                                      For Each sKod As String In {"zzz", "C001"}
+                                                          c.txtCariKod.Text = sKod
+                                                          GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c.txtCariKod, {New KeyEventArgs(Keys.Enter)})
+                                                          oAyril(c, c.dgList, c.txtCariKod)
+                                                      Next
                                                   End Sub),
             TestEnv.OnForm(Of frmFis)(Sub(f)
                                           f.TabControl1.SelectedTab = f.TabPage7
@@ -404,10 +408,16 @@ Public Class SalesDocumentTests
                                           f.txtKodIsim.Text = "YOK" : f.cmdListele.PerformClick()
                                           oAyril(f, f.dgList, f.txtKodIsim)
                                           GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.dgList, {EventArgs.Empty})
+                                          f.txtKodIsim.Text = "S002" : f.cmdListele.PerformClick()
+                                          If f.dgList.VisibleRowCount <> 1 Then sHata &= "Liste: S002 " & f.dgList.VisibleRowCount & vbLf
                                           f.TabControl1.SelectedTab = f.TabPage2
                                           f.cmdEkle.PerformClick()
                                       End Sub),
             TestEnv.OnForm(Of frmStokSelect2)(Sub(s)
+                                                  oAyril(s, s.dgList, s.txtKodIsim)
+                                                  s.cmdSec.PerformClick()
+                                                  s.txtKodIsim.Text = "zzz"
+                                                  s.cmdListele.PerformClick()
                                                   oAyril(s, s.dgList, s.txtKodIsim)
                                                   s.cmdSec.PerformClick()
                                                   s.txtKodIsim.Text = "S002"
