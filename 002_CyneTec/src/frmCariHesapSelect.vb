@@ -159,7 +159,9 @@ Public Class frmCariHesapSelect
 
         dgList.TableStyles.Add(DataGridColumnsFormat(dt.TableName, fColumns))
         dgList.RowHeadersVisible = False
+        ' Display-only, with no new-row line: with one, Mono's read-only grid fails when an empty list gets the focus.
         dgList.ReadOnly = True
+        dt.DefaultView.AllowNew = False
         ' An empty list until the search binds dt: Mono's grid needs one when the focus leaves it.
         dgList.DataSource = New ArrayList
 

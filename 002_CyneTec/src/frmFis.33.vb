@@ -53,8 +53,8 @@ Partial Public Class frmFis
 
         dgList.TableStyles.Add(DataGridColumnsFormat("STOKLAR", gridformat))
         dgList.RowHeadersVisible = False
+        ' Display-only, with no new-row line: with one, Mono's read-only grid fails when an empty list gets the focus.
         dgList.ReadOnly = True
-        ' No new row either: Mono's read-only grid fails when an empty list that allows one gets the focus.
         dt.DefaultView.AllowNew = False
         ' An empty list until the search binds dt: Mono's grid needs one when the focus leaves it.
         dgList.DataSource = New ArrayList
@@ -242,6 +242,8 @@ hata:
 Devam:
         Loop
 
+        ' Mono's read-only grid misses the first row added to a list it showed empty: bind afresh.
+        dgList.DataSource = Nothing
         dgList.DataSource = dt
 
         Exit Sub

@@ -1339,6 +1339,7 @@ Hata:
                 txtPartiKodu.Text = .cPARTILOT.pl_partikodu
                 txtLotNo.Text = .cPARTILOT.pl_lotno
             End If
+            .Dispose()
         End With
     End Sub
 

@@ -93,6 +93,8 @@ Public Class frmPartiLotSelect
             dataAdapter.Fill(dt)
         End If
 
+        ' Mono's read-only grid misses the first row added to a list it showed empty: bind afresh.
+        dgList.DataSource = Nothing
         dgList.DataSource = dt
         Exit Sub
 
@@ -140,6 +142,11 @@ HandleError:
         ' The style applies only because its name matches dt.TableName "PARTILOT".
         Me.dgList.TableStyles.Add(DataGridColumnsFormat(dt.TableName, col))
         Me.dgList.RowHeadersVisible = False
+        ' Display-only, with no new-row line: with one, Mono's read-only grid fails when an empty list gets the focus.
+        Me.dgList.ReadOnly = True
+        dt.DefaultView.AllowNew = False
+        ' An empty list until the search binds dt: Mono's grid needs one when the focus leaves it.
+        Me.dgList.DataSource = New ArrayList
         Exit Sub
 
 HandleError:

@@ -408,8 +408,8 @@ Public Class SalesDocumentTests
                                           f.txtKodIsim.Text = "YOK" : f.cmdListele.PerformClick()
                                           oAyril(f, f.dgList, f.txtKodIsim)
                                           GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.dgList, {EventArgs.Empty})
-                                          f.txtKodIsim.Text = "S002" : f.cmdListele.PerformClick()
-                                          If f.dgList.VisibleRowCount <> 1 Then sHata &= "Liste: S002 " & f.dgList.VisibleRowCount & vbLf
+                                          f.txtKodIsim.Text = "URUN 2" : f.cmdListele.PerformClick()
+                                          If f.dgList.VisibleRowCount <> 1 Then sHata &= "Liste: URUN 2 " & f.dgList.VisibleRowCount & vbLf
                                           f.TabControl1.SelectedTab = f.TabPage2
                                           f.cmdEkle.PerformClick()
                                       End Sub),

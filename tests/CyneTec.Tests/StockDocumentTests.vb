@@ -422,7 +422,8 @@ Public Class StockDocumentTests
     ' Job 38, new barcode and lot inside a transfer slip: an unknown EAN-8 is defined on S001 by frmBarkodTanimla
     ' (checks: EAN-13 length, no stock, a barcode already defined) and the scan goes on; L001 is lot tracked, its
     ' lot P24/7 is made in frmPartiLotItem (checks: no lot code, lot and quality values numeric, the same lot twice)
-    ' and chosen in frmPartiLotSelect. Both wait as new (bTransfer 2) for sending.
+    ' and chosen in frmPartiLotSelect, after a filter finding none where Seç does nothing. Both wait as new (bTransfer 2)
+    ' for sending.
     <Fact>
     Public Sub YeniBarkodVePartiLot()
         Hazirla()
@@ -458,6 +459,8 @@ Public Class StockDocumentTests
         s.AddRange({Okut("8690000000035"), TestEnv.OnForm(Of frmPartiLotSelect)(Sub(f) Bas(f.btnYeni)), fLot("", "0", "0"), fLot("P24", "x", "0"), fLot("P24", "7", "a"), fLot("P24", "7", "0"),
                     TestEnv.OnForm(Of frmPartiLotSelect)(Sub(f) Bas(f.btnYeni)), fLot("P24", "7", "0"), TestEnv.OnForm(Of frmPartiLotItem)(Sub(f) Bas(f.cmdVazgec)),
                     TestEnv.OnForm(Of frmPartiLotSelect)(Sub(f)
+                                                             f.txtPartiKod.Text = "Z" : Bas(f.btnBul) : Bas(f.cmdSec)
+                                                             f.txtPartiKod.Text = ""
                                                              Bas(f.btnBul)
                                                              Bas(f.cmdSec)
                                                          End Sub), Miktar("1")})
