@@ -89,8 +89,7 @@ Partial Public Class frmStokFiyatSelect
 
         dgList.TableStyles.Add(DataGridColumnsFormat(dt.TableName, arrColumns))
         dgList.RowHeadersVisible = False
-        ' Display-only, with no new-row ("*") line. Without AllowNew = False, Mono's grid still tries
-        ' to edit a row when it gets the focus, and with an empty dt there is none (IndexOutOfRange).
+        ' Display-only, with no new-row line: with one, Mono's read-only grid fails when an empty list gets the focus.
         dgList.ReadOnly = True
         dt.DefaultView.AllowNew = False
         ' An empty list until RefreshList binds dt: Mono's grid needs one when the focus leaves it.
