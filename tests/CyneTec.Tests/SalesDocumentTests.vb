@@ -384,10 +384,11 @@ Public Class SalesDocumentTests
     Public Sub SecicilerBosListedenAyrilir()
         Hazirla()
         Dim sHata As String = ""
+        Dim oOlay = Sub(c As Control, sOlay As String, e As EventArgs) GetType(Control).GetMethod(sOlay, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
         Dim oAyril = Sub(f As Form, oListe As Control, oKutu As Control)
                          Try
                              f.ActiveControl = oListe
-                             GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oListe, {EventArgs.Empty})
+                             oOlay(oListe, "OnClick", EventArgs.Empty)
                              f.ActiveControl = oKutu
                          Catch ex As Exception
                              sHata &= f.Name & ": " & ex.ToString() & vbLf
@@ -398,7 +399,7 @@ Public Class SalesDocumentTests
                                                       oAyril(c, c.dgList, c.txtCariKod)
                                                       For Each sKod As String In {"zzz", "C001"}
                                                           c.txtCariKod.Text = sKod
-                                                          GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c.txtCariKod, {New KeyEventArgs(Keys.Enter)})
+                                                          oOlay(c.txtCariKod, "OnKeyDown", New KeyEventArgs(Keys.Enter))
                                                           oAyril(c, c.dgList, c.txtCariKod)
                                                       Next
                                                   End Sub),
@@ -407,7 +408,7 @@ Public Class SalesDocumentTests
                                           oAyril(f, f.dgList, f.txtKodIsim)
                                           f.txtKodIsim.Text = "YOK" : f.cmdListele.PerformClick()
                                           oAyril(f, f.dgList, f.txtKodIsim)
-                                          GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.dgList, {EventArgs.Empty})
+                                          oOlay(f.dgList, "OnDoubleClick", EventArgs.Empty)
                                           f.txtKodIsim.Text = "URUN 2" : f.cmdListele.PerformClick()
                                           If f.dgList.VisibleRowCount <> 1 Then sHata &= "Liste: URUN 2 " & f.dgList.VisibleRowCount & vbLf
                                           f.TabControl1.SelectedTab = f.TabPage2
