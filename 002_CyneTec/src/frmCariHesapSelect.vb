@@ -188,6 +188,11 @@ Hata:
 
         bDataExist = True
 
+        ' Unbound during the fill: a grid bound to an empty list that gets its first row ignores every later change of
+        ' its current row under Mono. An empty table of dt's name, so Mono keeps the table style's columns (a list of
+        ' another name empties them) and an early exit leaves it bound.
+        dgList.DataSource = New DataTable(dt.TableName)
+
         ' Fill adds to the rows already in dt, so clearing first keeps a repeated search from
         ' listing accounts twice.
         dt.Rows.Clear()
@@ -428,8 +433,6 @@ flag1:
                 GoTo flag1
             End If
         End If
-        ' Mono's read-only grid misses the first row added to a list it showed empty: bind afresh.
-        dgList.DataSource = Nothing
         dgList.DataSource = dt
 
         Exit Sub

@@ -378,8 +378,8 @@ Public Class SalesDocumentTests
     ' Issue 19: the customer picker, the document's "Liste" tab and the stock picker of "(+)" open with an empty grid; a
     ' tap on it and then on the search box (the focus leaves the grid), and Seç before Listele, raise no error; the
     ' searches and the line still work. Issue 22: the grids show no append line: a search that finds nothing, then a tap,
-    ' a double tap or Seç, picks nothing and raises nothing; the next search lists its rows, and Enter on a customer code
-    ' that finds one customer picks it.
+    ' a double tap or Seç, picks nothing and raises nothing; the next search lists its rows. Issue 25: after the empty
+    ' search, Enter on a code that lists two customers, a tap on the second and Seç pick the second.
     <Fact>
     Public Sub SecicilerBosListedenAyrilir()
         Hazirla()
@@ -397,11 +397,13 @@ Public Class SalesDocumentTests
         Gir(typEvrakTuru.Fatura_AcikToptanSatis, "", {},
             TestEnv.OnForm(Of frmCariHesapSelect)(Sub(c)
                                                       oAyril(c, c.dgList, c.txtCariKod)
-                                                      For Each sKod As String In {"zzz", "C001"}
+                                                      For Each sKod As String In {"zzz", "T0"}
                                                           c.txtCariKod.Text = sKod
                                                           oOlay(c.txtCariKod, "OnKeyDown", New KeyEventArgs(Keys.Enter))
                                                           oAyril(c, c.dgList, c.txtCariKod)
                                                       Next
+                                                      c.dgList.CurrentRowIndex = 1
+                                                      c.cmdSec.PerformClick()
                                                   End Sub),
             TestEnv.OnForm(Of frmFis)(Sub(f)
                                           f.TabControl1.SelectedTab = f.TabPage7
@@ -427,7 +429,7 @@ Public Class SalesDocumentTests
                                               End Sub), Miktar("2"))
         Assert.True(sHata = "", sHata)
         Assert.Equal({"Kaydetmek istediğinizden emin misiniz?"}, TestEnv.Messages)
-        Assert.Equal("C001|S002|2", Satirlar("SELECT sth_cari_kodu,sth_stok_kod,sth_miktar FROM STOK_HAREKETLERI"))
+        Assert.Equal("T002|S002|2", Satirlar("SELECT sth_cari_kodu,sth_stok_kod,sth_miktar FROM STOK_HAREKETLERI"))
     End Sub
 
     ' The input checks of document entry, on one sales invoice of the demo: saving with no line, a line before the
