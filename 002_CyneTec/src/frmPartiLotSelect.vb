@@ -46,7 +46,12 @@ Public Class frmPartiLotSelect
         Dim dataAdapter     As SqlCeDataAdapter
         Dim dataAdapterC    As SqlDataAdapter
 
-        ' The grid stays bound to the same dt, so clearing and refilling it keeps the table style
+        ' Unbound during the fill: a grid bound to an empty list that gets its first row ignores every later change of
+        ' its current row under Mono. An empty copy of dt, with no new row like dt, so an early exit leaves it bound;
+        ' not an ArrayList, whose binding would clear the columns of dt's table style under Mono.
+        dgList.DataSource = New DataView(dt.Clone())
+        CType(dgList.DataSource, DataView).AllowNew = False
+        ' The grid is bound to the same dt again after the fill, so clearing and refilling it keeps the table style
         ' set up in Initialize_DataGrid.
         dt.Rows.Clear()
 
@@ -93,8 +98,6 @@ Public Class frmPartiLotSelect
             dataAdapter.Fill(dt)
         End If
 
-        ' Mono's read-only grid misses the first row added to a list it showed empty: bind afresh.
-        dgList.DataSource = Nothing
         dgList.DataSource = dt
         Exit Sub
 
