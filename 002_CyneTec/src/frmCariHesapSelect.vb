@@ -189,10 +189,9 @@ Hata:
         bDataExist = True
 
         ' Unbound during the fill: a grid bound to an empty list that gets its first row ignores every later change of
-        ' its current row under Mono. An empty table of dt's name, so Mono keeps the table style's columns (a list of
-        ' another name empties them) and an early exit leaves it bound.
-        dgList.DataSource = New DataTable(dt.TableName)
-
+        ' its current row under Mono. An empty copy of dt with no new-row line, so an early exit leaves it bound and the
+        ' table style keeps its columns (Mono empties them when the grid takes a list of another name).
+        dgList.DataSource = New DataView(dt.Clone()) With {.AllowNew = False}
         ' Fill adds to the rows already in dt, so clearing first keeps a repeated search from
         ' listing accounts twice.
         dt.Rows.Clear()

@@ -192,9 +192,9 @@ hata:
             sqlQuery = "SELECT sto_RECno,sto_kod,sto_isim FROM STOKLAR WHERE 1=1 AND sto_pasif_fl = 0 " & sqlText & "  ORDER BY sto_kod"
 
             ' Unbound during the fill: a grid bound to an empty list that gets its first row ignores every later change of
-            ' its current row under Mono. An empty list, so an early exit leaves it bound; a view named STOKLAR with no
-            ' new row, as Mono clears the columns of the STOKLAR style when the grid takes a list of another name.
-            dgList.DataSource = New DataView(New DataTable("STOKLAR")) With {.AllowNew = False}
+            ' its current row under Mono. An empty copy of dt with no new-row line, so an early exit leaves it bound and the
+            ' table style keeps its columns (Mono empties them when the grid takes a list of another name).
+            dgList.DataSource = New DataView(dt.Clone()) With {.AllowNew = False}
             ' Cleared before each fill so a repeat pass or a new search does not add to earlier
             ' rows.
             dt.Rows.Clear()

@@ -47,10 +47,9 @@ Public Class frmPartiLotSelect
         Dim dataAdapterC    As SqlDataAdapter
 
         ' Unbound during the fill: a grid bound to an empty list that gets its first row ignores every later change of
-        ' its current row under Mono. An empty copy of dt, with no new row like dt, so an early exit leaves it bound;
-        ' not an ArrayList, whose binding would clear the columns of dt's table style under Mono.
-        dgList.DataSource = New DataView(dt.Clone())
-        CType(dgList.DataSource, DataView).AllowNew = False
+        ' its current row under Mono. An empty copy of dt with no new-row line, so an early exit leaves it bound and the
+        ' table style keeps its columns (Mono empties them when the grid takes a list of another name).
+        dgList.DataSource = New DataView(dt.Clone()) With {.AllowNew = False}
         ' The grid is bound to the same dt again after the fill, so clearing and refilling it keeps the table style
         ' set up in Initialize_DataGrid.
         dt.Rows.Clear()

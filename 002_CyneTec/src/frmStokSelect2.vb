@@ -541,6 +541,10 @@ TekrarGit:
         ' Passive stock items (sto_pasif_fl <> 0) are always excluded, whatever the filters.
         sqlcmd = "SELECT sto_RECno,sto_kod,sto_isim FROM STOKLAR WHERE 1=1 AND sto_pasif_fl = 0 " & sWHERE & "  ORDER BY sto_kod"
 
+        ' Unbound during the fill: a grid bound to an empty list that gets its first row ignores every later change of
+        ' its current row under Mono. An empty copy of dt with no new-row line, so an early exit leaves it bound and the
+        ' table style keeps its columns (Mono empties them when the grid takes a list of another name).
+        dgList.DataSource = New DataView(dt.Clone()) With {.AllowNew = False}
         ' dt is reused across listings. Its rows are cleared before each fill, including on the
         ' retry pass.
         dt.Rows.Clear()
@@ -589,8 +593,6 @@ TekrarGit:
             End If
         End If
 
-        ' Mono's read-only grid misses the first row added to a list it showed empty: bind afresh.
-        dgList.DataSource = Nothing
         dgList.DataSource = dt
 
         Exit Sub
