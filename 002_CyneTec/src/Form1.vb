@@ -92,11 +92,12 @@ Public Class Form1
                 If i Mod 10 = 0 Then Application.DoEvents()
             Next
             Application.DoEvents()
-            Dim writer As New System.IO.StreamWriter(strFile)
+            Using writer As New System.IO.StreamWriter(strFile)
             ' Write a line of text.
             writer.WriteLine(demo)
             ' Close the stream.
             writer.Close()
+            End Using
             MsgBox("başarılı")
         Catch ex As Exception
 
