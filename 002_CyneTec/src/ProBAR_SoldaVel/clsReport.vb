@@ -289,7 +289,7 @@ Public Class clsReport
 
                     .ExecuteNonQuery()
                 End With
-                .CommandText = "UPDATE Report SET dteCreateDate=nReportID WHERE nReportID=@@IDENTITY"
+                .CommandText = "UPDATE tbReport SET dteCreateDate=dteCreateDate WHERE nReportID=@@IDENTITY"
                 .ExecuteNonQuery()
 
 
@@ -317,6 +317,8 @@ Public Class clsReport
 err_:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not rsRead Is Nothing AndAlso Not rsRead.IsClosed Then rsRead.Close()
+        If bAlreadyConnected = False AndAlso dbConn.State = ConnectionState.Open Then StopDBConn()
         Exit Function
 
     End Function
@@ -330,6 +332,7 @@ err_:
         Dim result As Boolean = False
         Dim bAlreadyConnected As Boolean
         Dim bExist As Boolean
+        Dim sQueryFilter As String = sFilter
 
         If dbConn.State <> ConnectionState.Open Then
             bAlreadyConnected = False
@@ -356,7 +359,7 @@ err_:
 
                 If rsRead_Local.Read() = True Then
                     If IsDBNull(rsRead_Local!MAX_EditDate) = False Then
-                        sFilter = sFilter & " AND dteEditDate>=" & SQLDateTime(rsRead_Local!MAX_EditDate) & " "
+                        sQueryFilter = sQueryFilter & " AND dteEditDate>=" & SQLDateTime(rsRead_Local!MAX_EditDate) & " "
                     End If
                 End If
 
@@ -369,7 +372,7 @@ err_:
         With cmdComm
             .Connection = dbConn
 
-            .CommandText = "SELECT COUNT(*) ToplamKayit FROM Report WHERE 1=1 " & sFilter
+            .CommandText = "SELECT COUNT(*) ToplamKayit FROM tbReport WHERE 1=1 " & sQueryFilter
             rsRead = .ExecuteReader
             glb_ProsesMaxRecord = 0
             glb_ProsesActiveRecord = 0
@@ -380,7 +383,7 @@ err_:
 
             rsRead.Close()
 
-            .CommandText = "SELECT nReportID, bDeleted,dteCreateDate,nCreateUser,dteEditDate,nEditUser,nFirmaID,nReportTypeID, sName,sDesc,nDataSize,bHasQuery,bPasif FROM tbReport  WHERE 1=1 " & sFilter
+            .CommandText = "SELECT nReportID, bDeleted,dteCreateDate,nCreateUser,dteEditDate,nEditUser,nFirmaID,nReportTypeID, sName,sDesc,nDataSize,bHasQuery,bPasif FROM tbReport  WHERE 1=1 " & sQueryFilter
             .CommandText = .CommandText & "  ORDER BY nReportID "
             rsRead = .ExecuteReader
 
@@ -401,7 +404,7 @@ err_:
                 bHasQuery = IfDBNull(rsRead.Item("bHasQuery"), 0)
                 bPasif = IfDBNull(rsRead.Item("bPasif"), 0)
 
-                If sFilter = "" Then
+                If sQueryFilter = "" Then
                     Insert_Local()
                 Else
                     bExist = True
