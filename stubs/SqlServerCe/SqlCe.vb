@@ -214,6 +214,9 @@ Namespace System.Data.SqlServerCe
         Public Function GetInt32(ByVal i As Integer) As Integer
             Return Convert.ToInt32(Item(i))
         End Function
+        Public Function IsDBNull(ByVal i As Integer) As Boolean
+            Return Item(i) Is DBNull.Value
+        End Function
         Public Sub Close()
             bClosed = True
         End Sub

@@ -19,14 +19,14 @@ Module modDatabase
         cmd.Connection = dbConnCE
         Dim strSQL As String = "SELECT Variant,Value FROM tbVariants "
         cmd.CommandText = strSQL
-        Dim tbSets As SqlCeDataReader
+        Dim tbSets As SqlCeDataReader = Nothing
         tbSets = cmd.ExecuteReader
         While tbSets.Read
             Dim isim As String
             Dim deger As String
 
-            isim = IfDBNull(Trim(tbSets.GetString(0)), "")
-            deger = IfDBNull(Trim(tbSets.GetString(1)), "")
+            isim = If(tbSets.IsDBNull(0), "", Trim(tbSets.GetString(0)))
+            deger = If(tbSets.IsDBNull(1), "", Trim(tbSets.GetString(1)))
             SetProperty(isim, deger)
         End While
         tbSets.Close()
@@ -36,6 +36,7 @@ Module modDatabase
 ' Reached only through On Error, since the success path returns before this label; any failure
 ' shows the message and returns False.
 hata:
+        If tbSets IsNot Nothing AndAlso Not tbSets.IsClosed Then tbSets.Close()
         LoadSettings = False
         MsgBox("LoadSettings!Hata oluştu!" & vbCrLf & Err.Number & ":" _
         & Err.Description)
