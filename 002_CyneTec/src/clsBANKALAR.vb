@@ -441,7 +441,7 @@ L0:
 
         Return iResult
 L0:
-        If iConnActive Then
+        If Not iConnActive Then
             StopDBConn()
         End If
         Debug.WriteLine("clsBANKALAR - Select_Online ERR - " & ban_RECno & " - " & Err.Description)
@@ -536,6 +536,12 @@ L0:
         Return True
 
 L1:
+        If Not IsNothing(dr) Then
+            dr.Close()
+        End If
+        If Not iConnActive Then
+            StopDBConn()
+        End If
         iSonuc = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Return iSonuc
@@ -694,6 +700,9 @@ L0:
         If Not IsNothing(drCE) Then
             drCE.Close()
         End If
+        If Not iConnActive Then
+            StopDBConn()
+        End If
         Return iSonuc
 
     End Function
@@ -837,7 +846,8 @@ L0:
                          "SELECT @ban_RECno=@@IDENTITY" & vbCrLf
         Else
             UploadToServerQuery = "UPDATE BANKALAR SET ban_RECid_DBCno = " & ban_RECid_DBCno & ",ban_RECid_RECno = " & ban_RECid_RECno & ",ban_SpecRECNo = " & ban_SpecRECNo & ",ban_iptal = " & ban_iptal & ",ban_fileid = " & ban_fileid & ",ban_hidden = " & ban_hidden & ",ban_kilitli = " & ban_kilitli & ",ban_degisti = " & ban_degisti & ",ban_CheckSum = " & ban_CheckSum & ",ban_create_user = " & ban_create_user & ",ban_lastup_user = " & ban_lastup_user & ",ban_lastup_date = GETDATE(),ban_special1 = '" & Replace(Trim(ban_special1), "'", " ") & "',ban_special2 = '" & Replace(Trim(ban_special2), "'", " ") & "',ban_special3 = '" & Replace(Trim(ban_special3), "'", " ") & "',ban_kod = '" & Replace(Trim(ban_kod), "'", " ") & "',ban_ismi = '" & Replace(Trim(ban_ismi), "'", " ") & "',ban_sube = '" & Replace(Trim(ban_sube), "'", " ") & "',ban_hesapno = '" & Replace(Trim(ban_hesapno), "'", " ") & "',ban_firma_no = " & ban_firma_no & ",ban_hesap_tip = " & ban_hesap_tip & ",ban_mevduat_tip = " & ban_mevduat_tip & ",ban_kredi_tip = " & ban_kredi_tip & ",ban_muh_kod = '" & Replace(Trim(ban_muh_kod), "'", " ") & "',ban_ver_cek_muh_kod = '" & Replace(Trim(ban_ver_cek_muh_kod), "'", " ") & "',ban_tah_cek_muh_kod = '" & Replace(Trim(ban_tah_cek_muh_kod), "'", " ") & "',ban_tah_sen_muh_kod = '" & Replace(Trim(ban_tah_sen_muh_kod), "'", " ") & "',ban_tem_cek_muh_kod = '" & Replace(Trim(ban_tem_cek_muh_kod), "'", " ") & "',ban_tem_sen_muh_kod = '" & Replace(Trim(ban_tem_sen_muh_kod), "'", " ") & "',ban_mus_krdrkart_muh_kod = '" & Replace(Trim(ban_mus_krdrkart_muh_kod), "'", " ") & "',ban_frm_krdrkart_muh_kod = '" & Replace(Trim(ban_frm_krdrkart_muh_kod), "'", " ") & "',ban_must_havale_sozu_muh_kodu = '" & Replace(Trim(ban_must_havale_sozu_muh_kodu), "'", " ") & "',ban_firma_havale_emri_muh_kodu = '" & Replace(Trim(ban_firma_havale_emri_muh_kodu), "'", " ") & "',ban_doviz_cinsi = " & ban_doviz_cinsi & ",ban_vade_fark_yuzde = " & modMain.CommaToPoint(ban_vade_fark_yuzde) & ",ban_kredi_tavan = " & modMain.CommaToPoint(ban_kredi_tavan) & ",ban_risk_tavan = " & modMain.CommaToPoint(ban_risk_tavan) & ",ban_nakakincelenmesi = " & ban_nakakincelenmesi & ",ban_TCMB_Kodu = '" & Replace(Trim(ban_TCMB_Kodu), "'", " ") & "',ban_TCMB_Sube_Kodu = '" & Replace(Trim(ban_TCMB_Sube_Kodu), "'", " ") & "',ban_TCMB_Il_kodu = '" & Replace(Trim(ban_TCMB_Il_kodu), "'", " ") & "',ban_musteri_no = '" & Replace(Trim(ban_musteri_no), "'", " ") & "',ban_Ayni_banka_tahsil_suresi = " & ban_Ayni_banka_tahsil_suresi & ",ban_baska_banka_tahsil_suresi = " & ban_baska_banka_tahsil_suresi & ",ban_odul_katkisi_hesap_cinsi = " & ban_odul_katkisi_hesap_cinsi & ",ban_odul_katkisi_hesabi = '" & Replace(Trim(ban_odul_katkisi_hesabi), "'", " ") & "',ban_servis_komisyon_hesap_cinsi = " & ban_servis_komisyon_hesap_cinsi & ",ban_servis_komisyon_hesabi = '" & Replace(Trim(ban_servis_komisyon_hesabi), "'", " ") & "',ban_erken_odm_faiz_hesap_cinsi = " & ban_erken_odm_faiz_hesap_cinsi & ",ban_erken_odm_faiz_hesabi = '" & Replace(Trim(ban_erken_odm_faiz_hesabi), "'", " ") & "',ban_pos_tahsilat_cari_hesabi = '" & Replace(Trim(ban_pos_tahsilat_cari_hesabi), "'", " ") & "' WHERE ban_RECno = " & ban_RECno
-            UploadToServerQuery = "@ban_RECno=" & ban_RECno
+            UploadToServerQuery = UploadToServerQuery & vbCrLf & _
+                         "SELECT @ban_RECno=" & ban_RECno & vbCrLf
         End If
 
         Exit Function
