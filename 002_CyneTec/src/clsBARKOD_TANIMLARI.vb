@@ -338,7 +338,7 @@ HataVarWSQLCE:
         Return bAns
         Exit Function
 HataVarWSQLORDER:
-        If bOnlineAlreadyStarted Then
+        If Not bOnlineAlreadyStarted Then
             Call StopDBConn()
         End If
         Return bAns
@@ -429,6 +429,9 @@ HataVarWSQLORDER:
 HataVarWSQLORDER:
         bAns = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not bOnlineAlreadyStarted Then
+            Call StopDBConn()
+        End If
         Return bAns
         Exit Function
     End Function
@@ -573,6 +576,9 @@ HataVarWSQLCE_ORDER:
         If Not IsNothing(DTableCheck) Then
             DTableCheck.Close()
         End If
+        If Not bOnlineAlreadyStarted Then
+            Call StopDBConn()
+        End If
         Return bAns
     End Function
 
@@ -654,7 +660,7 @@ HataVarWSQLCE_ORDER:
             sQuery &= "SELECT @bar_RECno=@@IDENTITY" & vbNewLine
         Else
             sQuery = "UPDATE BARKOD_TANIMLARI" & " SET bar_RECid_DBCno = " & bar_RECid_DBCno & ",bar_RECid_RECno = " & bar_RECid_RECno & ",bar_SpecRECno = " & bar_SpecRECno & ",bar_iptal = " & bar_iptal & ",bar_fileid = " & bar_fileid & ",bar_hidden = " & bar_hidden & ",bar_kilitli = " & bar_kilitli & ",bar_degisti = " & bar_degisti & ",bar_checksum = " & bar_checksum & ",bar_create_user = " & bar_create_user & ",bar_lastup_user = " & bar_lastup_user & ",bar_lastup_date = GETDATE(),bar_special1 = '" & Replace(Trim(bar_special1), "'", " ") & "',bar_special2 = '" & Replace(Trim(bar_special2), "'", " ") & "',bar_special3 = '" & Replace(Trim(bar_special3), "'", " ") & "',bar_kodu = '" & Replace(Trim(bar_kodu), "'", " ") & "',bar_stokkodu = '" & Replace(Trim(bar_stokkodu), "'", " ") & "',bar_partikodu = '" & Replace(Trim(bar_partikodu), "'", " ") & "',bar_lotno = " & bar_lotno & ",bar_serino_veya_bagkodu = '" & Replace(Trim(bar_serino_veya_bagkodu), "'", " ") & "',bar_barkodtipi = " & bar_barkodtipi & ",bar_icerigi = " & bar_icerigi & ",bar_carpani = " & CommaToPoint(bar_carpani) & ",bar_birimpntr = " & bar_birimpntr & ",bar_master = " & bar_master & ",bar_bedenpntr = " & bar_bedenpntr & ",bar_renkpntr = " & bar_renkpntr & ",bar_baglantitipi = " & bar_baglantitipi & " WHERE bar_RECno = " & bar_RECno & ""
-            sQuery = "@bar_RECno=" & bar_RECno
+            sQuery &= vbNewLine & "SELECT @bar_RECno=" & bar_RECno & vbNewLine
         End If
         Return sQuery
         Exit Function
