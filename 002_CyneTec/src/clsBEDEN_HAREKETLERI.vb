@@ -431,6 +431,7 @@ Public Class clsBEDEN_HAREKETLERI
         Return True
 hata:
         result = False
+        If bBaglanti = False Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Return result
 
@@ -444,6 +445,7 @@ hata:
         Dim cmd2 As New SqlCeCommand
         Dim dReader2 As SqlCeDataReader
         Dim cmd3 As New SqlCeCommand
+        Dim sQryFilter As String = sFilter
         Dim result As Boolean = False
         If Not dbConn.State = ConnectionState.Open Then
             bBaglanti = False
@@ -466,7 +468,7 @@ hata:
             dReader2 = cmd3.ExecuteReader()
             If (dReader2.Read = True) Then
                 If IsDBNull(dReader2("MAX_EditDate")) = False Then
-                    sFilter = sFilter & " AND BdnHar_lastup_date>=" & SQLDateTime(CDate(dReader2("MAX_EditDate"))) & " "
+                    sQryFilter = sQryFilter & " AND BdnHar_lastup_date>=" & SQLDateTime(CDate(dReader2("MAX_EditDate"))) & " "
                 End If
             End If
             dReader2.Close()
@@ -476,7 +478,7 @@ hata:
 
         'Toplam kayıt bulunuyor
         cmd.Connection = dbConn
-        cmd.CommandText = "SELECT COUNT(*) ToplamKayit FROM " & pTABLENAME & " WHERE 1=1 " & sFilter
+        cmd.CommandText = "SELECT COUNT(*) ToplamKayit FROM " & pTABLENAME & " WHERE 1=1 " & sQryFilter
         dReader = cmd.ExecuteReader()
 
         glb_ProsesMaxRecord = 0
@@ -486,7 +488,7 @@ hata:
         End If
         dReader.Close()
 
-        cmd.CommandText = "SELECT BdnHar_RECno, BdnHar_RECid_DBCno,BdnHar_RECid_RECno,BdnHar_Spec_Rec_no,BdnHar_iptal,BdnHar_fileid,BdnHar_hidden,BdnHar_kilitli, BdnHar_degisti,BdnHar_checksum,BdnHar_create_user,BdnHar_create_date,BdnHar_lastup_user,BdnHar_lastup_date,BdnHar_special1, BdnHar_special2,BdnHar_special3,BdnHar_Tipi,BdnHar_DRECid_DBCno,BdnHar_DRECid_RECno,BdnHar_BedenNo,BdnHar_HarGor, BdnHar_KnsIsGor,BdnHar_KnsFat,BdnHar_TesMik FROM " & pTABLENAME & "  WHERE 1=1 " & sFilter
+        cmd.CommandText = "SELECT BdnHar_RECno, BdnHar_RECid_DBCno,BdnHar_RECid_RECno,BdnHar_Spec_Rec_no,BdnHar_iptal,BdnHar_fileid,BdnHar_hidden,BdnHar_kilitli, BdnHar_degisti,BdnHar_checksum,BdnHar_create_user,BdnHar_create_date,BdnHar_lastup_user,BdnHar_lastup_date,BdnHar_special1, BdnHar_special2,BdnHar_special3,BdnHar_Tipi,BdnHar_DRECid_DBCno,BdnHar_DRECid_RECno,BdnHar_BedenNo,BdnHar_HarGor, BdnHar_KnsIsGor,BdnHar_KnsFat,BdnHar_TesMik FROM " & pTABLENAME & "  WHERE 1=1 " & sQryFilter
         cmd.CommandText = cmd.CommandText & "  ORDER BY BdnHar_lastup_date,BdnHar_RECno "
         dReader = cmd.ExecuteReader()
 
@@ -519,7 +521,7 @@ hata:
             BdnHar_KnsFat = IfDBNull(dReader("BdnHar_KnsFat"), 0)
             BdnHar_TesMik = IfDBNull(dReader("BdnHar_TesMik"), 0)
 
-            If sFilter = "" Then
+            If sQryFilter = "" Then
                 Insert_Local()
             Else
                 bKayitVar = True
