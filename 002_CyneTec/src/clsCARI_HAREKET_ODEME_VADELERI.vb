@@ -421,6 +421,11 @@ ErrorUploadToServer:
 
         UploadToServer = False
 
+        If Not subDR Is Nothing AndAlso Not subDR.IsClosed Then subDR.Close()
+        If InitConn = False Then
+            StopDBConn()
+        End If
+
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
 
     End Function
@@ -438,6 +443,8 @@ ErrorUploadToServer:
         Dim subCMD_del As New SqlServerCe.SqlCeCommand
 
         Dim bInsert As Boolean
+
+        Dim sFilterOrg As String = sFilter
 
         Download_All_FromServer = False
 
@@ -472,6 +479,7 @@ ErrorUploadToServer:
             subCMD_local.Dispose()
         End If
 
+        Try
         With subCMD
             .Connection = dbConn
 
@@ -579,9 +587,14 @@ ErrorUploadToServer:
 
         Download_All_FromServer = True
 
+        Finally
+            If Not subDR Is Nothing AndAlso Not subDR.IsClosed Then subDR.Close()
+            sFilter = sFilterOrg
+
         If InitConn = False Then
             StopDBConn()
         End If
+        End Try
 
     End Function
 
