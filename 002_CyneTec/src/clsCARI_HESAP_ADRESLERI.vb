@@ -449,6 +449,7 @@ L0:
         If bWasOpen = False Then StopDBConn()
         Return True
 L1:     UploadToServer = False
+        If bWasOpen = False Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
     Function Download_All_FromServer(Optional ByVal bOnlyModified As Boolean = False, Optional ByVal bKaldigiYerdenDevanEt As Boolean = False) As Boolean
@@ -571,6 +572,8 @@ L1:     UploadToServer = False
 L0:
         If Not IsNothing(objReaderOnline) Then objReaderOnline.Close()
         If Not IsNothing(objReaderLocal) Then objReaderLocal.Close()
+        If bWasOpen = False Then StopDBConn()
+        MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
     Sub DropTable()
@@ -659,7 +662,7 @@ L0:
             updateStatement = updateStatement & "SELECT @adr_RECno=@@IDENTITY" & vbCrLf
         Else
             updateStatement = "UPDATE CARI_HESAP_ADRESLERI SET adr_RECid_DBCno = " & adr_RECid_DBCno & ",adr_RECid_RECno = " & adr_RECid_RECno & ",adr_SpecRECno = " & adr_SpecRECno & ",adr_iptal = " & adr_iptal & ",adr_fileid = " & adr_fileid & ",adr_hidden = " & adr_hidden & ",adr_kilitli = " & adr_kilitli & ",adr_degisti = " & adr_degisti & ",adr_checksum = " & adr_checksum & ",adr_create_user = " & adr_create_user & ",adr_lastup_user = " & adr_lastup_user & ",adr_lastup_date = GETDATE()" & ",adr_special1 = '" & Replace(Trim(adr_special1), "'", " ") & "',adr_special2 = '" & Replace(Trim(adr_special2), "'", " ") & "',adr_special3 = '" & Replace(Trim(adr_special3), "'", " ") & "',adr_cari_kod = '" & Replace(Trim(adr_cari_kod), "'", " ") & "',adr_adres_no = " & adr_adres_no & ",adr_aprint_fl = " & adr_aprint_fl & ",adr_cadde = '" & Replace(Trim(adr_cadde), "'", " ") & "',adr_sokak = '" & Replace(Trim(adr_sokak), "'", " ") & "',adr_posta_kodu = '" & Replace(Trim(adr_posta_kodu), "'", " ") & "',adr_ilce = '" & Replace(Trim(adr_ilce), "'", " ") & "',adr_il = '" & Replace(Trim(adr_il), "'", " ") & "',adr_ulke = '" & Replace(Trim(adr_ulke), "'", " ") & "',adr_tel_ulke_kodu = '" & Replace(Trim(adr_tel_ulke_kodu), "'", " ") & "',adr_tel_bolge_kodu = '" & Replace(Trim(adr_tel_bolge_kodu), "'", " ") & "',adr_tel_no1 = '" & Replace(Trim(adr_tel_no1), "'", " ") & "',adr_tel_no2 = '" & Replace(Trim(adr_tel_no2), "'", " ") & "',adr_tel_faxno = '" & Replace(Trim(adr_tel_faxno), "'", " ") & "',adr_tel_modem = '" & Replace(Trim(adr_tel_modem), "'", " ") & "',adr_yon_kodu = '" & Replace(Trim(adr_yon_kodu), "'", " ") & "',adr_uzaklik_kodu = " & adr_uzaklik_kodu & ",adr_temsilci_kodu = '" & Replace(Trim(adr_temsilci_kodu), "'", " ") & "',adr_ozel_not = '" & Replace(Trim(adr_ozel_not), "'", " ") & "',adr_ziyaretperyodu = " & adr_ziyaretperyodu & ",adr_ziyaretgunu = " & CommaToPoint(adr_ziyaretgunu) & ",adr_gps_enlem = " & CommaToPoint(adr_gps_enlem) & ",adr_gps_boylam = " & CommaToPoint(adr_gps_boylam) & ",adr_ziyarethaftasi = " & adr_ziyarethaftasi & ",adr_ziygunu2_1 = " & adr_ziygunu2_1 & ",adr_ziygunu2_2 = " & adr_ziygunu2_2 & ",adr_ziygunu2_3 = " & adr_ziygunu2_3 & ",adr_ziygunu2_4 = " & adr_ziygunu2_4 & ",adr_ziygunu2_5 = " & adr_ziygunu2_5 & ",adr_ziygunu2_6 = " & adr_ziygunu2_6 & ",adr_ziygunu2_7 = " & adr_ziygunu2_7 & " WHERE " & "adr_RECno = " & adr_RECno
-            updateStatement = "@adr_RECno=" & adr_RECno
+            updateStatement = updateStatement & vbCrLf & "SELECT @adr_RECno=" & adr_RECno & vbCrLf
         End If
         Return updateStatement
 L0:  MsgBox("Hata:" & Err.Number & "-" & Err.Description)
