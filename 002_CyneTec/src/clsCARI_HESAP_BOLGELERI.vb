@@ -279,7 +279,7 @@ Public Class clsCARI_HESAP_BOLGELERI
         If Not bConnOpened Then StopDBConn()
         Return bReturn
         RET_FALSE:
-        If bConnOpened Then StopDBConn()
+        If Not bConnOpened Then StopDBConn()
         Return bReturn
     End Function
 
@@ -352,6 +352,8 @@ Public Class clsCARI_HESAP_BOLGELERI
 
         RET_FALSE:
         bReturn = False
+        If Not dr Is Nothing AndAlso Not dr.IsClosed Then dr.Close()
+        If Not bConnOpened Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Return bReturn
 
@@ -465,6 +467,7 @@ Public Class clsCARI_HESAP_BOLGELERI
         RET_FALSE:
         If Not IsNothing(dr) Then dr.Close()
         If Not IsNothing(localDR) Then localDR.Close()
+        If Not bConnOpened Then StopDBConn()
 
         Return bReturn
     End Function
@@ -554,7 +557,7 @@ Public Class clsCARI_HESAP_BOLGELERI
 
             Str = "UPDATE CARI_HESAP_BOLGELERI SET bol_RECid_DBCno = " & CStr(bol_RECid_DBCno) & ",bol_RECid_RECno = " & CStr(bol_RECid_RECno) & ",bol_SpecRECno = " & CStr(bol_SpecRECno) & ",bol_iptal = " & CStr(bol_iptal) & ",bol_fileid = " & CStr(bol_fileid) & ",bol_hidden = " & CStr(bol_hidden) & ",bol_kilitli = " & CStr(bol_kilitli) & ",bol_degisti = " & CStr(bol_degisti) & ",bol_checksum = " & CStr(bol_checksum) & ",bol_create_user = " & CStr(bol_create_user) & ",bol_lastup_user = " & CStr(bol_lastup_user) & ",bol_lastup_date = GETDATE(),bol_special1 = '" & Replace(Trim(bol_special1), "'", " ") & "',bol_special2 = '" & Replace(Trim(bol_special2), "'", " ") & "',bol_special3 = '" & Replace(Trim(bol_special3), "'", " ") & "',bol_kod = '" & Replace(Trim(bol_kod), "'", " ") & "',bol_ismi = '" & Replace(Trim(bol_ismi), "'", " ") & "' WHERE bol_RECno = " & bol_RECno
 
-            Str = "@bol_RECno=" & CStr(bol_RECno)
+            Str = Str & vbCrLf & "SELECT @bol_RECno=" & CStr(bol_RECno) & vbCrLf
 
         End If
 
