@@ -366,6 +366,8 @@ L0:
 L1:
         bResult = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not dr Is Nothing Then dr.Close()
+        If bInternalConn = False Then StopDBConn()
         Return bResult
     End Function
 
@@ -375,6 +377,7 @@ L1:
         Dim cmdSelect As SqlCommand = New SqlCommand, cmdTemp As SqlCeCommand = New SqlCeCommand, cmdEditDate As SqlCeCommand = New SqlCeCommand
         Dim bResult As Boolean = False, drTemp As SqlCeDataReader, drSource As SqlDataReader
         Dim drEditDate As SqlCeDataReader
+        Dim sCallerFilter As String = sFilter
 
         fList = New clsFieldList
 
@@ -398,7 +401,7 @@ L1:
                     .CommandText = "SELECT MAX(crg_RECno) as MAX_RECno FROM CARI_HESAP_GRUPLARI WHERE 1=1 "
                     drTemp = .ExecuteReader
                     If drTemp.Read = True Then
-                        sFilter = sFilter & "AND crg_RECno > " & IfDBNull(drTemp.Item("MAX_RECno"), 0)
+                        sFilter = sFilter & " AND crg_RECno > " & IfDBNull(drTemp.Item("MAX_RECno"), 0)
                     End If
                     drTemp.Close()
                     drTemp.Dispose()
@@ -476,6 +479,7 @@ L1:
             drSource.Close()
         End With
         bResult = True
+        sFilter = sCallerFilter
         If bInternalConn = False Then StopDBConn()
         Return bResult
 
@@ -483,6 +487,8 @@ L0:
         If Not IsNothing(drSource) Then drSource.Close()
         If Not IsNothing(drTemp) Then drTemp.Close()
         If Not IsNothing(drEditDate) Then drEditDate.Close()
+        sFilter = sCallerFilter
+        If bInternalConn = False Then StopDBConn()
         Return bResult
 
     End Function
@@ -608,7 +614,7 @@ L0:
                 ",crg_isim = '" & Replace(Trim(crg_isim), "'", " ") & "'" & _
                 ",crg_muhasebe_kodu = '" & Replace(Trim(crg_muhasebe_kodu), "'", " ") & "'" & _
                 " WHERE crg_RECno = " & CStr(crg_RECno)
-            UploadToServerQuery = "@crg_RECno=" & crg_RECno
+            UploadToServerQuery = UploadToServerQuery & vbNewLine & "SELECT @crg_RECno=" & crg_RECno & vbNewLine
         End If
 
         Exit Function
