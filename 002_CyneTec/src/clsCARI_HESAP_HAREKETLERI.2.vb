@@ -10,13 +10,19 @@ Partial Public Class clsCARI_HESAP_HAREKETLERI
         If cha_RECno = 0 Then
             MyCmd.Connection = dbConnCE
             MyCmd.CommandText = "SELECT MAX(cha_RECno) as MAXID FROM " & pTABLENAME & " WHERE 1=1 "
-            RdrNck = MyCmd.ExecuteReader()
-            If RdrNck.Read Then
-                If Not IsDBNull(RdrNck("MAXID")) Then cha_RECno = CLng(RdrNck("MAXID"))
-            End If
-            RdrNck.Close()
-            RdrNck.Dispose()
-            MyCmd.Dispose()
+            Try
+                RdrNck = MyCmd.ExecuteReader()
+                Try
+                    If RdrNck.Read Then
+                        If Not IsDBNull(RdrNck("MAXID")) Then cha_RECno = CLng(RdrNck("MAXID"))
+                    End If
+                Finally
+                    RdrNck.Close()
+                    RdrNck.Dispose()
+                End Try
+            Finally
+                MyCmd.Dispose()
+            End Try
             cha_RECno = cha_RECno + 1
         End If
         With cmd
@@ -57,8 +63,11 @@ Partial Public Class clsCARI_HESAP_HAREKETLERI
                                 "" & cha_Tevkifat_turu & "," & cha_ticaret_turu & "," & CommaToPoint(cha_otvtutari) & "," & cha_otvvergisiz_fl & ",'" & Replace(Trim(cha_projekodu), "'", " ") & "'," & cha_sozlesme_DBCno & "," & cha_sozlesme_RECno & ", " & _
                                 "'" & Replace(Trim(cha_yat_tes_kodu), "'", " ") & "','" & Replace(Trim(cha_ciro_cari_kodu), "'", " ") & "'," & cha_oivergisiz_fl & "," & cha_meblag_ana_doviz_icin_gecersiz_fl & "," & cha_meblag_alt_doviz_icin_gecersiz_fl & "," & cha_meblag_orj_doviz_icin_gecersiz_fl & "," & cha_ciroprim_DBCno & ", " & _
                                 "" & cha_ciroprim_RECno & "," & bTransfer & ")"
-            .ExecuteNonQuery()
-            .Dispose()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                .Dispose()
+            End Try
         End With
         Return Nothing
     End Function
