@@ -164,8 +164,11 @@ Partial Public Class clsCARI_HESAP_HAREKETLERI
             ' The affected-row count is discarded. If no row has this cha_RECno, the statement
             ' changes nothing and no error is raised. A database error propagates to the caller,
             ' since nothing here catches it.
-            .ExecuteNonQuery()
-            .Dispose()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                .Dispose()
+            End Try
         End With
 
     End Function
@@ -182,8 +185,11 @@ Partial Public Class clsCARI_HESAP_HAREKETLERI
             ' The key is concatenated as a whole number, so no quoting or culture formatting is
             ' involved.
             .CommandText = "DELETE FROM  " & pTABLENAME & "  WHERE cha_RECno = " & cha_RECno
-            .ExecuteNonQuery()
-            .Dispose()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                .Dispose()
+            End Try
         End With
     End Sub
 
