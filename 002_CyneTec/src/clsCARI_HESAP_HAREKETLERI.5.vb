@@ -10,7 +10,7 @@ Partial Public Class clsCARI_HESAP_HAREKETLERI
     Public Function Select_Online() As Boolean
         Dim TransactionOwner As Boolean
         Dim cmd As New SqlCommand
-        Dim dr As SqlDataReader
+        Dim dr As SqlDataReader = Nothing
         ' Stays False on the early exit below. It becomes True only after the query has run.
         Select_Online = False
 
@@ -168,6 +168,7 @@ Partial Public Class clsCARI_HESAP_HAREKETLERI
         ' must fit in a 64-bit integer.
         cmd.Parameters.Add("@cha_RECno", SqlDbType.BigInt).Value = cha_RECno
 
+        Try
         dr = cmd.ExecuteReader()
 
         ' At most the first matching row is used. When no row matches, every field keeps its
@@ -311,17 +312,20 @@ Partial Public Class clsCARI_HESAP_HAREKETLERI
             cha_ciroprim_RECno = IfDBNull(dr.Item("cha_ciroprim_RECno"), 0)
 
         End If
-        ' The reader must be closed before the connection is reused or closed. While a
-        ' SqlDataReader is open, its connection will not run another command, and this matters
-        ' when the caller's open connection is used afterwards.
-        dr.Close()
 
         ' True means the query ran, not that a row was found.
         Select_Online = True
 
+        Finally
+        ' The reader must be closed before the connection is reused or closed. While a
+        ' SqlDataReader is open, its connection will not run another command, and this matters
+        ' when the caller's open connection is used afterwards.
+        If dr IsNot Nothing Then dr.Close()
+
         ' Only a connection opened by this call is stopped here. A connection the caller had open
         ' stays open for its further work.
         If Not TransactionOwner Then StopDBConn()
+        End Try
 
     End Function
 
