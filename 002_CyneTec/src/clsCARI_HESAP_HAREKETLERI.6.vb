@@ -9,7 +9,7 @@ Partial Public Class clsCARI_HESAP_HAREKETLERI
         Dim SQLcmd As System.Data.SqlClient.SqlCommand
         Dim SQLReader As System.Data.SqlClient.SqlDataReader
 
-        Dim blnStartedConn As Boolean
+        Dim blnStartedConn As Boolean = True
         Dim bInsert As Boolean
         On Error GoTo err_
 
@@ -153,6 +153,9 @@ Partial Public Class clsCARI_HESAP_HAREKETLERI
 
 err_: UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If blnStartedConn = False Then
+            StopDBConn()
+        End If
 
     End Function
 
