@@ -155,9 +155,12 @@ Partial Public Class clsCARI_HESAP_HAREKETLERI
                 ",bTransfer INT DEFAULT 0)"
             ' This throws if a table with the same name already exists, so a caller that may run
             ' twice has to check for the table or handle the error.
-            .ExecuteNonQuery()
-            ' Only the command is released here; dbConnCE stays open for later use.
-            .Dispose()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                ' Only the command is released here; dbConnCE stays open for later use.
+                .Dispose()
+            End Try
         End With
     End Function
 
