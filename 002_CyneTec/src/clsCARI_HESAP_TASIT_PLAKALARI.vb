@@ -410,6 +410,14 @@ err_:
         UploadToServer = False
 
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+
+        If sqlRead IsNot Nothing AndAlso Not sqlRead.IsClosed Then
+            sqlRead.Close()
+        End If
+
+        If bConnected = False AndAlso dbConn.State = ConnectionState.Open Then
+            Call StopDBConn()
+        End If
     End Function
 
     Public Function Download_All_FromServer(Optional ByVal bOnlyModified As Boolean = False) As Boolean
@@ -418,6 +426,7 @@ err_:
         Dim sqlComm2 As New SqlServerCe.SqlCeCommand
         Dim sqlRead As SqlClient.SqlDataReader
         Dim sqlComm3 As New SqlServerCe.SqlCeCommand
+        Dim sWhere As String = sFilter
 
         Download_All_FromServer = False
 
@@ -444,10 +453,10 @@ err_:
 
             With sqlComm2
                 .Connection = dbConnCE
-                .CommandText = "SELECT MAX(plk_lastup_date) as MAX_EditDate FROM CARI_HESAP_TASIT_PLAKALARI WHERE 1=1 " & sFilter
+                .CommandText = "SELECT MAX(plk_lastup_date) as MAX_EditDate FROM CARI_HESAP_TASIT_PLAKALARI WHERE 1=1 " & sWhere
                 sqlRead2 = .ExecuteReader()
                 If sqlRead2.Read AndAlso Not IsDBNull(sqlRead2.Item("MAX_EditDate")) Then
-                    sFilter &= " AND plk_lastup_date>=" & SQLDateTime(sqlRead2.Item("MAX_EditDate")) & " "
+                    sWhere &= " AND plk_lastup_date>=" & SQLDateTime(sqlRead2.Item("MAX_EditDate")) & " "
                 End If
                 sqlRead2.Close()
                 sqlRead2.Dispose()
@@ -460,7 +469,7 @@ err_:
         With sqlComm
             .Connection = dbConn
 
-            .CommandText = "SELECT COUNT(*) ToplamKayit FROM CARI_HESAP_TASIT_PLAKALARI WHERE 1=1 " & sFilter
+            .CommandText = "SELECT COUNT(*) ToplamKayit FROM CARI_HESAP_TASIT_PLAKALARI WHERE 1=1 " & sWhere
             sqlRead = .ExecuteReader()
             glb_ProsesMaxRecord = 0
             glb_ProsesActiveRecord = 0
@@ -473,12 +482,13 @@ err_:
                 "plk_RECno, plk_RECid_DBCno,plk_RECid_RECno,plk_SpecRECno,plk_iptal,plk_fileid,plk_hidden,plk_kilitli, " & _
                 "plk_degisti,plk_checksum,plk_create_user,plk_create_date,plk_lastup_user,plk_lastup_date,plk_special1, plk_special2,plk_special3," & _
                 "plk_kod,plk_arac,plk_musterikodu" & _
-                " FROM CARI_HESAP_TASIT_PLAKALARI  WHERE 1=1 " & sFilter
+                " FROM CARI_HESAP_TASIT_PLAKALARI  WHERE 1=1 " & sWhere
 
             .CommandText = .CommandText & "  ORDER BY plk_lastup_date,plk_RECno "
 
             sqlRead = .ExecuteReader()
 
+            Try
             Do While sqlRead.Read()
                 glb_ProsesActiveRecord += 1
 
@@ -503,7 +513,7 @@ err_:
                 plk_arac = IfDBNull(sqlRead.Item("plk_arac"), "")
                 plk_musterikodu = IfDBNull(sqlRead.Item("plk_musterikodu"), "")
 
-                If sFilter = "" Then
+                If sWhere = "" Then
                     Insert_Local()
                 Else
                     Dim bNewRecord As Boolean
@@ -539,6 +549,13 @@ err_:
                     Exit Do
                 End If
             Loop
+            Catch
+                sqlRead.Close()
+                If bConnected = False Then
+                    Call StopDBConn()
+                End If
+                Throw
+            End Try
 
             sqlRead.Close()
 
