@@ -428,6 +428,9 @@ L0:
         End If
         Exit Function
 L0:
+        If Not dtr Is Nothing Then
+            dtr.Close()
+        End If
         If bAlreadyOpen = False Then
             StopDBConn()
         End If
@@ -509,6 +512,12 @@ L0:
         End If
         Return True
 L1:
+        If Not dtr Is Nothing Then
+            dtr.Close()
+        End If
+        If bAlreadyOpen = False And lOK = True Then
+            StopDBConn()
+        End If
 
         bResult = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
@@ -649,6 +658,9 @@ L0:
         End If
         If Not IsNothing(dtrCE) Then
             dtrCE.Close()
+        End If
+        If bAlreadyOpen = False And lOK = True Then
+            StopDBConn()
         End If
         Return False
 
@@ -872,7 +884,8 @@ L0:
                            & "',mye_is_telno = '" & Replace(Trim(mye_is_telno), "'", " ") _
                            & "',mye_ev_telno = '" & Replace(Trim(mye_ev_telno), "'", " ") _
                            & "' WHERE mye_RECno = " & mye_RECno
-            lResult = "@mye_RECno=" & CStr(mye_RECno)
+            lResult = lSQLString & vbCrLf
+            lResult += "SELECT @mye_RECno=" & CStr(mye_RECno) & vbCrLf
         End If
         Return lResult
 L0:
