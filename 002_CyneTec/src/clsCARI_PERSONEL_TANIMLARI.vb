@@ -412,7 +412,8 @@ dbErrHnd:
         Return Success
 
 dbErrHnd:
-        If bConWasOpen Then StopDBConn()
+        If Not dr Is Nothing Then dr.Close()
+        If Not bConWasOpen Then StopDBConn()
         Return Success
     End Function
 
@@ -484,6 +485,7 @@ dbErrHnd:
 
 L1:
         Success = False
+        If Not bConWasOpen Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Return Success
 
@@ -502,6 +504,7 @@ L1:
         Dim Success As Boolean = False
         Dim CARIPersonelTanimlariX As clsCARI_PERSONEL_TANIMLARI
         Dim bInsert As Boolean
+        Dim sFilterOrg As String = sFilter
 
         If dbConn.State <> ConnectionState.Open Then
             bConWasOpen = False
@@ -607,6 +610,7 @@ L1:
         End With
 
         Success = True
+        sFilter = sFilterOrg
 
         If Not bConWasOpen Then StopDBConn()
 
@@ -616,6 +620,8 @@ L1:
         If Not IsNothing(dr) Then dr.Close()
         If Not IsNothing(drCE) Then drCE.Close()
         If Not IsNothing(drMaxRecordCE) Then drMaxRecordCE.Close()
+        sFilter = sFilterOrg
+        If Not bConWasOpen Then StopDBConn()
 
         Return Success
     End Function
@@ -735,7 +741,7 @@ L1:
                             "',cari_per_mail = '" & Replace(Trim(cari_per_mail), "'", " ") & _
                             "' WHERE cari_per_RECno = " & CStr(cari_per_RECno)
 
-            UploadToServerQuery = "@cari_per_RECno=" & CStr(cari_per_RECno)
+            UploadToServerQuery = UploadToServerQuery & vbCrLf & "SELECT @cari_per_RECno=" & CStr(cari_per_RECno) & vbCrLf
         End If
         Exit Function
 L1:
