@@ -460,6 +460,7 @@ Public Class clsDEPOLAR_ARASI_SIPARISLER
 
 hata:
         UploadToServer = False
+        If YeniBaglanti = False Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
 
     End Function
@@ -649,6 +650,8 @@ Son:
         If Not SQLReader Is Nothing Then SQLReader.Close()
         If Not SQLMAXReader Is Nothing Then SQLMAXReader.Close()
         If Not SQLReader2 Is Nothing Then SQLReader2.Close()
+        If YeniBaglanti = False Then StopDBConn()
+        MsgBox("Hata:" & Err.Number & "-" & Err.Description)
 
     End Function
     Sub DropTable()
@@ -795,7 +798,7 @@ Son:
   "ssip_girdepo = " & ssip_girdepo & ",ssip_cikdepo = " & ssip_cikdepo & ",ssip_kapat_fl = " & ssip_kapat_fl & "," & _
   "ssip_birim_pntr = " & ssip_birim_pntr & " WHERE ssip_RECno = " & ssip_RECno
 
-            UploadToServerQuery = "@ssip_RECno=" & ssip_RECno
+            UploadToServerQuery += vbCrLf & "SELECT @ssip_RECno=" & ssip_RECno & vbCrLf
 
         End If
 
