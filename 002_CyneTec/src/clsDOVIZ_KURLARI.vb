@@ -422,6 +422,8 @@ Public Class clsDOVIZ_KURLARI
 
 Error_:
         bReturn = False
+        If ReadRec IsNot Nothing AndAlso Not ReadRec.IsClosed Then ReadRec.Close()
+        If bPropStartCon = False AndAlso dbConn.State = ConnectionState.Open Then StopDBConn()
 
         MsgBox("Hata:" & Err().Number & "-" & Err().Description)
 
@@ -438,6 +440,7 @@ Error_:
         Dim ReadTemp As SqlServerCe.SqlCeDataReader
 
         Dim bNewRec As Boolean
+        Dim sQueryFilter As String = sFilter
         Dim bReturn As Boolean = False
         Dim bPropStartCon As Boolean
 
@@ -467,7 +470,7 @@ Error_:
                 ReadTemp = .ExecuteReader()
                 If ReadTemp.Read() Then
                     If Not IsDBNull(ReadTemp.Item("MAX_EditDate")) Then
-                        sFilter += " AND dov_lastup_date>=" & SQLDateTime(ReadTemp.Item("MAX_EditDate")) & " "
+                        sQueryFilter += " AND dov_lastup_date>=" & SQLDateTime(ReadTemp.Item("MAX_EditDate")) & " "
                     End If
                 End If
                 ReadTemp.Close()
@@ -481,7 +484,7 @@ Error_:
         cmdMs.Connection = dbConn
         cmdMs.CommandText = "SELECT COUNT(*) ToplamKayit " & _
                             "FROM MikroDB_V12..DOVIZ_KURLARI " & _
-                            "WHERE 1=1 " & sFilter
+                            "WHERE 1=1 " & sQueryFilter
         ReadRec = cmdMs.ExecuteReader
 
         glb_ProsesMaxRecord = 0
@@ -497,7 +500,7 @@ Error_:
                             "dov_degisti,dov_checksum,dov_create_user,dov_create_date,dov_lastup_user,dov_lastup_date,dov_special1, " & _
                             "dov_special2,dov_special3,dov_no,dov_tarih,dov_fiyat1,dov_fiyat2,dov_fiyat3, " & _
                             "dov_fiyat4 " & _
-                            "FROM MikroDB_V12..DOVIZ_KURLARI  WHERE 1=1 " & sFilter
+                            "FROM MikroDB_V12..DOVIZ_KURLARI  WHERE 1=1 " & sQueryFilter
         cmdMs.CommandText += "  ORDER BY dov_lastup_date,dov_RECno "
 
         ReadRec = cmdMs.ExecuteReader
@@ -529,7 +532,7 @@ Error_:
             dov_fiyat4 = IfDBNull(ReadRec.Item("dov_fiyat4"), 0)
 
             'kaydýn server'dan gelmesi
-            If sFilter = "" Then
+            If sQueryFilter = "" Then
                 Insert_Local()
                 GoTo NextRec
             End If
