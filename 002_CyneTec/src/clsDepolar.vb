@@ -563,6 +563,14 @@ L0:
 L1:
         bReturn = False
 
+        If Not iReader Is Nothing Then
+            iReader.Close()
+        End If
+
+        If bAlreadyOnline = False Then
+            StopDBConn()
+        End If
+
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
 
     End Function
@@ -717,6 +725,10 @@ L0:
 
         If Not IsNothing(dr) Then
             dr.Close()
+        End If
+
+        If bAlreadyOnline = False Then
+            StopDBConn()
         End If
         Return (bReturn)
     End Function
@@ -913,7 +925,7 @@ L0:
                 "dep_tel_faxno = '" & Replace(Trim(dep_tel_faxno), "'", " ") & "'," & _
                 "dep_tel_modem = '" & Replace(Trim(dep_tel_modem), "'", " ") & "'," & _
                 "dep_envanter_harici_fl = " & dep_envanter_harici_fl & " WHERE dep_RECno = " & dep_RECno
-            UploadToServerQuery = "@dep_RECno=" & dep_RECno
+            UploadToServerQuery = UploadToServerQuery & vbNewLine & "SELECT @dep_RECno=" & dep_RECno & vbNewLine
         End If
         Exit Function
 L0:
