@@ -486,6 +486,10 @@ L0:
 L1:
         bResult = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not IsNothing(drNet) Then
+            drNet.Close()
+        End If
+        If bWasConnectedNet = False Then StopDBConn()
         Return bResult
     End Function
 
@@ -500,6 +504,7 @@ L1:
         Dim pFieldList As clsFieldList
         Dim bResult As Boolean = False
         Dim sSQL As String
+        Dim sQueryFilter As String = sFilter
 
         Dim oETIKETBAS As clsETIKETBAS
 
@@ -530,7 +535,7 @@ L1:
                     .CommandText = "SELECT MAX(Etkb_RECno) as MAX_RECno FROM ETIKETBAS WHERE 1=1 "
                     drMobil = .ExecuteReader
                     If drMobil.Read Then
-                        sFilter = sFilter & "AND Etkb_RECno > " & IfDBNull(drMobil("MAX_RECno"), 0)
+                        sQueryFilter = sQueryFilter & "AND Etkb_RECno > " & IfDBNull(drMobil("MAX_RECno"), 0)
                     End If
                     drMobil.Close()
                     drMobil.Dispose()
@@ -545,7 +550,7 @@ L1:
 
                 If drCE.Read Then
                     If IsDBNull(drCE("MAX_EditDate")) = False Then
-                        sFilter = sFilter & " AND Etkb_lastup_date>=" & SQLDateTime(drCE("MAX_EditDate")) & " "
+                        sQueryFilter = sQueryFilter & " AND Etkb_lastup_date>=" & SQLDateTime(drCE("MAX_EditDate")) & " "
                     End If
                 End If
                 drCE.Close()
@@ -557,7 +562,7 @@ L1:
         'Get total record count for progress bar
         With cmdSelect
             .Connection = dbConn
-            .CommandText = "SELECT COUNT(*) ToplamKayit FROM ETIKETBAS WITH (NOLOCK) WHERE 1=1 " & sFilter
+            .CommandText = "SELECT COUNT(*) ToplamKayit FROM ETIKETBAS WITH (NOLOCK) WHERE 1=1 " & sQueryFilter
 
             drNet = .ExecuteReader
         End With
@@ -575,7 +580,7 @@ L1:
         'Generate select command
         With cmdSelect
             .CommandText = GenerateSelectQuery(pTABLENAME, pFieldList) & _
-                            " WHERE 1 = 1 " & sFilter
+                            " WHERE 1 = 1 " & sQueryFilter
             If bOnlyModified Then
                 .CommandText = .CommandText & "  ORDER BY Etkb_lastup_date,Etkb_RECno "
             Else
@@ -593,7 +598,7 @@ L1:
             oETIKETBAS = New clsETIKETBAS(True)
             LoadFrom_SQLDataReader(drNet, oETIKETBAS)
             'if records were empty or a full table load then insert records else check existence
-            If sFilter = "" Or (bKaldigiYerdenDevanEt = True And bOnlyModified = False) Then
+            If sQueryFilter = "" Or (bKaldigiYerdenDevanEt = True And bOnlyModified = False) Then
                 oETIKETBAS.Insert_Local()
             Else
                 bInsertMode = True
@@ -637,6 +642,9 @@ L0:
         If Not IsNothing(drMobil) Then
             drMobil.Close()
         End If
+
+        MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If bWasConnectedNet = False Then StopDBConn()
 
         Return bResult
     End Function
@@ -838,7 +846,7 @@ L0:
                             "Etkb_BasilacakMiktar = " & Etkb_BasilacakMiktar & _
                             " WHERE Etkb_RECno = " & Etkb_RECno
             sSQL = sSQLUpdate
-            sSQL = "@Etkb_RECno=" & Etkb_RECno
+            sSQL = sSQL & vbCrLf & "SELECT @Etkb_RECno=" & Etkb_RECno & vbCrLf
         End If
 
 
