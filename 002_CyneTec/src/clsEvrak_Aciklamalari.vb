@@ -293,11 +293,11 @@ Public Class clsEVRAK_ACIKLAMALARI
                 egk_evracik10 = IfDBNull(rsAdo.Item("egk_evracik10"), "")
                 egk_sipgenkarorani = IfDBNull(rsAdo.Item("egk_sipgenkarorani"), 0)
                 bTransfer = rsAdo.Item("bTransfer")
+                Select_Local = True
             End If
             rsAdo.Close()
             rsAdo.Dispose()
             .Dispose()
-            Select_Local = True
         End With
     End Function
 
@@ -353,9 +353,9 @@ Public Class clsEVRAK_ACIKLAMALARI
                 egk_evracik9 = IfDBNull(rsAdo.Item("egk_evracik9"), "")
                 egk_evracik10 = IfDBNull(rsAdo.Item("egk_evracik10"), "")
                 egk_sipgenkarorani = IfDBNull(rsAdo.Item("egk_sipgenkarorani"), 0)
+                Select_Online = True
             End If
             rsAdo.Close()
-            Select_Online = True
         End With
         If Not bKapatS Then StopDBConn()
     End Function
@@ -478,6 +478,8 @@ Public Class clsEVRAK_ACIKLAMALARI
 Hata:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not IsNothing(rsAdo) Then rsAdo.Close()
+        If Not bKapatS Then StopDBConn()
     End Function
 
     Public Function Download_All_FromServer(Optional ByVal bOnlyModified As Boolean = False, Optional ByVal bKaldigiYerdenDevanEt As Boolean = False) As Boolean
@@ -486,6 +488,7 @@ Hata:
         Dim cmd As New SqlClient.SqlCommand, rsAdo As SqlClient.SqlDataReader
         Dim cmdCE As New SqlServerCe.SqlCeCommand, cmdCEMax As New SqlServerCe.SqlCeCommand
         Dim rsAdoMax As SqlServerCe.SqlCeDataReader, rsAdoCE As SqlServerCe.SqlCeDataReader
+        Dim sQueryFilter As String = sFilter
 
         Download_All_FromServer = False
         If dbConn.State <> ConnectionState.Open Then
@@ -507,7 +510,7 @@ Hata:
                     .CommandText = "SELECT MAX(egk_RECno) as MAX_RECno FROM EVRAK_ACIKLAMALARI WHERE 1=1 "
                     rsAdoMax = .ExecuteReader
                     If rsAdoMax.Read Then
-                        sFilter = sFilter & "AND egk_RECno > " & IfDBNull(rsAdoMax.Item("MAX_RECno"), 0)
+                        sQueryFilter = sQueryFilter & "AND egk_RECno > " & IfDBNull(rsAdoMax.Item("MAX_RECno"), 0)
                     End If
                     rsAdoMax.Close()
                     rsAdoMax.Dispose()
@@ -522,7 +525,7 @@ Hata:
 
                 If rsAdoCE.Read Then
                     If Not IsDBNull(rsAdoCE.Item("MAX_EditDate")) Then
-                        sFilter = sFilter & " AND egk_lastup_date>=" & SQLDateTime(rsAdoCE.Item("MAX_EditDate")) & " "
+                        sQueryFilter = sQueryFilter & " AND egk_lastup_date>=" & SQLDateTime(rsAdoCE.Item("MAX_EditDate")) & " "
                     End If
                 End If
                 rsAdoCE.Close()
@@ -534,7 +537,7 @@ Hata:
         With cmd
             .Connection = dbConn
             .CommandText = "SELECT COUNT(*) ToplamKayit FROM EVRAK_ACIKLAMALARI WITH (NOLOCK) WHERE 1=1 "
-            .CommandText = .CommandText & sFilter
+            .CommandText = .CommandText & sQueryFilter
             rsAdo = .ExecuteReader
             glb_ProsesMaxRecord = 0
             glb_ProsesActiveRecord = 0
@@ -543,7 +546,7 @@ Hata:
             End If
             rsAdo.Close()
             .CommandText = "SELECT egk_RECno, egk_RECid_DBCno,egk_RECid_RECno,egk_SpecRECno,egk_iptal,egk_fileid,egk_hidden,egk_kilitli, egk_degisti,egk_checksum,egk_create_user,egk_create_date,egk_lastup_user,egk_lastup_date,egk_special1, egk_special2,egk_special3,egk_dosyano,egk_hareket_tip,egk_evr_tip,egk_evr_seri,egk_evr_sira, egk_evr_ustkod,egk_evr_doksayisi,egk_evracik1,egk_evracik2,egk_evracik3,egk_evracik4,egk_evracik5, egk_evracik6,egk_evracik7,egk_evracik8,egk_evracik9,egk_evracik10,egk_sipgenkarorani FROM EVRAK_ACIKLAMALARI WITH (NOLOCK) WHERE 1=1 "
-            .CommandText = .CommandText & sFilter
+            .CommandText = .CommandText & sQueryFilter
             If bOnlyModified Then
                 .CommandText = .CommandText & "  ORDER BY egk_lastup_date,egk_RECno "
             Else
@@ -587,7 +590,7 @@ Hata:
                 egk_evracik9 = Replace(IfDBNull(rsAdo.Item("egk_evracik9"), ""), "'", " ")
                 egk_evracik10 = Replace(IfDBNull(rsAdo.Item("egk_evracik10"), ""), "'", " ")
                 egk_sipgenkarorani = IfDBNull(rsAdo.Item("egk_sipgenkarorani"), 0)
-                If sFilter = "" Or (bKaldigiYerdenDevanEt And Not bOnlyModified) Then
+                If sQueryFilter = "" Or (bKaldigiYerdenDevanEt And Not bOnlyModified) Then
                     Insert_Local()
                 Else
                     bInsertData = True
@@ -618,10 +621,12 @@ Hata:
         If Not bKapatS Then StopDBConn()
         Exit Function
 Hata:
+        MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         If Not IsNothing(rsAdo) Then rsAdo.Close()
         If Not IsNothing(rsAdoMax) Then rsAdoMax.Close()
         If Not IsNothing(rsAdoCE) Then rsAdoCE.Close()
         If Not IsNothing(cmdCE) Then cmdCE.Dispose()
+        If Not bKapatS Then StopDBConn()
     End Function
 
     Public Sub DropTable()
