@@ -689,11 +689,11 @@ Public Class clsFIRMALAR
                 fir_mukellefiyet = IfDBNull(dr("fir_mukellefiyet"), 0)
                 fir_kan_kab_ed_gider_kodu = IfDBNull(dr("fir_kan_kab_ed_gider_kodu"), "")
                 bTransfer = dr("bTransfer")
+                Select_Local = True
             End If
             dr.Close()
             dr.Dispose()
             cmd.Dispose()
-            Select_Local = True
         End With
     End Function
     Public Function Select_Online() As Boolean
@@ -920,10 +920,9 @@ Public Class clsFIRMALAR
                 fir_EAN_kodu = IfDBNull(dr("fir_EAN_kodu"), "")
                 fir_mukellefiyet = IfDBNull(dr("fir_mukellefiyet"), 0)
                 fir_kan_kab_ed_gider_kodu = IfDBNull(dr("fir_kan_kab_ed_gider_kodu"), "")
+                Select_Online = True
             End If
             dr.Close()
-
-            Select_Online = True
 
             If Not bConnChanged Then
                 StopDBConn()
@@ -1299,6 +1298,9 @@ Public Class clsFIRMALAR
         Exit Function
 errorHandler:
         UploadToServer = False
+        If Not bConnChanged Then
+            StopDBConn()
+        End If
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
     Public Function Download_All_FromServer(Optional ByVal bOnlyModified As Boolean = False) As Boolean
@@ -1310,6 +1312,7 @@ errorHandler:
         Dim drLocalId As SqlServerCe.SqlCeDataReader
         Dim bNewRecord As Boolean
         Dim bConnChanged As Boolean
+        Dim sDownFilter As String = sFilter
 
         Download_All_FromServer = False
 
@@ -1339,7 +1342,7 @@ errorHandler:
             drLocal = cmdLocal.ExecuteReader
             If drLocal.Read Then
                 If Not IsDBNull(drLocal("MAX_EditDate")) Then
-                    sFilter += " AND fir_lastup_date>=" & SQLDateTime(drLocal("MAX_EditDate")) & " "
+                    sDownFilter += " AND fir_lastup_date>=" & SQLDateTime(drLocal("MAX_EditDate")) & " "
                 End If
             End If
             drLocal.Close()
@@ -1352,7 +1355,7 @@ errorHandler:
         cmd.Connection = dbConn
 
         '•••••••••••••••••••••••••••••••••••••••••••••••••••••••••••••••••••••••••••••
-        cmd.CommandText = "SELECT COUNT(*) ToplamKayit FROM FIRMALAR WHERE 1=1 " & sFilter
+        cmd.CommandText = "SELECT COUNT(*) ToplamKayit FROM FIRMALAR WHERE 1=1 " & sDownFilter
         dr = cmd.ExecuteReader
         glb_ProsesMaxRecord = 0
         glb_ProsesActiveRecord = 0
@@ -1463,7 +1466,7 @@ errorHandler:
                                          ", fir_mukellefiyet" & _
                                          ",fir_kan_kab_ed_gider_kodu" & _
                                          " FROM FIRMALAR " & _
-                                         " WHERE 1=1 " & sFilter
+                                         " WHERE 1=1 " & sDownFilter
         cmd.CommandText += "  ORDER BY fir_lastup_date,fir_RECno "
         dr = cmd.ExecuteReader
         Do While dr.Read
@@ -1571,7 +1574,7 @@ errorHandler:
             fir_mukellefiyet = IfDBNull(dr("fir_mukellefiyet"), 0)
             fir_kan_kab_ed_gider_kodu = IfDBNull(dr("fir_kan_kab_ed_gider_kodu"), "")
 
-            If sFilter = "" Then
+            If sDownFilter = "" Then
                 Insert_Local()
             Else
                 bNewRecord = True
