@@ -162,6 +162,7 @@ Public Class clsHIZMET_HESAPLARI
                 Me.hiz_isk_grup = IfDBNull(dreader.Item("hiz_isk_grup"), "")
                 Me.hiz_KDV = IfDBNull(dreader.Item("hiz_KDV"), 0)
                 Me.bTransfer = CType(dreader.Item("bTransfer"), Long)
+                bRet = True
             End If
             dreader.Close()
             dreader.Dispose()
@@ -169,7 +170,6 @@ Public Class clsHIZMET_HESAPLARI
         End With
         cmdLocal = Nothing
 
-        bRet = True
         Select_Local = bRet
     End Function
 
@@ -224,10 +224,10 @@ Public Class clsHIZMET_HESAPLARI
                 Me.hiz_doviz_cinsi = IfDBNull(dreader.Item("hiz_doviz_cinsi"), 0)
                 Me.hiz_isk_grup = IfDBNull(dreader.Item("hiz_isk_grup"), "")
                 Me.hiz_KDV = IfDBNull(dreader.Item("hiz_KDV"), 0)
+                bRet = True
             End If
             dreader.Close()
 
-            bRet = True
 
             If bFromLocal = False Then StopDBConn()
         End With
@@ -309,6 +309,8 @@ L0:
 L0:
         bRet = False
         MsgBox("Hata:" & Err.Number.ToString & "-" & Err.Description)
+        If Not dreader Is Nothing AndAlso Not dreader.IsClosed Then dreader.Close()
+        If bFromLocal = False Then StopDBConn()
         UploadToServer = bRet
     End Function
 
@@ -566,7 +568,7 @@ L0:
             UploadToServerQuery = "UPDATE HIZMET_HESAPLARI SET hiz_RECid_DBCno = " & CStr(Me.hiz_RECid_DBCno) & ",hiz_RECid_RECno = " & CStr(Me.hiz_RECid_RECno) & ",hiz_SpecRecno = " & CStr(Me.hiz_SpecRecno) & ",hiz_iptal = " & CStr(Me.hiz_iptal) & ",hiz_fileid = " & CStr(Me.hiz_fileid) & ",hiz_hidden = " & CStr(Me.hiz_hidden) & ",hiz_kilitli = " & CStr(Me.hiz_kilitli) & ",hiz_degisti = " & CStr(Me.hiz_degisti) & ",hiz_checksum = " & CStr(Me.hiz_checksum) & ",hiz_create_user = " & CStr(Me.hiz_create_user) & ",hiz_lastup_user = " & CStr(Me.hiz_lastup_user) & ",hiz_lastup_date = GETDATE(),hiz_special1 = '" & Replace(Trim(Me.hiz_special1), "'", " ") & "',hiz_special2 = '" & Replace(Trim(Me.hiz_special2), "'", " ") & "',hiz_special3 = '" _
             & Replace(Trim(Me.hiz_special3), "'", " ") & "',hiz_tip = " & CStr(Me.hiz_tip) & ",hiz_kod = '" & Replace(Trim(Me.hiz_kod), "'", " ") & "',hiz_isim = '" & Replace(Trim(Me.hiz_isim), "'", " ") & "',hiz_sat_muh_kod = '" & Replace(Trim(Me.hiz_sat_muh_kod), "'", " ") & "',hiz_sat_iade_muh_kod = '" & Replace(Trim(Me.hiz_sat_iade_muh_kod), "'", " ") & "',hiz_mal_muh_kod = '" & Replace(Trim(Me.hiz_mal_muh_kod), "'", " ") & "',hiz_sat_mal_muh_kod = '" & Replace(Trim(Me.hiz_sat_mal_muh_kod), "'", " ") & "',hiz_mal_yan_muh_kod = '" & Replace(Trim(Me.hiz_mal_yan_muh_kod), "'", " ") & "',hiz_fiyat = " & CommaToPoint(Me.hiz_fiyat) _
             & ",hiz_doviz_cinsi = " & CStr(Me.hiz_doviz_cinsi) & ",hiz_isk_grup = '" & Replace(Trim(Me.hiz_isk_grup), "'", " ") & "',hiz_KDV = " & CStr(Me.hiz_KDV) & " WHERE hiz_RECno = " & CStr(Me.hiz_RECno)
-            UploadToServerQuery = "@hiz_RECno=" & CStr(Me.hiz_RECno)
+            UploadToServerQuery = UploadToServerQuery & vbNewLine & "SELECT @hiz_RECno=" & CStr(Me.hiz_RECno) & vbNewLine
         End If
 
         Exit Function
