@@ -747,6 +747,7 @@ Public Class clsIHRACAT_DOSYALARI
 err_:
         Info()
         UploadToServer = False
+        If bOnlineOpen = False Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description())
     End Function
 
@@ -938,6 +939,7 @@ err_:
         If IsNothing(sqlDR) = False Then sqlDR.Close()
         If IsNothing(destSqlDR) = False Then destSqlDR.Close()
         If IsNothing(destSqlDR_MaxDate) = False Then destSqlDR_MaxDate.Close()
+        If bOnlineOpen = False Then StopDBConn()
 
     End Function
 
@@ -1199,7 +1201,7 @@ err_:
             "',ihr_Araci_CariKodu = '" & Replace(Trim(Me.ihr_Araci_CariKodu), "'", " ") & _
             "',ihr_Akreditif = '" & Replace(Trim(Me.ihr_Akreditif), "'", " ") & _
             "' WHERE ihr_RECno = " & Me.ihr_RECno
-            UploadToServerQuery = "@ihr_RECno=" & Me.ihr_RECno
+            UploadToServerQuery = UploadToServerQuery & vbNewLine & "SELECT @ihr_RECno=" & Me.ihr_RECno & vbNewLine
         End If
 
         Exit Function
