@@ -770,9 +770,12 @@ Public Class clsISEMIRLERI
         ' True is returned only after the statements ran without an error.
         UploadToServer = True
         Exit Function
-' The error path does not close a connection that this call opened.
+' The error path also closes a connection that this call opened.
 ErrHndl:
         UploadToServer = False
+        If bServerConnected = False Then
+            StopDBConn() 'Eğer sunucu bağlantısı bu fonksiyon içinde açıldıysa kapat
+        End If
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Exit Function
     End Function
@@ -1225,7 +1228,7 @@ ErrHndl:
             ",is_Baglanti_RECID_DBCNO = " & is_Baglanti_RECID_DBCNO & _
             ",is_Baglanti_RECID_RECNO = " & is_Baglanti_RECID_RECNO & _
             " WHERE is_RECno = " & is_RECno
-            stQuery = "@is_RECno=" & is_RECno
+            stQuery = stQuery & vbNewLine & "SELECT @is_RECno=" & is_RECno & vbNewLine
             UploadToServerQuery = stQuery
         End If
 
