@@ -521,7 +521,7 @@ ErrLabel:
 
     ''' <summary>
     ''' bConnectedRightNow is True when the server connection was already open on entry. Only a
-    ''' connection opened here is closed on the success path.
+    ''' connection opened here is closed, on success and on error.
     ''' </summary>
     Public Function Select_Online() As Boolean
         On Error GoTo ErrLabel
@@ -569,7 +569,7 @@ ErrLabel:
         If Not rdr Is Nothing Then
             rdr.Close()
         End If
-        If bConnectedRightNow = True Then Call StopDBConn()
+        If bConnectedRightNow = False Then Call StopDBConn()
         Return RetVal
     End Function
 
@@ -660,6 +660,8 @@ ErrLabel:
 ErrLabel:
         RetVal = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not rdr Is Nothing Then rdr.Close()
+        If bConnectedRightNow = False Then Call StopDBConn()
         Return RetVal
     End Function
 
@@ -715,7 +717,7 @@ ErrLabel:
                     ' server row qualifies. Example: a local maximum of 500 fetches only server
                     ' rows 501 and up. The condition is appended after "WHERE 1=1 ", which ends in
                     ' a space.
-                    sFilter = sFilter & "AND kon_RECno > " & IfDBNull(rdrCE2("MAX_RECno"), 0)
+                    sFilter = sFilter & " AND kon_RECno > " & IfDBNull(rdrCE2("MAX_RECno"), 0)
                 End If
                 rdrCE2.Close()
                 rdrCE2.Dispose()
@@ -831,6 +833,7 @@ ErrLabel:
         If IsNothing(rdr) = False Then rdr.Close()
         If IsNothing(rdrCE) = False Then rdrCE.Close()
         If IsNothing(rdrCE2) = False Then rdrCE2.Close()
+        If bConnectedRightNow = False Then Call StopDBConn()
         Return RetVal
     End Function
 
@@ -1088,7 +1091,7 @@ ErrLabel:
                         "',kons_lot_no = " & kons_lot_no & _
                         ",kons_projekodu = '" & Replace(Trim(kons_projekodu), "'", " ") & _
                         "' WHERE kon_RECno = " & kon_RECno
-            UploadToServerQuery = "@kon_RECno=" & kon_RECno
+            UploadToServerQuery = UploadToServerQuery & vbNewLine & "SELECT @kon_RECno=" & kon_RECno & vbNewLine
         End If
 
         ' Exit Function returns the text built into UploadToServerQuery.
