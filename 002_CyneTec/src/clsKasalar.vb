@@ -344,7 +344,8 @@ hata:
         If Not _localTransaction Then Call StopDBConn()
         Return _returnValue
 hata:
-        If _localTransaction Then Call StopDBConn()
+        If Not IsNothing(_dr) Then _dr.Close()
+        If Not _localTransaction Then Call StopDBConn()
         Return _returnValue
     End Function
 
@@ -420,6 +421,8 @@ hata:
 hata:
         _returnValue = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not IsNothing(_dr) Then _dr.Close()
+        If Not _localTransaction Then Call StopDBConn()
 
         Return _returnValue
 
@@ -582,6 +585,8 @@ hata:
             _drCE.Close()
         End If
 
+        If Not _localTransaction Then Call StopDBConn()
+
         Return _returnValue
 
     End Function
@@ -738,8 +743,8 @@ hata:
             "kas_nakakincelenmesi = " & Me.kas_nakakincelenmesi & _
             " WHERE kas_RECno = " & Me.kas_RECno
 
-            UploadToServerQuery = _sql
-            UploadToServerQuery = "@kas_RECno=" & Me.kas_RECno
+            UploadToServerQuery = _sql & vbCrLf
+            UploadToServerQuery = UploadToServerQuery & "SELECT @kas_RECno=" & Me.kas_RECno & vbCrLf
 
         End If
 
