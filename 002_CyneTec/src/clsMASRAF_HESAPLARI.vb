@@ -447,6 +447,8 @@ Public Class clsMASRAF_HESAPLARI
 
 ErrorHandler:
         UploadToServer = False
+        If Not dr Is Nothing AndAlso Not dr.IsClosed Then dr.Close()
+        If bConnected = False Then StopDBConn()
         MsgBox("Hata:" & CStr(Err.Number) & "-" & Err.Description)
         Exit Function
     End Function
@@ -512,6 +514,7 @@ ErrorHandler:
 
         With SqlCmd
             .Connection = dbConn
+            Try
             .CommandText = "SELECT COUNT(*) ToplamKayit FROM MASRAF_HESAPLARI WHERE 1=1 " & sFilter
             dr = .ExecuteReader
             glb_ProsesMaxRecord = 0
@@ -602,6 +605,11 @@ ErrorHandler:
                 System.Windows.Forms.Application.DoEvents()
                 If glb_ProsesCanceled Then Exit Do
             Loop
+            Catch
+                If Not dr Is Nothing AndAlso Not dr.IsClosed Then dr.Close()
+                If bConnected = False Then StopDBConn()
+                Throw
+            End Try
             dr.Close()
         End With
 
@@ -744,7 +752,7 @@ ErrorHandler:
             "',his_gel_tablo_muhkod = '" & Replace(Trim(his_gel_tablo_muhkod), "'", " ") & _
             "',his_dovcinsi = " & CStr(his_dovcinsi) & _
            " WHERE his_RECno = " & CStr(his_RECno) & ""
-            Query = "@his_RECno=" & CStr(his_RECno)
+            Query = Query & vbNewLine & "SELECT @his_RECno=" & CStr(his_RECno) & vbNewLine
         End If
         Return Query
 
