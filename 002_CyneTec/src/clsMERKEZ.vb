@@ -372,6 +372,8 @@ Replace(Trim(Online_special3), "'", " ") & "')"
         Return (True)
 HataVar:
         UploadToServer = False
+        If Not dbRSSQL Is Nothing Then dbRSSQL.Close()
+        If bAlreadyConnected = False AndAlso dbConn.State <> ConnectionState.Closed Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -384,6 +386,7 @@ HataVar:
         Dim dbRSSQL As System.Data.SqlClient.SqlDataReader
         Dim dbRSCE As SqlCeDataReader
         Dim bAddNewRECORD As Boolean
+        Dim sQueryFilter As String = sFilter
 
         Download_All_FromServer = False
 
@@ -413,7 +416,7 @@ HataVar:
                 dbRSCE = .ExecuteReader
                 If dbRSCE.Read Then
                     If Not IsDBNull(dbRSCE("MAX_EditDate")) Then
-                        sFilter = sFilter & " AND Online_lastup_date>=" & SQLDateTime(dbRSCE("MAX_EditDate")) & " "
+                        sQueryFilter = sQueryFilter & " AND Online_lastup_date>=" & SQLDateTime(dbRSCE("MAX_EditDate")) & " "
                     End If
                 End If
                 dbRSCE.Close()
@@ -424,7 +427,7 @@ HataVar:
 
         dbcmdSQL.Connection = dbConn
         'ToplamKayit SAYISINI BUL
-        dbcmdSQL.CommandText = "SELECT COUNT(*) ToplamKayit FROM MERKEZ WHERE 1=1 " & sFilter
+        dbcmdSQL.CommandText = "SELECT COUNT(*) ToplamKayit FROM MERKEZ WHERE 1=1 " & sQueryFilter
         dbRSSQL = dbcmdSQL.ExecuteReader
         glb_ProsesMaxRecord = 0
         glb_ProsesActiveRecord = 0
@@ -433,8 +436,9 @@ HataVar:
         End If
         dbRSSQL.Close()
 
-        dbcmdSQL.CommandText = "SELECT Online_RECno, Online_RECid_DBCno,Online_RECid_RECno,Online_SpecRECNo,Online_iptal,Online_fileid,Online_hidden,Online_kilitli, Online_degisti,Online_CheckSum,Online_create_user,Online_create_date,Online_lastup_user,Online_lastup_date,Online_special1, Online_special2,Online_special3 FROM MERKEZ  WHERE 1=1 " & sFilter
+        dbcmdSQL.CommandText = "SELECT Online_RECno, Online_RECid_DBCno,Online_RECid_RECno,Online_SpecRECNo,Online_iptal,Online_fileid,Online_hidden,Online_kilitli, Online_degisti,Online_CheckSum,Online_create_user,Online_create_date,Online_lastup_user,Online_lastup_date,Online_special1, Online_special2,Online_special3 FROM MERKEZ  WHERE 1=1 " & sQueryFilter
         dbcmdSQL.CommandText = dbcmdSQL.CommandText & "  ORDER BY Online_lastup_date,Online_RECno "
+        Try
         dbRSSQL = dbcmdSQL.ExecuteReader
 
         Do While dbRSSQL.Read
@@ -457,7 +461,7 @@ HataVar:
             Online_special2 = IfDBNull(dbRSSQL("Online_special2"), "")
             Online_special3 = IfDBNull(dbRSSQL("Online_special3"), "")
 
-            If sFilter = "" Then
+            If sQueryFilter = "" Then
                 'Tüm tablo silinecek
                 Insert_Local()
             Else
@@ -485,6 +489,11 @@ HataVar:
             If glb_ProsesCanceled Then Exit Do
         Loop
         dbRSSQL.Close()
+        Catch
+            If Not dbRSSQL.IsClosed Then dbRSSQL.Close()
+            If bAlreadyConnected = False Then StopDBConn()
+            Throw
+        End Try
 
         Download_All_FromServer = True
         If bAlreadyConnected = False Then
