@@ -695,6 +695,8 @@ Public Class clsODEME_EMIRLERI
         Exit Function
 EXIT_FUNCTION:
         UploadToServer = False
+        If dbReader IsNot Nothing AndAlso Not dbReader.IsClosed Then dbReader.Close()
+        If bConnStatus = False AndAlso dbConn.State = ConnectionState.Open Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -706,6 +708,7 @@ EXIT_FUNCTION:
         Dim dbCommCE As New SqlServerCe.SqlCeCommand
         Dim dbReaderTemp As SqlServerCe.SqlCeDataReader
         Dim dbReader As SqlClient.SqlDataReader
+        Dim sQueryFilter As String = sFilter
 
         Download_All_FromServer = False
         If dbConn.State <> ConnectionState.Open Then
@@ -734,7 +737,7 @@ EXIT_FUNCTION:
                 If dbReaderTemp.Read Then
                     If IsDBNull(dbReaderTemp("MAX_EditDate")) = False Then
 
-                        sFilter = sFilter & " AND sck_lastup_date>=" & SQLDateTime(CType(dbReaderTemp("MAX_EditDate"), Date)) & " "
+                        sQueryFilter = sQueryFilter & " AND sck_lastup_date>=" & SQLDateTime(CType(dbReaderTemp("MAX_EditDate"), Date)) & " "
                     End If
                 End If
                 dbReaderTemp.Close()
@@ -745,7 +748,7 @@ EXIT_FUNCTION:
 
         With dbComm
             .Connection = dbConn
-            .CommandText = "SELECT COUNT(*) ToplamKayit FROM ODEME_EMIRLERI WHERE 1=1 " & sFilter
+            .CommandText = "SELECT COUNT(*) ToplamKayit FROM ODEME_EMIRLERI WHERE 1=1 " & sQueryFilter
             dbReader = .ExecuteReader
             glb_ProsesMaxRecord = 0
             glb_ProsesActiveRecord = 0
@@ -754,7 +757,7 @@ EXIT_FUNCTION:
             End If
             dbReader.Close()
             .CommandText = "SELECT sck_RECno, sck_RECid_DBCno,sck_RECid_RECno,sck_SpecRECno,sck_iptal,sck_fileid,sck_hidden,sck_kilitli, sck_degisti,sck_checksum,sck_create_user,sck_create_date,sck_lastup_user,sck_lastup_date,sck_special1, sck_special2,sck_special3,sck_firmano,sck_subeno,sck_tip,sck_refno,sck_bankano, sck_borclu,sck_vdaire_no,sck_vade,sck_tutar,sck_doviz,sck_odenen,sck_degerleme_islendi, sck_banka_adres1,sck_sube_adres2,sck_borclu_tel,sck_hesapno_sehir,sck_no,sck_duzen_tarih,sck_sahip_cari_cins, sck_sahip_cari_kodu,sck_sahip_cari_grupno,sck_nerede_cari_cins,sck_nerede_cari_kodu,sck_nerede_cari_grupno,sck_ilk_hareket_tarihi,sck_ilk_evrak_seri, sck_ilk_evrak_sira_no,sck_ilk_evrak_satir_no,sck_son_hareket_tarihi,sck_doviz_kur,sck_sonpoz,sck_imza,sck_srmmrk, sck_kesideyeri,Sck_TCMB_Banka_kodu,Sck_TCMB_Sube_kodu,Sck_TCMB_il_kodu,SckTasra_fl,sck_projekodu,sck_masraf1, sck_masraf1_isleme,sck_masraf2,sck_masraf2_isleme,sck_odul_katkisi_tutari,sck_servis_komisyon_tutari,sck_erken_odeme_faiz_tutari,sck_odul_katkisi_tutari_islendi_fl, sck_servis_komisyon_tutari_islendi_fl,sck_erken_odeme_faiz_tutari_islendi_fl,sck_kredi_karti_tipi,sck_taksit_sayisi,sck_kacinci_taksit,sck_uye_isyeri_no,sck_kredi_karti_no  FROM ODEME_EMIRLERI " & _
-                    " WHERE 1=1 " & sFilter
+                    " WHERE 1=1 " & sQueryFilter
             .CommandText &= "  ORDER BY sck_lastup_date,sck_RECno "
             dbReader = .ExecuteReader()
             While dbReader.Read
@@ -830,7 +833,7 @@ EXIT_FUNCTION:
                 sck_kacinci_taksit = IfDBNull(dbReader("sck_kacinci_taksit"), 0)
                 sck_uye_isyeri_no = Replace(IfDBNull(dbReader("sck_uye_isyeri_no"), ""), "'", " ")
                 sck_kredi_karti_no = Replace(IfDBNull(dbReader("sck_kredi_karti_no"), ""), "'", " ")
-                If sFilter = "" Then
+                If sQueryFilter = "" Then
                     Insert_Local()
                 Else
                     Dim bInsertCase As Boolean
@@ -1094,7 +1097,7 @@ EXIT_FUNCTION:
         Else
             UploadToServerQuery = "UPDATE ODEME_EMIRLERI SET " & _
                              "sck_RECid_DBCno = " & sck_RECid_DBCno & ",sck_RECid_RECno = " & sck_RECid_RECno & ",sck_SpecRECno = " & sck_SpecRECno & ",sck_iptal = " & sck_iptal & ",sck_fileid = " & sck_fileid & ",sck_hidden = " & sck_hidden & ",sck_kilitli = " & sck_kilitli & ",sck_degisti = " & sck_degisti & ",sck_checksum = " & sck_checksum & ",sck_create_user = " & sck_create_user & ",sck_lastup_user = " & sck_lastup_user & ",sck_lastup_date = GETDATE(),sck_special1 = '" & Replace(Trim(sck_special1), "'", " ") & "',sck_special2 = '" & Replace(Trim(sck_special2), "'", " ") & "',sck_special3 = '" & Replace(Trim(sck_special3), "'", " ") & "',sck_firmano = " & sck_firmano & ",sck_subeno = " & sck_subeno & ",sck_tip = " & sck_tip & ",sck_refno = '" & Replace(Trim(sck_refno), "'", " ") & "',sck_bankano = '" & Replace(Trim(sck_bankano), "'", " ") & "',sck_borclu = '" & Replace(Trim(sck_borclu), "'", " ") & "',sck_vdaire_no = '" & Replace(Trim(sck_vdaire_no), "'", " ") & "',sck_vade = " & SQLDateTime(sck_vade) & ",sck_tutar = " & CommaToPoint(sck_tutar) & ",sck_doviz = " & sck_doviz & ",sck_odenen = " & CommaToPoint(sck_odenen) & ",sck_degerleme_islendi = " & sck_degerleme_islendi & ",sck_banka_adres1 = '" & Replace(Trim(sck_banka_adres1), "'", " ") & "',sck_sube_adres2 = '" & Replace(Trim(sck_sube_adres2), "'", " ") & "',sck_borclu_tel = '" & Replace(Trim(sck_borclu_tel), "'", " ") & "',sck_hesapno_sehir = '" & Replace(Trim(sck_hesapno_sehir), "'", " ") & "',sck_no = '" & Replace(Trim(sck_no), "'", " ") & "',sck_duzen_tarih = " & SQLDateTime(sck_duzen_tarih) & ",sck_sahip_cari_cins = " & sck_sahip_cari_cins & ",sck_sahip_cari_kodu = '" & Replace(Trim(sck_sahip_cari_kodu), "'", " ") & "',sck_sahip_cari_grupno = " & sck_sahip_cari_grupno & ",sck_nerede_cari_cins = " & sck_nerede_cari_cins & ",sck_nerede_cari_kodu = '" & Replace(Trim(sck_nerede_cari_kodu), "'", " ") & "',sck_nerede_cari_grupno = " & sck_nerede_cari_grupno & ",sck_ilk_hareket_tarihi = " & SQLDateTime(sck_ilk_hareket_tarihi) & ",sck_ilk_evrak_seri = '" & Replace(Trim(sck_ilk_evrak_seri), "'", " ") & "',sck_ilk_evrak_sira_no = " & sck_ilk_evrak_sira_no & ",sck_ilk_evrak_satir_no = " & sck_ilk_evrak_satir_no & ",sck_son_hareket_tarihi = " & SQLDateTime(sck_son_hareket_tarihi) & ",sck_doviz_kur = " & CommaToPoint(sck_doviz_kur) & ",sck_sonpoz = " & sck_sonpoz & ",sck_imza = " & sck_imza & ",sck_srmmrk = '" & Replace(Trim(sck_srmmrk), "'", " ") & "',sck_kesideyeri = '" & Replace(Trim(sck_kesideyeri), "'", " ") & "',Sck_TCMB_Banka_kodu = '" & Replace(Trim(Sck_TCMB_Banka_kodu), "'", " ") & "',Sck_TCMB_Sube_kodu = '" & Replace(Trim(Sck_TCMB_Sube_kodu), "'", " ") & "',Sck_TCMB_il_kodu = '" & Replace(Trim(Sck_TCMB_il_kodu), "'", " ") & "',SckTasra_fl = " & SckTasra_fl & ",sck_projekodu = '" & Replace(Trim(sck_projekodu), "'", " ") & "',sck_masraf1 = " & CommaToPoint(sck_masraf1) & ",sck_masraf1_isleme = " & sck_masraf1_isleme & ",sck_masraf2 = " & CommaToPoint(sck_masraf2) & ",sck_masraf2_isleme = " & sck_masraf2_isleme & ",sck_odul_katkisi_tutari = " & CommaToPoint(sck_odul_katkisi_tutari) & ",sck_servis_komisyon_tutari = " & CommaToPoint(sck_servis_komisyon_tutari) & ",sck_erken_odeme_faiz_tutari = " & CommaToPoint(sck_erken_odeme_faiz_tutari) & ",sck_odul_katkisi_tutari_islendi_fl = " & sck_odul_katkisi_tutari_islendi_fl & ",sck_servis_komisyon_tutari_islendi_fl = " & sck_servis_komisyon_tutari_islendi_fl & ",sck_erken_odeme_faiz_tutari_islendi_fl = " & sck_erken_odeme_faiz_tutari_islendi_fl & ",sck_kredi_karti_tipi = " & sck_kredi_karti_tipi & ",sck_taksit_sayisi = " & sck_taksit_sayisi & ",sck_kacinci_taksit = " & sck_kacinci_taksit & ",sck_uye_isyeri_no = '" & Replace(Trim(sck_uye_isyeri_no), "'", " ") & "',sck_kredi_karti_no = '" & Replace(Trim(sck_kredi_karti_no), "'", " ") & "' WHERE sck_RECno = " & sck_RECno
-            UploadToServerQuery = "SELECT @sck_RECno=" & sck_RECno & vbCrLf
+            UploadToServerQuery = UploadToServerQuery & vbCrLf & "SELECT @sck_RECno=" & sck_RECno & vbCrLf
         End If
 
         Exit Function
