@@ -452,6 +452,8 @@ Public Class clsODEME_PLANLARI
 ' Any error shows its number and text and returns False.
 Err_:
         UploadToServer = False
+        If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
+        If Not bBaglantiVardi Then StopDBConn()
         MsgBox("Hata:" & Err().Number & "-" & Err().Description)
 
     End Function
@@ -734,7 +736,7 @@ Err_:
   & "',odp_vergi = '" & Replace(Trim(odp_vergi), "'", " ") _
   & "',odp_ortgun = " & CStr(odp_ortgun) _
   & " WHERE odp_RECno = " & CStr(odp_RECno)
-            UploadToServerQuery = "@odp_RECno=" & CStr(odp_RECno)
+            UploadToServerQuery = UploadToServerQuery & vbCrLf & "SELECT @odp_RECno=" & CStr(odp_RECno) & vbCrLf
         End If
 
         Exit Function
