@@ -443,7 +443,7 @@ HATALI:
         Exit Function
 HATALI:
         If Not dr Is Nothing Then dr.Close()
-        If BaglanmaBool Then StopDBConn()
+        If Not BaglanmaBool Then StopDBConn()
     End Function
 
     Public Function UploadToServer(ByVal trans As SqlTransaction) As Boolean
@@ -522,6 +522,8 @@ HATALI:
 
 HATALI:
         UploadToServer = False
+        If Not dr Is Nothing Then dr.Close()
+        If Not BaglanmaBool Then StopDBConn()
 
         MsgBox("Hata:" & CStr(Err.Number) & "-" & Err.Description)
     End Function
@@ -655,6 +657,8 @@ HATALI:
         If Not IsNothing(dr) Then dr.Close()
         If Not IsNothing(dr3) Then dr3.Close()
         If Not IsNothing(dr2) Then dr2.Close()
+        If Not BaglanmaBool Then StopDBConn()
+        MsgBox("Hata:" & CStr(Err.Number) & "-" & Err.Description)
     End Function
 
     Public Sub DropTable()
@@ -840,7 +844,7 @@ HATALI:
                     "',pl_kod9 = '" & Replace(Trim(pl_kod9), "'", " ") & _
                     "',pl_kod10 = '" & Replace(Trim(pl_kod10), "'", " ") & _
                     "' WHERE pl_RECno = " & CStr(pl_RECno)
-            SQLText = "@pl_RECno=" & CStr(pl_RECno)
+            SQLText = SQLText & vbNewLine & "SELECT @pl_RECno=" & CStr(pl_RECno) & vbNewLine
         End If
 
         Return SQLText
