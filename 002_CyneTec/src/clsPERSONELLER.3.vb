@@ -258,10 +258,13 @@ Partial Public Class clsPERSONELLER
             ' The row is found only by per_RECno. If no local row has that number, nothing is
             ' written and no error is raised, because the affected-row count returned here is
             ' discarded. This method never inserts a row.
-            .ExecuteNonQuery()
-            ' Only the command is released; the shared connection is left as it was for other
-            ' callers.
-            .Dispose()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                ' Only the command is released; the shared connection is left as it was for other
+                ' callers.
+                .Dispose()
+            End Try
         End With
     End Function
 
