@@ -8,7 +8,7 @@ Partial Public Class clsPERSONELLER
     Public Function Select_Local() As Boolean
 
         Dim command As New SqlCeCommand
-        Dim data As SqlCeDataReader
+        Dim data As SqlCeDataReader = Nothing
         Dim retval As Boolean = False
         ' With the connection closed, the function leaves here without querying, and the Boolean
         ' result is False. Only this path returns False.
@@ -25,6 +25,7 @@ Partial Public Class clsPERSONELLER
         ' Columns below are read by name. Renaming or dropping a column in PERSONELLER breaks this
         ' method at run time, not at compile time. The same happens with any new field whose
         ' column is missing from the local database.
+        Try
         data = command.ExecuteReader()
 
         ' Only the first matching row is read. If per_RECno occurs more than once in the table,
@@ -291,11 +292,15 @@ Partial Public Class clsPERSONELLER
 
         End If
 
+        Finally
         ' The reader is closed before the command is disposed. The connection stays open and
         ' remains available to other callers of dbConnCE.
-        data.Close()
-        data.Dispose()
-        command.Dispose()
+            If data IsNot Nothing Then
+                data.Close()
+                data.Dispose()
+            End If
+            command.Dispose()
+        End Try
 
         ' True means the query ran, not that a row matched. When no row matches, every field keeps
         ' the value it had before the call. Callers that need to know whether a record was found
