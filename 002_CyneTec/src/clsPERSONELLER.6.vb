@@ -8,7 +8,7 @@ Partial Public Class clsPERSONELLER
     ''' </summary>
     Public Function Select_Online() As Boolean
         Dim cmd As New SqlClient.SqlCommand
-        Dim rs As SqlClient.SqlDataReader
+        Dim rs As SqlClient.SqlDataReader = Nothing
         Dim SelectOnline As Boolean = False
         ' Records whether dbConn was already open on entry. Only a connection opened by this
         ' method is closed again at the end, so a caller's open connection stays open.
@@ -74,6 +74,7 @@ Partial Public Class clsPERSONELLER
                           " FROM PERSONELLER WHERE per_RECno = " & per_RECno
 
         ' The reader keeps dbConn busy from here until rs.Close below.
+        Try
         rs = cmd.ExecuteReader
         ' Only the first row is read. Any further rows that matched are discarded when the reader
         ' is closed.
@@ -339,9 +340,12 @@ Partial Public Class clsPERSONELLER
         ' This is set after the reader is closed, whether or not Read found a row. True means the
         ' query ran, not that a record was loaded.
         SelectOnline = True
-        ' Closes the connection only when this method opened it. A connection that was open on
-        ' entry is left open for the caller.
-        If Not BaglantiVar Then StopDBConn()
+        Finally
+            If rs IsNot Nothing AndAlso Not rs.IsClosed Then rs.Close()
+            ' Closes the connection only when this method opened it. A connection that was open on
+            ' entry is left open for the caller.
+            If Not BaglantiVar Then StopDBConn()
+        End Try
         Return SelectOnline
     End Function
 
