@@ -17,6 +17,7 @@ Partial Public Class clsPERSONELLER
         Dim sqlCmdCE As New SqlCeCommand
         Dim bServerConnected As Boolean
         Dim bAlreadyDefined As Boolean
+        Dim sFilterOrg As String = sFilter
 
         ' Set first so the early exit on a failed connection returns False.
         Download_All_FromServer = False
@@ -59,7 +60,7 @@ Partial Public Class clsPERSONELLER
                     ' local row are fetched again, and rows saved on the server in that same
                     ' instant are not skipped. Those rows then go through the update path below.
                     ' The condition is appended to the field sFilter itself, so the count and data
-                    ' queries below see it, and it is still there after this call returns.
+                    ' queries below see it, until it is restored at the end of this call.
                     sFilter = sFilter & " AND per_lastup_date>=" & SQLDateTime(CDate(sqlCmdCE_Tarih("MAX_EditDate"))) & " "
                 End If
             End If
@@ -131,6 +132,7 @@ Partial Public Class clsPERSONELLER
         sqlCmd.CommandText = sqlCmd.CommandText & _
                             "  ORDER BY per_lastup_date,per_RECno "
 
+        Try
         sqlDReader = sqlCmd.ExecuteReader
         Do While sqlDReader.Read
             ' Progress position, measured against glb_ProsesMaxRecord from the count above.
@@ -431,11 +433,16 @@ Partial Public Class clsPERSONELLER
         ' complete copy from a partial one.
         Download_All_FromServer = True
 
+        Finally
+        sqlDReader.Close()
+        sFilter = sFilterOrg
+
         ' bServerConnected False means this call opened the server connection, so it is closed
         ' again here.
         If bServerConnected = False Then
             StopDBConn()
         End If
+        End Try
     End Function
 
 End Class
