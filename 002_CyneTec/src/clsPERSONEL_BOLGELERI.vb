@@ -279,6 +279,8 @@ Public Class clsPERSONEL_BOLGELERI
 
 ErrorHandler:
         UploadToServer = False
+        If Not drDB Is Nothing AndAlso Not drDB.IsClosed Then drDB.Close()
+        If Not bOnlineToggle AndAlso dbConn.State = ConnectionState.Open Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
 
     End Function
@@ -289,6 +291,7 @@ ErrorHandler:
         Dim drOnline As SqlClient.SqlDataReader, drLocal As SqlServerCe.SqlCeDataReader
 
         Download_All_FromServer = False
+        Dim sBaseFilter As String = sFilter
 
         Dim bOnlineToggle As Boolean
         If dbConn.State <> ConnectionState.Open Then
@@ -393,6 +396,7 @@ ErrorHandler:
 
         End While
         drOnline.Close()
+        sFilter = sBaseFilter
 
         Download_All_FromServer = True
 
