@@ -125,8 +125,11 @@ Partial Public Class clsPROFORMA_SIPARISLER
             ' The affected-row count is thrown away. When no row has this pro_RECno, nothing is
             ' written and no error is raised, so the caller cannot tell a missing row from a saved
             ' one.
-            .ExecuteNonQuery()
-            .Dispose()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                .Dispose()
+            End Try
         End With
         sqlComm = Nothing
         ' Nothing is always returned, so callers cannot use the result to check success.
@@ -145,8 +148,11 @@ Partial Public Class clsPROFORMA_SIPARISLER
             ' pro_RECno is a Long and is put into the text unquoted, so the statement is always a
             ' plain numeric match on that one column.
             .CommandText = "DELETE FROM PROFORMA_SIPARISLER WHERE pro_RECno = " & pro_RECno
-            .ExecuteNonQuery()
-            .Dispose()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                .Dispose()
+            End Try
         End With
         sqlComm = Nothing
     End Sub
