@@ -7,7 +7,7 @@ Partial Public Class clsPROFORMA_SIPARISLER
     ''' </summary>
     Public Function Select_Online() As Boolean
         Dim dbComm As New SqlClient.SqlCommand
-        Dim dbRead As SqlClient.SqlDataReader
+        Dim dbRead As SqlClient.SqlDataReader = Nothing
         Dim bMyReturn As Boolean = False
 
         Dim bPreOpened As Boolean
@@ -34,6 +34,7 @@ Partial Public Class clsPROFORMA_SIPARISLER
         ' The key is bound before the fields are overwritten. pro_RECno is both the lookup input
         ' and, after a match, reloaded from the row.
         dbComm.Parameters.AddWithValue("@pro_RECno", pro_RECno)
+        Try
         dbRead = dbComm.ExecuteReader
         ' Only the first row is read. If nothing matches, every field keeps whatever value it had
         ' before the call.
@@ -146,14 +147,16 @@ Partial Public Class clsPROFORMA_SIPARISLER
             pro_OtvVergisiz_Fl = modUtility.IfDBNull(dbRead.Item("pro_OtvVergisiz_Fl"), 0)
             pro_paket_kod = modUtility.IfDBNull(dbRead.Item("pro_paket_kod"), "")
         End If
-        ' The reader must be closed before the connection is stopped, and before the connection is
-        ' used for another command.
-        dbRead.Close()
         ' Set regardless of whether Read found a row. To confirm a match, compare the loaded
         ' fields rather than the return value.
         bMyReturn = True
+        Finally
+        ' The reader must be closed before the connection is stopped, and before the connection is
+        ' used for another command.
+        If dbRead IsNot Nothing Then dbRead.Close()
         ' Closes only a connection this call opened, leaving a caller's open connection untouched.
         If bPreOpened = False Then CyneTec.StopDBConn()
+        End Try
 
         Return bMyReturn
     End Function
