@@ -286,6 +286,10 @@ Partial Public Class clsPROFORMA_SIPARISLER
 hatahandle:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not readerSQL Is Nothing Then readerSQL.Close()
+        If dbIsActive = False Then
+            StopDBConn()
+        End If
     End Function
 
 
