@@ -11,10 +11,11 @@ Partial Public Class clsPROFORMA_SIPARISLER
         Dim ConnStatus, Exist As Boolean
         Dim cmdMaster_SQL As New System.Data.SqlClient.SqlCommand
         Dim cmd_CE As New System.Data.SqlServerCe.SqlCeCommand
-        Dim rdrMaster_CE As SqlServerCe.SqlCeDataReader
-        Dim rdrMaster_SQL As SqlClient.SqlDataReader
+        Dim rdrMaster_CE As SqlServerCe.SqlCeDataReader = Nothing
+        Dim rdrMaster_SQL As SqlClient.SqlDataReader = Nothing
         Dim cmdMaster_CE As New System.Data.SqlServerCe.SqlCeCommand
         Dim bProcessOK As Boolean = False
+        Dim sOrjFiltre As String = sFilter
 
         'Veritabanı bağlantısı aktif değil ise, bağlantı saglaniyor.
         If dbConn.State <> ConnectionState.Open Then
@@ -30,6 +31,7 @@ Partial Public Class clsPROFORMA_SIPARISLER
             bProcessOK = True
         End If
 
+        Try
         ' A full copy empties the local table first. The rows that follow are then inserted
         ' without any existence check when sFilter is empty.
         If Not bOnlyModified Then
@@ -277,10 +279,17 @@ Partial Public Class clsPROFORMA_SIPARISLER
 
         Download_All_FromServer = True
 
-        ' Leaves a connection opened by the caller untouched.
-        If bProcessOK = False Then
-            StopDBConn()
-        End If
+        Finally
+            sFilter = sOrjFiltre
+            If rdrMaster_CE IsNot Nothing Then rdrMaster_CE.Dispose()
+            If rdrMaster_SQL IsNot Nothing Then rdrMaster_SQL.Close()
+            cmd_CE.Dispose()
+            cmdMaster_SQL.Dispose()
+            ' Leaves a connection opened by the caller untouched.
+            If bProcessOK = False Then
+                StopDBConn()
+            End If
+        End Try
 
     End Function
 End Class
