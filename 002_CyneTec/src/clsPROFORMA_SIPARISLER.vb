@@ -439,9 +439,13 @@ Partial Public Class clsPROFORMA_SIPARISLER
                     & CStr(pro_OtvVergisiz_Fl) & ",'" _
                & Replace(Trim(pro_paket_kod), "'", " ") & "'," _
                & CStr(bTransfer) & ")"
-            .ExecuteNonQuery()
-            ' The command is single-use. Each call to Insert_Local builds a new one.
-            .Dispose()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                ' The command is single-use. Each call to Insert_Local builds a new one.
+                .Dispose()
+                cmdOku.Dispose()
+            End Try
         End With
     End Function
 End Class
