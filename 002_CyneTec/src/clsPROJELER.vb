@@ -364,7 +364,7 @@ L0:
 
         Return Status
 L0:
-        If bOpenBeforeConn Then StopDBConn()
+        If bOpenBeforeConn = False Then StopDBConn()
         Return Status
     End Function
 
@@ -435,6 +435,8 @@ L0:
         Return True
 L1:
         Status = False
+        If drTemp IsNot Nothing Then drTemp.Close()
+        If bOpenBeforeConn = False Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Return Status
 
@@ -564,6 +566,7 @@ L0:
         If IsNothing(drSource) = False Then drSource.Close()
         If IsNothing(drTemp2) = False Then drTemp2.Close()
         If IsNothing(drTemp) = False Then drTemp.Close()
+        If bOpenBeforeConn = False Then StopDBConn()
 
         Return Status
     End Function
@@ -738,7 +741,7 @@ L0:
                 ",pro_aciklama = '" & Replace(Trim(Me.pro_aciklama), "'", " ") & "'" & _
                 " WHERE pro_RECno = " & CType(Me.pro_RECno, String)
 
-            UploadToServerQuery = "@pro_RECno=" & CType(Me.pro_RECno, String)
+            UploadToServerQuery = UploadToServerQuery & vbNewLine & "SELECT @pro_RECno=" & CType(Me.pro_RECno, String) & vbNewLine
 
         End If
 
