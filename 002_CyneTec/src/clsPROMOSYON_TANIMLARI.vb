@@ -592,6 +592,10 @@ Public Class clsPROMOSYON_TANIMLARI
         Return (True)
 ErrorHandler:
         UploadToServer = False
+        If Not reader Is Nothing AndAlso Not reader.IsClosed Then reader.Close()
+        If bStatus = False Then
+            StopDBConn()
+        End If
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
