@@ -16,16 +16,21 @@ Partial Public Class clsPERSONELLER
 
             sCECmdMaxId.Connection = dbConnCE
             sCECmdMaxId.CommandText = "SELECT MAX(per_RECno) as MAXID FROM PERSONELLER WHERE 1=1 "
-            Dim readerMaxId As SqlCeDataReader = sCECmdMaxId.ExecuteReader()
-            If readerMaxId.Read Then
-                If Not IsDBNull(readerMaxId.Item("MAXID")) Then
-                    Me.per_RECno = CLng(readerMaxId.Item("MAXID"))
+            Dim readerMaxId As SqlCeDataReader = Nothing
+            Try
+                readerMaxId = sCECmdMaxId.ExecuteReader()
+                If readerMaxId.Read Then
+                    If Not IsDBNull(readerMaxId.Item("MAXID")) Then
+                        Me.per_RECno = CLng(readerMaxId.Item("MAXID"))
+                    End If
                 End If
-            End If
-
-            readerMaxId.Close()
-            readerMaxId.Dispose()
-            sCECmdMaxId.Dispose()
+            Finally
+                If readerMaxId IsNot Nothing Then
+                    readerMaxId.Close()
+                    readerMaxId.Dispose()
+                End If
+                sCECmdMaxId.Dispose()
+            End Try
 
             Me.per_RECno = Me.per_RECno + 1
         End If
@@ -307,8 +312,11 @@ Partial Public Class clsPERSONELLER
         Me.per_srmmrkbaglanti_tip & ",'" & _
         Replace(Trim(Me.per_srmmrkdaganah_kodu), "'", " ") & "' ," & _
         Me.bTransfer & ")"
-        insertCommand.ExecuteNonQuery()
-        insertCommand.Dispose()
+        Try
+            insertCommand.ExecuteNonQuery()
+        Finally
+            insertCommand.Dispose()
+        End Try
         insertCommand = Nothing
 
     End Function
