@@ -212,6 +212,7 @@ Fin:
 
         On Error GoTo ErrorHandler
         UploadToServer = False
+        bState = True
 
         If dbConnCE.State <> ConnectionState.Open Then
             MsgBox("Yerel veri tabanı bağlantısı yok!")
@@ -244,9 +245,6 @@ Fin:
                             "VALUES (" & CStr(bDeleted) & "," & SQLDateTime(dteCreateDate) & "," & CStr(nCreateUser) & "," & SQLDateTime(dteEditDate) & "," & CStr(nEditUser) & "," & CStr(nFirmaID) & "," & CStr(nPrb_MobileReportTypeID) & ",'" & Replace(Trim(sName), "'", " ") & "','" & Replace(Trim(sDesc), "'", " ") & "'," & CStr(bPasif) & " )"
                 .ExecuteNonQuery()
 
-                .CommandText = "UPDATE Prb_MobileReport SET dteCreateDate=nPrb_MobileReportID WHERE nPrb_MobileReportID=@@IDENTITY"
-                .ExecuteNonQuery()
-
                 .CommandText = "select @@IDENTITY as RECid"
                 drOnline = .ExecuteReader
                 If drOnline.Read = True Then
@@ -276,6 +274,12 @@ Fin:
 
 ErrorHandler:
         UploadToServer = False
+        If Not drOnline Is Nothing Then
+            If Not drOnline.IsClosed Then drOnline.Close()
+        End If
+        If bState = False Then
+            StopDBConn()
+        End If
         MsgBox("Hata:" & CStr(Err.Number) & "-" & Err.Description)
         Exit Function
 
@@ -289,6 +293,7 @@ ErrorHandler:
         Dim cmdLocal As New SqlServerCe.SqlCeCommand
         Dim drLocal As SqlServerCe.SqlCeDataReader
         Dim bNew As Boolean
+        Dim sWhere As String = sFilter
         Dim bState As Boolean
 
         Download_All_FromServer = False
@@ -313,12 +318,12 @@ ErrorHandler:
         Else
             With cmdSelectCE
                 .Connection = dbConnCE
-                .CommandText = "SELECT MAX(dteEditDate) as MAX_EditDate FROM tbPrb_MobileReport WHERE 1=1 " & sFilter
+                .CommandText = "SELECT MAX(dteEditDate) as MAX_EditDate FROM tbPrb_MobileReport WHERE 1=1 " & sWhere
                 drLocal = .ExecuteReader()
 
                 If drLocal.Read = True Then
                     If IsDBNull(drLocal!MAX_EditDate) = False Then
-                        sFilter = sFilter & " AND dteEditDate >=" & SQLDateTime(drLocal!MAX_EditDate) & " "
+                        sWhere = sWhere & " AND dteEditDate >=" & SQLDateTime(drLocal!MAX_EditDate) & " "
                     End If
                 End If
 
@@ -331,7 +336,7 @@ ErrorHandler:
         With cmdOnline
             .Connection = dbConn
 
-            .CommandText = "SELECT COUNT(*) ToplamKayit FROM Prb_MobileReport WHERE 1=1 " & sFilter
+            .CommandText = "SELECT COUNT(*) ToplamKayit FROM tbPrb_MobileReport WHERE 1=1 " & sWhere
             drOnline = .ExecuteReader()
 
             glb_ProsesMaxRecord = 0
@@ -343,7 +348,7 @@ ErrorHandler:
 
             drOnline.Close()
 
-            .CommandText = "SELECT nPrb_MobileReportID, bDeleted,dteCreateDate,nCreateUser,dteEditDate,nEditUser,nFirmaID,nPrb_MobileReportTypeID, sName,sDesc,bPasif FROM tbPrb_MobileReport " & " WHERE 1=1 " & sFilter
+            .CommandText = "SELECT nPrb_MobileReportID, bDeleted,dteCreateDate,nCreateUser,dteEditDate,nEditUser,nFirmaID,nPrb_MobileReportTypeID, sName,sDesc,bPasif FROM tbPrb_MobileReport " & " WHERE 1=1 " & sWhere
             .CommandText = .CommandText & " " & " ORDER BY nPrb_MobileReportID "
 
             drOnline = .ExecuteReader()
@@ -364,7 +369,7 @@ ErrorHandler:
                 sDesc = IfDBNull(drOnline!sDesc, "")
                 bPasif = IfDBNull(drOnline!bPasif, 0)
 
-                If sFilter = "" Then
+                If sWhere = "" Then
                     Call Insert_Local()
                 Else
                     bNew = True
