@@ -34,7 +34,7 @@ Public Class clsRecordList
     End Function
 
     Public Function Add(ByVal value As clsRecord) As Integer
-        mvar_ar.add(value)
+        Return mvar_ar.Add(value)
     End Function
 
     Public Sub Clear()
