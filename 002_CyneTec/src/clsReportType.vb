@@ -305,8 +305,6 @@ Public sFilter As String
 
             End With
             With cmd
-                .CommandText = "UPDATE ReportType SET dteCreateDate=nReportTypeID WHERE nReportTypeID=@@IDENTITY"
-                .ExecuteNonQuery()
 
                 ' @@IDENTITY is the last identity created on this connection's session, so this
                 ' must follow the insert on the same connection with no other insert in between.
@@ -342,6 +340,8 @@ Public sFilter As String
         Return True
 Err_Renamed:
         UploadToServer = False
+        If drd IsNot Nothing AndAlso Not drd.IsClosed Then drd.Close()
+        If bInternalDBOpened = False AndAlso cmd.Connection IsNot Nothing Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
     ''' <summary>
@@ -363,6 +363,7 @@ Err_Renamed:
         Dim bInsert As Boolean
 
         Download_All_FromServer = False
+        Dim sBaseFilter As String = Me.sFilter
 
         If dbConn.State <> ConnectionState.Open Then
             bInternalDBOpened = False
@@ -392,9 +393,9 @@ Err_Renamed:
 
                 If drdLocal.Read() Then
                     If Not IsDBNull(drdLocal.Item("MAX_EditDate")) Then
-                        ' The edit-date condition is appended to sFilter, which stays on the
-                        ' object and also narrows both server queries below. A caller may preset
-                        ' sFilter with extra conditions starting with AND.
+                        ' The edit-date condition is appended to sFilter for this run and also
+                        ' narrows both server queries below; the caller's sFilter is restored at
+                        ' the end. A caller may preset sFilter with extra conditions starting with AND.
                         Me.sFilter = Me.sFilter & " AND dteEditDate>=" & SQLDateTime(drdLocal.Item("MAX_EditDate")) & " "
                     End If
                 End If
@@ -411,7 +412,7 @@ Err_Renamed:
 
             ' The count only sets the progress maximum. glb_ProsesActiveRecord rises by one per
             ' row read.
-            .CommandText = "SELECT COUNT(*) ToplamKayit FROM ReportType WHERE 1=1 " & _
+            .CommandText = "SELECT COUNT(*) ToplamKayit FROM tbReportType WHERE 1=1 " & _
              sFilter
 
             drd = .ExecuteReader
@@ -486,6 +487,7 @@ Err_Renamed:
                 End If
             End While
             drd.Close()
+            Me.sFilter = sBaseFilter
 
             Download_All_FromServer = True
             '-------------
