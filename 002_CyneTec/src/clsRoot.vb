@@ -299,6 +299,9 @@ Public Class clsRoot
         End If
 
         If bDeleted = 1 Then
+            If Not SqlConnection Then
+                StopDBConn()
+            End If
             Exit Function
         End If
 
@@ -352,7 +355,7 @@ Public Class clsRoot
                                         " )"
 
                 .ExecuteNonQuery()
-                .CommandText = "UPDATE Root SET dteCreateDate=nRootID WHERE nRootID=@@IDENTITY"
+                .CommandText = "UPDATE tbRoot SET dteCreateDate=" & SQLDateTime(dteCreateDate) & " WHERE nRootID=@@IDENTITY"
                 .ExecuteNonQuery()
                 .CommandText = "select @@IDENTITY as RECid"
 
@@ -392,6 +395,12 @@ Public Class clsRoot
 
 HataVar:
         UploadToServer = False
+        If dbRdr IsNot Nothing AndAlso Not dbRdr.IsClosed Then
+            dbRdr.Close()
+        End If
+        If Not SqlConnection Then
+            StopDBConn()
+        End If
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -406,6 +415,7 @@ HataVar:
         Dim dbCmdU As New SqlCeCommand
         Dim dbRdr As SqlDataReader
         Dim dbRdrL As SqlCeDataReader
+        Dim sQueryFilter As String = sFilter
 
         Download_All_FromServer = False
         SqlConnection = False
@@ -434,7 +444,7 @@ HataVar:
                 dbRdrL = .ExecuteReader
                 If dbRdrL.Read Then
                     If Not IsDBNull(dbRdrL("MAX_EditDate")) Then
-                        sFilter &= " AND dteEditDate>=" & SQLDateTime(dbRdrL("MAX_EditDate")) & " "
+                        sQueryFilter &= " AND dteEditDate>=" & SQLDateTime(dbRdrL("MAX_EditDate")) & " "
                     End If
                 End If
                 dbRdrL.Close()
@@ -445,7 +455,7 @@ HataVar:
 
         dbCmd.Connection = dbConn
 
-        dbCmd.CommandText = "SELECT COUNT(*) ToplamKayit FROM tbRoot WHERE 1=1 " & sFilter
+        dbCmd.CommandText = "SELECT COUNT(*) ToplamKayit FROM tbRoot WHERE 1=1 " & sQueryFilter
 
         dbRdr = dbCmd.ExecuteReader
         glb_ProsesMaxRecord = 0
@@ -457,7 +467,7 @@ HataVar:
 
         dbCmd.CommandText = "SELECT nRootID, bDeleted,dteCreateDate,nCreateUser,dteEditDate,nEditUser,nPersonelID,sPersonelKod, nCariKartID,sCariKod,bGorevTamam,nSiraNo,dtTarih,sNorth,sEast, bSiraliZiyaret,dtIslemZamani" & _
                            " FROM tbRoot " & _
-                           " WHERE 1=1 " & sFilter
+                           " WHERE 1=1 " & sQueryFilter
         dbCmd.CommandText &= "  ORDER BY nRootID "
 
         dbRdr = dbCmd.ExecuteReader
@@ -482,7 +492,7 @@ HataVar:
             dtIslemZamani = IfDBNull(dbRdr("dtIslemZamani"), DateSerial(1900, 1, 1))
 
 
-            If sFilter = "" Then
+            If sQueryFilter = "" Then
                 Insert_Local()
             Else
                 bInsert = True
