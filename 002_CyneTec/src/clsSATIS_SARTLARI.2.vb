@@ -180,6 +180,7 @@ hell:
         If Not rdr Is Nothing Then
             rdr.Close()
         End If
+        sqlCMD.Dispose()
     End Function
 
 End Class
