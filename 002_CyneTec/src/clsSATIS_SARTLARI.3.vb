@@ -130,8 +130,11 @@ Partial Public Class clsSATIS_SARTLARI
             " WHERE sat_RECno = " & CStr(sat_RECno)
 
             ' The count of affected rows is discarded.
-            .ExecuteNonQuery()
-            .Dispose()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                .Dispose()
+            End Try
         End With
         ' Reached only if ExecuteNonQuery did not throw; any exception goes straight to the
         ' caller.
@@ -149,8 +152,11 @@ Partial Public Class clsSATIS_SARTLARI
             .Connection = dbConnCE
             ' Only the key is used; every other field is ignored.
             .CommandText = "DELETE FROM SATIS_SARTLARI WHERE sat_RECno = " & CStr(sat_RECno)
-            .ExecuteNonQuery()
-            .Dispose()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                .Dispose()
+            End Try
         End With
     End Sub
 
