@@ -28,6 +28,7 @@ Partial Public Class clsSATIS_SARTLARI
 
         '// datareader'? doldur!
         dr = dbCmd.ExecuteReader
+        Try
 
         ' At most one row is read. If several rows share the number, only the first is copied.
         If dr.Read Then
@@ -144,12 +145,13 @@ Partial Public Class clsSATIS_SARTLARI
             ' bTransfer is the only column read without a null default.
             bTransfer = CLng(dr("bTransfer"))
         End If
-
+        Finally
         ' The reader is closed before the command is disposed, which frees the connection for the
         ' next command.
         dr.Close()
         dr.Dispose()
         dbCmd.Dispose()
+        End Try
 
         bRetVal = True
 
