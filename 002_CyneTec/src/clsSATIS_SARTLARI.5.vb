@@ -12,7 +12,7 @@ Partial Public Class clsSATIS_SARTLARI
     Public Function UploadToServer(ByVal trans As SqlTransaction) As Boolean
         On Error GoTo Hata_Handler
 
-        Dim bDBBaglantisiAcikti As Boolean
+        Dim bDBBaglantisiAcikti As Boolean = True
         Dim bIsNew As Boolean
         Dim cmd As SqlCommand
         Dim dataRead As SqlDataReader
@@ -88,6 +88,8 @@ Partial Public Class clsSATIS_SARTLARI
 Hata_Handler:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not IsNothing(dataRead) Then dataRead.Close()
+        If bDBBaglantisiAcikti = False Then StopDBConn()
 
     End Function
 
@@ -98,7 +100,8 @@ Hata_Handler:
     Public Function Download_All_FromServer(Optional ByVal bOnlyModified As Boolean = False, Optional ByVal bKaldigiYerdenDevanEt As Boolean = False) As Boolean
         On Error GoTo Hata_Handler
 
-        Dim bDBBaglantisiAcikti As Boolean
+        Dim bDBBaglantisiAcikti As Boolean = True
+        Dim sOrjFiltre As String = sFilter
         Dim bIsNew As Boolean
         Dim objFieldList As clsFieldList
         Dim cmd As New SqlCommand
@@ -137,7 +140,7 @@ Hata_Handler:
                 cmdCE.CommandText = "SELECT MAX(sat_RECno) as MAX_RECno FROM SATIS_SARTLARI WHERE 1=1 "
                 dataReadCE = cmdCE.ExecuteReader
                 If dataReadCE.Read = True Then
-                    sFilter = sFilter & "AND sat_RECno > " & IfDBNull(dataReadCE("MAX_RECno"), 0)
+                    sFilter = sFilter & " AND sat_RECno > " & IfDBNull(dataReadCE("MAX_RECno"), 0)
                 End If
                 dataReadCE.Close()
                 dataReadCE.Dispose()
@@ -227,14 +230,18 @@ Hata_Handler:
 
         If bDBBaglantisiAcikti = False Then StopDBConn()
 
+        sFilter = sOrjFiltre
         Exit Function
 
 Hata_Handler:
 
-        ' Failures return False without a message. Only the readers are closed here.
+        ' Failures return False without a message. The readers are closed here, and the remote
+        ' connection if this method opened it.
+        sFilter = sOrjFiltre
         If Not IsNothing(dataRead) Then dataRead.Close()
         If Not IsNothing(dataReadCE) Then dataReadCE.Close()
         If Not IsNothing(dataReadCE_EditDate) Then dataReadCE_EditDate.Close()
+        If bDBBaglantisiAcikti = False Then StopDBConn()
 
     End Function
 
