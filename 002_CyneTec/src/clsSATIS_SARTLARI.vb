@@ -304,11 +304,13 @@ Partial Public Class clsSATIS_SARTLARI
         Call AddColumnsFromDefaultFieldList(pTABLENAME, ArrayColumns, DefaultFieldList)
 
 
+        sqlcmd.Dispose()
         Return True
 hell:
         ' dr stays Nothing when the failure comes before ExecuteReader, so it is closed only if it
         ' was opened.
         If dr Is Nothing = False Then dr.Close()
+        sqlcmd.Dispose()
 
         Return False
 
