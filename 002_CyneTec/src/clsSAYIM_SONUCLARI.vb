@@ -238,12 +238,11 @@ Public Class clsSAYIM_SONUCLARI
                 sym_lot_no = IfDBNull(dtrLocal("sym_lot_no"), 0)
                 sym_serino = IfDBNull(dtrLocal("sym_serino"), "")
                 bTransfer = dtrLocal("bTransfer")
-
+                bFlag = True
             End If
             dtrLocal.Close()
             dtrLocal.Dispose()
             .Dispose()
-            bFlag = True
             Select_Local = bFlag
         End With
     End Function
@@ -311,9 +310,9 @@ Public Class clsSAYIM_SONUCLARI
                 sym_parti_kodu = IfDBNull(dtrOnline("sym_parti_kodu"), "")
                 sym_lot_no = IfDBNull(dtrOnline("sym_lot_no"), 0)
                 sym_serino = IfDBNull(dtrOnline("sym_serino"), "")
+                bFlag = True
             End If
             dtrOnline.Close()
-            bFlag = True
             If bConnFlag = False Then
                 StopDBConn()
             End If
@@ -433,6 +432,8 @@ Public Class clsSAYIM_SONUCLARI
         Exit Function
 HataVar:
         UploadToServer = False
+        If Not dtrOnline Is Nothing AndAlso Not dtrOnline.IsClosed Then dtrOnline.Close()
+        If bConnFlag = False Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -444,6 +445,7 @@ HataVar:
         Dim dtrOnline As SqlClient.SqlDataReader
         Dim dtrLocal As SqlServerCe.SqlCeDataReader
         Dim dtrLocalFound As SqlServerCe.SqlCeDataReader
+        Dim sQueryFilter As String = sFilter
         Dim bFlag As Boolean = False
         Dim bConnFlag As Boolean
         Dim bNewRecord As Boolean
@@ -472,7 +474,7 @@ HataVar:
                 dtrLocal = .ExecuteReader
                 If dtrLocal.Read Then
                     If Not IsDBNull(dtrLocal("MAX_EditDate")) Then
-                        sFilter = sFilter & " AND sym_lastup_date>=" & SQLDateTime(dtrLocal("MAX_EditDate")) & " "
+                        sQueryFilter = sQueryFilter & " AND sym_lastup_date>=" & SQLDateTime(dtrLocal("MAX_EditDate")) & " "
                     End If
                 End If
                 dtrLocal.Close()
@@ -482,7 +484,7 @@ HataVar:
         End If
         With cmdOnline
             .Connection = dbConn
-            .CommandText = "SELECT COUNT(*) ToplamKayit FROM SAYIM_SONUCLARI WHERE 1=1 " & sFilter
+            .CommandText = "SELECT COUNT(*) ToplamKayit FROM SAYIM_SONUCLARI WHERE 1=1 " & sQueryFilter
             dtrOnline = .ExecuteReader
             glb_ProsesMaxRecord = 0
             glb_ProsesActiveRecord = 0
@@ -495,7 +497,7 @@ HataVar:
             "sym_special2,sym_special3,sym_tarihi,sym_depono,sym_evrakno,sym_satirno,sym_Stokkodu, " &
             "sym_reyonkodu,sym_koridorkodu,sym_rafkodu,sym_miktar1,sym_miktar2,sym_miktar3,sym_miktar4, " &
             "sym_miktar5,sym_birim_pntr,sym_barkod,sym_renkno,sym_bedenno,sym_parti_kodu,sym_lot_no, " &
-            "sym_serino FROM SAYIM_SONUCLARI  WHERE 1=1 " & sFilter
+            "sym_serino FROM SAYIM_SONUCLARI  WHERE 1=1 " & sQueryFilter
             .CommandText = .CommandText & "  ORDER BY sym_lastup_date,sym_RECno "
             dtrOnline = .ExecuteReader
 
@@ -539,7 +541,7 @@ HataVar:
                 sym_lot_no = IfDBNull(dtrOnline("sym_lot_no"), 0)
                 sym_serino = Replace(IfDBNull(dtrOnline("sym_serino"), ""), "'", " ")
 
-                If sFilter = "" Then
+                If sQueryFilter = "" Then
                     'koşul yoksa sadece insert yapılır(ilk kurulum-dosya aktarma)
                     Call Insert_Local()
                 Else 'koşul varsa  önce locali kontrol edilir---------------------
