@@ -167,7 +167,7 @@ Partial Public Class clsSIPARISLER
         ' before Insert_Local is called.
         INSERTSQL = GenerateInsertQuery(pTABLENAME, fList)
         ' An empty query means nothing is executed and the function returns False.
-        If INSERTSQL = String.Empty Then Exit Function
+        If INSERTSQL = String.Empty Then CMD.Dispose() : Exit Function
 
         ' The same command object that ran the MAX lookup is reused. Its text and connection are
         ' replaced here.
@@ -188,6 +188,7 @@ err_:
         ' Reached on any runtime error. The function then ends with the False set at the start,
         ' and the error details are not passed on.
         If DR Is Nothing = False Then DR.Close()
+        If CMD Is Nothing = False Then CMD.Dispose()
     End Function
 
 End Class
