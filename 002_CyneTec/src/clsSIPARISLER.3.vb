@@ -117,8 +117,11 @@ Partial Public Class clsSIPARISLER
                 & ",sip_OtvVergisiz_Fl = " & sip_OtvVergisiz_Fl _
                 & " ,bTransfer = " & bTransfer _
                 & " WHERE sip_RECno = " & sip_RECno
-            .ExecuteNonQuery()
-            .Dispose()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                .Dispose()
+            End Try
         End With
         bReturn = True
 
@@ -129,8 +132,11 @@ Partial Public Class clsSIPARISLER
         With comm
             .Connection = dbConnCE
             .CommandText = "DELETE FROM SIPARISLER WHERE sip_RECno = " & sip_RECno
-            .ExecuteNonQuery()
-            .Dispose()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                .Dispose()
+            End Try
         End With
     End Sub
 #End Region
