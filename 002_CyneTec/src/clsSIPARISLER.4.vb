@@ -21,6 +21,7 @@ Partial Public Class clsSIPARISLER
         cmdSelect.CommandText = "SELECT * FROM SIPARISLER WHERE " & _
             "sip_RECno = " & CStr(sip_RECno)
         rdr = cmdSelect.ExecuteReader()
+        Try
         If rdr.Read = True Then
             ' A null column becomes 0, "" or DateSerial(1900, 1, 1), so a missing value reads the
             ' same as a stored zero or empty text.
@@ -129,9 +130,11 @@ Partial Public Class clsSIPARISLER
             sip_OtvVergisiz_Fl = CByte(IfDBNull(rdr("sip_OtvVergisiz_Fl"), 0))
             bTransfer = CLng(rdr("bTransfer"))
         End If
+        Finally
         rdr.Close()
         rdr.Dispose()
         cmdSelect.Dispose()
+        End Try
         ' True is returned whether or not a row matched. With no match the fields keep whatever
         ' values they held before the call.
         Select_Local = True
@@ -189,6 +192,9 @@ Partial Public Class clsSIPARISLER
 ' Any runtime error after On Error lands here. The error is not raised to the caller; a False
 ' result is the only sign of it. The connection is closed on the same rule as the success path.
 ErrHand:
+        If rdr IsNot Nothing AndAlso Not rdr.IsClosed Then
+            rdr.Close()
+        End If
         If Not conectionOpenedHere Then
             StopDBConn()
         End If
