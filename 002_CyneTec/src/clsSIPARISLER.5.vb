@@ -114,9 +114,8 @@ Partial Public Class clsSIPARISLER
     Public sip_OtvVergisiz_Fl As Byte = 0
     Private pTABLENAME As String = "SIPARISLER"
     ''' <summary>
-    ''' Download_All_FromServer only appends conditions to this, starting with " AND", and never
-    ''' clears it, so an earlier filter or resume condition stays in force on later calls on the
-    ''' same instance.
+    ''' Download_All_FromServer appends its resume or date condition, starting with " AND", for
+    ''' that call only and puts the filter back when it returns.
     ''' </summary>
     Public sFilter As String = ""
 
@@ -211,6 +210,10 @@ Partial Public Class clsSIPARISLER
 
 L1:
         UploadToServer = False
+        If IsNothing(reader) = False Then reader.Close()
+        If bActive = False Then
+            Call StopDBConn()
+        End If
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -228,6 +231,7 @@ L1:
         Dim bReturn As Boolean = False
         Dim fl As New clsFieldList
         Dim dbRec As clsSIPARISLER
+        Dim sOrjFiltre As String = sFilter
 
         Download_All_FromServer = bReturn
 
@@ -256,7 +260,7 @@ L1:
                 If readerCE_.Read Then
                     ' If the local table is empty, MAX is NULL and becomes 0, so everything is
                     ' fetched. A local maximum of 1250 adds "AND sip_RECno > 1250".
-                    Me.sFilter &= "AND sip_RECno > " & modUtility.IfDBNull(readerCE_.Item("MAX_RECno"), 0)
+                    Me.sFilter &= " AND sip_RECno > " & modUtility.IfDBNull(readerCE_.Item("MAX_RECno"), 0)
                 End If
                 readerCE_.Close()
                 readerCE_.Dispose()
@@ -357,12 +361,17 @@ L1:
             Call StopDBConn()
         End If
 
+        sFilter = sOrjFiltre
         Exit Function
 ' Readers may still be open when an error occurs. The result stays False, as set at the start.
 L0:
+        sFilter = sOrjFiltre
         If IsNothing(reader) = False Then reader.Close()
         If IsNothing(readerCE_) = False Then readerCE_.Close()
         If IsNothing(readerCE) = False Then readerCE.Close()
+        If bActive = False Then
+            Call StopDBConn()
+        End If
     End Function
 
 
