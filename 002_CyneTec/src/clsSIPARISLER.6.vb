@@ -262,7 +262,7 @@ Partial Public Class clsSIPARISLER
             CommaToPoint(Me.sip_otvtutari) & ",sip_OtvVergisiz_Fl = " & _
              Me.sip_OtvVergisiz_Fl & _
             " WHERE sip_RECno = " & Me.sip_RECno
-            UploadToServerQuery = "@sip_RECno=" & sip_RECno
+            UploadToServerQuery &= vbCrLf & "SELECT @sip_RECno=" & sip_RECno & vbCrLf
         End If
         ' Without this, the success path would fall through into HataVar, show an error and return
         ' an empty string.
