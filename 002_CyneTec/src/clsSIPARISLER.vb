@@ -169,6 +169,7 @@ Partial Public Class clsSIPARISLER : Implements IDisposable
             .Connection = dbConnCE
             .ExecuteNonQuery()
         End With
+        cmdHelper.Dispose()
         ' This runs only after the CREATE has succeeded, because it alters a table that must
         ' already exist. An error here also jumps to errLbl.
         AddColumnsFromDefaultFieldList(pTABLENAME, FieldList, DefaultFieldList())
@@ -179,6 +180,7 @@ Partial Public Class clsSIPARISLER : Implements IDisposable
 ' still Nothing if the failure came before ExecuteReader.
 errLbl:
         If Not dr Is Nothing Then dr.Close()
+        If Not cmdHelper Is Nothing Then cmdHelper.Dispose()
         Return False
     End Function
 End Class
