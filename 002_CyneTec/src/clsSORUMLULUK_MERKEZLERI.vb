@@ -326,7 +326,7 @@ HATA:
         Return bResult
 HATA:
         If Not dbRead Is Nothing Then dbRead.Close()
-        If bBagliydi Then StopDBConn()
+        If Not bBagliydi Then StopDBConn()
         Return bResult
     End Function
 
@@ -402,6 +402,8 @@ HATA:
         Return True
 HATA:
         bResult = False
+        If Not dbRead Is Nothing Then dbRead.Close()
+        If Not bBaglanti Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Return bResult
 
@@ -530,9 +532,11 @@ HATA:
         Return bResult
 
 HATA:
+        MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         If Not IsNothing(dbReadOnline) Then dbReadOnline.Close()
         If Not IsNothing(dbReadCE2) Then dbReadCE2.Close()
         If Not IsNothing(dbReadCE) Then dbReadCE.Close()
+        If Not bBaglanti Then StopDBConn()
         Return bResult
     End Function
 
@@ -637,7 +641,7 @@ HATA:
             UploadToServerQuery = UploadToServerQuery & "SELECT @som_RECno=@@IDENTITY" & Chr(13) & Chr(10)
         Else
             UploadToServerQuery = "UPDATE " & pTABLENAME & " SET som_RECid_DBCno = " & som_RECid_DBCno & ",som_RECid_RECno = " & som_RECid_RECno & ",som_SpecRECno = " & som_SpecRECno & ",som_iptal = " & som_iptal & ",som_fileid = " & som_fileid & ",som_hidden = " & som_hidden & ",som_kilitli = " & som_kilitli & ",som_degisti = " & som_degisti & ",som_checksum = " & som_checksum & ",som_create_user = " & som_create_user & ",som_lastup_user = " & som_lastup_user & ",som_lastup_date = GETDATE(),som_special1 = '" & Replace(Trim("" & som_special1), "'", " ") & "',som_special2 = '" & Replace(Trim("" & som_special2), "'", " ") & "',som_special3 = '" & Replace(Trim("" & som_special3), "'", " ") & "',som_kod = '" & Replace(Trim("" & som_kod), "'", " ") & "',som_isim = '" & Replace(Trim("" & som_isim), "'", " ") & "',som_DogrudanUrtSrmMrk = " & som_DogrudanUrtSrmMrk & ",som_DagAnahKodu = '" & Replace(Trim("" & som_DagAnahKodu), "'", " ") & "',som_MuhArtikeli = '" & Replace(Trim("" & som_MuhArtikeli), "'", " ") & "',som_MaliyetDagitimSekli = " & som_MaliyetDagitimSekli & ",som_MaliyetDagitimKaynak = " & som_MaliyetDagitimKaynak & ",som_tipi = " & som_tipi & ",som_satis_fiyat_liste_no = " & som_satis_fiyat_liste_no & " WHERE som_RECno = " & som_RECno
-            UploadToServerQuery = "@som_RECno=" & som_RECno
+            UploadToServerQuery = UploadToServerQuery & Chr(13) & Chr(10) & "SELECT @som_RECno=" & som_RECno & Chr(13) & Chr(10)
         End If
 
         Return UploadToServerQuery
