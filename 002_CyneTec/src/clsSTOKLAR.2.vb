@@ -211,7 +211,7 @@ Partial Public Class clsSTOKLAR
 
         ' An empty query means there is nothing to run. The method returns False without writing
         ' anything. A record number assigned above stays on the object.
-        If query = String.Empty Then Return False
+        If query = String.Empty Then MyCmd.Dispose() : Return False
 
         With MyCmd
             .CommandText = query
@@ -233,6 +233,8 @@ Duzelt:
         If Not otherDR Is Nothing Then
             otherDR.Close()
         End If
+
+        If Not MyCmd Is Nothing Then MyCmd.Dispose()
 
         Return False
 
