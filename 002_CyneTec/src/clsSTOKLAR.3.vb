@@ -44,9 +44,11 @@ Partial Public Class clsSTOKLAR
 
             ' The affected row count is discarded, so a sto_RECno with no matching row updates
             ' nothing and raises no error.
-            .ExecuteNonQuery()
-
-            .Dispose()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                .Dispose()
+            End Try
         End With
 
         ' True is returned whenever the statement ran without an exception, even when no row
@@ -74,9 +76,11 @@ Partial Public Class clsSTOKLAR
             .CommandText = "DELETE FROM STOKLAR WHERE sto_RECno = " & sto_RECno
             ' The object's own fields are left as loaded, so a later Update_Local on this object
             ' matches no row.
-            .ExecuteNonQuery()
-
-            .Dispose()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                .Dispose()
+            End Try
         End With
 
     End Sub
