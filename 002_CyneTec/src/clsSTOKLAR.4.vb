@@ -37,6 +37,7 @@ Partial Public Class clsSTOKLAR
         ' assignment below overwrites it with the stored value.
         cmdLOCAL_Student.Parameters.AddWithValue("@sto_RECno", sto_RECno)
         lReader = cmdLOCAL_Student.ExecuteReader
+        Try
 
         ' Only the first matching row is read; any further rows are ignored. bTransfer, read at
         ' the end of this block, is the one column assigned directly with no IfDBNull default.
@@ -205,9 +206,11 @@ Partial Public Class clsSTOKLAR
 
         ' The reader must be closed before the command is disposed. This releases the reader's
         ' hold on the shared connection so that later commands on dbConnCE can run.
+        Finally
         lReader.Close()
         lReader.Dispose()
         cmdLOCAL_Student.Dispose()
+        End Try
 
         '***********************************************************************************************************
         bResult = True
