@@ -208,7 +208,8 @@ Partial Public Class clsSTOKLAR
         If Not bwasconnected Then StopDBConn()
 
         Return bReady
-L0:     If Not bwasconnected Then StopDBConn()
+L0:     If Not IsNothing(pReader) Then pReader.Close()
+        If Not bwasconnected Then StopDBConn()
 
         Return bReady
     End Function
@@ -294,6 +295,8 @@ L0:     If Not bwasconnected Then StopDBConn()
         Return True
 L1:     bReady = False
         MsgBox("Hata:" + CStr(Err.Number) + "-" + Err.Description)
+        If Not IsNothing(pReader) Then pReader.Close()
+        If Not bwasconnected Then StopDBConn()
         Return bReady
     End Function
 
@@ -437,6 +440,7 @@ L1:     bReady = False
 L0:     If Not IsNothing(rdr) Then rdr.Close()
         If Not IsNothing(rdrCE) Then rdrCE.Close()
         If Not IsNothing(rdrCEt) Then rdrCEt.Close()
+        If Not bwasconnected Then StopDBConn()
         Return bReady
     End Function
 
