@@ -369,7 +369,7 @@ Partial Public Class clsSTOKLAR
             ",sto_maxiskonto_orani = " & CommaToPoint(sto_maxiskonto_orani) & _
             " WHERE sto_RECno = " & CStr(sto_RECno)
             'Updating Query
-            bResult = "@sto_RECno=" & CStr(sto_RECno)
+            bResult &= vbCrLf & "SELECT @sto_RECno=" & CStr(sto_RECno) & vbCrLf
         End If
         ' Returns the text built by whichever branch ran.
         UploadToServerQuery = bResult
