@@ -239,6 +239,7 @@ Partial Public Class clsSTOKLAR
         AddColumnsFromDefaultFieldList(pTABLENAME, colCol, DefaultFieldList())
 
         ' Returning here keeps a successful run from falling into ErrHandler.
+        sqlCmd.Dispose()
         Return True
 
 ErrHandler:
@@ -247,6 +248,7 @@ ErrHandler:
         If rs IsNot Nothing Then
             rs.Close()
         End If
+        sqlCmd.Dispose()
         Return False
     End Function
 
