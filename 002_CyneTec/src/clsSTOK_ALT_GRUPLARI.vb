@@ -306,7 +306,7 @@ Hata_Renamed:
         Return bResult
 
 Hata_Renamed:
-        If bAlreadyConn = True Then StopDBConn()
+        If bAlreadyConn = False Then StopDBConn()
         Return bResult
     End Function
 
@@ -386,6 +386,7 @@ Hata_Renamed:
 
 Hata_Renamed:
         UploadToServer = False
+        If bAlreadyConn = False Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Exit Function
     End Function
@@ -513,6 +514,7 @@ Hata_Renamed:
         If Not IsNothing(dr) Then dr.Close()
         If Not IsNothing(dr2) Then dr2.Close()
         If Not IsNothing(drCE) Then drCE.Close()
+        If bAlreadyConn = False Then StopDBConn()
         Return bResult
     End Function
 
@@ -663,7 +665,8 @@ Hata_Renamed:
                 ",sta_ana_grup_kod = '" & Replace(Trim(sta_ana_grup_kod), "'", " ") & "'" & _
                 " WHERE sta_RECno = " & sta_RECno
 
-            sSQL = "@sta_RECno=" & sta_RECno
+            sSQL = sSQL & vbNewLine & _
+                "SELECT @sta_RECno=" & sta_RECno & vbNewLine
         End If
 
         Return sSQL
