@@ -150,6 +150,7 @@ Public Class clsSTOK_AMBALAJLARI
         With cmdSelect
             .Connection = dbConn
             .CommandText = "SELECT amb_RECno, amb_RECid_DBCno,amb_RECid_RECno,amb_SpecRECno,amb_iptal,amb_fileid,amb_hidden,amb_kilitli, amb_degisti,amb_checksum,amb_create_user,amb_create_date,amb_lastup_user,amb_lastup_date,amb_special1, amb_special2,amb_special3,amb_kod,amb_ismi,amb_miktar,amb_dara FROM STOK_AMBALAJLARI WHERE amb_RECno = " & amb_RECno
+            Try
             dr = .ExecuteReader
             If dr.Read Then
                 amb_RECno = CLng(IfDBNull(dr("amb_RECno"), 0))
@@ -177,9 +178,11 @@ Public Class clsSTOK_AMBALAJLARI
 
             End If
 
-            dr.Close()
             Select_Online = True
+            Finally
+            If dr IsNot Nothing Then dr.Close()
             If bCN = False Then StopDBConn()
+            End Try
         End With
     End Function
 
@@ -241,6 +244,8 @@ Public Class clsSTOK_AMBALAJLARI
         Return True
 ex:
         UploadToServer = False
+        If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
+        If Not bCN Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -252,6 +257,7 @@ ex:
         Dim bInsertMode As Boolean
         Dim drLocal As SqlCeDataReader
         Dim dr As SqlDataReader
+        Dim sFilterOrg As String = Me.sFilter
         Download_All_FromServer = False
         If Not dbConn.State = ConnectionState.Open Then
             bCN = False
@@ -262,6 +268,7 @@ ex:
         Else
             bCN = True
         End If
+        Try
         If bOnlyModified = False Then
 
 
@@ -361,8 +368,11 @@ ex:
         End With
 
         Download_All_FromServer = True
-
-        If bCN = False Then StopDBConn()
+        Finally
+            Me.sFilter = sFilterOrg
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
+            If bCN = False Then StopDBConn()
+        End Try
 
     End Function
 
