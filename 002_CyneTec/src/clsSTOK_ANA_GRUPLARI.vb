@@ -290,7 +290,8 @@ On Error GoTo hata
         End If
         Return bSonuc
         hata:
-        If bConnExist Then
+        If Not IsNothing(scrTemp) Then scrTemp.Close()
+        If Not bConnExist Then
             StopDBConn()
         End If
         Return bSonuc
@@ -371,6 +372,10 @@ On Error GoTo hata
         Return True
         hata:
         bSonuc = False
+        If Not IsNothing(scrTemp) Then scrTemp.Close()
+        If Not bConnExist Then
+            StopDBConn()
+        End If
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Return bSonuc
     End Function
@@ -495,6 +500,9 @@ On Error GoTo hata
         If Not IsNothing(scr) Then scr.Close()
         If Not IsNothing(sdrCheck) Then sdrCheck.Close()
         If Not IsNothing(sdrMaxDate) Then sdrMaxDate.Close()
+        If Not bConnExist Then
+            StopDBConn()
+        End If
 
         Return bSonuc
     End Function
@@ -578,7 +586,7 @@ On Error GoTo hata
             UploadToServerQuery += "SELECT @san_RECno=@@IDENTITY" & vbNewLine
         Else
             UploadToServerQuery = "UPDATE STOK_ANA_GRUPLARI SET san_RECid_DBCno = " & san_RECid_DBCno & ",san_RECid_RECno = " & san_RECid_RECno & ",san_SpecRECno = " & san_SpecRECno & ",san_iptal = " & san_iptal & ",san_fileid = " & san_fileid & ",san_hidden = " & san_hidden & ",san_kilitli = " & san_kilitli & ",san_degisti = " & san_degisti & ",san_checksum = " & san_checksum & ",san_create_user = " & san_create_user & ",san_lastup_user = " & san_lastup_user & ",san_lastup_date = GETDATE(),san_special1 = '" & Replace(Trim(san_special1), "'", " ") & "',san_special2 = '" & Replace(Trim(san_special2), "'", " ") & "',san_special3 = '" & Replace(Trim(san_special3), "'", " ") & "',san_kod = '" & Replace(Trim(san_kod), "'", " ") & "',san_isim = '" & Replace(Trim(san_isim), "'", " ") & "' WHERE san_RECno = " & san_RECno
-            UploadToServerQuery = "@san_RECno=" & san_RECno
+            UploadToServerQuery += vbNewLine & "SELECT @san_RECno=" & san_RECno & vbNewLine
 
         End If
 
