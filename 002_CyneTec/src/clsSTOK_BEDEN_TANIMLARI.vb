@@ -468,7 +468,7 @@ L0:
         If Not bConnState Then StopDBConn()
         Return retVal
 L0:
-        If bConnState Then StopDBConn()
+        If Not bConnState Then StopDBConn()
         Return retVal
     End Function
     Public Function UploadToServer(ByVal trans As SqlClient.SqlTransaction) As Boolean
@@ -535,6 +535,8 @@ L0:
 L1:
         retVal = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not dr Is Nothing Then dr.Close()
+        If Not bConnState Then StopDBConn()
         Return retVal
     End Function
     Public Function Download_All_FromServer(Optional ByVal bOnlyModified As Boolean = False, Optional ByVal bKaldigiYerdenDevanEt As Boolean = False) As Boolean
@@ -651,6 +653,7 @@ L0:
         If Not IsNothing(dr) Then dr.Close()
         If Not IsNothing(drSel) Then drSel.Close()
         If Not IsNothing(drEdit) Then drEdit.Close()
+        If Not bConnState Then StopDBConn()
         Return retVal
     End Function
     Public Sub DropTable()
@@ -840,7 +843,7 @@ L0:
 "bdn_kirilim_40 = '" & Replace(Trim(bdn_kirilim_40), "'", " ") & "' " & _
 "WHERE bdn_RECno = " & bdn_RECno
 
-            UploadToServerQuery = "@bdn_RECno=" & bdn_RECno
+            UploadToServerQuery = UploadToServerQuery & vbCrLf & "SELECT @bdn_RECno=" & bdn_RECno & vbCrLf
         End If
 
         Return UploadToServerQuery
