@@ -319,6 +319,7 @@ Public Class clsSTOK_CARI_ISKONTO_TANIMLARI
                             " isk_mas4_uygulama,isk_mas4_yuzde" & _
                             " FROM STOK_CARI_ISKONTO_TANIMLARI WHERE isk_RECno = " & isk_RECno
 
+            Try
             drTemp = .ExecuteReader
             If drTemp.Read Then
                 Me.isk_RECno = IfDBNull(drTemp.Item("isk_RECno"), 0)
@@ -374,11 +375,11 @@ Public Class clsSTOK_CARI_ISKONTO_TANIMLARI
                 Me.isk_mas4_uygulama = IfDBNull(drTemp.Item("isk_mas4_uygulama"), 0)
                 Me.isk_mas4_yuzde = IfDBNull(drTemp.Item("isk_mas4_yuzde"), 0)
             End If
-            drTemp.Close()
-
             Select_Online = True
-
+            Finally
+            If drTemp IsNot Nothing Then drTemp.Close()
             If bConnState = False Then StopDBConn()
+            End Try
         End With
     End Function
 
@@ -513,6 +514,8 @@ Public Class clsSTOK_CARI_ISKONTO_TANIMLARI
 lblError:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not drTemp Is Nothing AndAlso Not drTemp.IsClosed Then drTemp.Close()
+        If bConnState = False Then StopDBConn()
 
     End Function
 
@@ -629,6 +632,7 @@ lblError:
             End If
 
             drTemp = .ExecuteReader
+            Try
             While drTemp.Read = True
                 glb_ProsesActiveRecord = glb_ProsesActiveRecord + 1
 
@@ -728,6 +732,11 @@ lblError:
                 ' a later resumed run continues from them.
                 If glb_ProsesCanceled = True Then Exit While
             End While
+            Catch
+                If Not drTemp.IsClosed Then drTemp.Close()
+                If bConnState = False Then StopDBConn()
+                Throw
+            End Try
             drTemp.Close()
 
             ' This is reached after a cancel too, so True does not mean every row was fetched.
@@ -918,7 +927,7 @@ lblError:
                           ",isk_mas4_aciklama = '" & Replace(Trim(Me.isk_mas4_aciklama), "'", " ") & "',isk_mas4_uygulama = " & Me.isk_mas4_uygulama & ",isk_mas4_yuzde = " & CommaToPoint(Me.isk_mas4_yuzde) & _
                           " WHERE isk_RECno = " & Me.isk_RECno
 
-            UploadToServerQuery = "@isk_RECno=" & Me.isk_RECno
+            UploadToServerQuery = UploadToServerQuery & vbNewLine & "SELECT @isk_RECno=" & Me.isk_RECno & vbNewLine
         End If
 
         Exit Function
