@@ -279,6 +279,7 @@ Public Class clsSTOK_DEPO_DETAYLARI
 
         cmd.Connection = modMain.dbConn
         cmd.CommandText = "SELECT sdp_RECno, sdp_RECid_DBCno,sdp_RECid_RECno,sdp_SpecRECno,sdp_iptal,sdp_fileid,sdp_hidden,sdp_kilitli, sdp_degisti,sdp_checksum,sdp_create_user,sdp_create_date,sdp_lastup_user,sdp_lastup_date,sdp_special1, sdp_special2,sdp_special3,sdp_depo_kod,sdp_depo_no,sdp_kar_orani,sdp_min_stok,sdp_sip_stok, sdp_max_stok,sdp_ver_sipbirimpntr,sdp_al_sipbirimpntr,sdp_sipsure,sdp_yerkodu,sdp_satisdursun,sdp_sipdursun, sdp_malkabuldursun,sdp_MalKabulGun1,sdp_MalKabulGun2,sdp_MalKabulGun3,sdp_MalKabulGun4,sdp_MalKabulGun5,sdp_MalKabulGun6, sdp_MalKabulGun7,sdp_siparisGun1,sdp_siparisGun2,sdp_siparisGun3,sdp_siparisGun4,sdp_siparisGun5,sdp_siparisGun6, sdp_siparisGun7,sdp_IskontoYapilamaz,sdp_Tasfiyede_Fl,sdp_Pasif_fl,sdp_sat_cari_kod,sdpKasaIskontoOrani,sdpKasaIskontoTutari  FROM STOK_DEPO_DETAYLARI WHERE sdp_RECno = " & sdp_RECno
+        Try
         rdr = cmd.ExecuteReader()
         If rdr.Read() Then
             sdp_RECno = CLng(modUtility.IfDBNull(rdr("sdp_RECno"), 0))
@@ -332,9 +333,11 @@ Public Class clsSTOK_DEPO_DETAYLARI
             sdpKasaIskontoOrani = CDbl(modUtility.IfDBNull(rdr("sdpKasaIskontoOrani"), 0))
             sdpKasaIskontoTutari = CDbl(modUtility.IfDBNull(rdr("sdpKasaIskontoTutari"), 0))
         End If
-        rdr.Close()
         Select_Online = True
+        Finally
+        If rdr IsNot Nothing Then rdr.Close()
         If Not bConnWasOpen Then modMain.StopDBConn()
+        End Try
     End Function
 
     Public Function UploadToServer(ByVal trans As SqlTransaction) As Boolean
@@ -464,6 +467,12 @@ Public Class clsSTOK_DEPO_DETAYLARI
 
 ErrHandler:
         UploadToServer = False
+        If Not IsNothing(rdr) Then
+            rdr.Close()
+        End If
+        If Not bConnWasOpen Then
+            modMain.StopDBConn()
+        End If
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -638,6 +647,10 @@ ErrHandler:
         If Not IsNothing(rdrLastDate) Then
             rdrLastDate.Close()
         End If
+        If Not bConnWasOpen Then
+            modMain.StopDBConn()
+        End If
+        MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
     Public Sub DropTable()
@@ -741,7 +754,7 @@ ErrHandler:
                 "',sdpKasaIskontoOrani = " & modMain.CommaToPoint(sdpKasaIskontoOrani) & _
                 ",sdpKasaIskontoTutari = " & modMain.CommaToPoint(sdpKasaIskontoTutari) & _
                 " WHERE sdp_RECno = " & sdp_RECno
-            sQuery = "@sdp_RECno=" & sdp_RECno
+            sQuery = sQuery & vbCrLf & "SELECT @sdp_RECno=" & sdp_RECno & vbCrLf
         End If
         Return sQuery
 
