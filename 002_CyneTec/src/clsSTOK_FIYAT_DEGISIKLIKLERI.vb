@@ -304,11 +304,11 @@ Public Class clsSTOK_FIYAT_DEGISIKLIKLERI
                 fid_prof_RECid_RECno = IfDBNull(DrTemp.Item("fid_prof_RECid_RECno"), 0)
 
                 bTransfer = DrTemp.Item("bTransfer")
+                Select_Local = True
             End If
             DrTemp.Close()
             DrTemp.Dispose()
             .Dispose()
-            Select_Local = True
         End With
     End Function
 
@@ -385,9 +385,9 @@ Public Class clsSTOK_FIYAT_DEGISIKLIKLERI
                 fid_prof_RECid_DBCno = IfDBNull(DrRec.Item("fid_prof_RECid_DBCno"), 0)
                 fid_prof_RECid_RECno = IfDBNull(DrRec.Item("fid_prof_RECid_RECno"), 0)
 
+                Select_Online = True
             End If
             DrRec.Close()
-            Select_Online = True
             If SL_Connection = False Then
                 StopDBConn()
             End If
@@ -541,6 +541,12 @@ Public Class clsSTOK_FIYAT_DEGISIKLIKLERI
 HataVarControl:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not drtmp Is Nothing Then
+            If Not drtmp.IsClosed Then drtmp.Close()
+        End If
+        If localSL_Connection = False Then
+            StopDBConn()
+        End If
     End Function
 
     Function Download_All_FromServer(Optional ByVal bOnlyModified As Boolean = False) As Boolean
@@ -551,6 +557,7 @@ HataVarControl:
         Dim SqlCmdCont As New SqlServerCe.SqlCeCommand
         Dim localSL_Connection As Boolean
         Dim bInsert As Boolean
+        Dim sOrgFilter As String = sFilter
 
         Download_All_FromServer = False
 
@@ -610,6 +617,7 @@ HataVarControl:
             .CommandText = .CommandText & "  ORDER BY fid_lastup_date,fid_RECno "
 
             DrRec = .ExecuteReader
+            Try
             While DrRec.Read
                 glb_ProsesActiveRecord = glb_ProsesActiveRecord + 1
                 fid_RECno = IfDBNull(DrRec.Item("fid_RECno"), 0)
@@ -683,11 +691,14 @@ HataVarControl:
                     Exit While
                 End If
             End While
-            DrRec.Close()
             Download_All_FromServer = True
-            If localSL_Connection = False Then
-                StopDBConn()
-            End If
+            Finally
+                DrRec.Close()
+                If localSL_Connection = False Then
+                    StopDBConn()
+                End If
+                sFilter = sOrgFilter
+            End Try
         End With
     End Function
 
