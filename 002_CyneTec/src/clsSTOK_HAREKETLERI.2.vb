@@ -11,7 +11,7 @@ Partial Public Class clsSTOK_HAREKETLERI
 
         Dim sqlInsert As New SqlCeCommand
         Dim sqlSelect As New SqlCeCommand
-        Dim sqlReader As SqlCeDataReader
+        Dim sqlReader As SqlCeDataReader = Nothing
 
         ' A record number of 0 means none has been given, and the next free one is assigned. Any
         ' other value is inserted exactly as set, with no check that it is already in use.
@@ -21,20 +21,24 @@ Partial Public Class clsSTOK_HAREKETLERI
             ' The number is read from the same table the insert writes to, so numbering is counted
             ' separately for each table name.
             sqlSelect.CommandText = "SELECT MAX(sth_RECno) as MAXID FROM " + pTABLENAME + " WHERE 1=1 "
-            sqlReader = sqlSelect.ExecuteReader
-            If sqlReader.Read() Then
-                ' MAX over an empty table returns one row holding NULL. Skipping it leaves
-                ' sth_RECno at 0, so the first record gets number 1.
-                If Not IsDBNull(sqlReader("MAXID")) Then
-                    sth_RECno = sqlReader("MAXID")
+            Try
+                sqlReader = sqlSelect.ExecuteReader
+                If sqlReader.Read() Then
+                    ' MAX over an empty table returns one row holding NULL. Skipping it leaves
+                    ' sth_RECno at 0, so the first record gets number 1.
+                    If Not IsDBNull(sqlReader("MAXID")) Then
+                        sth_RECno = sqlReader("MAXID")
+                    End If
                 End If
-            End If
-
-            ' The reader and the select command are released before the insert is built and run on
-            ' the same connection.
-            sqlReader.Close()
-            sqlReader.Dispose()
-            sqlSelect.Dispose()
+            Finally
+                ' The reader and the select command are released before the insert is built and run on
+                ' the same connection.
+                If sqlReader IsNot Nothing Then
+                    sqlReader.Close()
+                    sqlReader.Dispose()
+                End If
+                sqlSelect.Dispose()
+            End Try
 
             ' The new number is one above the highest in the table. For example, a MAX of 41 makes
             ' this record 42.
@@ -87,8 +91,11 @@ Partial Public Class clsSTOK_HAREKETLERI
                             CommaToPoint(sth_genel_uretim_4) & "," & CommaToPoint(sth_genel_uretim_5) & ",'" & Replace(Trim(sth_yat_tes_kodu), "'", " ") & "'," & sth_oiv_pntr & "," & CommaToPoint(sth_oiv_vergi) & "," & sth_oivvergisiz_fl & "," & bTransfer & ")"
             ' If this throws, sth_RECno already holds the assigned number. Calling again on the
             ' same object reuses that number instead of querying MAX again.
-            .ExecuteNonQuery()
-            .Dispose()
+            Try
+                .ExecuteNonQuery()
+            Finally
+                .Dispose()
+            End Try
         End With
 
         ' The result is always Nothing. Success or failure shows only through whether an exception
