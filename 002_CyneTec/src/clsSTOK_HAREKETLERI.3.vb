@@ -169,11 +169,14 @@ Partial Public Class clsSTOK_HAREKETLERI
              " ,bTransfer = " & Me.bTransfer & " " & _
             "WHERE sth_RECno = " & Me.sth_RECno
             ' The affected-row count is discarded. If no row has this sth_RECno, nothing changes
-            ' and no error is raised. If execution throws, the exception reaches the caller and
-            ' the Dispose below does not run.
-            .ExecuteNonQuery()
-            ' Only the command is released. The shared connection stays open for the next call.
-            .Dispose()
+            ' and no error is raised. If execution throws, the exception reaches the caller after
+            ' the Dispose below runs.
+            Try
+                .ExecuteNonQuery()
+            Finally
+                ' Only the command is released. The shared connection stays open for the next call.
+                .Dispose()
+            End Try
         End With
     End Function
 
@@ -188,9 +191,12 @@ Partial Public Class clsSTOK_HAREKETLERI
         ' Every row carrying this sth_RECno is deleted. If none exists, the statement succeeds and
         ' nothing is removed.
         comm.CommandText = "DELETE FROM " & pTABLENAME & " WHERE sth_RECno = " & Me.sth_RECno
-        comm.ExecuteNonQuery()
-        ' Not reached if ExecuteNonQuery throws. The exception goes straight to the caller.
-        comm.Dispose()
+        Try
+            comm.ExecuteNonQuery()
+        Finally
+            ' Runs even if ExecuteNonQuery throws. The exception then goes on to the caller.
+            comm.Dispose()
+        End Try
     End Sub
 
 End Class
