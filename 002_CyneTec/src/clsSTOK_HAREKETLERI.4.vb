@@ -25,6 +25,7 @@ Partial Public Class clsSTOK_HAREKETLERI
         ' all of them, or the reader throws when a missing name is looked up.
         dbComm.CommandText = "SELECT * FROM " & pTABLENAME & " WHERE sth_RECno = " & sth_RECno
         dbRead = dbComm.ExecuteReader
+        Try
 
         ' Only the first matching row is used. If no row matches, every field keeps the value it
         ' had before the call. Callers cannot tell this case apart from a successful read by the
@@ -187,11 +188,13 @@ Partial Public Class clsSTOK_HAREKETLERI
             bTransfer = dbRead("bTransfer")
         End If
 
-        ' The reader is closed before the command is disposed. These lines run only when no
+        Finally
+        ' The reader is closed before the command is disposed. These lines run even when an
         ' exception occurs above.
         dbRead.Close()
         dbRead.Dispose()
         dbComm.Dispose()
+        End Try
         ' True reports that the query ran, not that a row was found.
         Select_Local = True
     End Function
