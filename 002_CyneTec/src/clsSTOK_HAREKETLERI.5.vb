@@ -14,7 +14,7 @@ Partial Public Class clsSTOK_HAREKETLERI
     Public Function Select_Online() As Boolean
         Dim dbCmd As New SqlCommand
 
-        Dim dbReader As SqlDataReader
+        Dim dbReader As SqlDataReader = Nothing
         Dim bRes As Boolean = False
         ' Despite the name, this records whether the connection was already open on entry. That
         ' decides who closes it at the end.
@@ -67,6 +67,7 @@ Partial Public Class clsSTOK_HAREKETLERI
         & "WHERE sth_RECno = " & sth_RECno
 
         ' Execute the statement.
+        Try
         dbReader = dbCmd.ExecuteReader
 
         ' Take the first row.
@@ -238,6 +239,8 @@ Partial Public Class clsSTOK_HAREKETLERI
         ' the value it had before the call. A True result alone does not show that the record
         ' exists.
         bRes = True
+        Finally
+        If dbReader IsNot Nothing Then dbReader.Close()
 
         ' if connection was open when this sub was started, leave it open. Otherwise close it again.
         If bWasInTransaction = False Then
@@ -245,6 +248,7 @@ Partial Public Class clsSTOK_HAREKETLERI
             ' had already open stays open for the caller's further work.
             StopDBConn()
         End If
+        End Try
 ' Both the normal path and the connection-failure jump end here, so bRes is the only result the
 ' caller gets.
 Method_Return:
