@@ -124,6 +124,10 @@ Partial Public Class clsSTOK_HAREKETLERI
         Return True
 cmd_err:
         UploadToServer = False
+        If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
+        If bTemp = False AndAlso dbCmd IsNot Nothing AndAlso dbCmd.Connection IsNot Nothing Then
+            StopDBConn()
+        End If
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
