@@ -17,7 +17,7 @@ Partial Public Class clsSTOK_HAREKETLERI
         Optional ByVal bKaldigiYerdenDevanEt As Boolean = False _
     ) As Boolean
         ' Any error jumps to Catch_Err with bFonReturnValue still False. The error path closes the
-        ' readers but does not call StopDBConn.
+        ' readers and calls StopDBConn when this call opened the connection.
         On Error GoTo Catch_Err
 
         Dim bNewConnectionOpenedHere As Boolean
@@ -29,6 +29,7 @@ Partial Public Class clsSTOK_HAREKETLERI
         Dim bInsert As Boolean
         Dim rsServer_DR As System.Data.SqlClient.SqlDataReader
         Dim bFonReturnValue As Boolean = False
+        Dim sFilterOrj As String = sFilter
 
 #If UseMsgBox Then
         If bShowDebug Then MsgBox(Me.pTABLENAME & ".Download_All_FromServer Start!")
@@ -359,6 +360,7 @@ Partial Public Class clsSTOK_HAREKETLERI
         ' This is also reached after a cancel. A True result does not mean every counted row was
         ' copied.
         bFonReturnValue = True
+        sFilter = sFilterOrj
 
         If bNewConnectionOpenedHere = False Then
             StopDBConn()
@@ -369,6 +371,8 @@ Catch_Err:
         If IsNothing(rsServer_DR) = False Then rsServer_DR.Close()
         If IsNothing(rsTarget_DR) = False Then rsTarget_DR.Close()
         If IsNothing(rsSource_DR) = False Then rsSource_DR.Close()
+        sFilter = sFilterOrj
+        If bNewConnectionOpenedHere = False Then StopDBConn()
         Return bFonReturnValue
     End Function
 
