@@ -346,9 +346,12 @@ Partial Public Class clsSTOK_HAREKETLERI
       ")"
       ' Throws SqlCeException when the table already exists or the statement is invalid, and
       ' InvalidOperationException when dbConnCE is not open. Either error reaches the caller.
-      .ExecuteNonQuery()
-      ' Releases only the command. dbConnCE stays open for other callers.
-      .Dispose()
+      Try
+        .ExecuteNonQuery()
+      Finally
+        ' Releases only the command. dbConnCE stays open for other callers.
+        .Dispose()
+      End Try
     End With
 
   End Function
