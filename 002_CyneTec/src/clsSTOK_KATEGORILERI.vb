@@ -248,12 +248,12 @@ hell:
                 Me.ktg_kod = IfDBNull(dr("ktg_kod"), "")
                 Me.ktg_isim = IfDBNull(dr("ktg_isim"), "")
                 Me.bTransfer = dr("bTransfer")
+                bResult = True
             End If
             dr.Close()
             dr.Dispose()
             .Dispose()
         End With
-        bResult = True
         Return bResult
     End Function
 
@@ -287,16 +287,16 @@ hell:
             dr = .ExecuteReader
             While dr.Read
                 LoadFrom_SQLDataReader(dr, Me)
+                bResult = True
             End While
             dr.Close()
         End With
 
-        bResult = True
         If Not bOldDbConnStatus Then StopDBConn()
         Return bResult
 
 hell:
-        If bOldDbConnStatus Then StopDBConn()
+        If Not bOldDbConnStatus Then StopDBConn()
         Return bResult
 
     End Function
@@ -377,6 +377,8 @@ hell:
 hell:
         bResult = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not IsNothing(dr) Then dr.Close()
+        If Not bOldDbConnStatus Then StopDBConn()
         Return bResult
     End Function
 
@@ -395,6 +397,7 @@ hell:
         Dim cmdLocalLastUP As SqlCeCommand = New SqlCeCommand
         Dim bCreateNewRecord As Boolean
         Dim cFL As clsFieldList = New clsFieldList
+        Dim sOldFilter As String = sFilter
 
 
         Dim bOldDbConnStatus As Boolean
@@ -508,12 +511,15 @@ hell:
         End With
 
         If Not bOldDbConnStatus Then StopDBConn()
+        sFilter = sOldFilter
         Return bResult
 
 hell:
         If Not IsNothing(dr) Then dr.Close()
         If Not IsNothing(dr2) Then dr2.Close()
         If Not IsNothing(dr3) Then dr3.Close()
+        If Not bOldDbConnStatus Then StopDBConn()
+        sFilter = sOldFilter
         Return bResult
 
     End Function
@@ -583,7 +589,7 @@ hell:
             UploadToServerQuery &= "SELECT @ktg_RECno=@@IDENTITY" & vbNewLine
         Else
             UploadToServerQuery = ("UPDATE STOK_KATEGORILERI SET ktg_RECid_DBCno = " & Me.ktg_RECid_DBCno & ",ktg_RECid_RECno = " & Me.ktg_RECid_RECno & ",ktg_SpecRECno = " & Me.ktg_SpecRECno & ",ktg_iptal = " & Me.ktg_iptal & ",ktg_fileid = " & Me.ktg_fileid & ",ktg_hidden = " & Me.ktg_hidden & ",ktg_kilitli = " & Me.ktg_kilitli & ",ktg_degisti = " & Me.ktg_degisti & ",ktg_checksum = " & Me.ktg_checksum & ",ktg_create_user = " & Me.ktg_create_user & ",ktg_lastup_user = " & Me.ktg_lastup_user & ",ktg_lastup_date = GETDATE(),ktg_special1 = '" & Replace(Trim(Me.ktg_special1), "'", " ") & "',ktg_special2 = '" & Replace(Trim(Me.ktg_special2), "'", " ") & "',ktg_special3 = '" & Replace(Trim(Me.ktg_special3), "'", " ") & "',ktg_kod = '" & Replace(Trim(Me.ktg_kod), "'", " ") & "',ktg_isim = '" & Replace(Trim(Me.ktg_isim), "'", " ") & "' WHERE ktg_RECno = " & Me.ktg_RECno)
-            UploadToServerQuery = "@ktg_RECno=" & Me.ktg_RECno
+            UploadToServerQuery &= vbNewLine & "SELECT @ktg_RECno=" & Me.ktg_RECno & vbNewLine
         End If
 
         Exit Function
