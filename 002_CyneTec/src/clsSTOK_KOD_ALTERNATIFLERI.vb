@@ -183,6 +183,7 @@ Public Class clsSTOK_KOD_ALTERNATIFLERI
             .CommandText = "SELECT * FROM STOK_KOD_ALTERNATIFLERI WHERE sak_RECNo = " & sak_RECNo
             dbRead = .ExecuteReader
             If dbRead.Read Then
+                bReturn = True
 
                 sak_RECNo = IfDBNull(dbRead("sak_RECNo"), 0)
                 sak_RECid_DBCno = IfDBNull(dbRead("sak_RECid_DBCno"), 0)
@@ -211,7 +212,6 @@ Public Class clsSTOK_KOD_ALTERNATIFLERI
             dbRead.Close()
             dbRead.Dispose()
             .Dispose()
-            bReturn = True
         End With
         Return bReturn
 L0:
@@ -241,6 +241,7 @@ L0:
                              " FROM STOK_KOD_ALTERNATIFLERI WHERE sak_RECNo = " & sak_RECNo
             dbRead = .ExecuteReader
             If dbRead.Read Then
+                bReturn = True
 
                 sak_RECNo = IfDBNull(dbRead("sak_RECNo"), 0)
                 sak_RECid_DBCno = IfDBNull(dbRead("sak_RECid_DBCno"), 0)
@@ -267,7 +268,6 @@ L0:
 
             End If
             dbRead.Close()
-            bReturn = True
             If bConnState = False Then
                 StopDBConn()
             End If
@@ -379,6 +379,12 @@ L0:
 L0:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not dbRead Is Nothing AndAlso Not dbRead.IsClosed Then
+            dbRead.Close()
+        End If
+        If bConnState = False Then
+            StopDBConn()
+        End If
     End Function
     Public Function Download_All_FromServer(Optional ByVal bOnlyModified As Boolean = False) As Boolean
         Dim bConnState As Boolean
@@ -388,6 +394,7 @@ L0:
         Dim dbCmdCE As New SqlCeCommand
         Dim dbReadCE As SqlCeDataReader
         Dim bReturn As Boolean = False
+        Dim sOldFilter As String = sFilter
 
 
         If dbConn.State <> ConnectionState.Open Then
@@ -445,6 +452,7 @@ L0:
                              " FROM STOK_KOD_ALTERNATIFLERI  WHERE 1=1 " & sFilter
         dbCmd.CommandText = dbCmd.CommandText & "  ORDER BY sak_lastup_date,sak_RECNo "
         dbRead = dbCmd.ExecuteReader
+        Try
         While dbRead.Read = True
             glb_ProsesActiveRecord = glb_ProsesActiveRecord + 1
             sak_RECNo = IfDBNull(dbRead("sak_RECNo"), 0)
@@ -499,13 +507,16 @@ L0:
                 Exit While
             End If
         End While
-        dbRead.Close()
 
 
         bReturn = True
-        If bConnState = False Then
-            StopDBConn()
-        End If
+        Finally
+            dbRead.Close()
+            If bConnState = False Then
+                StopDBConn()
+            End If
+            sFilter = sOldFilter
+        End Try
 L0:
         Return bReturn
     End Function
