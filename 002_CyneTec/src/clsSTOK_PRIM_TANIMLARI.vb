@@ -176,6 +176,7 @@ Public Class clsSTOK_PRIM_TANIMLARI
             .CommandText = "SELECT * FROM STOK_PRIM_TANIMLARI WHERE prim_RECno = " & prim_RECno
             rs = .ExecuteReader
             If rs.Read Then
+                bReturn = True
 
                 prim_RECno = IfDBNull(rs.Item("prim_RECno"), 0)
                 prim_RECid_DBCno = IfDBNull(rs.Item("prim_RECid_DBCno"), 0)
@@ -209,7 +210,7 @@ Public Class clsSTOK_PRIM_TANIMLARI
             rs.Close()
             rs.Dispose()
             .Dispose()
-            Select_Local = True
+            Select_Local = bReturn
         End With
     End Function
     Public Function Select_Online() As Boolean
@@ -257,6 +258,7 @@ Public Class clsSTOK_PRIM_TANIMLARI
                      " FROM STOK_PRIM_TANIMLARI WHERE prim_RECno = " & prim_RECno
             rs = .ExecuteReader
             If rs.Read Then
+                bReturn = True
                 prim_RECno = IfDBNull(rs.Item("prim_RECno"), 0)
                 prim_RECid_DBCno = IfDBNull(rs.Item("prim_RECid_DBCno"), 0)
                 prim_RECid_RECno = IfDBNull(rs.Item("prim_RECid_RECno"), 0)
@@ -287,7 +289,7 @@ Public Class clsSTOK_PRIM_TANIMLARI
             End If
 
             rs.Close()
-            Select_Online = True
+            Select_Online = bReturn
             If bAlreadyConnected = False Then
                 StopDBConn()
             End If
@@ -397,6 +399,10 @@ Public Class clsSTOK_PRIM_TANIMLARI
 
 err_:
         UploadToServer = False
+        If Not rs Is Nothing AndAlso Not rs.IsClosed Then rs.Close()
+        If bAlreadyConnected = False And dbConn.State = ConnectionState.Open Then
+            StopDBConn()
+        End If
 
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
@@ -409,6 +415,7 @@ err_:
         Download_All_FromServer = False
         Dim bAlreadyConnected As Boolean
         Dim bInsert As Boolean
+        Dim sWhere As String = sFilter
         If dbConn.State <> ConnectionState.Open Then
             bAlreadyConnected = False
             If StartDBConn() = False Then
@@ -433,7 +440,7 @@ err_:
                 rslocal = cmd1.ExecuteReader
                 If rslocal.Read Then
                     If IsDBNull(rslocal.Item("MAX_EditDate")) = False Then
-                        sFilter = sFilter & " AND prim_lastup_date>=" & SQLDateTime(rslocal.Item("MAX_EditDate")) & " "
+                        sWhere = sWhere & " AND prim_lastup_date>=" & SQLDateTime(rslocal.Item("MAX_EditDate")) & " "
                     End If
                 End If
                 rslocal.Close()
@@ -445,7 +452,7 @@ err_:
         End If
         With cmd_srv
             .Connection = dbConn
-            .CommandText = "SELECT COUNT(*) ToplamKayit FROM STOK_PRIM_TANIMLARI WHERE 1=1 " & sFilter
+            .CommandText = "SELECT COUNT(*) ToplamKayit FROM STOK_PRIM_TANIMLARI WHERE 1=1 " & sWhere
             rs = .ExecuteReader
             glb_ProsesMaxRecord = 0
             glb_ProsesActiveRecord = 0
@@ -478,9 +485,10 @@ err_:
                    "prim_max_vade_sapma," & _
                    "prim_hesap_sekli," & _
                    "prim_odemeye_bagli" & _
-                     " FROM STOK_PRIM_TANIMLARI  WHERE 1=1 " & sFilter
+                     " FROM STOK_PRIM_TANIMLARI  WHERE 1=1 " & sWhere
             .CommandText = .CommandText & "  ORDER BY prim_lastup_date,prim_RECno "
             rs = .ExecuteReader
+            Try
             Do While rs.Read
                 glb_ProsesActiveRecord = glb_ProsesActiveRecord + 1
                 prim_RECno = IfDBNull(rs.Item("prim_RECno"), 0)
@@ -511,7 +519,7 @@ err_:
                 prim_hesap_sekli = IfDBNull(rs.Item("prim_hesap_sekli"), 0)
                 prim_odemeye_bagli = IfDBNull(rs.Item("prim_odemeye_bagli"), 0)
 
-                If sFilter = "" Then
+                If sWhere = "" Then
                     Insert_Local()
                 Else
                     '?Update || ?Insert kontrolu 
@@ -537,13 +545,15 @@ err_:
                 System.Windows.Forms.Application.DoEvents()
                 If glb_ProsesCanceled = True Then Exit Do
             Loop
-            rs.Close()
             Download_All_FromServer = True
+            Finally
+                rs.Close()
+                If bAlreadyConnected = False Then
+                    StopDBConn()
+                End If
+            End Try
 
         End With
-        If bAlreadyConnected = False Then
-            StopDBConn()
-        End If
     End Function
     Public Sub DropTable()
         If dbConnCE.State <> ConnectionState.Open Then
