@@ -451,14 +451,13 @@ HATA:
                     rnk_kirilim_60 = CStr(IfDBNull(.Item("rnk_kirilim_60"), ""))
 
                     bTransfer = CLng(.Item("bTransfer"))
-
+                    bReturn = True
                 End If
                 .Close()
                 .Dispose()
             End With
             .Dispose()
         End With
-        bReturn = True
         Select_Local = bReturn
     End Function
     Public Function Select_Online() As Boolean
@@ -486,10 +485,9 @@ HATA:
             While myReader.Read
 
                 LoadFrom_SQLDataReader(myReader, Me)
-
+                bReturn = True
             End While
             myReader.Close()
-            bReturn = True
 
             If bConnectionWasAlreadyReady = False Then StopDBConn()
 
@@ -505,6 +503,7 @@ HATA:
         Dim bReturn As Boolean = False
         Dim mySQLComm As New SqlCommand
         Dim bConnectionWasAlreadyReady As Boolean
+        Dim mySQLReader As SqlDataReader
         If dbConnCE.State <> ConnectionState.Open Then
             MsgBox("Yerel veri tabanı bağlantısı yok!")
             Exit Function
@@ -532,7 +531,6 @@ HATA:
             End If
 
 
-            Dim mySQLReader As SqlDataReader
             Dim sSQL As String
             If bInsert Then
                 sSQL = GenerateInsertQueryOnline(pTABLENAME, "rnk_", LoadFieldList)
@@ -568,6 +566,8 @@ HATA:
 HATA:
         bReturn = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not IsNothing(mySQLReader) Then mySQLReader.Close()
+        If bConnectionWasAlreadyReady = False Then StopDBConn()
         UploadToServer = bReturn
     End Function
 
@@ -584,6 +584,7 @@ HATA:
         Dim fl As New clsFieldList
         Dim myReaderCE As SqlCeDataReader
         Dim myReaderSQL As SqlDataReader
+        Dim sOldFilter As String = sFilter
 
         If dbConn.State <> ConnectionState.Open Then
             bConnectionWasAlreadyReady = False
@@ -688,12 +689,15 @@ HATA:
         End With
         bReturn = True
         If bConnectionWasAlreadyReady = False Then StopDBConn()
+        sFilter = sOldFilter
         Download_All_FromServer = bReturn
         Exit Function
 HATA:
         If Not IsNothing(myReaderSQL) Then myReaderSQL.Close()
         If Not IsNothing(myReaderCE2) Then myReaderCE2.Close()
         If Not IsNothing(myReaderCE) Then myReaderCE.Close()
+        If bConnectionWasAlreadyReady = False Then StopDBConn()
+        sFilter = sOldFilter
         Exit Function
     End Function
     Public Sub DropTable()
@@ -781,7 +785,7 @@ HATA:
                 "',rnk_kirilim_31 = '" & Replace(Trim(rnk_kirilim_31), "'", " ") & "',rnk_kirilim_32 = '" & Replace(Trim(rnk_kirilim_32), "'", " ") & "',rnk_kirilim_33 = '" & Replace(Trim(rnk_kirilim_33), "'", " ") & "',rnk_kirilim_34 = '" & Replace(Trim(rnk_kirilim_34), "'", " ") & "',rnk_kirilim_35 = '" & Replace(Trim(rnk_kirilim_35), "'", " ") & "',rnk_kirilim_36 = '" & Replace(Trim(rnk_kirilim_36), "'", " ") & "',rnk_kirilim_37 = '" & Replace(Trim(rnk_kirilim_37), "'", " ") & "',rnk_kirilim_38 = '" & Replace(Trim(rnk_kirilim_38), "'", " ") & "',rnk_kirilim_39 = '" & Replace(Trim(rnk_kirilim_39), "'", " ") & "',rnk_kirilim_40 = '" & Replace(Trim(rnk_kirilim_40), "'", " ") & _
                 "',rnk_kirilim_41 = '" & Replace(Trim(rnk_kirilim_41), "'", " ") & "',rnk_kirilim_42 = '" & Replace(Trim(rnk_kirilim_42), "'", " ") & "',rnk_kirilim_43 = '" & Replace(Trim(rnk_kirilim_43), "'", " ") & "',rnk_kirilim_44 = '" & Replace(Trim(rnk_kirilim_44), "'", " ") & "',rnk_kirilim_45 = '" & Replace(Trim(rnk_kirilim_45), "'", " ") & "',rnk_kirilim_46 = '" & Replace(Trim(rnk_kirilim_46), "'", " ") & "',rnk_kirilim_47 = '" & Replace(Trim(rnk_kirilim_47), "'", " ") & "',rnk_kirilim_48 = '" & Replace(Trim(rnk_kirilim_48), "'", " ") & "',rnk_kirilim_49 = '" & Replace(Trim(rnk_kirilim_49), "'", " ") & "',rnk_kirilim_50 = '" & Replace(Trim(rnk_kirilim_50), "'", " ") & _
                 "',rnk_kirilim_51 = '" & Replace(Trim(rnk_kirilim_51), "'", " ") & "',rnk_kirilim_52 = '" & Replace(Trim(rnk_kirilim_52), "'", " ") & "',rnk_kirilim_53 = '" & Replace(Trim(rnk_kirilim_53), "'", " ") & "',rnk_kirilim_54 = '" & Replace(Trim(rnk_kirilim_54), "'", " ") & "',rnk_kirilim_55 = '" & Replace(Trim(rnk_kirilim_55), "'", " ") & "',rnk_kirilim_56 = '" & Replace(Trim(rnk_kirilim_56), "'", " ") & "',rnk_kirilim_57 = '" & Replace(Trim(rnk_kirilim_57), "'", " ") & "',rnk_kirilim_58 = '" & Replace(Trim(rnk_kirilim_58), "'", " ") & "',rnk_kirilim_59 = '" & Replace(Trim(rnk_kirilim_59), "'", " ") & "',rnk_kirilim_60 = '" & Replace(Trim(rnk_kirilim_60), "'", " ") & "' WHERE rnk_RECno = " & rnk_RECno
-            UploadToServerQuery = "@rnk_RECno=" & rnk_RECno
+            UploadToServerQuery &= vbNewLine & "SELECT @rnk_RECno=" & rnk_RECno & vbNewLine
         End If
 
         Exit Function
