@@ -207,13 +207,13 @@ Public Class clsSTOK_REYONLARI
                 ryn_kod = IfDBNull(dr.Item("ryn_kod"), "")
                 ryn_ismi = IfDBNull(dr.Item("ryn_ismi"), "")
                 bTransfer = dr.Item("bTransfer")
+                Select_Local = True
             End If
             dr.Close()
             dr.Dispose()
             cmdLocal.Dispose()
             '********************************************************************************************************************
         End With
-        Select_Local = True
 CLOSE_Err:
         '********************************************************************************************************************
     End Function
@@ -275,11 +275,11 @@ CLOSE_Err:
                 ryn_special3 = IfDBNull(dr.Item("ryn_special3"), "")
                 ryn_kod = IfDBNull(dr.Item("ryn_kod"), "")
                 ryn_ismi = IfDBNull(dr.Item("ryn_ismi"), "")
+                Select_Online = True
             End If
             dr.Close()
             '********************************************************************************************************************
         End With
-        Select_Online = True
         If bWasOpen = False Then
             StopDBConn()
         End If
@@ -411,6 +411,8 @@ CLOSE_Err:
 hata:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not dr Is Nothing AndAlso Not dr.IsClosed Then dr.Close()
+        If bWasOpen = False Then StopDBConn()
     End Function
     Function Download_All_FromServer(Optional ByVal bOnlyModified As Boolean = False) As Boolean
         Download_All_FromServer = False
@@ -434,6 +436,7 @@ hata:
         Dim drOnline As SqlDataReader
         Dim cmdINS As New SqlCeCommand
         Dim drINS As SqlCeDataReader
+        Dim sQueryFilter As String = sFilter
         '********************************************************************************************************************
 
         '********************************************************************************************************************
@@ -448,7 +451,7 @@ hata:
             drINS = cmdINS.ExecuteReader
             If drINS.Read = True Then
                 If IsDBNull(drINS("MAX_EditDate")) = False Then
-                    sFilter = sFilter & " AND ryn_lastup_date>=" & SQLDateTime(CDate(drINS("MAX_EditDate"))) & " "
+                    sQueryFilter = sQueryFilter & " AND ryn_lastup_date>=" & SQLDateTime(CDate(drINS("MAX_EditDate"))) & " "
                 End If
             End If
             drINS.Close()
@@ -457,7 +460,7 @@ hata:
         End If
         With cmdOnline
             .Connection = dbConn
-            .CommandText = "SELECT COUNT(*) ToplamKayit FROM STOK_REYONLARI WHERE 1=1 " & sFilter
+            .CommandText = "SELECT COUNT(*) ToplamKayit FROM STOK_REYONLARI WHERE 1=1 " & sQueryFilter
 
             drOnline = .ExecuteReader
             glb_ProsesMaxRecord = 0
@@ -488,9 +491,10 @@ hata:
                 ",ryn_kod" & _
                 ",ryn_ismi" & _
                 " FROM STOK_REYONLARI " & _
-                " WHERE 1=1 " & sFilter
+                " WHERE 1=1 " & sQueryFilter
             .CommandText = .CommandText & "  ORDER BY ryn_lastup_date,ryn_RECno "
             drOnline = .ExecuteReader()
+            Try
             Do While drOnline.Read
                 '********************************************************************************************************************
                 glb_ProsesActiveRecord = glb_ProsesActiveRecord + 1
@@ -514,7 +518,7 @@ hata:
                 ryn_kod = IfDBNull(drOnline.Item("ryn_kod"), "")
                 ryn_ismi = IfDBNull(drOnline.Item("ryn_ismi"), "")
                 '********************************************************************************************************************
-                If sFilter = "" Then
+                If sQueryFilter = "" Then
                     Call Insert_Local()
                 Else
                     bExists = True
@@ -541,6 +545,11 @@ hata:
                     Exit Do
                 End If
             Loop
+            Catch
+                drOnline.Close()
+                If bWasOpen = False Then StopDBConn()
+                Throw
+            End Try
             drOnline.Close()
             '********************************************************************************************************************
         End With
