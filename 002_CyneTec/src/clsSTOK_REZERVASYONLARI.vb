@@ -262,6 +262,7 @@ Public Class clsSTOK_REZERVASYONLARI
                 stokrez_gecerliliktarihi = IfDBNull(sqlRead("stokrez_gecerliliktarihi"), DateSerial(1900, 1, 1))    '28
 
                 bTransfer = sqlRead("bTransfer")
+                _Result = True
 
 
             End If
@@ -270,8 +271,6 @@ Public Class clsSTOK_REZERVASYONLARI
             sqlRead.Close()
             sqlRead.Dispose()
             .Dispose()
-
-            _Result = True
 
         End With
 
@@ -364,12 +363,11 @@ Public Class clsSTOK_REZERVASYONLARI
                 stokrez_aciklama = IfDBNull(sqlRead("stokrez_aciklama"), "")                              '26
                 stokrez_durumu = IfDBNull(sqlRead("stokrez_durumu"), 0)                                   '27
                 stokrez_gecerliliktarihi = IfDBNull(sqlRead("stokrez_gecerliliktarihi"), DateSerial(1900, 1, 1))    '28
+                _Result = True
 
             End If
 
             sqlRead.Close()
-
-            _Result = True
 
 
             If Not _Connected Then
@@ -522,6 +520,8 @@ Public Class clsSTOK_REZERVASYONLARI
 Err_:
         _Result = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If sqlRead IsNot Nothing AndAlso Not sqlRead.IsClosed Then sqlRead.Close()
+        If Not _Connected Then StopDBConn()
 
         Return _Result
 
@@ -535,6 +535,7 @@ Err_:
         Dim sqlRead As SqlClient.SqlDataReader
         Dim sqlReadCE As SqlCeDataReader
         Dim _Result As Boolean = False
+        Dim sWhere As String = sFilter
 
         If dbConn.State <> ConnectionState.Open Then
             _Connected = False
@@ -563,7 +564,7 @@ Err_:
                 sqlReadCE = .ExecuteReader
                 If sqlReadCE.Read Then
                     If Not IsDBNull(sqlReadCE("MAX_EditDate")) Then
-                        sFilter = sFilter & " AND stokrez_lastup_date>=" & SQLDateTime(CDate(sqlReadCE("MAX_EditDate"))) & " "
+                        sWhere = sWhere & " AND stokrez_lastup_date>=" & SQLDateTime(CDate(sqlReadCE("MAX_EditDate"))) & " "
                     End If
                 End If
                 sqlReadCE.Close()
@@ -575,7 +576,7 @@ Err_:
         With sqlCmd
             .Connection = dbConn
 
-            .CommandText = "SELECT COUNT(*) ToplamKayit FROM STOK_REZERVASYONLARI WHERE 1=1 " & sFilter & ""
+            .CommandText = "SELECT COUNT(*) ToplamKayit FROM STOK_REZERVASYONLARI WHERE 1=1 " & sWhere & ""
 
             sqlRead = .ExecuteReader
             glb_ProsesMaxRecord = 0
@@ -617,12 +618,13 @@ Err_:
                            ",stokrez_durumu" & _
                            ",stokrez_gecerliliktarihi " & _
                            " FROM STOK_REZERVASYONLARI " & _
-                           " WHERE 1=1 " & sFilter
+                           " WHERE 1=1 " & sWhere
 
             .CommandText += "  ORDER BY stokrez_lastup_date,stokrez_RECno "
 
             sqlRead = .ExecuteReader()
 
+            Try
             Do While sqlRead.Read()
                 glb_ProsesActiveRecord += 1
 
@@ -658,7 +660,7 @@ Err_:
 
 
 
-                If sFilter = "" Then
+                If sWhere = "" Then
                     'bütün kayitlar indiriliyor
                     Insert_Local()
                 Else
@@ -691,13 +693,14 @@ Err_:
                 If glb_ProsesCanceled Then Exit Do
             Loop
 
-            sqlRead.Close()
-
             _Result = True
+            Finally
+                sqlRead.Close()
 
-            If Not _Connected Then
-                StopDBConn()
-            End If
+                If Not _Connected Then
+                    StopDBConn()
+                End If
+            End Try
 
         End With
 
