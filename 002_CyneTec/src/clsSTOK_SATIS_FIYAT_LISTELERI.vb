@@ -237,11 +237,11 @@ Public Class clsSTOK_SATIS_FIYAT_LISTELERI
                 Me.sfiyat_deg_nedeni = IfDBNull(cReader("sfiyat_deg_nedeni"), 0)
                 Me.sfiyat_primyuzdesi = IfDBNull(cReader("sfiyat_primyuzdesi"), 0)
                 Me.bTransfer = cReader("bTransfer")
+                Select_Local = True
             End If
             cReader.Close()
             cReader.Dispose()
             .Dispose()
-            Select_Local = True
         End With
         cmd = Nothing
 
@@ -300,10 +300,10 @@ Public Class clsSTOK_SATIS_FIYAT_LISTELERI
                 Me.sfiyat_iskontokod = IfDBNull(cReader("sfiyat_iskontokod"), "")
                 Me.sfiyat_deg_nedeni = IfDBNull(cReader("sfiyat_deg_nedeni"), 0)
                 Me.sfiyat_primyuzdesi = IfDBNull(cReader("sfiyat_primyuzdesi"), 0)
+                Select_Online = True
             End If
             cReader.Close()
 
-            Select_Online = True
             If Not bWasConnected Then StopDBConn()
         End With
         cmd = Nothing
@@ -436,6 +436,8 @@ Public Class clsSTOK_SATIS_FIYAT_LISTELERI
 
 UploadError:
         UploadToServer = False
+        If cReader IsNot Nothing AndAlso Not cReader.IsClosed Then cReader.Close()
+        If Not bWasConnected AndAlso dbConn.State = ConnectionState.Open Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -448,6 +450,7 @@ UploadError:
         Dim cLocalRead As New SqlCeCommand
         Dim cReader As SqlClient.SqlDataReader
         Dim cReadLocal As SqlCeDataReader
+        Dim sOldFilter As String = Me.sFilter
 
         Download_All_FromServer = False
 
@@ -471,7 +474,7 @@ UploadError:
                     .CommandText = "SELECT MAX(sfiyat_RECno) as MAX_RECno FROM STOK_SATIS_FIYAT_LISTELERI WHERE 1=1 "
                     cReadLocal = .ExecuteReader
                     If cReadLocal.Read Then
-                        Me.sFilter = Me.sFilter & "AND sfiyat_RECno > " & IfDBNull(cReadLocal("MAX_RECno"), 0)
+                        Me.sFilter = Me.sFilter & " AND sfiyat_RECno > " & IfDBNull(cReadLocal("MAX_RECno"), 0)
                     End If
                     cReadLocal.Close()
                     cReadLocal.Dispose()
@@ -518,6 +521,7 @@ UploadError:
                 .CommandText = .CommandText & " ORDER BY sfiyat_RECno "
             End If
             cReader = .ExecuteReader
+            Try
             While cReader.Read
                 glb_ProsesActiveRecord += 1
 
@@ -573,9 +577,12 @@ UploadError:
                 System.Windows.Forms.Application.DoEvents()
                 If glb_ProsesCanceled = True Then Exit While
             End While
-            cReader.Close()
             Download_All_FromServer = True
-            If Not bWasConnected Then StopDBConn()
+            Finally
+                cReader.Close()
+                If Not bWasConnected Then StopDBConn()
+                Me.sFilter = sOldFilter
+            End Try
         End With
         cmd = Nothing
 
@@ -711,7 +718,7 @@ UploadError:
                 ",sfiyat_deg_nedeni = " & Me.sfiyat_deg_nedeni & _
                 ",sfiyat_primyuzdesi = " & CommaToPoint(sfiyat_primyuzdesi) & _
                 " WHERE sfiyat_RECno = " & Me.sfiyat_RECno
-            lSQL = "@sfiyat_RECno=" & Me.sfiyat_RECno
+            lSQL = lSQL & vbCrLf & "SELECT @sfiyat_RECno=" & Me.sfiyat_RECno & vbCrLf
         End If
 
         UploadToServerQuery = lSQL
