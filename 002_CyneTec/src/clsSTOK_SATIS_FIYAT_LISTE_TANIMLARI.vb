@@ -330,14 +330,12 @@ L0:
                 sfl_iskonto_uygulama = IfDBNull(drCE.Item("sfl_iskonto_uygulama"), 0)
                 sfl_sabit_iskonto = IfDBNull(drCE.Item("sfl_sabit_iskonto"), "")
                 bTransfer = drCE.Item("bTransfer")
-
+                bReturn = True
             End If
             drCE.Close()
             drCE.Dispose()
             cmdCE.Dispose()
         End With
-
-        bReturn = True
 
         Return bReturn
 
@@ -372,11 +370,11 @@ L0:
 
         While drSQL.Read
             LoadFrom_SQLDataReader(drSQL, Me)
+            bReturn = True
         End While
 
         drSQL.Close()
 
-        bReturn = True
 
         If bConnFlag = False Then
             StopDBConn()
@@ -457,6 +455,8 @@ L0:
 
 L1:
         bReturn = False
+        If Not drSQL Is Nothing Then drSQL.Close()
+        If bConnFlag = False Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Return bReturn
 
@@ -475,6 +475,7 @@ L1:
         Dim pFields As New clsFieldList
         Dim bConnFlag As Boolean
         Dim bInsert As Boolean
+        Dim sOldFilter As String = sFilter
 
         If Not dbConn.State = ConnectionState.Open Then
             bConnFlag = False
@@ -579,6 +580,7 @@ L1:
         If bConnFlag = False Then
             StopDBConn()
         End If
+        sFilter = sOldFilter
 
         Return bReturn
 
@@ -586,6 +588,8 @@ L0:
         If IsNothing(drSQL) = False Then drSQL.Close()
         If IsNothing(drCE) = False Then drCE.Close()
         If IsNothing(drCE2) = False Then drCE2.Close()
+        If bConnFlag = False Then StopDBConn()
+        sFilter = sOldFilter
 
         Return bReturn
 
@@ -729,7 +733,7 @@ L0:
                        & ",sfl_sabit_doviz = " & sfl_sabit_doviz _
                        & ",sfl_iskonto_uygulama = " & sfl_iskonto_uygulama _
                        & ",sfl_sabit_iskonto = '" & Replace(Trim(sfl_sabit_iskonto), "'", " ") & "' WHERE sfl_RECno = " & sfl_RECno
-            UploadToServerQuery = "@sfl_RECno=" & sfl_RECno
+            UploadToServerQuery = UploadToServerQuery & vbNewLine & "SELECT @sfl_RECno=" & sfl_RECno & vbNewLine
         End If
 
         Exit Function
