@@ -164,6 +164,7 @@ Public Class clsSTOK_SEKTORLERI
 
             bTransfer = SqlAdapter("bTransfer")
 
+            Select_Local = True
         End If
 
         SqlAdapter.Close()
@@ -171,7 +172,6 @@ Public Class clsSTOK_SEKTORLERI
         SqlComm.Dispose()
         SqlComm = Nothing
 
-        Select_Local = True
 
     End Function
     Public Function Select_Online() As Boolean
@@ -222,12 +222,12 @@ Public Class clsSTOK_SEKTORLERI
             sktr_ismi = IfDBNull(SqlAdapter("sktr_ismi"), "")
             sktr_muhkodu = IfDBNull(SqlAdapter("sktr_muhkodu"), "")
 
+            Select_Online = True
         End If
 
         SqlAdapter.Close()
 
 
-        Select_Online = True
 
         If OpenDB = False Then
             StopDBConn()
@@ -306,6 +306,8 @@ Public Class clsSTOK_SEKTORLERI
         Exit Function
 Hata:
         UploadToServer = False
+        If Not SqlAdapter Is Nothing AndAlso Not SqlAdapter.IsClosed Then SqlAdapter.Close()
+        If OpenDB = False AndAlso dbConn.State = ConnectionState.Open Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
 
 #End If
@@ -318,6 +320,7 @@ Hata:
         Dim SqlCommRead As New SqlCeCommand
         Dim SqlAdapter As SqlDataReader
         Dim SqlAdapter1 As SqlCeDataReader
+        Dim sDateFilter As String = ""
         Download_All_FromServer = False
 
         If dbConn.State <> ConnectionState.Open Then
@@ -342,7 +345,7 @@ Hata:
             SqlAdapter1 = SqlCommRead.ExecuteReader
             If SqlAdapter1.Read Then
                 If Not IsDBNull(SqlAdapter1("MAX_EditDate")) Then
-                    sFilter &= " AND sktr_lastup_date>=" & SQLDateTime(SqlAdapter1("MAX_EditDate")) & " "
+                    sDateFilter = " AND sktr_lastup_date>=" & SQLDateTime(SqlAdapter1("MAX_EditDate")) & " "
                 End If
             End If
             SqlAdapter1.Close()
@@ -355,7 +358,7 @@ Hata:
 
         SqlComm.Connection = dbConn
 
-        SqlComm.CommandText = "SELECT COUNT(*) ToplamKayit FROM STOK_SEKTORLERI WHERE 1=1 " & sFilter
+        SqlComm.CommandText = "SELECT COUNT(*) ToplamKayit FROM STOK_SEKTORLERI WHERE 1=1 " & sFilter & sDateFilter
         SqlAdapter = SqlComm.ExecuteReader
         glb_ProsesMaxRecord = 0
         glb_ProsesActiveRecord = 0
@@ -367,10 +370,11 @@ Hata:
 
         SqlComm.CommandText = "SELECT sktr_RECno, sktr_RECid_DBCno,sktr_RECid_RECno,sktr_SpecRECno,sktr_iptal,sktr_fileid,sktr_hidden,sktr_kilitli, " & _
                  "sktr_degisti,sktr_checksum,sktr_create_user,sktr_create_date,sktr_lastup_user,sktr_lastup_date,sktr_special1, " & _
-                 "sktr_special2,sktr_special3,sktr_kod,sktr_ismi,sktr_muhkodu FROM STOK_SEKTORLERI  WHERE 1=1 " & sFilter
+                 "sktr_special2,sktr_special3,sktr_kod,sktr_ismi,sktr_muhkodu FROM STOK_SEKTORLERI  WHERE 1=1 " & sFilter & sDateFilter
         SqlComm.CommandText &= "  ORDER BY sktr_lastup_date,sktr_RECno "
         SqlAdapter = SqlComm.ExecuteReader
 
+        Try
         Do While SqlAdapter.Read
             glb_ProsesActiveRecord = glb_ProsesActiveRecord + 1
             sktr_RECno = IfDBNull(SqlAdapter("sktr_RECno"), 0)
@@ -394,7 +398,7 @@ Hata:
             sktr_ismi = IfDBNull(SqlAdapter("sktr_ismi"), "")
             sktr_muhkodu = IfDBNull(SqlAdapter("sktr_muhkodu"), "")
 
-            If sFilter = "" Then
+            If sFilter & sDateFilter = "" Then
                 Insert_Local()
             Else
                 InsertLocal = True
@@ -422,12 +426,14 @@ Hata:
             End If
 
         Loop
-        SqlAdapter.Close()
 
         Download_All_FromServer = True
-        If OpenDB = False Then
-            StopDBConn()
-        End If
+        Finally
+            SqlAdapter.Close()
+            If OpenDB = False Then
+                StopDBConn()
+            End If
+        End Try
 
 #End If
     End Function
