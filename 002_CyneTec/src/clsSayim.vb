@@ -203,8 +203,6 @@ Public Class clsSayim
                 .ExecuteNonQuery()
             End With
 
-            oCmdOnline.CommandText = "UPDATE Sayim SET sAciklama=nSayimID WHERE nSayimID=@@IDENTITY"
-            oCmdOnline.ExecuteNonQuery()
             oCmdOnline.CommandText = "select @@IDENTITY as RECid"
             Dim oReader5 As SqlClient.SqlDataReader = oCmdOnline.ExecuteReader
             If oReader5.Read Then
@@ -231,6 +229,7 @@ Public Class clsSayim
         Return True
 hata:
         UploadToServer = False
+        If dbConnLocalClosed = True Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
     Public Function Download_All_FromServer(Optional ByVal bOnlyModified As Boolean = False) As Boolean
@@ -273,7 +272,7 @@ hata:
         End If
 
         oCmdOnline.Connection = dbConn
-        oCmdOnline.CommandText = "SELECT COUNT(*) ToplamKayit FROM Sayim WHERE 1=1 " & sFilter
+        oCmdOnline.CommandText = "SELECT COUNT(*) ToplamKayit FROM tbSayim WHERE 1=1 " & sFilter
         oReaderOnline = oCmdOnline.ExecuteReader
         glb_ProsesMaxRecord = 0
         glb_ProsesActiveRecord = 0
