@@ -221,7 +221,7 @@ Public Class clsSayimSub
                     .ExecuteNonQuery()
                     .Dispose()
                     'YENI
-                    .CommandText = "UPDATE SayimSub SET sStokKod=nSayimSubID" & " WHERE nSayimSubID=@@IDENTITY"
+                    .CommandText = "UPDATE tbSayimSub SET sStokKod=sStokKod" & " WHERE nSayimSubID=@@IDENTITY"
                     .ExecuteNonQuery()
 
                     .CommandText = "select @@IDENTITY as RECid"
@@ -256,6 +256,8 @@ Public Class clsSayimSub
         Exit Function
 Err_Renamed:
         UploadToServer = False
+        If Not dR Is Nothing AndAlso Not dR.IsClosed Then dR.Close()
+        If bConnInTheBeginning = False AndAlso dbConn.State = ConnectionState.Open Then StopDBConn()
         MsgBox("Hata:" & CStr(Err.Number) & "-" & Err.Description)
     End Function
 #End Region
@@ -312,10 +314,11 @@ Err_Renamed:
             End With
         End If
 
+        Try
         With cmd1
             .Connection = dbConn
 
-            .CommandText = "SELECT COUNT(*) ToplamKayit FROM SayimSub WHERE 1=1 " & sFilter
+            .CommandText = "SELECT COUNT(*) ToplamKayit FROM tbSayimSub WHERE 1=1 " & sFilter
             dR = .ExecuteReader()
             glb_ProsesMaxRecord = 0
             glb_ProsesActiveRecord = 0
@@ -378,6 +381,10 @@ Err_Renamed:
             If bConnInTheBeginning = False Then StopDBConn()
 
         End With
+        Finally
+            If Not dR Is Nothing AndAlso Not dR.IsClosed Then dR.Close()
+            If bConnInTheBeginning = False AndAlso dbConn.State = ConnectionState.Open Then StopDBConn()
+        End Try
 
     End Function
 
