@@ -285,7 +285,7 @@ Public Class clsTESLIM_TURLERI
         '   Online veritabanina veri gonderilmesi
         ' ******************************************************************************************
         On Error GoTo upload_error
-        Dim bTempConnState As Boolean
+        Dim bTempConnState As Boolean = True
         Dim dbCommLoc As SqlClient.SqlCommand
         Dim dbCommOnl As SqlCommand
         Dim dRd As SqlDataReader
@@ -394,6 +394,10 @@ Public Class clsTESLIM_TURLERI
 upload_error:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If Not dRd Is Nothing AndAlso Not dRd.IsClosed Then dRd.Close()
+        If bTempConnState = False Then
+            StopDBConn()
+        End If
     End Function
 
     Public Function Download_All_FromServer(Optional ByVal bOnlyModified As Boolean = False, Optional ByVal bKaldigiYerdenDevanEt As Boolean = False) As Boolean
@@ -683,7 +687,7 @@ upload_error:
                 "',tslt_kod = '" & Replace(Trim(tslt_kod), "'", " ") & _
                 "',tslt_ismi = '" & Replace(Trim(tslt_ismi), "'", " ") & _
                 "' WHERE tslt_RECno = " & tslt_RECno
-            UploadToServerQuery = "@tslt_RECno=" & tslt_RECno
+            UploadToServerQuery = UploadToServerQuery & vbNewLine & "SELECT @tslt_RECno=" & tslt_RECno & vbNewLine
         End If
         Exit Function
         '----------------------------------------------------------------------------------------------------------------------------------
