@@ -550,6 +550,8 @@ Public Class clsVERI_TABANLARI
         Return True
 Err_Renamed:
         bRet = False
+        If Not drm Is Nothing Then If Not drm.IsClosed Then drm.Close()
+        If bdbWASopen = False Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -562,6 +564,7 @@ Err_Renamed:
         Dim comLocal As New SqlCeCommand
         Dim drm As SqlCeDataReader
         Dim bdbWASopen As Boolean
+        Dim sDownloadFilter As String = sFilter
 
         Dim bRet As Boolean = False
 
@@ -586,14 +589,14 @@ Err_Renamed:
             comLocal.Connection = dbConnCE
             comLocal.CommandText = "SELECT MAX(DB_lastup_date) as MAX_EditDate FROM VERI_TABANLARI WHERE 1=1 " & sFilter
             drm = comLocal.ExecuteReader
-            If drm.Read Then If IsDBNull(drm("MAX_EditDate")) = False Then sFilter = sFilter & " AND DB_lastup_date>=" & SQLDateTime(drm("MAX_EditDate")) & " "
+            If drm.Read Then If IsDBNull(drm("MAX_EditDate")) = False Then sDownloadFilter = sDownloadFilter & " AND DB_lastup_date>=" & SQLDateTime(drm("MAX_EditDate")) & " "
             drm.Close()
             drm.Dispose()
             comLocal.Dispose()
         End If
         'serverdaki verileri tek tek indir
         com.Connection = dbConn
-        com.CommandText = "SELECT COUNT(*) ToplamKayit FROM MikroDB_V12..VERI_TABANLARI WHERE 1=1 " & sFilter
+        com.CommandText = "SELECT COUNT(*) ToplamKayit FROM MikroDB_V12..VERI_TABANLARI WHERE 1=1 " & sDownloadFilter
         dr = com.ExecuteReader()
         glb_ProsesMaxRecord = 0
         glb_ProsesActiveRecord = 0
@@ -634,7 +637,7 @@ Err_Renamed:
                 "DB_MOdSoz_seri," & _
                 "DB_MKrKrt_seri" & _
                 " FROM MikroDB_V12..VERI_TABANLARI " & _
-                " WHERE 1=1 " & sFilter
+                " WHERE 1=1 " & sDownloadFilter
         com.CommandText &= "  ORDER BY DB_lastup_date,DB_RECno "
         dr = com.ExecuteReader()
 
@@ -676,7 +679,7 @@ Err_Renamed:
             Me.DB_MOdSoz_seri = Replace(IfDBNull(dr("DB_MOdSoz_seri"), ""), "'", " ")
             Me.DB_MKrKrt_seri = Replace(IfDBNull(dr("DB_MKrKrt_seri"), ""), "'", " ")
 
-            If sFilter = "" Then
+            If sDownloadFilter = "" Then
                 Insert_Local()
             Else
                 bInsert = True
