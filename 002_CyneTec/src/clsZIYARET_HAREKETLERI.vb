@@ -548,6 +548,12 @@ Public Class clsZIYARET_HAREKETLERI
 ErrHnd:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If IsNothing(adocmdSrvRd) = False Then
+            adocmdSrvRd.Close()
+        End If
+        If bFlag = False Then
+            StopDBConn()
+        End If
     End Function
     Function Download_All_FromServer(Optional ByVal bOnlyModified As Boolean = False, Optional ByVal bKaldigiYerdenDevanEt As Boolean = False) As Boolean
         On Error GoTo ErrHnd
@@ -699,6 +705,7 @@ ErrHnd:
         End With
         Exit Function
 ErrHnd:
+        MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         If IsNothing(adocmdSrvRd) = False Then
             adocmdSrvRd.Close()
         End If
@@ -707,6 +714,9 @@ ErrHnd:
         End If
         If IsNothing(adocmdLocalRd) = False Then
             adocmdLocalRd.Close()
+        End If
+        If bFlag = False Then
+            StopDBConn()
         End If
 
         Exit Function
@@ -818,7 +828,7 @@ ErrHnd:
                             & ",zyrt_Sor_MrkKodu = '" & Replace(Trim(zyrt_Sor_MrkKodu), "'", " ") & "'" _
                             & ",zyrt_ProjeKodu = '" & Replace(Trim(zyrt_ProjeKodu), "'", " ") & "'" _
                             & " WHERE zyrt_RECno = " & zyrt_RECno & ""
-            UploadToServerQuery = "@zyrt_RECno=" & zyrt_RECno
+            UploadToServerQuery = UploadToServerQuery & vbCrLf & "SELECT @zyrt_RECno=" & zyrt_RECno & vbCrLf
         End If
         Exit Function
 ErrHnd:
