@@ -179,8 +179,6 @@ Public Class clsmye_CustomData
                 .ExecuteNonQuery()
             End With
 
-            newCmd.CommandText = "UPDATE mye_CustomData SET RecID_RECno=TableID WHERE TableID=@@IDENTITY"
-            newCmd.ExecuteNonQuery()
             newCmd.CommandText = "select @@IDENTITY as RECid"
             rs = newCmd.ExecuteReader
             If rs.Read Then
@@ -201,6 +199,8 @@ Public Class clsmye_CustomData
         Return True
 
 hata:
+        If rs IsNot Nothing AndAlso Not rs.IsClosed Then rs.Close()
+        If Not bCheckBaglanti Then StopDBConn()
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
