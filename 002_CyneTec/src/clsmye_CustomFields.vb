@@ -153,7 +153,7 @@ Public Class clsmye_CustomFields
                 .ExecuteNonQuery()
             End With
             With dbCommand
-                .CommandText = "UPDATE mye_CustomFields SET FieldType=TableID WHERE TableID=@@IDENTITY"
+                .CommandText = "UPDATE mye_CustomFields SET FieldType=" & FieldType & " WHERE TableID=@@IDENTITY"
                 .ExecuteNonQuery()
                 .CommandText = "select @@IDENTITY as RECid"
                 dbReader = .ExecuteReader()
@@ -175,6 +175,8 @@ Public Class clsmye_CustomFields
 hata:
         UploadToServer = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If dbReader IsNot Nothing AndAlso Not dbReader.IsClosed Then dbReader.Close()
+        If Not OpenAlready AndAlso dbConn.State <> ConnectionState.Closed Then Call StopDBConn()
     End Function
     Public Function Download_All_FromServer(Optional ByVal bOnlyModified As Boolean = False) As Boolean
         Dim dbCommand As New SqlClient.SqlCommand
