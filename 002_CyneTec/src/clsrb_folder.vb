@@ -179,8 +179,6 @@ Public Class clsrb_folder
                     .ExecuteNonQuery()
                 End With
                 'Identity Çekiliyor
-                SqlCMD.CommandText = "UPDATE rb_folder SET parent_id=folder_id WHERE folder_id=@@IDENTITY"
-                SqlCMD.ExecuteNonQuery()
                 SqlCMD.CommandText = "select @@IDENTITY as RECid"
                 sqlReader = SqlCMD.ExecuteReader
                 If sqlReader.Read Then
@@ -200,6 +198,8 @@ Public Class clsrb_folder
 
 err_:
         UploadToServer = False
+        If sqlReader IsNot Nothing AndAlso Not sqlReader.IsClosed Then sqlReader.Close()
+        If Not bMainConnStatus AndAlso dbConn.State = ConnectionState.Open Then StopDBConn()
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -269,6 +269,7 @@ err_:
             sqlReader = .ExecuteReader
             '********************************************************************************
 
+            Try
             While sqlReader.Read
                 glb_ProsesActiveRecord += 1
 
@@ -305,6 +306,11 @@ err_:
                     Exit While
                 End If
             End While
+            Catch
+                sqlReader.Close()
+                If Not ConnStatus Then StopDBConn()
+                Throw
+            End Try
             sqlReader.Close()
 
         End With
