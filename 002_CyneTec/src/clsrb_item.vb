@@ -59,7 +59,7 @@ Public Class clsrb_item
             'Çalışacağı veri bağlantısını vererek komutumuzu oluşturuyoruz
             .Connection = dbConnCE
             'Daha sonra sql sorgumuzu tanımlıyoruz
-            .CommandText = "INSERT INTO rb_item (item_id, folder_id,item_name,item_size,item_type,modified,deleted,,bTransfer) VALUES (" & item_id & ", " & folder_id & ",'" & Replace(Trim(item_name), "'", " ") & "'," & item_size & "," & item_type & "," & SQLDateTime(modified) & "," & SQLDateTime(deleted) & ",," & bTransfer & ")"
+            .CommandText = "INSERT INTO rb_item (item_id, folder_id,item_name,item_size,item_type,modified,deleted,bTransfer) VALUES (" & item_id & ", " & folder_id & ",'" & Replace(Trim(item_name), "'", " ") & "'," & item_size & "," & item_type & "," & SQLDateTime(modified) & "," & SQLDateTime(deleted) & "," & bTransfer & ")"
             .ExecuteNonQuery()
             .Dispose()
         End With
@@ -74,7 +74,7 @@ Public Class clsrb_item
             .Connection = dbConnCE
             'Daha sonra sql sorgumuzu tanımlıyoruz
 
-            .CommandText = "UPDATE rb_item SET item_id = " & item_id & ",folder_id = " & folder_id & ",item_name = '" & Replace(Trim(item_name), "'", " ") & "',item_size = " & item_size & ",item_type = " & item_type & ",modified = " & SQLDateTime(modified) & ",deleted = " & SQLDateTime(deleted) & ", ,bTransfer = " & bTransfer & " WHERE item_id = " & item_id
+            .CommandText = "UPDATE rb_item SET item_id = " & item_id & ",folder_id = " & folder_id & ",item_name = '" & Replace(Trim(item_name), "'", " ") & "',item_size = " & item_size & ",item_type = " & item_type & ",modified = " & SQLDateTime(modified) & ",deleted = " & SQLDateTime(deleted) & ",bTransfer = " & bTransfer & " WHERE item_id = " & item_id
             .ExecuteNonQuery()
 
             .Dispose()
@@ -149,8 +149,9 @@ Public Class clsrb_item
             'Çalışacağı veri bağlantısını vererek komutumuzu oluşturuyoruz
             .Connection = dbConn
             'Daha sonra sql sorgumuzu tanımlıyoruz
-            .CommandText = "SELECT item_id, folder_id,item_name,item_size,item_type,modified,deleted, FROM rb_item WHERE item_id = " & item_id
+            .CommandText = "SELECT item_id, folder_id,item_name,item_size,item_type,modified,deleted FROM rb_item WHERE item_id = " & item_id
             'dataReader nesnesine veri okuyucumuzu dolduruyoruz
+            Try
             dbDR = .ExecuteReader()
 
             If dbDR.Read() Then
@@ -165,8 +166,10 @@ Public Class clsrb_item
             dbDR.Close()
             DBRet = True
 
+            Finally
+                If Not bExistConn Then StopDBConn()
+            End Try
         End With
-        If Not bExistConn Then StopDBConn()
 
         Return DBRet
     End Function
@@ -176,7 +179,7 @@ Public Class clsrb_item
     Public Function UploadToServer() As Boolean
         On Error GoTo err_
 
-        Dim bExistConn As Boolean
+        Dim bExistConn As Boolean = True
         Dim bExistsRec As Boolean
         Dim dbComm As New SqlCommand
         Dim dbDR As SqlDataReader
@@ -212,11 +215,9 @@ Public Class clsrb_item
             If bExistsRec = True Then
                 With dbComm
                     'Daha sonra sql sorgumuzu tanımlıyoruz
-                    .CommandText = "INSERT INTO rb_item (folder_id,item_name,item_size,item_type,modified,deleted,) VALUES (" & folder_id & ",'" & Replace(Trim(item_name), "'", " ") & "'," & item_size & "," & item_type & "," & SQLDateTime(modified) & "," & SQLDateTime(deleted) & ", )"
+                    .CommandText = "INSERT INTO rb_item (folder_id,item_name,item_size,item_type,modified,deleted) VALUES (" & folder_id & ",'" & Replace(Trim(item_name), "'", " ") & "'," & item_size & "," & item_type & "," & SQLDateTime(modified) & "," & SQLDateTime(deleted) & ")"
                     .ExecuteNonQuery()
                 End With
-                .CommandText = "UPDATE rb_item SET item_name=item_id WHERE item_id=@@IDENTITY"
-                .ExecuteNonQuery()
                 .CommandText = "select @@IDENTITY as RECid"
                 dbDR = .ExecuteReader()
                 If dbDR.Read Then
@@ -226,7 +227,7 @@ Public Class clsrb_item
 
             Else
                 With dbComm
-                    .CommandText = "UPDATE rb_item SET folder_id = " & folder_id & ",item_name = '" & Replace(Trim(item_name), "'", " ") & "',item_size = " & item_size & ",item_type = " & item_type & ",modified = " & SQLDateTime(modified) & ",deleted = " & SQLDateTime(deleted) & ", WHERE item_id = " & item_id
+                    .CommandText = "UPDATE rb_item SET folder_id = " & folder_id & ",item_name = '" & Replace(Trim(item_name), "'", " ") & "',item_size = " & item_size & ",item_type = " & item_type & ",modified = " & SQLDateTime(modified) & ",deleted = " & SQLDateTime(deleted) & " WHERE item_id = " & item_id
                     .ExecuteNonQuery()
                 End With
             End If
@@ -237,6 +238,7 @@ Public Class clsrb_item
         Return True
 
 err_:
+        If Not bExistConn Then StopDBConn()
         DBRet = False
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
         Return DBRet
@@ -248,6 +250,7 @@ err_:
         Dim dbSV_Comm As New SqlCommand
         Dim dbCE_Comm As New SqlCeCommand
         Dim dbCE_SelComm As New SqlCeCommand
+        Dim sModFilter As String = ""
         Dim dbDR As SqlDataReader
         Dim DBRet As Boolean = False
 
@@ -275,14 +278,14 @@ err_:
                 'Çalışacağı veri bağlantısını vererek komutumuzu oluşturuyoruz
                 .Connection = dbConnCE
                 'Daha sonra sql sorgumuzu tanımlıyoruz
-                .CommandText = "SELECT MAX() as MAX_EditDate FROM rb_item WHERE 1=1 " & sFilter
+                .CommandText = "SELECT MAX(modified) as MAX_EditDate FROM rb_item WHERE 1=1 " & sFilter
                 'dataReader nesnesine veri okuyucumuzu dolduruyoruz
                 Dim CE_DR As SqlCeDataReader
 
                 CE_DR = .ExecuteReader()
                 If CE_DR.Read() Then
                     If Not IsDBNull(CE_DR("MAX_EditDate")) Then
-                        sFilter = sFilter & " AND >=" & SQLDateTime(CE_DR("MAX_EditDate")) & " "
+                        sModFilter = " AND modified >=" & SQLDateTime(CE_DR("MAX_EditDate")) & " "
                     End If
                 End If
                 CE_DR.Close()
@@ -295,7 +298,7 @@ err_:
             'Çalışacağı veri bağlantısını vererek komutumuzu oluşturuyoruz
             .Connection = dbConn
             'Daha sonra sql sorgumuzu tanımlıyoruz
-            .CommandText = "SELECT COUNT(*) ToplamKayit FROM rb_item WHERE 1=1 " & sFilter
+            .CommandText = "SELECT COUNT(*) ToplamKayit FROM rb_item WHERE 1=1 " & sFilter & sModFilter
             'dataReader nesnesine veri okuyucumuzu dolduruyoruz
             dbDR = .ExecuteReader()
             glb_ProsesMaxRecord = 0
@@ -304,8 +307,8 @@ err_:
                 glb_ProsesMaxRecord = IfDBNull(dbDR("ToplamKayit"), 0)
             End If
             dbDR.Close()
-            .CommandText = "SELECT item_id, folder_id,item_name,item_size,item_type,modified,deleted, FROM rb_item  WHERE 1=1 " & sFilter
-            .CommandText = .CommandText & "  ORDER BY ,item_id "
+            .CommandText = "SELECT item_id, folder_id,item_name,item_size,item_type,modified,deleted FROM rb_item  WHERE 1=1 " & sFilter & sModFilter
+            .CommandText = .CommandText & "  ORDER BY item_id "
             dbDR = .ExecuteReader()
 
             While dbDR.Read()
@@ -317,7 +320,7 @@ err_:
                 item_type = IfDBNull(dbDR("item_type"), 0)
                 modified = IfDBNull(dbDR("modified"), DateSerial(1900, 1, 1))
                 deleted = IfDBNull(dbDR("deleted"), DateSerial(1900, 1, 1))
-                If sFilter = "" Then
+                If sFilter & sModFilter = "" Then
                     Insert_Local()
                 Else
                     bExistsRec = True
