@@ -92,7 +92,7 @@ hata:
                         ' miktar sipariş miktarından büyük
                         dMiktar = dMiktar - (CType(SipSevk_SIPARISLER.Item(i), clsSIPARISLER).sip_miktar - CType(SipSevk_SIPARISLER.Item(i), clsSIPARISLER).sip_teslim_miktar - CType(clSTOK_HAREKETLERI.Item(i), clsSTOK_HAREKETLERI).sth_miktar)
                         CType(clSTOK_HAREKETLERI.Item(i), clsSTOK_HAREKETLERI).sth_miktar = CType(SipSevk_SIPARISLER.Item(i), clsSIPARISLER).sip_miktar - CType(SipSevk_SIPARISLER.Item(i), clsSIPARISLER).sip_teslim_miktar
-                        CType(clSTOK_HAREKETLERI.Item(i), clsSTOK_HAREKETLERI).sth_aciklama = cSTOK_HAREKETLERI.sth_aciklama & " " & txtBarcode.Text.Trim
+                        If glb_FisSatirAciklama <> "OKUMA_SAYISI" Then CType(clSTOK_HAREKETLERI.Item(i), clsSTOK_HAREKETLERI).sth_aciklama = cSTOK_HAREKETLERI.sth_aciklama & " " & txtBarcode.Text.Trim
                         If CType(clSTOKLAR.Item(i), clsSTOKLAR).sto_renkDetayli = 1 Or CType(clSTOKLAR.Item(i), clsSTOKLAR).sto_bedenli_takip = 1 Then
                             CType(clBEDEN_HAREKETLERI.Item(i), clsBEDEN_HAREKETLERI).BdnHar_HarGor = CType(clSTOK_HAREKETLERI.Item(i), clsSTOK_HAREKETLERI).sth_miktar
                         End If
@@ -292,12 +292,12 @@ hata:
             cCmts.sym_reyonkodu = 0 : cCmts.sym_rafkodu = txtRafKodu.Text : cCmts.sym_koridorkodu = 0
 
             If CType(clSTOKLAR.Item(i), clsSTOKLAR).sto_bedenli_takip Then
-                lBedenNumarasi = CType(clBEDEN_HAREKETLERI.Item(i), clsBEDEN_HAREKETLERI).BdnHar_BedenNo Mod 40
+                lBedenNumarasi = ((CType(clBEDEN_HAREKETLERI.Item(i), clsBEDEN_HAREKETLERI).BdnHar_BedenNo - 1) Mod 40) + 1
 
-                ' Size-tracked items pack size and color into one number: size is the remainder by
-                ' 40, color is the quotient rounded to nearest, plus one. For 85: size 5, 85/40 =
-                ' 2.125 rounds to 2, so color 3.
-                lRenkNumarasi = CType(Math.Round(CType(clBEDEN_HAREKETLERI.Item(i), clsBEDEN_HAREKETLERI).BdnHar_BedenNo / 40, 0) + 1, Long)
+                ' Size-tracked items pack size and color into one number, (color - 1) * 40 + size,
+                ' size 1 to 40. For 85: size (84 Mod 40) + 1 = 5, color (84 \ 40) + 1 = 3; for 40:
+                ' size 40, color 1.
+                lRenkNumarasi = ((CType(clBEDEN_HAREKETLERI.Item(i), clsBEDEN_HAREKETLERI).BdnHar_BedenNo - 1) \ 40) + 1
             ElseIf CType(clSTOKLAR.Item(i), clsSTOKLAR).sto_renkDetayli Then
                 ' Color-only items store the color number directly; items with neither kind of
                 ' tracking save size and color as 0.
@@ -374,7 +374,8 @@ hata:
         Dim teCariOdemePlanNo As Long
         ' The combo text must begin with the plan number, followed by a comma or nothing; "12,..."
         ' gives 12.
-        teCariOdemePlanNo = CType(Split(cboODEMEPLANI.Text, ",")(0), Long)
+        teCariOdemePlanNo = 0
+        If IsNumeric(Split(cboODEMEPLANI.Text, ",")(0)) Then teCariOdemePlanNo = CType(Split(cboODEMEPLANI.Text, ",")(0), Long)
         If IsNumeric(teCariOdemePlanNo) = False Then teCariOdemePlanNo = 0
         Return teCariOdemePlanNo
     End Function
