@@ -294,6 +294,7 @@ DisaCik:
 		Exit Sub
 ChkError:
 		lblWait.Visible = False
+		If b = True And dbConn.State = ConnectionState.Open Then StopDBConn()
 		MsgBox("(SisGonder) Hata:" & Err.Number & "-" & Err.Description)
 	End Sub
 
@@ -362,8 +363,8 @@ Cik:
 	End Function
 
 	''' <summary>
-	''' Sends one slip by the record number of its header row. Type 6 is not in this filter, so for
-	''' such a row the loop reads nothing and True is returned.
+	''' Sends one slip by the record number of its header row, using the same types as the bulk
+	''' send.
 	''' </summary>
 	Private Function SendTekAmbarFisiToServer(ByVal sth_RecNo As Long) As Boolean
 		Dim cmd As New SqlCeCommand
@@ -371,7 +372,7 @@ Cik:
 		Dim res As Boolean = False
 
 		cmd.Connection = dbConnCE
-		cmd.CommandText = "SELECT * FROM STOK_HAREKETLERI WHERE sth_satirno = 0 AND (sth_evraktip= 0 OR sth_evraktip= 2 OR sth_evraktip= 15) AND bTransfer = 0 AND sth_recNo=" & sth_RecNo & _
+		cmd.CommandText = "SELECT * FROM STOK_HAREKETLERI WHERE sth_satirno = 0 AND (sth_evraktip= 0 OR sth_evraktip= 2 OR sth_evraktip= 15 OR sth_evraktip= 6) AND bTransfer = 0 AND sth_recNo=" & sth_RecNo & _
 								" ORDER BY MID "
 		DataReader = cmd.ExecuteReader()
 		Dim sth_evrakno_seri As String
@@ -431,6 +432,7 @@ Cik:
 		c.ssip_RECno = ssip_RECno
 		If Not c.Select_Local() Then
 			MsgBox("ssip_RECno=" & ssip_RECno & " Yerel veri tabanından okunamadı!", MsgBoxStyle.Information)
+			If bAddOwnTrans Then StopDBConn()
 			Exit Function
 		End If
 
@@ -458,7 +460,7 @@ Cik:
 			dbComm.Parameters.Clear()
 			dbComm.Parameters.Add(New SqlParameter("@seri", "" & c.ssip_evrakno_seri))
 			ToplamKayit = dbComm.ExecuteScalar
-			If ToplamKayit > 0 Then GoTo ilk
+			If ToplamKayit > 0 Then DataReader.Close() : DataReader.Dispose() : cmd.Dispose() : GoTo ilk
 		End If
 		DataReader.Close() : DataReader.Dispose()
 
@@ -581,6 +583,8 @@ ChkError2:
 		MsgBox("(SendDepolarArasiSiparisFisiToServer) Kayıt sırasında hata oluştu yapılan işlemler geri alındı!" + vbCrLf + "Hata:" & Err.Number & "-" & Err.Description)
 		Exit Function
 ChkError:
+		If Not DataReader Is Nothing Then DataReader.Close()
+		If bAddOwnTrans And dbConn.State = ConnectionState.Open Then StopDBConn()
 		MsgBox("(SendDepolarArasiSiparisFisiToServer) Hata:" & Err.Number & "-" & Err.Description)
 	End Function
 
@@ -654,7 +658,7 @@ ChkError:
 				dbComm.Parameters.Clear()
 				dbComm.Parameters.Add(New SqlParameter("@seri", "" & sth_evrakno_seri))
 				ToplamKayit = dbComm.ExecuteScalar
-				If ToplamKayit > 0 Then GoTo ilk
+				If ToplamKayit > 0 Then DataReader.Close() : DataReader.Dispose() : cmd.Dispose() : GoTo ilk
 			End If
 			DataReader.Close() : DataReader.Dispose()
 		End If
@@ -897,6 +901,13 @@ ilk:
 		If bAddOwnTrans Then StopDBConn()
 		Return True
 ChkError:
+		If dbConn.State = ConnectionState.Open Then
+			dbComm.Connection = dbConn
+			dbComm.Parameters.Clear()
+			dbComm.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK TRANSACTION" & vbCrLf & "set implicit_transactions off"
+			dbComm.ExecuteNonQuery()
+			If bAddOwnTrans Then StopDBConn()
+		End If
 		MsgBox("(SendAmbarFisiToServer) Hata:" & Err.Number & "-" & Err.Description)
 	End Function
 
@@ -977,7 +988,7 @@ ChkError:
 				While DataReader.Read()
 					cmdPureDeleteChildsSql = New SqlCeCommand
 					cmdPureDeleteChildsSql.Connection = dbConnCE
-					cmdPureDeleteChildsSql.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE BdnHar_DRECid_RECno = " & DataReader("ssip_RECno")
+					cmdPureDeleteChildsSql.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE BdnHar_Tipi = 'B' AND BdnHar_DRECid_RECno = " & DataReader("ssip_RECno")
 					cmdPureDeleteChildsSql.ExecuteNonQuery()
 					' The note delete repeats for every line; after the first pass it matches
 					' nothing.
@@ -1027,7 +1038,7 @@ ChkError:
 				While DataReader.Read()
 					cmdPureDeleteChildsSql = New SqlCeCommand
 					cmdPureDeleteChildsSql.Connection = dbConnCE
-					cmdPureDeleteChildsSql.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE BdnHar_DRECid_RECno = " & DataReader("sth_RECno")
+					cmdPureDeleteChildsSql.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE BdnHar_Tipi = 'S' AND BdnHar_DRECid_RECno = " & DataReader("sth_RECno")
 					cmdPureDeleteChildsSql.ExecuteNonQuery()
 					cmdPureDeleteChildsSql.Dispose()
 				End While
@@ -1081,7 +1092,7 @@ ChkError:
 		While DataReader.Read()
 			cmdPureDeleteChildsSql = New SqlCeCommand
 			cmdPureDeleteChildsSql.Connection = dbConnCE
-			cmdPureDeleteChildsSql.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE BdnHar_DRECid_RECno = " & DataReader("sth_RECno")
+			cmdPureDeleteChildsSql.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE BdnHar_Tipi = 'S' AND BdnHar_DRECid_RECno = " & DataReader("sth_RECno")
 			cmdPureDeleteChildsSql.ExecuteNonQuery()
 			cmdPureDeleteChildsSql.CommandText = "DELETE EVRAK_ACIKLAMALARI WHERE egk_evr_tip=" & IfDBNull(DataReader("sth_evraktip"), 0) & " AND egk_dosyano = " & IfDBNull(DataReader("sth_fileid"), 0) & " AND egk_hareket_tip = " & IfDBNull(DataReader("sth_tip"), 0) & " AND egk_evr_seri = @seri AND egk_evr_sira = " & IfDBNull(DataReader("sth_evrakno_sira"), 0)
 			cmdPureDeleteChildsSql.Parameters.Add(New SqlCeParameter("@seri", CStr(IfDBNull(DataReader("sth_evrakno_seri"), ""))))
@@ -1104,7 +1115,7 @@ ChkError:
 		While DataReader.Read()
 			cmdPureDeleteChildsSql = New SqlCeCommand
 			cmdPureDeleteChildsSql.Connection = dbConnCE
-			cmdPureDeleteChildsSql.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE BdnHar_DRECid_RECno = " & DataReader("ssip_RECno")
+			cmdPureDeleteChildsSql.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE BdnHar_Tipi = 'B' AND BdnHar_DRECid_RECno = " & DataReader("ssip_RECno")
 			cmdPureDeleteChildsSql.ExecuteNonQuery()
 			cmdPureDeleteChildsSql.CommandText = "DELETE EVRAK_ACIKLAMALARI WHERE egk_dosyano = " & IfDBNull(DataReader("ssip_fileid"), 0) & " AND egk_evr_seri = @seri AND egk_evr_sira = " & IfDBNull(DataReader("ssip_evrakno_sira"), 0)
 			cmdPureDeleteChildsSql.Parameters.Add(New SqlCeParameter("@seri", CStr(IfDBNull(DataReader("ssip_evrakno_seri"), ""))))
@@ -1203,6 +1214,7 @@ ChkError:
 					If .Result = MsgBoxResult.Ok Then
 						glb_RptDepolarArasiSiparisFisi = .ReportName
 					End If
+					.Dispose()
 				End With
 			End If
 			' Without an order design, the stock slip design is used.
@@ -1232,6 +1244,7 @@ ChkError:
 					If .Result = MsgBoxResult.Ok Then
 						glb_RptAmbarFisi = .ReportName
 					End If
+					.Dispose()
 				End With
 			End If
 			With New frmPrintPreview
@@ -1248,19 +1261,19 @@ ChkError:
 	End Sub
 
 	Private Sub miYeni_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miYeni.Click
-		Yeni()
+		If cmdYeni.Enabled Then Yeni()
 	End Sub
 
 	Private Sub miDuzelt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miDuzelt.Click
-		Duzelt()
+		If cmdDuzelt.Enabled Then Duzelt()
 	End Sub
 
 	Private Sub miSil_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miSil.Click
-		Sil()
+		If cmdSil.Enabled Then Sil()
 	End Sub
 
 	Private Sub miYazdir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miYazdir.Click
-		Yazdir()
+		If cmdYazdir.Enabled Then Yazdir()
 	End Sub
 
 	Private Sub miGonder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miGonder.Click
@@ -1272,7 +1285,7 @@ ChkError:
 	End Sub
 
 	Private Sub miTemizle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miTemizle.Click
-		Temizle()
+		cmdTemizle_Click(sender, e)
 	End Sub
 
 	Private Sub miCikis_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miCikis.Click
