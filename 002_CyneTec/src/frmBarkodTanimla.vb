@@ -338,6 +338,7 @@ Public Class frmBarkodTanimla
 
             If bExistRec Then
                 MsgBox("Aynı barkod tanımından başka bir kayıt var!")
+                If bConnStarted Then StopDBConn()
                 Exit Sub
             End If
 
@@ -369,6 +370,7 @@ Public Class frmBarkodTanimla
 
             ' The record reaches the server only when this commit succeeds.
             transSQL.Commit()
+            If bConnStarted Then StopDBConn()
 
         End If
 
@@ -379,12 +381,14 @@ Public Class frmBarkodTanimla
         Exit Sub
 
 Hata:
-        transSQL.Rollback()
+        If transSQL IsNot Nothing Then transSQL.Rollback()
         MsgBox("(cmdKaydet) Hata:" & Err.Number & "-" & Err.Description & vbCrLf & "Yapılan işlemler geri alındı!")
+        If bConnStarted Then StopDBConn()
         Exit Sub
 
 HataGenel:
         MsgBox("(cmdKaydet) Hata:" & Err.Number & "-" & Err.Description)
+        If bConnStarted Then StopDBConn()
 
     End Sub
 End Class
