@@ -104,6 +104,7 @@ hell:
 hell:
         If IsNothing(dtrData_ce) = False Then dtrData_ce.Close()
         If IsNothing(dtrData_sql) = False Then dtrData_sql.Close()
+        If bLocalDBConnectionSelfOpened Then StopDBConn()
         MsgBox("(RefreshList) HELL:" & Err().Number & " " & Err.Description)
         Exit Function
     End Function
