@@ -305,9 +305,9 @@ L0:
             Exit Sub
         End If
 
-        ' Only a new card is checked for a duplicate code, because an existing card's code box
-        ' is read-only once transferred.
-        If cCARI_HESAPLAR.cari_RECno = 0 Then
+        ' A new card, or an existing card whose code was changed while its code box was still
+        ' editable, is checked for a duplicate code.
+        If cCARI_HESAPLAR.cari_RECno = 0 OrElse StrComp(Trim(txtKod.Text), Trim(cCARI_HESAPLAR.cari_kod), CompareMethod.Text) <> 0 Then
             If CariKodVarMi(True, txtKod.Text) Then
                 MsgBox("Aynı cari kodundan başka bir kayıt daha var!", MsgBoxStyle.Information)
                 Exit Sub
