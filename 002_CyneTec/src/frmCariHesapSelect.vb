@@ -436,6 +436,7 @@ flag1:
 
         Exit Sub
 Hata:
+        If bConnOpenHere And dbConn.State = ConnectionState.Open Then Call StopDBConn()
         MsgBox("(RefreshList) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -1135,11 +1136,11 @@ Hata:
     End Sub
 
     Private Sub miYeni_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miYeni.Click
-        Call Yeni()
+        If cmdYeni.Enabled Then Call Yeni()
     End Sub
 
     Private Sub miDuzelt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miDuzelt.Click
-        Call Duzelt()
+        If cmdDuzelt.Enabled Then Call Duzelt()
     End Sub
 
     Private Sub miSec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miSec.Click
