@@ -185,6 +185,7 @@ Public Class frmCariIslemler
 ' The unsent-document check and the order-selection copy above run once per NewFiche call, not
 ' again on each serial repeat.
 label0:
+        bSeciliFisIptal = True
         ' Boundaries are exclusive. Codes 100, 500, 600, 700, 800 and 900 match no branch.
         If (EvrakTuru > 100 And EvrakTuru < 500) Or EvrakTuru = typEvrakTuru.AmbarFisi_DepolarArasiSiparisFisi Then
             Dim ffrmFis As New frmFis
@@ -285,8 +286,8 @@ label0:
             End With
         End If
         ' Jumps back to label0 to open a fresh form of the same document type after each saved
-        ' one. The loop ends only when a branch sets bSeciliFisIptal to True, which happens when a
-        ' form returns anything other than Ok.
+        ' one. The loop ends when bSeciliFisIptal stays True, which happens when a form returns
+        ' anything other than Ok or when no form is opened for the type.
         If glb_bSeriFisGirisiYapilabilsin = 1 And bSeciliFisIptal = False Then
             GoTo label0
         End If
