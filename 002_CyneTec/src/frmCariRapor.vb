@@ -22,6 +22,8 @@ Public Class frmCariRapor
         On Error GoTo err_
 
         Dim dt As New System.Data.DataTable
+        Dim isSQLConnOpened As Boolean
+        Dim onlineReader As SqlClient.SqlDataReader = Nothing
 
         sFilter = _sFilter
 
@@ -42,7 +44,6 @@ Public Class frmCariRapor
 
             Dim dbComm As New System.Data.SqlClient.SqlCommand
             Dim mysqlStr As String
-            Dim isSQLConnOpened As Boolean
 
             'SQL bağlantısı kontrolü ve açılması
             '==================================================================
@@ -78,6 +79,7 @@ Public Class frmCariRapor
             dbComm.Parameters.AddWithValue("@cari_kod", cari_kod)
 
             Dim dbReader As SqlClient.SqlDataReader = dbComm.ExecuteReader
+            onlineReader = dbReader
             ' With no row, the label keeps the caller's balance.
             If dbReader.Read Then
                 lblCariBakiye.Text = "Bakiye:" & _
@@ -137,6 +139,8 @@ Public Class frmCariRapor
         '==================================================================
 err_:
         MsgBox("(FormShow) Hata:" & Err.Number & "-" & Err.Description)
+        If onlineReader IsNot Nothing AndAlso Not onlineReader.IsClosed Then onlineReader.Close()
+        If isSQLConnOpened AndAlso dbConn.State <> ConnectionState.Closed Then StopDBConn()
 
     End Sub
 
@@ -187,5 +191,8 @@ err_:
 
 err_:
         MsgBox("Hata:" & Err.Number & "-" & Err.Description)
+        If dbReader IsNot Nothing AndAlso Not dbReader.IsClosed Then dbReader.Close()
+        If isSQLConnOpened AndAlso dbConn.State <> ConnectionState.Closed Then StopDBConn()
+        myPrintPrev.Dispose()
     End Sub
 End Class
