@@ -132,6 +132,7 @@ Partial Public Class frmCariSipSelect
                 End While
 
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical)
             Finally
                 If dr IsNot Nothing Then dr.Close()
                 If OnlineConection Then
@@ -167,6 +168,7 @@ Partial Public Class frmCariSipSelect
                 If Not dbConn.State = ConnectionState.Open Then
                     If Not StartDBConn() Then
                         MsgBox("Uzak sunucu bağlantısı kurulamadı!", MsgBoxStyle.Information)
+                        dr.Close() : dr.Dispose() : cmd.Dispose()
                         Exit Function
                     End If
                     OnlineConection = True
@@ -178,6 +180,7 @@ Partial Public Class frmCariSipSelect
                 Dim drOnln As SqlClient.SqlDataReader
                 Dim item As ListViewItem
 
+                Try
                 While dr.Read
                     item = New ListViewItem
                     cmdOnln.CommandText = " SELECT cari_RECno,cari_kod,cari_unvan1 FROM CARI_HESAPLAR WHERE cari_kod=@kod "
@@ -195,22 +198,29 @@ Partial Public Class frmCariSipSelect
                     drOnln.Close()
                     Me.lwList.Items.Add(item)
                 End While
-
-                If OnlineConection Then
-                    StopDBConn()
-                End If
+                Catch
+                    If drOnln IsNot Nothing Then drOnln.Close()
+                    dr.Close() : dr.Dispose() : cmd.Dispose()
+                    Throw
+                Finally
+                    If OnlineConection Then
+                        StopDBConn()
+                    End If
+                End Try
 
             Else
 
                 Dim item As ListViewItem
                 Dim drModem As SqlCeDataReader
+                Dim cmdModem As New SqlCeCommand
+                cmdModem.Connection = dbConnCE
 
                 While dr.Read
                     item = New ListViewItem
-                    cmd.CommandText = " SELECT cari_RECno,cari_kod,cari_unvan1 FROM CARI_HESAPLAR WHERE cari_kod=@kod "
-                    cmd.Parameters.Clear()
-                    cmd.Parameters.Add(New SqlCeParameter("@kod", dr("sip_musteri_kod")))
-                    drModem = cmd.ExecuteReader
+                    cmdModem.CommandText = " SELECT cari_RECno,cari_kod,cari_unvan1 FROM CARI_HESAPLAR WHERE cari_kod=@kod "
+                    cmdModem.Parameters.Clear()
+                    cmdModem.Parameters.Add(New SqlCeParameter("@kod", dr("sip_musteri_kod")))
+                    drModem = cmdModem.ExecuteReader
 
                     If drModem.Read() Then
                         item.Text = CInt(IfDBNull(drModem("cari_RECno"), 0))
@@ -222,6 +232,7 @@ Partial Public Class frmCariSipSelect
                     drModem.Close() : drModem.Dispose()
                     Me.lwList.Items.Add(item)
                 End While
+                cmdModem.Dispose()
 
             End If
 
@@ -240,7 +251,7 @@ Partial Public Class frmCariSipSelect
         End If
 
         ' Only this path sets CariKod.
-        CariKod = lwList.FocusedItem.SubItems(2).Text
+        CariKod = lwList.Items(lwList.SelectedIndices(0)).SubItems(2).Text
         Me.Result = MsgBoxResult.Ok
 
         Me.Close()
