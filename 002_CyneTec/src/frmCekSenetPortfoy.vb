@@ -89,6 +89,11 @@ Public Class frmCekSenetPortfoy
 
         Exit Sub
 RefreshList_Err:
+        If Not dbReaderCE Is Nothing Then
+            dbReaderCE.Close()
+            dbReaderCE.Dispose()
+        End If
+        dbCommandCE.Dispose()
         ' The list was hidden before loading and must reappear on failure.
         Me.lwList.Visible = True 'error olusuysa kesinlikle göster.
         MsgBox("(RefreshList) Hata:" & Err.Number & "-" & Err.Description)
@@ -139,6 +144,11 @@ RefreshList_Err:
         Me.Close()
         Exit Sub
 cmdSec_Click_Err:
+        If Not dbReaderCE Is Nothing Then
+            dbReaderCE.Close()
+            dbReaderCE.Dispose()
+        End If
+        dbCommandCE.Dispose()
         MsgBox("(cmdSec_Click) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
