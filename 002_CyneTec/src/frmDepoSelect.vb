@@ -70,6 +70,7 @@ On Error GoTo RRLHERR
                 lwList.Items.Add(liX)
             Loop
             drX.Close()
+            cmdx.Dispose()
             If bAutoConn Then StopDBConn()
 
         Else
@@ -99,6 +100,10 @@ RRLHERR:
         If Not drX Is Nothing Then
             drX.Close()
         End If
+        If Not cmdx Is Nothing Then
+            cmdx.Dispose()
+        End If
+        If bAutoConn Then StopDBConn()
 
         MsgBox("(RefreshList) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
