@@ -13,14 +13,14 @@ Public Class frmEtiketPrint
     ''' </summary>
     Public Result As MsgBoxResult = MsgBoxResult.Cancel
     ''' <summary>
-    ''' Holds the selected first price. It is written only by cboFiyat_SelectedIndexChanged.
+    ''' Holds the selected first price. It is written by cboFiyat_SelectedIndexChanged, and FillFiyat sets it to 0 when no price is found.
     ''' </summary>
     Dim m_mFiyat1 As Double
     Dim m_mFiyat2 As Double
     Private cSTOK_SATIS_FIYAT_LISTELERI As New clsSTOK_SATIS_FIYAT_LISTELERI(True)
     Dim sfiyat_RECno As Long
     ''' <summary>
-    ''' Price list numbers in priority order. These are filled only by FormNew, and FillFiyat needs
+    ''' Price list numbers in priority order. These are filled by FormNew and FormEdit, and FillFiyat needs
     ''' them.
     ''' </summary>
     Dim arrFiyat1 As ArrayList
@@ -37,6 +37,25 @@ Public Class frmEtiketPrint
     ''' dialog.
     ''' </summary>
     Public Sub FormNew()
+        FiyatSiralari()
+
+        ' The label printer code is shown read-only and stored with each job.
+        txtPrinterKod.Text = glb_EtiketPrinterKod
+
+        ShowDialog()
+
+    End Sub
+    ''' <summary>
+    ''' Builds the price list priority lists, which a lookup through FillFiyat reads, and shows the dialog.
+    ''' </summary>
+    Public Sub FormEdit()
+        FiyatSiralari()
+        ShowDialog()
+    End Sub
+    ''' <summary>
+    ''' Builds the price list priority lists, which a lookup through FillFiyat reads.
+    ''' </summary>
+    Private Sub FiyatSiralari()
         arrFiyat1 = New ArrayList
         arrFiyat2 = New ArrayList
         ' The setting is a comma-separated list of price list numbers, e.g. "3,1". A blank setting
@@ -52,18 +71,6 @@ Public Class frmEtiketPrint
             ' A blank second-price setting falls back to list 2.
             arrFiyat2.Add(2)
         End If
-
-        ' The label printer code is shown read-only and stored with each job.
-        txtPrinterKod.Text = glb_EtiketPrinterKod
-
-        ShowDialog()
-
-    End Sub
-    ''' <summary>
-    ''' Shows the dialog without building arrFiyat1, which a lookup through FillFiyat reads.
-    ''' </summary>
-    Public Sub FormEdit()
-        ShowDialog()
     End Sub
 
     Private Sub txtBarkod_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtBarkod.GotFocus
@@ -101,7 +108,10 @@ Public Class frmEtiketPrint
         Dim sBarkod As String = txtBarkod.Text.Trim
         Dim sStokKod As String = ""
         ' An empty entry ends the handler here, after the connection step above.
-        If sBarkod = "" Then Exit Sub
+        If sBarkod = "" Then
+            If bOpenedByMe Then StopDBConn()
+            Exit Sub
+        End If
         If Not FindBarkod(sBarkod) Then
             ' A 13- or 8-character code that is not found is retried without its last character.
             ' This lets a code stored without its final check digit still match.
@@ -736,10 +746,14 @@ DELIVER:
             Next
             If bFound Then Exit For
         Next
-        ' Selecting index 0 raises cboFiyat_SelectedIndexChanged, and only that handler writes
+        ' Selecting index 0 raises cboFiyat_SelectedIndexChanged, and that handler writes
         ' m_mFiyat1. The gram price and Kaydet both read that field after this call. When no list
-        ' matches, m_mFiyat1 keeps whatever value it held before.
-        If cboFiyat1.Items.Count > 0 Then cboFiyat1.SelectedIndex = 0
+        ' matches, m_mFiyat1 is set to 0.
+        If cboFiyat1.Items.Count > 0 Then
+            cboFiyat1.SelectedIndex = 0
+        Else
+            m_mFiyat1 = 0
+        End If
         Exit Sub
 
 hata:
@@ -870,7 +884,10 @@ hata:
             System.Windows.Forms.Application.DoEvents()
         Loop
 
-        If Not bSuccess Then Exit Sub
+        If Not bSuccess Then
+            lblWait.Visible = False
+            Exit Sub
+        End If
         Dim sSQL As String
 
         Dim Mycommand As New SqlClient.SqlCommand
@@ -922,6 +939,7 @@ hata:
         Exit Sub
 ' On error the connection is closed and the wait label hidden. Result stays Cancel.
 hata:
+        MsgBox("(cmdPrint) Hata:" & Err.Number & "-" & Err.Description)
         StopDBConn()
         lblWait.Visible = False
     End Sub
