@@ -274,8 +274,8 @@ Hata:
                     ' Only the first comma-separated part of the colour and size is sent here, and
                     ' it must parse as an integer. A parse error throws inside the Try and rolls
                     ' back the batch.
-                    If .sRenk <> "" Then lRenkNo = CInt(.sRenk.Split(",")(0))
-                    If .sBeden <> "" Then lBedenNo = CInt(.sBeden.Split(",")(0))
+                    If .sRenk <> "" Then lRenkNo = CInt(.sRenk.Split(",")(0)) Else lRenkNo = 0
+                    If .sBeden <> "" Then lBedenNo = CInt(.sBeden.Split(",")(0)) Else lBedenNo = 0
                 End With
 
 
@@ -312,8 +312,13 @@ Hata:
             If dbremotecmd.Connection.State = ConnectionState.Open Then rTrans.Commit()
         Catch ex As Exception
             If dbremotecmd.Connection.State = ConnectionState.Open Then rTrans.Rollback()
-            If boolisRemoteOpen Then StopDBConn()
+            If Not boolisRemoteOpen Then StopDBConn()
+            MsgBox("HATA:(SendEtiketToServerAll) " & ex.Message, MsgBoxStyle.OkOnly)
             Exit Function
+        Finally
+            dbDR.Close()
+            dbDR.Dispose()
+            dbCmd.Dispose()
         End Try
 
         'Sonraki degere gec
@@ -358,10 +363,10 @@ Cikis:
                 .nEtiketPrintID = 0
                 ' Here the second comma-separated part is sent instead. A value without a comma
                 ' throws before anything is uploaded or marked.
-                If .sRenk <> "" Then .sRenk = .sRenk.Split(",")(1)
-                If .sBeden <> "" Then .sBeden = .sBeden.Split(",")(1)
-
                 Try
+                    If .sRenk <> "" Then .sRenk = .sRenk.Split(",")(1)
+                    If .sBeden <> "" Then .sBeden = .sBeden.Split(",")(1)
+
                     .UploadToServer(Nothing, True)
                 Catch ex As Exception
                     MsgBox("HATA:(SendEtiketToServer)" & Err.Number & " - " & Err.Description, MsgBoxStyle.OkOnly)
