@@ -150,6 +150,10 @@ HataVar:
             drNET.Close()
         End If
 
+        If bDbConnected = True And dbConn.State = ConnectionState.Open Then
+            StopDBConn()
+        End If
+
         MsgBox("(RefreshList) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
     Private Sub cmdYeni_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdYeni.Click
@@ -472,6 +476,9 @@ ErrorHand:
         cha.cha_RECno = cha_RECno
         If cha.Select_Local() = False Then
             MsgBox("cha_RECno=" & cha_RECno & " Yerel veri tabanından okunamadı!", MsgBoxStyle.Information)
+            If bDbConnected = True Then
+                StopDBConn()
+            End If
             Return bReturn
         End If
 
@@ -719,7 +726,9 @@ ErrorHand:
 HataVar:
         If cmdNET.Connection.State = ConnectionState.Open Then
 
-            cmdNET.CommandText = "ROLLBACK TRANSACTION"
+            cmdNET.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK TRANSACTION" & vbCrLf & _
+                "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbCrLf & _
+                "set implicit_transactions off"
             cmdNET.ExecuteNonQuery()
             If bDbConnected = True Then
                 StopDBConn()
@@ -729,6 +738,9 @@ HataVar:
                "Hata:" & Err.Number & "-" & Err.Description)
         Return False
 ErrorHand:
+        If bDbConnected = True And dbConn.State = ConnectionState.Open Then
+            StopDBConn()
+        End If
         MsgBox("(SendFaturaToServer) Hata:" & Err.Number & "-" & Err.Description)
         Return False
 
@@ -779,7 +791,7 @@ ErrorHand:
             cmdCE_Other = New SqlCeCommand
             cmdCE_Other.Connection = dbConnCE
 
-            cmdCE_Other.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE BdnHar_DRECid_RECno = " & dr("sth_RECno")
+            cmdCE_Other.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE BdnHar_Tipi = 'S' AND BdnHar_DRECid_RECno = " & dr("sth_RECno")
 
             cmdCE_Other.ExecuteNonQuery()
             cmdCE_Other.Dispose()
@@ -891,6 +903,7 @@ HataVar:
                 If .Result = MsgBoxResult.Ok Then
                     glb_RptFatura = .ReportName
                 End If
+                .Dispose()
             End With
         End If
 
@@ -962,7 +975,7 @@ HataVar:
             While drStk.Read
                 Dim cmdDel As New SqlCeCommand
                 cmdDel.Connection = dbConnCE
-                cmdDel.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE BdnHar_DRECid_RECno = " & drStk("sth_RECno")
+                cmdDel.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE BdnHar_Tipi = 'S' AND BdnHar_DRECid_RECno = " & drStk("sth_RECno")
                 cmdDel.ExecuteNonQuery()
                 cmdDel.Dispose()
             End While
@@ -1076,19 +1089,19 @@ HataVar:
     End Sub
 
     Private Sub miYeni_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miYeni.Click
-        Yeni()
+        If cmdYeni.Enabled Then Yeni()
     End Sub
 
     Private Sub miDuzelt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miDuzelt.Click
-        Duzelt()
+        If cmdDuzelt.Enabled Then Duzelt()
     End Sub
 
     Private Sub miSil_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miSil.Click
-        Sil()
+        If cmdSil.Enabled Then Sil()
     End Sub
 
     Private Sub miYazdir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miYazdir.Click
-        Yazdir()
+        If cmdYazdir.Enabled Then Yazdir()
     End Sub
 
     Private Sub miGonder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miGonder.Click
@@ -1100,7 +1113,7 @@ HataVar:
     End Sub
 
     Private Sub miTemizle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miTemizle.Click
-        Temizle()
+        cmdTemizle_Click(sender, e)
     End Sub
 
     Private Sub miCikis_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miCikis.Click
