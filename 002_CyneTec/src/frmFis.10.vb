@@ -93,7 +93,7 @@ Partial Public Class frmFis
                 clKON.kon_RECno = read_CE("kon_RECno")
                 'Hareket Okunuyor
                 If clKON.Select_Local = False Then
-                    Exit Function
+                    GoTo cikis
                 Else
                     cmd_CE_Tmp2 = New SqlCeCommand
                     cmd_CE_Tmp2.Connection = dbConnCE
@@ -152,7 +152,7 @@ Partial Public Class frmFis
                     cmd_CE_Tmp = New SqlCeCommand
                     cmd_CE_Tmp.Connection = dbConnCE
                     cmd_CE_Tmp.CommandText = "SELECT pro_RECno FROM PROJELER WHERE pro_kodu = @kod"
-                    cmd_CE_Tmp.Parameters.Add(New SqlCeParameter("@kod", If(clSTK.sth_proje_kodu, "")))
+                    cmd_CE_Tmp.Parameters.Add(New SqlCeParameter("@kod", If(clKON.kons_projekodu, "")))
                     clPRO.pro_RECno = IfDBNull(cmd_CE_Tmp.ExecuteScalar, 0)
                     ' A record number of 0 means no project matched, and clPRO stays unloaded.
                     If clPRO.pro_RECno > 0 Then
@@ -162,7 +162,7 @@ Partial Public Class frmFis
                     cmd_CE_Tmp = New SqlCeCommand
                     cmd_CE_Tmp.Connection = dbConnCE
                     cmd_CE_Tmp.CommandText = "SELECT som_RECno FROM SORUMLULUK_MERKEZLERI WHERE som_kod = @kod"
-                    cmd_CE_Tmp.Parameters.Add(New SqlCeParameter("@kod", If(clSTK.sth_stok_srm_merkezi, "")))
+                    cmd_CE_Tmp.Parameters.Add(New SqlCeParameter("@kod", If(clKON.kon_stok_srm_merkez, "")))
                     clSOR.som_RECno = IfDBNull(cmd_CE_Tmp.ExecuteScalar, 0)
                     ' A missing centre is allowed, but a found centre that cannot be loaded aborts
                     ' the whole load.
@@ -366,6 +366,7 @@ cikis:
         If Not read_CE_Tmp2 Is Nothing Then read_CE_Tmp2.Close()
         If Not read_CE_Tmp Is Nothing Then read_CE_Tmp.Close()
         If Not read_Online Is Nothing Then read_Online.Close()
+        If Connected = True Then StopDBConn()
         Exit Function
 
 ' Runtime errors end here; the readers are closed before the error number and text are shown.
@@ -374,6 +375,7 @@ hata:
         If Not read_CE_Tmp2 Is Nothing Then read_CE_Tmp2.Close()
         If Not read_CE_Tmp Is Nothing Then read_CE_Tmp.Close()
         If Not read_Online Is Nothing Then read_Online.Close()
+        If Connected = True Then StopDBConn()
 
         MsgBox("(Load_KonsinyeIrsaliyesi) Hata:" & Err.Number & "-" & Err.Description)
     End Function
