@@ -72,7 +72,7 @@ Partial Public Class frmFis
         cSTOK_HAREKETLERI.sth_RECno = sth_RECno
         ' The first record read supplies the document type, series and number that key every later
         ' query.
-        If cSTOK_HAREKETLERI.Select_Local = False Then Exit Function
+        If cSTOK_HAREKETLERI.Select_Local = False Then GoTo HataVar
 
         EvrakTuru = GetEvrakTuru_STOK_HAREKET(cSTOK_HAREKETLERI.sth_tip, cSTOK_HAREKETLERI.sth_cins, cSTOK_HAREKETLERI.sth_normal_iade, cSTOK_HAREKETLERI.sth_evraktip, -1)
 
@@ -383,6 +383,7 @@ HataVar:
         If dtrCE IsNot Nothing Then dtrCE.Close()
         If dtrCE2 IsNot Nothing Then dtrCE2.Close()
         If dtrSQL IsNot Nothing Then dtrSQL.Close()
+        If bStartDB = True Then StopDBConn()
         Exit Function
 
 ' Runtime errors land here. The function shows the error number and description and returns False.
@@ -390,6 +391,7 @@ HataMesaji:
         If dtrCE IsNot Nothing Then dtrCE.Close()
         If dtrCE2 IsNot Nothing Then dtrCE2.Close()
         If dtrSQL IsNot Nothing Then dtrSQL.Close()
+        If bStartDB = True Then StopDBConn()
         MsgBox("(Load_AmbarFisi) Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
