@@ -103,7 +103,7 @@ Partial Public Class frmFis
             ' Rows whose RECno is 0 are skipped and add nothing to the lists.
             If dbDataReader1("ssip_RECno") <> 0 Then
                 ssipRec.ssip_RECno = CLng(dbDataReader1("ssip_RECno"))
-                If Not ssipRec.Select_Local Then Exit Function
+                If Not ssipRec.Select_Local Then GoTo L0
                 ' A unit pointer of 0 is treated as unit 1, so the conversion below always has a
                 ' factor to pick.
                 If ssipRec.ssip_birim_pntr = 0 Then ssipRec.ssip_birim_pntr = 1
@@ -316,6 +316,7 @@ L0:
         If Not dbDataReader3 Is Nothing Then dbDataReader3.Close()
         If Not dbDataReader2 Is Nothing Then dbDataReader2.Close()
         If Not dbReader Is Nothing Then dbReader.Close()
+        If StartNewConnection = True Then StopDBConn()
         Exit Function
 ' Runtime error path: readers are closed and the error number and text are shown, then False is
 ' returned.
@@ -324,6 +325,7 @@ L1:
         If Not dbDataReader3 Is Nothing Then dbDataReader3.Close()
         If Not dbDataReader2 Is Nothing Then dbDataReader2.Close()
         If Not dbReader Is Nothing Then dbReader.Close()
+        If StartNewConnection = True Then StopDBConn()
         MsgBox("(Load_DepolarArasiSiparis) Hata:" & Err.Number & "-" & Err.Description)
     End Function
 #End Region
