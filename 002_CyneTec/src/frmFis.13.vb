@@ -584,6 +584,7 @@ dbErr:
         If Not reader Is Nothing Then reader.Close()
         If Not _sirreader Is Nothing Then _sirreader.Close()
         If Not dbreader Is Nothing Then dbreader.Close()
+        If bConnected Then StopDBConn()
         Return bRes
 ' Any runtime error lands here. The readers are closed and the error number and description are
 ' shown before returning False.
@@ -594,6 +595,7 @@ OnHata:
         If Not _sirreader Is Nothing Then _sirreader.Close()
         If Not dbreader Is Nothing Then dbreader.Close()
         MsgBox("(Load_Fatura) Hata:" & Err.Number & "-" & Err.Description)
+        If bConnected Then StopDBConn()
         Return bRes
     End Function
 
