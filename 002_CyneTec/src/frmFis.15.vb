@@ -617,6 +617,7 @@ L0:
         If Not reader3 Is Nothing Then reader3.Close()
         If Not reader2 Is Nothing Then reader2.Close()
         If Not reader_online Is Nothing Then reader_online.Close()
+        If bOnline = True Then StopDBConn()
 
         Exit Function
 
@@ -627,6 +628,7 @@ L1:
         If Not reader3 Is Nothing Then reader3.Close()
         If Not reader2 Is Nothing Then reader2.Close()
         If Not reader_online Is Nothing Then reader_online.Close()
+        If bOnline = True Then StopDBConn()
 
         MsgBox("(Load_Siparis) Hata:" & Err.Number & "-" & Err.Description)
 
