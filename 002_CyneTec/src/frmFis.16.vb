@@ -468,6 +468,7 @@ LabelEnd:
         If Not (dr2 Is Nothing) Then dr2.Close()
         If Not (drOnline Is Nothing) Then drOnline.Close()
 
+        If (bOnlineConnAcik) Then StopDBConn()
         Exit Function
 LabelErr:
         If Not (dr Is Nothing) Then dr.Close()
@@ -476,6 +477,7 @@ LabelErr:
         If Not (drOnline Is Nothing) Then drOnline.Close()
 
         MsgBox("(Load_Proforma) Hata:" & Err.Number & "-" & Err.Description)
+        If (bOnlineConnAcik) Then StopDBConn()
 
     End Function
 
