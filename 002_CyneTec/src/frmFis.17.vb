@@ -67,7 +67,7 @@ Partial Public Class frmFis
         ' This movement is read only for its type and note number. It is read again inside the
         ' loop.
         clSTOK_HAREKETLERI2.sth_RECno = sth_RECno
-        If clSTOK_HAREKETLERI2.Select_Local() = False Then Exit Function
+        If clSTOK_HAREKETLERI2.Select_Local() = False Then GoTo HataVar
 
         With clSTOK_HAREKETLERI2
             EvrakTuru = GetEvrakTuru_STOK_HAREKET(.sth_tip, .sth_cins, .sth_normal_iade, .sth_evraktip, -1)
@@ -535,6 +535,9 @@ HataVar:
         If Not rsResultsSQL Is Nothing Then
             rsResultsSQL.Close()
         End If
+        If XX = True Then
+            StopDBConn()
+        End If
         Exit Function
 ' Runtime errors caught by On Error land here. Readers are closed, the error number and text are
 ' shown, and False is returned.
@@ -557,6 +560,9 @@ Hata:
         End If
         If Not rsResultsSQL Is Nothing Then
             rsResultsSQL.Close()
+        End If
+        If XX = True Then
+            StopDBConn()
         End If
         MsgBox("(Load_Irsaliye) Hata:" & Err.Number & "-" & Err.Description)
     End Function
