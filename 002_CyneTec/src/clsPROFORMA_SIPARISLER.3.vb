@@ -28,6 +28,7 @@ Partial Public Class clsPROFORMA_SIPARISLER
         ' call. With no matching record, it and every other field keep their previous values.
         m_cmd.Parameters.AddWithValue("@pro_RECno", pro_RECno)
         m_ReturnRow = m_cmd.ExecuteReader
+        Try
 
         ' Only the first returned row is read. If several rows share the same pro_RECno, the rest
         ' are ignored.
@@ -145,12 +146,14 @@ Partial Public Class clsPROFORMA_SIPARISLER
             ' value for the row to load.
             Me.bTransfer = m_ReturnRow("bTransfer")
         End If
+        Finally
 
         ' The reader is closed before the command is disposed. Only objects created in this
         ' function are released here; dbConnCE is not.
         m_ReturnRow.Close()
         m_ReturnRow.Dispose()
         m_cmd.Dispose()
+        End Try
 
         ' True means the query ran, not that a record was found. A missing pro_RECno also returns
         ' True with the fields unchanged, so callers needing to detect that must check the data
