@@ -468,7 +468,7 @@ GDenenme:
                 Do While dbRd.Read
                     dbCmd_BedenHar = New SqlServerCe.SqlCeCommand
                     dbCmd_BedenHar.Connection = dbConnCE
-                    dbCmd_BedenHar.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE BdnHar_DRECid_RECno = " & dbRd.Item("sth_RECno")
+                    dbCmd_BedenHar.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE BdnHar_Tipi = 'S' AND BdnHar_DRECid_RECno = " & dbRd.Item("sth_RECno")
                     dbCmd_BedenHar.ExecuteNonQuery()
                     dbCmd_BedenHar.Dispose()
                 Loop
@@ -841,6 +841,7 @@ GDenenme:
         Exit Sub
 Hata:
         lblWait.Visible = False
+        If bSunucuBaglanisiAcilsin And dbConn.State = ConnectionState.Open Then StopDBConn()
         MsgBox("(SisGonder) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -975,7 +976,7 @@ GDenenme:
         Do While dbRd.Read = True
             dbCmd_BedenHar = New SqlServerCe.SqlCeCommand
             dbCmd_BedenHar.Connection = dbConnCE
-            dbCmd_BedenHar.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE BdnHar_DRECid_RECno = " & dbRd.Item("sth_RECno")
+            dbCmd_BedenHar.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE BdnHar_Tipi = 'S' AND BdnHar_DRECid_RECno = " & dbRd.Item("sth_RECno")
             dbCmd_BedenHar.ExecuteNonQuery()
 
             dbCmd_BedenHar.CommandText = "DELETE EVRAK_ACIKLAMALARI WHERE egk_evr_tip=" & CStr(IfDBNull(dbRd.Item("sth_evraktip"), 0)) & " AND egk_dosyano = " & CStr(IfDBNull(dbRd.Item("sth_fileid"), 0)) & " AND egk_hareket_tip = " & CStr(IfDBNull(dbRd.Item("sth_tip"), 0)) & " AND egk_evr_seri = '" & Replace(CStr(IfDBNull(dbRd.Item("sth_evrakno_seri"), "")), "'", "''") & "' AND egk_evr_sira = " & CStr(IfDBNull(dbRd.Item("sth_evrakno_sira"), 0))
@@ -1407,19 +1408,19 @@ GDenenmeFATURA:
     End Function
 
     Private Sub miYeni_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miYeni.Click
-        Call Yeni()
+        If cmdYeni.Enabled Then Call Yeni()
     End Sub
 
     Private Sub miDuzelt_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miDuzelt.Click
-        Call Duzelt()
+        If cmdDuzelt.Enabled Then Call Duzelt()
     End Sub
 
     Private Sub miSil_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miSil.Click
-        Call Sil()
+        If cmdSil.Enabled Then Call Sil()
     End Sub
 
     Private Sub miYazdir_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miYazdir.Click
-        Call Yazdir()
+        If cmdYazdir.Enabled Then Call Yazdir()
     End Sub
 
     Private Sub miGonder_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miGonder.Click
@@ -1431,7 +1432,7 @@ GDenenmeFATURA:
     End Sub
 
     Private Sub miTemizle_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miTemizle.Click
-        Call Temizle()
+        Call cmdTemizle_Click(sender, e)
     End Sub
 
     Private Sub miCikis_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles miCikis.Click
