@@ -441,6 +441,7 @@ TAMAM:
         Exit Sub
 hata:
         lblWait.Visible = False
+        If bDbConnActive And dbConn.State = ConnectionState.Open Then StopDBConn()
         MsgBox("(SisGonder) Hata:" & Err.Number & "-" & Err.Description)
         Exit Sub
     End Sub
@@ -1148,19 +1149,19 @@ hata:
     '--- miContextMenu
     '-------------------------------------------------
     Private Sub miYeni_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miYeni.Click
-        Yeni()
+        If cmdYeni.Enabled Then Yeni()
     End Sub
 
     Private Sub miDuzelt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miDuzelt.Click
-        Duzelt()
+        If cmdDuzelt.Enabled Then Duzelt()
     End Sub
 
     Private Sub miSil_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miSil.Click
-        Sil()
+        If cmdSil.Enabled Then Sil()
     End Sub
 
     Private Sub miYazdir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miYazdir.Click
-        Yazdir()
+        If cmdYazdir.Enabled Then Yazdir()
     End Sub
 
     Private Sub miGonder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miGonder.Click
@@ -1172,9 +1173,7 @@ hata:
     End Sub
 
     Private Sub miTemizle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miTemizle.Click
-        ' The menu item runs Temizle without the confirmation prompt and without refreshing the
-        ' list, unlike the button.
-        Temizle()
+        cmdTemizle_Click(sender, e)
     End Sub
 
     Private Sub miCikis_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miCikis.Click
