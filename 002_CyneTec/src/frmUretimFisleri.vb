@@ -269,7 +269,7 @@ ErrorHandler:
         While DBRs.Read
             DBComm2 = New SqlServerCe.SqlCeCommand
             DBComm2.Connection = dbConnCE
-            DBComm2.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE BdnHar_DRECid_RECno = " & DBRs("sth_RECno")
+            DBComm2.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE BdnHar_Tipi = 'S' AND BdnHar_DRECid_RECno = " & DBRs("sth_RECno")
             DBComm2.ExecuteNonQuery()
             DBComm2.Dispose()
         End While
@@ -321,7 +321,7 @@ ErrorHandler:
         While DBRs.Read
             DBComm1 = New SqlServerCe.SqlCeCommand
             DBComm1.Connection = dbConnCE
-            DBComm1.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE BdnHar_DRECid_RECno = " & DBRs("sth_RECno")
+            DBComm1.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE BdnHar_Tipi = 'S' AND BdnHar_DRECid_RECno = " & DBRs("sth_RECno")
             DBComm1.ExecuteNonQuery()
             DBComm1.CommandText = "DELETE EVRAK_ACIKLAMALARI WHERE egk_evr_tip=" & IfDBNull(DBRs("sth_evraktip"), 0) & " AND egk_dosyano = " & IfDBNull(DBRs("sth_fileid"), 0) & " AND egk_hareket_tip = " & IfDBNull(DBRs("sth_tip"), 0) & " AND egk_evr_seri = @seri AND egk_evr_sira = " & IfDBNull(DBRs("sth_evrakno_sira"), 0)
             ' Each pass uses a new command, so the @seri parameter is added once per row.
@@ -394,6 +394,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         lblWait.Visible = False
+        If isDBConnOpen1 And dbConn.State = ConnectionState.Open Then StopDBConn()
         MsgBox("(SisGonder) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
