@@ -359,6 +359,8 @@ Public Class DocumentListTests
     Public Sub AmbarFisleriPrintSendOneClearSendAll()
         Hazirla()
         StokSatiri(7, 2, 2, 6, "AF", 1) : DepolarArasiSiparis(8, "DS", 1)
+        ' An order whose line shares the slip's record number, with its size row ('P'): Temizle must leave it.
+        Siparis(7, "SP", 1) : With New clsBEDEN_HAREKETLERI(True, False, "BEDEN_HAREKETLERI") : .BdnHar_Tipi = "P" : .BdnHar_DRECid_RECno = 7 : .BdnHar_HarGor = 4 : .Insert_Local() : End With
         Dim sDepo As String() = Nothing, sBaski As String = "", sSiparis As String = "", sGonder As String = ""
         Liste(Of frmAmbarFisleri)(Sub(f)
                                       sDepo = {f.lwList.Items(0).SubItems(7).Text, f.lwList.Items(0).SubItems(8).Text}
@@ -376,6 +378,7 @@ Public Class DocumentListTests
         Assert.Equal("7|1,8|0 / 8|0 / 8|1", sGonder)
         Assert.Equal(1, Sunucu("SELECT * FROM STOK_HAREKETLERI WHERE sth_evrakno_seri = 'AF' AND sth_evraktip = 2 AND sth_giris_depo_no = 2"))
         Assert.Equal(1, Sunucu("SELECT * FROM DEPOLAR_ARASI_SIPARISLER WHERE ssip_evrakno_seri = 'DS' AND ssip_miktar = 5"))
+        Assert.Equal(1, CInt(TestEnv.Local("SELECT COUNT(*) FROM BEDEN_HAREKETLERI WHERE BdnHar_Tipi = 'P' AND BdnHar_DRECid_RECno = 7")))
     End Sub
 
     ' Job 45: a production slip (consumption for a work order); Yazdır prints it, Gönder sends it, Temizle
