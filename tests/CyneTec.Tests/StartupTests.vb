@@ -38,6 +38,8 @@ Public Class StartupTests
         Assert.Equal("pelletor", GetSetting("DBUserName"))
         Assert.Equal("COM4", GetSetting("PrinterPort"))
         Assert.Equal(sProgVersiyon, GetSetting("glb_NelerYeni"))
+        TestEnv.Local("DELETE FROM tbVariants WHERE Variant = 'DBServerName'") ' read after a setting with no value
+        TestEnv.Local("INSERT INTO tbVariants (Variant, Value) VALUES ('Bos', NULL)")
         SaveSetting("DBServerName", "127.0.0.1")
         dbConnCE.Close()
 
