@@ -60,7 +60,7 @@ Partial Public Class frmFis
 
 
         ' In online stock-card mode the remote connection is opened here. CE_BUSY records this so
-        ' it is stopped again after a successful load.
+        ' it is stopped again however the load ends.
         If glb_OnlineStokKartlari = 1 Then
             If StartDBConn() = False Then
                 MsgBox("Uzak sunucu bağlantısı kurulamadı!", MsgBoxStyle.Information)
@@ -243,6 +243,7 @@ LoadError:
         If Not dr Is Nothing Then dr.Close()
         If Not drDepo Is Nothing Then drDepo.Close()
         If Not drStok Is Nothing Then drStok.Close()
+        If CE_BUSY = True Then StopDBConn()
 
         Exit Function
 LoadErrorX:
@@ -250,6 +251,7 @@ LoadErrorX:
         If Not dr Is Nothing Then dr.Close()
         If Not drDepo Is Nothing Then drDepo.Close()
         If Not drStok Is Nothing Then drStok.Close()
+        If CE_BUSY = True Then StopDBConn()
 
         MsgBox("(Load_Sayim) Hata:" & Err.Number & "-" & Err.Description)
 
