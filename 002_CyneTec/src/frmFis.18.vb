@@ -78,12 +78,11 @@ Partial Public Class frmFis
                 End If
             End If
 
-            ' The size and colour are both packed into BdnHar_BedenNo: size is the remainder and
-            ' colour is the rounded quotient plus one. For 85 that gives size 5 and colour 3
-            ' (85/40 = 2.125, rounded to 2). Math.Round rounds halves to even, so 100 gives 2.5 →
-            ' 2 and colour 3, and 30 gives 0.75 → 1 and colour 2.
-            nBeden = cBEDEN_HAREKETLERI.BdnHar_BedenNo Mod 40
-            nRenk = Math.Round(cBEDEN_HAREKETLERI.BdnHar_BedenNo / 40, 0) + 1
+            ' The size and colour are both packed into BdnHar_BedenNo as (colour - 1) * 40 + size,
+            ' size 1 to 40. For 85 that gives size (84 Mod 40) + 1 = 5 and colour (84 \ 40) + 1 = 3;
+            ' 30 gives size 30 and colour 1.
+            nBeden = ((cBEDEN_HAREKETLERI.BdnHar_BedenNo - 1) Mod 40) + 1
+            nRenk = ((cBEDEN_HAREKETLERI.BdnHar_BedenNo - 1) \ 40) + 1
             BedenOzAdi = ""
             Dim RenkOzAdi As String = ""
             If cSTOKLAR.sto_renkDetayli Then
@@ -194,8 +193,8 @@ HataVar:
         Dim nRenk As Long
         ' This uses the same size and colour split as RefreshDetay, so both screens show the same
         ' size and colour for a line.
-        nBeden = cBEDEN_HAREKETLERI.BdnHar_BedenNo Mod 40
-        nRenk = Math.Round(cBEDEN_HAREKETLERI.BdnHar_BedenNo / 40, 0) + 1
+        nBeden = ((cBEDEN_HAREKETLERI.BdnHar_BedenNo - 1) Mod 40) + 1
+        nRenk = ((cBEDEN_HAREKETLERI.BdnHar_BedenNo - 1) \ 40) + 1
         Dim BedenOzAdi As String
         BedenOzAdi = ""
         Dim RenkOzAdi As String = ""
