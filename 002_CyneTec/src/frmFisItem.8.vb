@@ -195,9 +195,9 @@ hata_muhtemel:
         Call LoadComboRenkBeden()
 
         ' Size and colour share one number: BedenNo = (colour - 1) * 40 + size. For example, 45
-        ' gives size 45 Mod 40 = 5 and colour Round(45 / 40) + 1 = 2.
-        iBeden = cBEDEN_HAREKETLERI.BdnHar_BedenNo Mod 40
-        iRenk = Math.Round(cBEDEN_HAREKETLERI.BdnHar_BedenNo / 40, 0) + 1
+        ' gives size (44 Mod 40) + 1 = 5 and colour (44 \ 40) + 1 = 2.
+        iBeden = ((cBEDEN_HAREKETLERI.BdnHar_BedenNo - 1) Mod 40) + 1
+        iRenk = ((cBEDEN_HAREKETLERI.BdnHar_BedenNo - 1) \ 40) + 1
         If cSTOKLAR.sto_bedenli_takip <> enmBedenliTakip.Farksiz Then
             cboBeden.Text = GetBedenKirilim(cSTOKLAR.sto_beden_kodu, iBeden)
         End If
