@@ -562,12 +562,12 @@ Err_Alnebex:
                     StrRenkNo = ""
                     If bFoundRenkBedenGrupla = True Then
                         If CType(clSTOKLAR(i), clsSTOKLAR).sto_bedenli_takip <> 0 Or CType(clSTOKLAR(i), clsSTOKLAR).sto_renkDetayli <> 0 Then
-                            ' BdnHar_BedenNo packs size and colour into one number: size = value
-                            ' Mod 40, colour = Math.Round(value / 40) + 1. For 85 that gives size
-                            ' 5 and colour 3. RefreshDetay decodes it the same way, so change both
-                            ' together.
-                            Dim BedenNo As Long = (cBEDEN_HAREKETLERI.BdnHar_BedenNo Mod 40)
-                            Dim RenkNo As Long = Math.Round(cBEDEN_HAREKETLERI.BdnHar_BedenNo / 40, 0) + 1
+                            ' BdnHar_BedenNo packs size and colour into one number: size =
+                            ' (value - 1) Mod 40 + 1, colour = (value - 1) \ 40 + 1. For 85 that gives
+                            ' size 5 and colour 3. RefreshDetay decodes it the same way, so change
+                            ' both together.
+                            Dim BedenNo As Long = ((cBEDEN_HAREKETLERI.BdnHar_BedenNo - 1) Mod 40) + 1
+                            Dim RenkNo As Long = ((cBEDEN_HAREKETLERI.BdnHar_BedenNo - 1) \ 40) + 1
                             If CType(clSTOKLAR(i), clsSTOKLAR).sto_bedenli_takip <> 0 Then
                                 StrBedenNo = GetBedenKirilim(CType(clSTOKLAR(i), clsSTOKLAR).sto_beden_kodu, BedenNo)
                             End If
@@ -1484,11 +1484,11 @@ Err_Alnebex:
                     OkumaSayisi += CLng(cSTOK_HAREKETLERI.sth_aciklama)
                 End If
             End If
-            ' This uses the same packing as Kaydet_UretimFisi: size = BdnHar_BedenNo Mod 40 and
-            ' colour = Math.Round(BdnHar_BedenNo / 40) + 1. For example, 85 gives size 5 and
+            ' This uses the same packing as Kaydet_UretimFisi: size = (BdnHar_BedenNo - 1) Mod 40
+            ' + 1 and colour = (BdnHar_BedenNo - 1) \ 40 + 1. For example, 85 gives size 5 and
             ' colour 3.
-            BedenNo = (cBEDEN_HAREKETLERI.BdnHar_BedenNo Mod 40)
-            RenkNo = Math.Round(cBEDEN_HAREKETLERI.BdnHar_BedenNo / 40, 0) + 1
+            BedenNo = ((cBEDEN_HAREKETLERI.BdnHar_BedenNo - 1) Mod 40) + 1
+            RenkNo = ((cBEDEN_HAREKETLERI.BdnHar_BedenNo - 1) \ 40) + 1
             Dim StrBeden As String = ""
             Dim StrRenk As String = ""
             If cSTOKLAR.sto_renkDetayli <> 0 Then
