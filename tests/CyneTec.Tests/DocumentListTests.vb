@@ -177,9 +177,10 @@ Public Class DocumentListTests
         TestEnv.Local("UPDATE CARI_HESAPLAR_BAKIYE SET mIslemBakiye = mIslemBakiye - 50 WHERE cari_kod = 'C001'")
     End Sub
 
-    Private Shared Sub Etiket(ByVal nID As Long, ByVal sBarkod As String)
+    Private Shared Sub Etiket(ByVal nID As Long, ByVal sBarkod As String, Optional ByVal sRenkBeden As String = "")
         With New clsEtiketPrint(True)
             .nEtiketPrintID = nID : .sKod = "S001" : .sIsim = "Stok Bir" : .sBarkod = sBarkod : .nPrintCount = 3 : .dtTarih = Today
+            .sRenk = sRenkBeden : .sBeden = sRenkBeden
             .Insert_Local()
         End With
     End Sub
@@ -501,6 +502,11 @@ Public Class DocumentListTests
         Assert.Equal(1, Sunucu("SELECT * FROM tbEtiketPrint WHERE sBarkod = '8690001'"))
         Assert.Equal(1, Sunucu("SELECT * FROM ETIKETBAS WHERE Etkb_Barkodu = '8690002' AND Etkb_evrakno_seri = 'ET' AND Etkb_evrakno_sira = 4"))
         Assert.Equal(5, glb_EtiketGuncelSiraNo)
+        ' A label with colour and size 3, then one without: the second goes up with colour and size 0.
+        Etiket(3, "8690003", "3,X") : Etiket(4, "8690004")
+        Liste(Of frmEtiketler)(Sub(f) f.cmdSisGonder.PerformClick(), TestEnv.OnMessage("Barkodlar sisteme gonderilsin mi?", "Yes"))
+        Assert.Equal(1, Sunucu("SELECT * FROM ETIKETBAS WHERE Etkb_Barkodu = '8690003' AND Etkb_RenkNo = 3 AND Etkb_BedenNo = 3"))
+        Assert.Equal(1, Sunucu("SELECT * FROM ETIKETBAS WHERE Etkb_Barkodu = '8690004' AND Etkb_RenkNo = 0 AND Etkb_BedenNo = 0"))
     End Sub
 
     ' Sil (answered Yes) puts back what an unsent document moved: the invoice its stock, customer balance and
