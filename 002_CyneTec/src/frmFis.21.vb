@@ -589,8 +589,8 @@ Partial Public Class frmFis
 
 
                             '//Beden , Renk kodunu buluyoruz.
-                            Dim RenkID As Long = cIS.BdnHar_BedenNo Mod 40
-                            Dim BedenID As Long = (cIS.BdnHar_BedenNo \ 40) + 1
+                            Dim RenkID As Long = ((cIS.BdnHar_BedenNo - 1) Mod 40) + 1
+                            Dim BedenID As Long = ((cIS.BdnHar_BedenNo - 1) \ 40) + 1
 
                             If CType(clSTOKLAR(lammar), clsSTOKLAR).sto_bedenli_takip Then
                                 Beden = GetBedenKirilim(CType(clSTOKLAR(lammar), clsSTOKLAR).sto_beden_kodu, RenkID)
