@@ -380,6 +380,14 @@ Public Class DocumentListTests
         Assert.Equal(1, Sunucu("SELECT * FROM STOK_HAREKETLERI WHERE sth_evrakno_seri = 'AF' AND sth_evraktip = 2 AND sth_giris_depo_no = 2"))
         Assert.Equal(1, Sunucu("SELECT * FROM DEPOLAR_ARASI_SIPARISLER WHERE ssip_evrakno_seri = 'DS' AND ssip_miktar = 5"))
         Assert.Equal(1, CInt(TestEnv.Local("SELECT COUNT(*) FROM BEDEN_HAREKETLERI WHERE BdnHar_Tipi = 'P' AND BdnHar_DRECid_RECno = 7")))
+        ' A stock transfer slip (type 6) sent alone with F.Gönder reaches the server and is marked sent.
+        StokSatiri(9, 6, 2, 3, "AV", 1)
+        Liste(Of frmAmbarFisleri)(Sub(f)
+                                      Bas(f.lwList, "9", f.cmdFisSisGonder)
+                                      sGonder = String.Join(",", Satirlar(f.lwList))
+                                  End Sub)
+        Assert.Equal("9|1,8|1", sGonder)
+        Assert.Equal(1, Sunucu("SELECT * FROM STOK_HAREKETLERI WHERE sth_evrakno_seri = 'AV' AND sth_evraktip = 6"))
     End Sub
 
     ' Job 45: a production slip (consumption for a work order); Yazdır prints it, Gönder sends it, Temizle
