@@ -182,18 +182,21 @@ Partial Public Class frmFis
             If cStok.sth_masraf1 > 0 Then
                 If bEditMasrafSatir(1) <> True Then IskMas_Yazildi(7) = 1
             End If
-            If cStok.sth_masraf1 > 0 Then
+            If cStok.sth_masraf2 > 0 Then
                 If bEditMasrafSatir(2) <> True Then IskMas_Yazildi(8) = 1
             End If
-            If cStok.sth_masraf1 > 0 Then
+            If cStok.sth_masraf3 > 0 Then
                 If bEditMasrafSatir(3) <> True Then IskMas_Yazildi(9) = 1
             End If
-            If cStok.sth_masraf1 > 0 Then
+            If cStok.sth_masraf4 > 0 Then
                 If bEditMasrafSatir(4) <> True Then IskMas_Yazildi(10) = 1
             End If
         Next i
 
         Dim birimKatsayi As Double
+        ' The quantities as typed, put back when the save stops, so that saving again converts
+        ' them only once.
+        Dim orjMiktar(clSTOK_HAREKETLERI.Count - 1) As Object
 
         ' Quantities are converted and flags set on each line, and the line is written back to the
         ' list.
@@ -221,6 +224,7 @@ Partial Public Class frmFis
                         Case Else
                             birimKatsayi = cSto.sto_birim1_katsayi
                     End Select
+                    orjMiktar(i) = .sth_miktar
 
                     ' A positive factor divides and a negative one multiplies by its absolute
                     ' value. With factor 12, a quantity of 24 becomes 2. With factor -6, 3 becomes
@@ -439,15 +443,25 @@ Partial Public Class frmFis
         Application.DoEvents()
 
         Exit Sub
-' This is the path for a user cancel or a failed check. It hides the wait panel and shows no
-' further message.
+' This is the path for a user cancel or a failed check. It hides the wait panel, puts back the
+' converted quantities and shows no further message.
 HATA_:
         panelWait.Visible = False
+        If cmdDeleteQuery IsNot Nothing Then cmdDeleteQuery.Dispose()
+        If orjMiktar IsNot Nothing Then
+            For i As Long = 0 To orjMiktar.Length - 1
+                If orjMiktar(i) IsNot Nothing Then
+                    cStok = CType(clSTOK_HAREKETLERI.Item(i), clsSTOK_HAREKETLERI)
+                    cStok.sth_miktar = orjMiktar(i)
+                    clSTOK_HAREKETLERI.Item(i) = cStok
+                End If
+            Next i
+        End If
         bWorking = False
         Exit Sub
-' The error number and description are shown, prefixed with the routine name.
+' The error number and description are shown, prefixed with the routine name, and HATA_ then cleans up.
 ERR_:
-        bWorking = False
         MsgBox("(cmdKaydet) Hata:" & Err.Number & "-" & Err.Description)
+        GoTo HATA_
     End Sub
 End Class

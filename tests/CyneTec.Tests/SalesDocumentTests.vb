@@ -186,7 +186,7 @@ Public Class SalesDocumentTests
     ' Job 27: an open and a closed wholesale invoice for C001; S001 costs 10 USD = 300 TL at the rate 30, tax 4 is %18.
     ' The open one has a 10% line discount (frmFisItem) and a 5% general discount 2 (frmFis), both typed on the number
     ' pad, and debits the customer's balance and movements; the closed one is booked on the cash box K01 (account kind
-    ' 4, so its subtotal is the net total).
+    ' 4, so its subtotal is the net total). A third, in a second unit, converts its quantity once though saved twice.
     <Fact>
     Public Sub SatisFaturasiAcikVeKapali()
         Hazirla()
@@ -211,6 +211,22 @@ Public Class SalesDocumentTests
         Assert.Equal("C001|605.34|1", Satirlar("SELECT car_kod,car_tutar,car_carhar_refid FROM CARI_HAREKETLER"))
         Assert.Equal(3L, glb_FatGuncelSira)
         Assert.Equal("S001|" & F2(2) & vbLf & F2(605.34), Oku(Sub(f) f.FormEdit_Fatura(1)))
+
+        ' 2 KOLI (factor -12): the save refused for the taken number 1, then saved as 3, stores 24 once converted.
+        Yerel("UPDATE STOKLAR SET sto_birim2_ad=@p0,sto_birim2_katsayi=@p1 WHERE sto_kod=@p2", "KOLI", -12, "S002")
+        Gir(eTip, "C001", {}, Okut(BARKOD2),
+            TestEnv.OnForm(Of frmFisItem)(Sub(i)
+                                              i.cboBirim.SelectedIndex = 1
+                                              i.txtMiktar.Text = "2"
+                                              i.cmdKaydet.PerformClick()
+                                          End Sub),
+            TestEnv.OnForm(Of frmFis)(Sub(f)
+                                          f.txtEvrakSira.Text = "1"
+                                          f.cmdKaydet.PerformClick()
+                                          f.txtEvrakSira.Text = "3"
+                                      End Sub), TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"))
+        Assert.Contains(TestEnv.Messages, Function(m) m.StartsWith("Aynı evrak seri ve sıra numarasından"))
+        Assert.Equal("S002|2|24", Satirlar("SELECT sth_stok_kod,sth_birim_pntr,sth_miktar FROM STOK_HAREKETLERI WHERE sth_evrakno_sira = 3"))
     End Sub
 
     ' Job 27's order option (order selection on, offline): a downloaded open order (bTransfer -1, 3 x S001 at 250) is
