@@ -306,6 +306,8 @@ Partial Public Class frmFis
             If IfDBNull(cmdSsce.ExecuteScalar, 0) > 0 Then
                 MsgBox("Aynı evrak seri ve sıra numarasından başka bir kayıt daha var!" & vbCrLf _
                 & "Evrak Seri:" & txtEvrakSeri.Text & "  Sıra No:" & txtEvrakSira.Text)
+                cmdSsce.Dispose()
+                cmdTemp.Dispose()
                 Exit Function
             End If
         End If
@@ -400,10 +402,7 @@ Partial Public Class frmFis
                 .sth_fat_recid_recno = 0
                 .sth_cari_kodu = ""
                 .sth_tarih = Me.dtTarih.Value.Date
-                ' The next line overwrites this, so sth_belge_tarih always ends up equal to
-                ' sth_tarih.
                 .sth_belge_tarih = Me.dtBelgeTarih.Value.Date
-                .sth_belge_tarih = .sth_tarih
                 .sth_evrakno_seri = Me.txtEvrakSeri.Text
                 .sth_evrakno_sira = CLng(Me.txtEvrakSira.Text)
 
@@ -478,20 +477,20 @@ Partial Public Class frmFis
                     End If
                 End If
 
-                ' From this statement on, every runtime error in the rest of the function is
-                ' skipped and execution goes on with the next statement, so HataVar is no longer
-                ' reached. Here it lets the 50-character cut pass when sth_aciklama is Nothing.
+                ' Until the next On Error statement, a runtime error is skipped and execution goes
+                ' on with the next statement. Here it lets the 50-character cut pass when
+                ' sth_aciklama is Nothing.
                 On Error Resume Next
                 If .sth_aciklama.Length > nLen Then
                     .sth_aciklama = .sth_aciklama.Substring(0, nLen)
                 End If
 
-                On Error Resume Next
+                On Error GoTo HataVar
                 If .sth_RECno = 0 Then
                     .sth_create_date = .sth_tarih
-                    .sth_create_date = DateAdd(DateInterval.Hour, Now.Hour, .sth_lastup_date)
-                    .sth_create_date = DateAdd(DateInterval.Minute, Now.Minute, .sth_lastup_date)
-                    .sth_create_date = DateAdd(DateInterval.Second, Now.Second, .sth_lastup_date)
+                    .sth_create_date = DateAdd(DateInterval.Hour, Now.Hour, .sth_create_date)
+                    .sth_create_date = DateAdd(DateInterval.Minute, Now.Minute, .sth_create_date)
+                    .sth_create_date = DateAdd(DateInterval.Second, Now.Second, .sth_create_date)
                     .Insert_Local()
                 Else
                     .Update_Local()
@@ -956,10 +955,10 @@ Partial Public Class frmFis
                     & CommaToPoint(cITEM.BirimFiyat) & ", " _
                     & CommaToPoint(cITEM.Tutar) & ", " _
                     & " " & CommaToPoint(cITEM.Iskonto1) & ",  " _
-                    & CommaToPoint(dblIskonto1Yuzde) & ", " _
-                    & CommaToPoint(dblIskonto2) & ", " _
-                    & CommaToPoint(dblIskonto2Yuzde) & ", " _
-                    & CommaToPoint(dblIskonto3) & ",  " _
+                    & CommaToPoint(cITEM.Iskonto1Yuzde) & ", " _
+                    & CommaToPoint(cITEM.Iskonto2) & ", " _
+                    & CommaToPoint(cITEM.Iskonto2Yuzde) & ", " _
+                    & CommaToPoint(cITEM.Iskonto3) & ",  " _
                     & CommaToPoint(cITEM.Iskonto3Yuzde) & ", " _
                     & CommaToPoint(cITEM.Iskonto4) & ", " _
                     & CommaToPoint(cITEM.Iskonto4Yuzde) & ", " _
@@ -996,13 +995,13 @@ Partial Public Class frmFis
                     cmdTemp.Parameters.AddWithValue("@StokKodu", If(cITEM.StokKodu, ""))
                     cmdTemp.Parameters.AddWithValue("@StokIsmi", If(cITEM.StokIsmi, ""))
                     cmdTemp.Parameters.AddWithValue("@Birim", If(cITEM.Birim, ""))
-                    cmdTemp.Parameters.AddWithValue("@IskontoAciklama", If(sIskontoAciklama, ""))
+                    cmdTemp.Parameters.AddWithValue("@IskontoAciklama", If(cITEM.IskontoAciklama, ""))
                     cmdTemp.Parameters.AddWithValue("@Personel", If(sPersonel, ""))
                     cmdTemp.Parameters.AddWithValue("@GirisDepo", If(sGirisDepo, ""))
                     cmdTemp.Parameters.AddWithValue("@CikisDepo", If(sCikisDepo, ""))
                     cmdTemp.Parameters.AddWithValue("@StokProjeKodu", If(cSTH.sth_proje_kodu, ""))
                     cmdTemp.Parameters.AddWithValue("@StokAciklama", If(cSTH.sth_aciklama, ""))
-                    cmdTemp.Parameters.AddWithValue("@Barkod", If(sBarkod, ""))
+                    cmdTemp.Parameters.AddWithValue("@Barkod", If(cITEM.Barkod, ""))
                     cmdTemp.Parameters.AddWithValue("@IsEmriNo", If(cISEMIRLERI.is_Kod, ""))
 
                     cmdTemp.ExecuteNonQuery()
@@ -1100,6 +1099,7 @@ Partial Public Class frmFis
                     If .Result = MsgBoxResult.Ok Then
                         glb_RptAmbarFisi = .ReportName
                     End If
+                    .Dispose()
                 End With
             End If
 
@@ -1108,6 +1108,8 @@ Partial Public Class frmFis
 
         End If
 
+        cmdSsce.Dispose()
+        cmdTemp.Dispose()
         ProgressBar1.Value = 9
         Application.DoEvents()
 
@@ -1115,10 +1117,12 @@ Partial Public Class frmFis
         Exit Function
 
 HataVar:
-        ' Reached only for errors raised before the first row gets to the On Error Resume Next in
-        ' the row loop. The function then returns False. Records already written before the error
-        ' are not undone here.
+        ' Reached for errors outside the skipped 50-character cut of the row note. The function
+        ' returns False unless the error came while printing. Records already written before the
+        ' error are not undone here.
         MsgBox("(Kaydet_AmbarFisi) Hata:" & Err.Number & "-" & Err.Description)
+        If cmdSsce IsNot Nothing Then cmdSsce.Dispose()
+        If cmdTemp IsNot Nothing Then cmdTemp.Dispose()
 
     End Function
 
