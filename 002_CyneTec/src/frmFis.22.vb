@@ -19,6 +19,7 @@ Partial Public Class frmFis
         BH = New clsBEDEN_HAREKETLERI(True, False, "BEDEN_HAREKETLERI")
         Dim cEvrakAciklamalari As New clsEVRAK_ACIKLAMALARI(True)
         Dim FisInfo As Integer
+        Dim bAciklamaKaydedildi As Boolean = False
         Dim Sth As clsSTOK_HAREKETLERI
         Dim sCommand1 As SqlServerCe.SqlCeCommand
 
@@ -82,7 +83,7 @@ Partial Public Class frmFis
                     .ssip_special3 = ""
 
                     .ssip_belgeno = txtBelgeNo.Text
-                    .ssip_belge_tarih = .ssip_tarih
+                    .ssip_belge_tarih = dtBelgeTarih.Value
 
                     .ssip_RECno = Sth.sth_RECno
                     .ssip_teslim_tarih = Sth.sth_malkbl_sevk_tarihi
@@ -108,7 +109,8 @@ Partial Public Class frmFis
                     FisInfo = .ssip_RECno
                 End With
 
-                If ix = 0 Then
+                If Not bAciklamaKaydedildi Then
+                    bAciklamaKaydedildi = True
                     With cEvrakAciklamalari
 
 
