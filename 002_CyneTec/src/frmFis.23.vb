@@ -179,7 +179,10 @@ Partial Public Class frmFis
                             If .KalanFisTutar > 0 Then
                                 ' If KayitOnGereksinim rejects the remaining amount, the save
                                 ' stops.
-                                If KayitOnGereksinim(.KalanFisTutar) = False Then Return False
+                                If KayitOnGereksinim(.KalanFisTutar) = False Then
+                                    .Dispose()
+                                    Return False
+                                End If
                             End If
                             nTahsilatRecNo = .TahsilatReferansNo
                             sTahsilatEvrakSeri = .EvrakSeri
@@ -243,9 +246,9 @@ Partial Public Class frmFis
                 .cha_d_cins = cCARI_HESAPLAR.cari_doviz_cinsi
                 lDovizCinsi = cCARI_HESAPLAR.cari_doviz_cinsi
             End If
-            ' The rate always follows the customer's currency, even when the account code is a
-            ' cash box.
-            dKur = GetDovizKuru(cCARI_HESAPLAR.cari_doviz_cinsi, AktifDovizTuru)
+            ' The rate follows the header currency, so a cash box uses the rate of its own
+            ' currency.
+            dKur = GetDovizKuru(lDovizCinsi, AktifDovizTuru)
             If dKur = 0 Then dKur = 1
 
             .cha_ciro_cari_kodu = cCARI_HESAPLAR.cari_kod
@@ -287,6 +290,10 @@ Partial Public Class frmFis
             .cha_ft_iskonto4 = 0
             .cha_ft_iskonto5 = 0
             .cha_ft_iskonto6 = 0
+            .cha_ft_masraf1 = 0
+            .cha_ft_masraf2 = 0
+            .cha_ft_masraf3 = 0
+            .cha_ft_masraf4 = 0
             .cha_vergi1 = 0
             .cha_vergi2 = 0
             .cha_vergi3 = 0
@@ -626,15 +633,15 @@ Partial Public Class frmFis
                         StokBakiyeGuncelle(cDEPOLAR_Cikis.dep_no, .sth_stok_kod, .sth_tip, .sth_miktar, True)
                     End If
 
-                    ' From here on, this handler replaces Err_. A failing statement in this loop
-                    ' and in the rest of the function is skipped, and execution continues.
+                    ' While the description is cut, a failing statement is skipped. The handler is
+                    ' set back to Err_ before the rows are written.
                     On Error Resume Next
 
                     If .sth_aciklama.Length > iAciklamaMaksimum Then
                         .sth_aciklama = .sth_aciklama.Substring(0, iAciklamaMaksimum)
                     End If
 
-                    On Error Resume Next
+                    On Error GoTo Err_
                     If Not .sth_RECno = 0 Then
                         .Update_Local()
                     Else
@@ -683,6 +690,7 @@ Partial Public Class frmFis
                         If .Result = MsgBoxResult.Ok Then
                             glb_RptFatura = .ReportName
                         End If
+                        .Dispose()
                     End With
                 End If
 
