@@ -285,8 +285,8 @@ Partial Public Class frmFis
                 IadeEvraktur = typEvrakTuru.Irsaliye_IhracKayitliMalIadeCikis
             ElseIf EvrakTuru = typEvrakTuru.Irsaliye_KonsinyeAlis Then
                 IadeEvraktur = typEvrakTuru.Irsaliye_KonsinyeIadeCikis
-            ElseIf EvrakTuru = typEvrakTuru.Irsaliye_PerakendeIadeCikis Then
-                IadeEvraktur = typEvrakTuru.Irsaliye_PerakendeAlis
+            ElseIf EvrakTuru = typEvrakTuru.Irsaliye_PerakendeAlis Then
+                IadeEvraktur = typEvrakTuru.Irsaliye_PerakendeIadeCikis
             ElseIf EvrakTuru = typEvrakTuru.Irsaliye_ToptanAlis Then
                 IadeEvraktur = typEvrakTuru.Irsaliye_ToptanIadeCikis
             End If
@@ -392,13 +392,13 @@ Partial Public Class frmFis
                     If .sth_aciklama.Length > aciklama_max_karakter Then
                         .sth_aciklama = .sth_aciklama.Substring(0, aciklama_max_karakter)
                     End If
-                    On Error Resume Next
+                    On Error GoTo HATA
 
                     If .sth_RECno = 0 Then
                         .sth_create_date = .sth_tarih
-                        .sth_create_date = DateAdd(DateInterval.Hour, Now.Hour, .sth_lastup_date)
-                        .sth_create_date = DateAdd(DateInterval.Minute, Now.Minute, .sth_lastup_date)
-                        .sth_create_date = DateAdd(DateInterval.Second, Now.Second, .sth_lastup_date)
+                        .sth_create_date = DateAdd(DateInterval.Hour, Now.Hour, .sth_create_date)
+                        .sth_create_date = DateAdd(DateInterval.Minute, Now.Minute, .sth_create_date)
+                        .sth_create_date = DateAdd(DateInterval.Second, Now.Second, .sth_create_date)
 
                         .Insert_Local()
                     Else
@@ -522,13 +522,13 @@ Partial Public Class frmFis
                 If .sth_aciklama.Length > aciklama_max_karakter Then
                     STOK_HAREKETLERI.sth_aciklama = .sth_aciklama.Substring(0, aciklama_max_karakter)
                 End If
-                On Error Resume Next
+                On Error GoTo HATA
 
                 If .sth_RECno = 0 Then
                     .sth_create_date = .sth_tarih
-                    .sth_create_date = DateAdd(DateInterval.Hour, Now.Hour, .sth_lastup_date)
-                    .sth_create_date = DateAdd(DateInterval.Minute, Now.Minute, .sth_lastup_date)
-                    .sth_create_date = DateAdd(DateInterval.Second, Now.Second, .sth_lastup_date)
+                    .sth_create_date = DateAdd(DateInterval.Hour, Now.Hour, .sth_create_date)
+                    .sth_create_date = DateAdd(DateInterval.Minute, Now.Minute, .sth_create_date)
+                    .sth_create_date = DateAdd(DateInterval.Second, Now.Second, .sth_create_date)
 
                     .Insert_Local()
                 Else
@@ -615,7 +615,7 @@ Partial Public Class frmFis
                         ' closes with Ok.
                         If .Result = MsgBoxResult.Ok Then glb_RptIrsaliye = .ReportName
                     End With
-                    frmPrintDesigners1 = Nothing
+                    frmPrintDesigners1.Dispose()
 
                 End If
 
