@@ -87,6 +87,7 @@ Err_:
         Dim i As Long
         Dim lngSiraNo As Long
         Dim lngOdemePlanNo As Long = 0
+        Dim lngYazdirRECno As Long = 0
         Dim ID As String
 
         cEVRAK_ACIKLAMALARI = New clsEVRAK_ACIKLAMALARI(True)
@@ -129,6 +130,7 @@ Err_:
             cmdCE.CommandText = "SELECT COUNT(*) as ToplamKayit FROM SIPARISLER WHERE sip_fileid=21 AND sip_tip=" & cSIPARISLER.sip_tip & " AND sip_cins=" & cSIPARISLER.sip_cins & " AND sip_evrakno_seri=@seri AND sip_evrakno_sira = " & CLng(txtEvrakSira.Text)
             If IfDBNull(cmdCE.ExecuteScalar, 0) > 0 Then
                 MsgBox("Aynı evrak seri ve sıra numarasından başka bir kayıt daha var!" & vbNewLine & "Evrak Seri:" & txtEvrakSeri.Text & "  Sıra No:" & txtEvrakSira.Text)
+                cmdCE.Dispose()
                 Exit Function
             End If
         End If    'RECno=0 ise
@@ -271,6 +273,7 @@ Err_:
                         .Update_Local()
                     End If
                 End With
+                lngYazdirRECno = cSIPARISLER.sip_RECno
 
                 With cBEDEN_HAREKETLERI
                     .BdnHar_DRECid_DBCno = 0
@@ -291,6 +294,7 @@ Err_:
                 lngSiraNo = lngSiraNo + 1
             End If
         Next i
+        cmdCE.Dispose()
 
         ' The result is set before printing, so an error while printing still leaves it True. The
         ' duplicate exit and the error handler leave it unset.
@@ -310,15 +314,17 @@ Err_:
                         If .Result = MsgBoxResult.Ok Then
                             glb_RptSiparis = .ReportName
                         End If
+                        .Dispose()
                     End With
                 End If
-                Call Siparis_Yazdir(cSIPARISLER.sip_RECno)
+                Call Siparis_Yazdir(lngYazdirRECno)
             End If
         End If
 
         System.Windows.Forms.Application.DoEvents()
         Exit Function
 Err_:
+        If Not cmdCE Is Nothing Then cmdCE.Dispose()
         MsgBox("(Kaydet_StokSiparis) Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
