@@ -148,16 +148,16 @@ Partial Public Class frmFis
                     .kon_fileid = 46
                     If .kon_RECno = 0 Then
                         .kon_create_date = .kon_tarih
-                        .kon_create_date = DateAdd(DateInterval.Hour, Now.Hour, .kon_lastup_date)
-                        .kon_create_date = DateAdd(DateInterval.Minute, Now.Minute, .kon_lastup_date)
-                        .kon_create_date = DateAdd(DateInterval.Second, Now.Second, .kon_lastup_date)
+                        .kon_create_date = DateAdd(DateInterval.Hour, Now.Hour, .kon_create_date)
+                        .kon_create_date = DateAdd(DateInterval.Minute, Now.Minute, .kon_create_date)
+                        .kon_create_date = DateAdd(DateInterval.Second, Now.Second, .kon_create_date)
 
                         .Insert_Local()
                     Else
                         .kon_create_date = .kon_tarih
-                        .kon_create_date = DateAdd(DateInterval.Hour, Now.Hour, .kon_lastup_date)
-                        .kon_create_date = DateAdd(DateInterval.Minute, Now.Minute, .kon_lastup_date)
-                        .kon_create_date = DateAdd(DateInterval.Second, Now.Second, .kon_lastup_date)
+                        .kon_create_date = DateAdd(DateInterval.Hour, Now.Hour, .kon_create_date)
+                        .kon_create_date = DateAdd(DateInterval.Minute, Now.Minute, .kon_create_date)
+                        .kon_create_date = DateAdd(DateInterval.Second, Now.Second, .kon_create_date)
 
                         .Update_Local()
                     End If
@@ -199,6 +199,7 @@ Partial Public Class frmFis
                         If .Result = MsgBoxResult.Ok Then
                             glb_RptIrsaliye = .ReportName
                         End If
+                        .Dispose()
                     End With
                 End If
                 KonsinyeIrsaliye_Yazdir()
@@ -367,9 +368,9 @@ ErrHandler:
                     End If
                     If .pro_RECno = 0 Then
                         .pro_create_date = .pro_tarihi
-                        .pro_create_date = DateAdd(DateInterval.Hour, Now.Hour, .pro_lastup_date)
-                        .pro_create_date = DateAdd(DateInterval.Minute, Now.Minute, .pro_lastup_date)
-                        .pro_create_date = DateAdd(DateInterval.Second, Now.Second, .pro_lastup_date)
+                        .pro_create_date = DateAdd(DateInterval.Hour, Now.Hour, .pro_create_date)
+                        .pro_create_date = DateAdd(DateInterval.Minute, Now.Minute, .pro_create_date)
+                        .pro_create_date = DateAdd(DateInterval.Second, Now.Second, .pro_create_date)
                         .Insert_Local()
                     Else
                         .Update_Local()

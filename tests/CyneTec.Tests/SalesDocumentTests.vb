@@ -305,6 +305,9 @@ Public Class SalesDocumentTests
         Assert.Equal("I|1|C001|1|2|600|108|1|1|0" & vbLf & "IG|1|C001|1|1|300|54|13|0|1" & vbLf & "IG|2|T001|2|5|1500|270|13|0|0" & vbLf & "I|2|T001|1|1|300|54|1|1|1",
                      Satirlar("SELECT sth_evrakno_seri,sth_evrakno_sira,sth_cari_kodu,sth_cikis_depo_no,sth_miktar,sth_tutar,sth_vergi,sth_evraktip,sth_tip,sth_normal_iade FROM STOK_HAREKETLERI ORDER BY sth_RECno"))
         Assert.Equal("K|1|T001|S001|4|0", Satirlar("SELECT kon_evrakno_seri,kon_evrakno_sira,kon_cari_kod,kon_stok_kod,kon_miktar,kon_tip FROM KONSINYE_HAREKETLERI"))
+        ' The consignment line is stamped at its creation as at its last update: the document day at the save's time.
+        Dim oKon As DataRow = Yerel("SELECT kon_lastup_date,kon_create_date FROM KONSINYE_HAREKETLERI").Rows(0)
+        Assert.InRange(CDate(oKon(1)).Subtract(CDate(oKon(0))).TotalSeconds, -1.0, 1.0)
         Assert.Equal("S001|1|48" & vbLf & "S001|2|5" & vbLf & "C001|0", Bakiyeler())
         Assert.Equal({3L, 3L, 2L}, {glb_IrsaliyeGuncelSira, glb_IrsaliyeGuncelSiraGiris, glb_KonsinyeGuncelSira})
         Assert.Equal("S001|" & F2(2) & vbLf & F2(708), Oku(Sub(f) f.FormEdit_Irsaliye(1)))
