@@ -38,8 +38,8 @@ Partial Public Class frmFis
         '********************************************************************************************************
         ' Kendisini otomatik terekrar çağırmasını engeller
         If bNoAction = True Then Exit Sub
-        ' The flag must be set before any text box is written below. It is cleared only at the
-        ' normal end of the method.
+        ' The flag must be set before any text box is written below. It is cleared at the normal
+        ' end of the method and in the error handler.
         bNoAction = True
 
         Dim i As Long
@@ -138,7 +138,10 @@ Partial Public Class frmFis
             lblToplamIskontoYuzdesi.Text = Format(nTopIskonto * 100 / nAraToplam, "#,##0.00")
             ' The expense percentage is of the net after discounts, the same base as
             ' mMasrafYuzde(1).
-            lblToplamMasrafYuzdesi.Text = Format(nTopMasraf * 100 / cAraToplam, "#,##0.00")
+            If cAraToplam <> 0 Then lblToplamMasrafYuzdesi.Text = Format(nTopMasraf * 100 / cAraToplam, "#,##0.00") Else lblToplamMasrafYuzdesi.Text = Format(0, "#,##0.00")
+        Else
+            lblToplamIskontoYuzdesi.Text = Format(0, "#,##0.00")
+            lblToplamMasrafYuzdesi.Text = Format(0, "#,##0.00")
         End If
 
         ' Tek Tek iskonto tutar ve yüzde değerlerini belirt
@@ -218,6 +221,7 @@ Partial Public Class frmFis
         bNoAction = False
         Exit Sub
 HataYakala:
+        bNoAction = False
         MsgBox("(IskontoMasrafHesapla) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -277,6 +281,9 @@ HataYakala:
         cmd.Dispose()
         Exit Sub
 HataVar:
+        If Not preview Is Nothing Then preview.Dispose()
+        If Not Dr Is Nothing Then Dr.Close() : Dr.Dispose()
+        If Not cmd Is Nothing Then cmd.Dispose()
         MsgBox("(Fatura_Yazdir) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -325,6 +332,9 @@ HataVar:
         cmd.Dispose()
         Exit Sub
 HataVar:
+        If Not preview Is Nothing Then preview.Dispose()
+        If Not Dr Is Nothing Then Dr.Close() : Dr.Dispose()
+        If Not cmd Is Nothing Then cmd.Dispose()
         MsgBox("(Irsaliye_Yazdir) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -373,6 +383,9 @@ HataVar:
         cmd.Dispose()
         Exit Sub
 HataVar:
+        If Not preview Is Nothing Then preview.Dispose()
+        If Not Dr Is Nothing Then Dr.Close() : Dr.Dispose()
+        If Not cmd Is Nothing Then cmd.Dispose()
         MsgBox("(KonsinyeIrsaliye_Yazdir) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -430,6 +443,9 @@ HataVar:
         cmd.Dispose()
         Exit Sub
 HataVar:
+        If Not preview Is Nothing Then preview.Dispose()
+        If Not Dr Is Nothing Then Dr.Close() : Dr.Dispose()
+        If Not cmd Is Nothing Then cmd.Dispose()
         MsgBox("(AmbarFisi_Yazdir) Hata:" & Err.Number & "-" & Err.Description)
 
     End Sub
@@ -465,6 +481,7 @@ HataVar:
             With selform
                 .FormShow(typAnaEvrakTuru.AmbarDepolarArasiSiparisFisi)
                 If .Result = MsgBoxResult.Ok Then glb_RptDepolarArasiSiparisFisi = .ReportName
+                .Dispose()
             End With
         End If
         Dim ReportName As String
@@ -482,9 +499,11 @@ HataVar:
         cmd.Dispose()
         Exit Sub
 HataVar:
+        If Not preview Is Nothing Then preview.Dispose()
         If Not Dr Is Nothing Then
             Dr.Close()
         End If
+        If Not cmd Is Nothing Then cmd.Dispose()
         MsgBox("(DepolarArasiSiparisFisi_Yazdir) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -524,9 +543,11 @@ HataVar:
         cmd.Dispose()
         Exit Sub
 HataVar:
+        If Not preview Is Nothing Then preview.Dispose()
         If Not Dr Is Nothing Then
             Dr.Close()
         End If
+        If Not cmd Is Nothing Then cmd.Dispose()
         MsgBox("(Siparis_Yazdir) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
