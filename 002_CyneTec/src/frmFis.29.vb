@@ -125,7 +125,9 @@ Partial Public Class frmFis
                                     .sth_miktar2 = .sth_miktar2 + dblMiktar
                                     .sth_tutar += (dblUnitPrice * dblMiktar)
                                     'Vergi için
-                                    CType(clSTOK_HAREKETLERI(i), clsSTOK_HAREKETLERI).sth_vergi = CType(dblVergi * CType(clSTOK_HAREKETLERI(i), clsSTOK_HAREKETLERI).sth_tutar / oldTutar, Double)
+                                    If oldTutar <> 0 Then
+                                        CType(clSTOK_HAREKETLERI(i), clsSTOK_HAREKETLERI).sth_vergi = CType(dblVergi * CType(clSTOK_HAREKETLERI(i), clsSTOK_HAREKETLERI).sth_tutar / oldTutar, Double)
+                                    End If
                                 End With
                             End If
                             Me.RefreshDetay()
@@ -217,6 +219,7 @@ Partial Public Class frmFis
                                 MsgBox("Okutulan satır sayısı " & glb_MaxSatirGiris & " den fazla olamaz.", MsgBoxStyle.Information)
                                 txtBarcode.Text = ""
                                 txtBarcode.Focus()
+                                fForm.Dispose()
                                 Exit Function
                             End If
 
@@ -237,6 +240,7 @@ Partial Public Class frmFis
                             clSTOK_HAREKETLERI.Add(.cSTOK_HAREKETLERI)
                             clSTOKLAR.Add(.cSTOKLAR)
                             clBEDEN_HAREKETLERI.Add(.cBEDEN_HAREKETLERI)
+                            SatirCounter += 1
                         End If
 
                     Else
@@ -313,6 +317,7 @@ Partial Public Class frmFis
                                             ' A removal scan arrives already negated, so it
                                             ' subtracts them.
                                             .sth_tutar = .sth_tutar + fForm.cSTOK_HAREKETLERI.sth_tutar
+                                            .sth_vergi = .sth_vergi + fForm.cSTOK_HAREKETLERI.sth_vergi
                                             .sth_iskonto1 = .sth_iskonto1 + fForm.cSTOK_HAREKETLERI.sth_iskonto1
                                             .sth_iskonto2 = .sth_iskonto2 + fForm.cSTOK_HAREKETLERI.sth_iskonto2
                                             .sth_iskonto3 = .sth_iskonto3 + fForm.cSTOK_HAREKETLERI.sth_iskonto3
@@ -334,6 +339,7 @@ Partial Public Class frmFis
                                 MsgBox("Okutulan satır sayısı " & glb_MaxSatirGiris & " den fazla olamaz.", MsgBoxStyle.Information)
                                 txtBarcode.Text = ""
                                 txtBarcode.Focus()
+                                fForm.Dispose()
                                 Exit Function
                             End If
 
@@ -449,18 +455,22 @@ Partial Public Class frmFis
                                     .sth_miktar2 = .sth_miktar2 + dblMiktar
                                     .sth_tutar += (dblUnitPrice * dblMiktar)
                                     'Vergi için
-                                    CType(clSTOK_HAREKETLERI(i), clsSTOK_HAREKETLERI).sth_vergi = CType(dblVergi * CType(clSTOK_HAREKETLERI(i), clsSTOK_HAREKETLERI).sth_tutar / oldTutar, Double)
+                                    If oldTutar <> 0 Then
+                                        CType(clSTOK_HAREKETLERI(i), clsSTOK_HAREKETLERI).sth_vergi = CType(dblVergi * CType(clSTOK_HAREKETLERI(i), clsSTOK_HAREKETLERI).sth_tutar / oldTutar, Double)
+                                    End If
                                     ' Each discount grows in proportion to the added quantity. For
                                     ' example, a discount of 5 on a quantity of 2, with 1.5
                                     ' scanned, becomes 5 + 5 * 1.5 / 2 = 8.75. A removal scan
                                     ' carries a negative dblMiktar and shrinks the discount the
                                     ' same way.
-                                    .sth_iskonto1 = .sth_iskonto1 + dblSthIskonto1 * dblMiktar / dblSthMiktar
-                                    .sth_iskonto2 = .sth_iskonto2 + dblSthIskonto2 * dblMiktar / dblSthMiktar
-                                    .sth_iskonto3 = .sth_iskonto3 + dblSthIskonto3 * dblMiktar / dblSthMiktar
-                                    .sth_iskonto4 = .sth_iskonto4 + dblSthIskonto4 * dblMiktar / dblSthMiktar
-                                    .sth_iskonto5 = .sth_iskonto5 + dblSthIskonto5 * dblMiktar / dblSthMiktar
-                                    .sth_iskonto6 = .sth_iskonto6 + dblSthIskonto6 * dblMiktar / dblSthMiktar
+                                    If dblSthMiktar <> 0 Then
+                                        .sth_iskonto1 = .sth_iskonto1 + dblSthIskonto1 * dblMiktar / dblSthMiktar
+                                        .sth_iskonto2 = .sth_iskonto2 + dblSthIskonto2 * dblMiktar / dblSthMiktar
+                                        .sth_iskonto3 = .sth_iskonto3 + dblSthIskonto3 * dblMiktar / dblSthMiktar
+                                        .sth_iskonto4 = .sth_iskonto4 + dblSthIskonto4 * dblMiktar / dblSthMiktar
+                                        .sth_iskonto5 = .sth_iskonto5 + dblSthIskonto5 * dblMiktar / dblSthMiktar
+                                        .sth_iskonto6 = .sth_iskonto6 + dblSthIskonto6 * dblMiktar / dblSthMiktar
+                                    End If
                                 End With
                             End If
                             Me.RefreshDetay()
@@ -516,6 +526,7 @@ Partial Public Class frmFis
                         If SipMiktarKontrol(.cSTOK_HAREKETLERI, .cBEDEN_HAREKETLERI) = False Then
                             txtBarcode.Text = ""
                             txtBarcode.Focus()
+                            fForm.Dispose()
                             Exit Function
                         End If
 
@@ -529,6 +540,7 @@ Partial Public Class frmFis
                                 MsgBox("Okutulan satır sayısı " & glb_MaxSatirGiris & " den fazla olamaz.", MsgBoxStyle.Information)
                                 txtBarcode.Text = ""
                                 txtBarcode.Focus()
+                                fForm.Dispose()
                                 Exit Function
                             End If
 
@@ -655,6 +667,7 @@ Partial Public Class frmFis
                                             With CType(clSTOK_HAREKETLERI(i), clsSTOK_HAREKETLERI)
                                                 .sth_miktar2 = .sth_miktar2 + fForm.cSTOK_HAREKETLERI.sth_miktar2
                                                 .sth_tutar = .sth_tutar + fForm.cSTOK_HAREKETLERI.sth_tutar
+                                                .sth_vergi = .sth_vergi + fForm.cSTOK_HAREKETLERI.sth_vergi
                                                 .sth_iskonto1 = .sth_iskonto1 + fForm.cSTOK_HAREKETLERI.sth_iskonto1
                                                 .sth_iskonto2 = .sth_iskonto2 + fForm.cSTOK_HAREKETLERI.sth_iskonto2
                                                 .sth_iskonto3 = .sth_iskonto3 + fForm.cSTOK_HAREKETLERI.sth_iskonto3
@@ -706,6 +719,7 @@ Partial Public Class frmFis
                                             With CType(clSTOK_HAREKETLERI(i), clsSTOK_HAREKETLERI)
                                                 .sth_miktar2 = .sth_miktar2 + fForm.cSTOK_HAREKETLERI.sth_miktar2
                                                 .sth_tutar = .sth_tutar + fForm.cSTOK_HAREKETLERI.sth_tutar
+                                                .sth_vergi = .sth_vergi + fForm.cSTOK_HAREKETLERI.sth_vergi
                                                 .sth_iskonto1 = .sth_iskonto1 + fForm.cSTOK_HAREKETLERI.sth_iskonto1
                                                 .sth_iskonto2 = .sth_iskonto2 + fForm.cSTOK_HAREKETLERI.sth_iskonto2
                                                 .sth_iskonto3 = .sth_iskonto3 + fForm.cSTOK_HAREKETLERI.sth_iskonto3
@@ -729,6 +743,7 @@ Partial Public Class frmFis
                                 MsgBox("Okutulan satır sayısı " & glb_MaxSatirGiris & " den fazla olamaz.", MsgBoxStyle.Information)
                                 txtBarcode.Text = ""
                                 txtBarcode.Focus()
+                                fForm.Dispose()
                                 Exit Function
                             End If
 

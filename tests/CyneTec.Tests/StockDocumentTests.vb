@@ -329,10 +329,12 @@ Public Class StockDocumentTests
     End Sub
 
     ' Job 36: a count of shelf R-07 in warehouse 2 (5 + 2 x S001) from frmSayimlar, with its checks (no line,
-    ' quantity not numeric, no warehouse), saved to SAYIM_SONUCLARI and read back by Düzelt.
+    ' quantity not numeric, a third line past a line limit of 2, no warehouse), saved to SAYIM_SONUCLARI and read
+    ' back by Düzelt.
     <Fact>
     Public Sub Sayim()
         Hazirla()
+        glb_MaxSatirGiris = 2
         Dim sOkunan As String = ""
         Dim fMiktar As Func(Of String, TestEnv.DriveStep) = Function(m) TestEnv.OnForm(Of frmFisItemSayim)(Sub(i)
                                                                                                                i.txtMiktar.Text = m
@@ -341,7 +343,7 @@ Public Class StockDocumentTests
         Dim s As New List(Of TestEnv.DriveStep) From {TestEnv.OnForm(Of frmSayimlar)(Sub(f) Bas(f.cmdYeni))}
         s.AddRange(Kaydet())
         s.Add(TestEnv.OnForm(Of frmFis)(Sub(f) f.txtRafKodu.Text = "R-07"))
-        s.AddRange({Okut(BARKOD), fMiktar("beş"), fMiktar("5"), Okut(BARKOD), fMiktar("2")})
+        s.AddRange({Okut(BARKOD), fMiktar("beş"), fMiktar("5"), Okut(BARKOD), fMiktar("2"), Okut(BARKOD), fMiktar("1")})
         s.AddRange(Kaydet())
         s.AddRange(Depo(False, 2))
         s.AddRange(Kaydet())
@@ -360,7 +362,7 @@ Public Class StockDocumentTests
                               f.FormShow()
                           End Using
                       End Sub, s.ToArray())
-        Assert.Equal({"Kaydetmek istediğinizden emin misiniz?", "Hiç kayıt girilmemiş!", "Miktar sayısal bir ifade olmak zorundadır!", "Kaydetmek istediğinizden emin misiniz?",
+        Assert.Equal({"Kaydetmek istediğinizden emin misiniz?", "Hiç kayıt girilmemiş!", "Miktar sayısal bir ifade olmak zorundadır!", "Okutulan satır sayısı 2 den fazla olamaz.", "Kaydetmek istediğinizden emin misiniz?",
                       "Lütfen depo seçiniz!", "Kaydetmek istediğinizden emin misiniz?", "Yaptığınız işlemler iptal edilecektir. Fişten çıkmak istediğinizden emin misiniz?"}, TestEnv.Messages)
         Assert.Equal("1|0|2|S001|R-07|5|1;1|1|2|S001|R-07|2|1", Satirlar("SELECT sym_evrakno,sym_satirno,sym_depono,sym_Stokkodu,sym_rafkodu,sym_miktar1,sym_birim_pntr FROM SAYIM_SONUCLARI ORDER BY sym_satirno"))
         Assert.Equal("1 R-07 2-DEPO2 2", sOkunan)
