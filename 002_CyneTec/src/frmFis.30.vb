@@ -58,6 +58,7 @@ Partial Public Class frmFis
                                 SipCariKod = .CariKod
                             Else
                                 sForm3.Dispose()
+                                sForm2.Dispose()
                                 Exit Sub
                             End If
                         End With
@@ -68,6 +69,7 @@ Partial Public Class frmFis
                         ' opens.
                         If cDEPOLAR_Cikis.dep_no = cDEPOLAR_Giris.dep_no Then
                             MsgBox("Lütfen depo seçiniz!", MsgBoxStyle.Information)
+                            sForm2.Dispose()
                             Exit Sub
                         End If
                     End If
@@ -120,6 +122,7 @@ Partial Public Class frmFis
                             If dbConn.State <> ConnectionState.Open Then
                                 If StartDBConn() = False Then
                                     MsgBox("Uzak sunucu bağlantısı kurulamadı!", MsgBoxStyle.Information)
+                                    sForm2.Dispose()
                                     Exit Sub
                                 Else
                                     DBConnState = True
@@ -139,6 +142,7 @@ Partial Public Class frmFis
                             cCARI_HESAPLAR.cari_RECno = iCariRecNo
                             If cCARI_HESAPLAR.Select_Online = False Then
                                 MsgBox("Cari kart yüklenemedi. Lütfen tekrar deneyiniz", MsgBoxStyle.Information)
+                                sForm2.Dispose()
                                 Exit Sub
                             End If
                         Else
@@ -153,6 +157,7 @@ Partial Public Class frmFis
                             cCARI_HESAPLAR.cari_RECno = iCariRecNo
                             If cCARI_HESAPLAR.Select_Local = False Then
                                 MsgBox("Cari kart yüklenemedi. Lütfen tekrar deneyiniz", MsgBoxStyle.Information)
+                                sForm2.Dispose()
                                 Exit Sub
                             End If
                         End If
@@ -167,6 +172,7 @@ Partial Public Class frmFis
                         If dbConn.State <> ConnectionState.Open Then
                             If StartDBConn() = False Then
                                 MsgBox("Uzak sunucu bağlantısı kurulamadı!", MsgBoxStyle.Information)
+                                sForm2.Dispose()
                                 Exit Sub
                             Else
                                 DBConnState = True
@@ -199,6 +205,7 @@ Partial Public Class frmFis
                         End If
                         SQLReader.Close()
                         cmd.Dispose()
+                        If DBConnState = True Then StopDBConn()
 
                     Else
                         Dim sCmd As New SqlServerCe.SqlCeCommand
@@ -365,6 +372,7 @@ ErrorHandler:
 
                     ' Closes the remote connection only if this block opened it.
                     If DBConnState = True Then StopDBConn()
+                    DBConnState = False
                 Else
                     Dim cmd As New SqlServerCe.SqlCeCommand
                     cmd.Connection = dbConnCE
@@ -483,6 +491,7 @@ ErrorHandler:
         Exit Sub
 
 ErrorHandler:
+        If DBConnState = True Then StopDBConn()
         MsgBox("(SiparisiYerlestir) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
