@@ -108,6 +108,7 @@ Partial Public Class frmFis
                 End If
                 sqlRdr.Close()
             End If
+            If bStartConn = True Then Call StopDBConn()
         End If
 
         Return cSTOK_HAREKETLERI
@@ -116,6 +117,7 @@ ExitHandler:
         Exit Function
 
 ErrorHandler:
+        If bStartConn = True Then Call StopDBConn()
         RaiseError("CariStokIskontoUygula")
     End Function
 
@@ -257,7 +259,7 @@ ErrorHandler:
         ApplyIskonto(5, True, False, 1)
     End Sub
     Private Sub btnIskonto6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnIskonto6.Click
-        If bEditIndirimSatir(5) = False Then
+        If bEditIndirimSatir(6) = False Then
             MsgBox("Genel indirim 6 uygulanamaz!", MsgBoxStyle.Information)
             Exit Sub
         End If
@@ -433,6 +435,7 @@ ErrHand:
         ' Each reader is closed here only if it was created before the error.
         If IsNothing(sqlCeRdr) = False Then sqlCeRdr.Close()
         If IsNothing(sqlRdr) = False Then sqlRdr.Close()
+        If bStartConn = True Then Call StopDBConn()
         MsgBox("(LoadCombo_AnaGrup) Hata:" & Err.Number.ToString & "-" & Err.Description)
         GoTo ExitHandler
     End Sub
@@ -508,6 +511,7 @@ ExitHandler:
 ErrHand:
         If IsNothing(sqlCeRdr) = False Then sqlCeRdr.Close()
         If IsNothing(sqlRdr) = False Then sqlRdr.Close()
+        If bStartConn = True Then Call StopDBConn()
         MsgBox("(LoadCombo_AltGrup) Hata:" & Err.Number.ToString & "-" & Err.Description)
         GoTo ExitHandler
     End Sub
@@ -571,6 +575,7 @@ ExitHandler:
 ErrHand:
         If IsNothing(sqlCeRdr) = False Then sqlCeRdr.Close()
         If IsNothing(sqlRdr) = False Then sqlRdr.Close()
+        If bStartConn = True Then Call StopDBConn()
         MsgBox("(LoadCombo_Kategori) Hata:" & Err.Number.ToString & "-" & Err.Description)
         GoTo ExitHandler
     End Sub
