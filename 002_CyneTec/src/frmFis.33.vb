@@ -250,6 +250,7 @@ Devam:
 
         Exit Sub
 hata:
+        If bCloseConn = True Then StopDBConn()
         MsgBox("(cmdListele) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
