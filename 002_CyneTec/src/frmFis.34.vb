@@ -77,6 +77,7 @@ Partial Public Class frmFis
                     If Not SipMiktarKontrol(.cSTOK_HAREKETLERI, .cBEDEN_HAREKETLERI) Then
                         Me.txtBarcode.Text = ""
                         Me.txtBarcode.Focus()
+                        frmFisItem.Dispose()
                         Exit Function
                     End If
                     ' The barcode is written before SiparisSevkinIcineEkle, so a line it adds to
@@ -91,6 +92,7 @@ Partial Public Class frmFis
                             MsgBox("Okutulan satır sayısı " & glb_MaxSatirGiris & " den fazla olamaz.")
                             Me.txtBarcode.Text = ""
                             Me.txtBarcode.Focus()
+                            frmFisItem.Dispose()
                             Exit Function
                         End If
                         'son eklenen urunun barkod bilgisini, stok rec no yerine satirdaki aciklama alanina yaz
@@ -206,6 +208,7 @@ Partial Public Class frmFis
                                     'Fişin bir satırında çıkış yapılıyorkende ama sayı sıfırın altına düşmediyse eskisi gibi devam edilecek
                                     CType(clSTOK_HAREKETLERI.Item(li), clsSTOK_HAREKETLERI).sth_miktar2 = CType(clSTOK_HAREKETLERI.Item(li), clsSTOK_HAREKETLERI).sth_miktar2 + .cSTOK_HAREKETLERI.sth_miktar2
                                     CType(clSTOK_HAREKETLERI.Item(li), clsSTOK_HAREKETLERI).sth_tutar = CType(clSTOK_HAREKETLERI.Item(li), clsSTOK_HAREKETLERI).sth_tutar + .cSTOK_HAREKETLERI.sth_tutar
+                                    CType(clSTOK_HAREKETLERI.Item(li), clsSTOK_HAREKETLERI).sth_vergi = CType(clSTOK_HAREKETLERI.Item(li), clsSTOK_HAREKETLERI).sth_vergi + .cSTOK_HAREKETLERI.sth_vergi
                                     CType(clSTOK_HAREKETLERI.Item(li), clsSTOK_HAREKETLERI).sth_iskonto1 = CType(clSTOK_HAREKETLERI.Item(li), clsSTOK_HAREKETLERI).sth_iskonto1 + .cSTOK_HAREKETLERI.sth_iskonto1
                                     CType(clSTOK_HAREKETLERI.Item(li), clsSTOK_HAREKETLERI).sth_iskonto2 = CType(clSTOK_HAREKETLERI.Item(li), clsSTOK_HAREKETLERI).sth_iskonto2 + .cSTOK_HAREKETLERI.sth_iskonto2
                                     CType(clSTOK_HAREKETLERI.Item(li), clsSTOK_HAREKETLERI).sth_iskonto3 = CType(clSTOK_HAREKETLERI.Item(li), clsSTOK_HAREKETLERI).sth_iskonto3 + .cSTOK_HAREKETLERI.sth_iskonto3
@@ -229,6 +232,7 @@ Partial Public Class frmFis
                             MsgBox("Okutulan satır sayısı " & glb_MaxSatirGiris & " den fazla olamaz.")
                             Me.txtBarcode.Text = ""
                             Me.txtBarcode.Focus()
+                            frmFisItem.Dispose()
                             Exit Function
                         End If
                         'son eklenen urunun barkod bilgisini, stok rec no yerine satirdaki aciklama alanina yaz
@@ -266,6 +270,7 @@ Partial Public Class frmFis
 ' Any runtime error in the function ends here with its number and description shown.
 hata:
         MsgBox("(Bul) HATA:" & Err.Number & " " & Err.Description)
+        If frmFisItem IsNot Nothing Then frmFisItem.Dispose()
     End Function
 
     Private Sub btnKlavye_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnKlavye.Click
