@@ -117,8 +117,8 @@ Partial Public Class frmFis
                         ' of what each line has left. Example: total 100, discount 1 amount 10 and
                         ' discount 2 amount 9 give a base of 90 and 10%, so a line of 60 with 6
                         ' already off gets 5.4.
-                        fIskontoTutarFarki = fIskontoTutarFarki - CDbl(txtIskontoTutar1.Text)
-                        fIskontoYuzdesi = (100 * fIskontoTutar) / fIskontoTutarFarki
+                        fIskontoTutarFarki = fIskontoTutarFarki - TutarDegeri(txtIskontoTutar1.Text)
+                        If fIskontoTutarFarki <> 0 Then fIskontoYuzdesi = (100 * fIskontoTutar) / fIskontoTutarFarki
                         For i = 0 To clSTOK_HAREKETLERI.Count - 1
                             objSTOK_HAREKETLERI = CType(clSTOK_HAREKETLERI(i), clsSTOK_HAREKETLERI)
                             fStokIskontoTutar = objSTOK_HAREKETLERI.sth_tutar - objSTOK_HAREKETLERI.sth_iskonto1
@@ -133,8 +133,8 @@ Partial Public Class frmFis
                         fIskontoTutarFarki += objSTOK_HAREKETLERI.sth_tutar
                     Next i
                     If fIskontoTutarFarki > 0 Then
-                        fIskontoTutarFarki = fIskontoTutarFarki - CDbl(txtIskontoTutar1.Text) - CDbl(txtIskontoTutar2.Text)
-                        fIskontoYuzdesi = (100 * fIskontoTutar) / fIskontoTutarFarki
+                        fIskontoTutarFarki = fIskontoTutarFarki - TutarDegeri(txtIskontoTutar1.Text) - TutarDegeri(txtIskontoTutar2.Text)
+                        If fIskontoTutarFarki <> 0 Then fIskontoYuzdesi = (100 * fIskontoTutar) / fIskontoTutarFarki
                         For i = 0 To clSTOK_HAREKETLERI.Count - 1
                             objSTOK_HAREKETLERI = CType(clSTOK_HAREKETLERI(i), clsSTOK_HAREKETLERI)
                             fStokIskontoTutar = objSTOK_HAREKETLERI.sth_tutar - objSTOK_HAREKETLERI.sth_iskonto1 - objSTOK_HAREKETLERI.sth_iskonto2
@@ -149,8 +149,8 @@ Partial Public Class frmFis
                         fIskontoTutarFarki += objSTOK_HAREKETLERI.sth_tutar
                     Next i
                     If fIskontoTutarFarki > 0 Then
-                        fIskontoTutarFarki = fIskontoTutarFarki - CDbl(txtIskontoTutar1.Text) - CDbl(txtIskontoTutar2.Text) - CDbl(txtIskontoTutar3.Text)
-                        fIskontoYuzdesi = (100 * fIskontoTutar) / fIskontoTutarFarki
+                        fIskontoTutarFarki = fIskontoTutarFarki - TutarDegeri(txtIskontoTutar1.Text) - TutarDegeri(txtIskontoTutar2.Text) - TutarDegeri(txtIskontoTutar3.Text)
+                        If fIskontoTutarFarki <> 0 Then fIskontoYuzdesi = (100 * fIskontoTutar) / fIskontoTutarFarki
                         For i = 0 To clSTOK_HAREKETLERI.Count - 1
                             objSTOK_HAREKETLERI = CType(clSTOK_HAREKETLERI(i), clsSTOK_HAREKETLERI)
                             fStokIskontoTutar = objSTOK_HAREKETLERI.sth_tutar - objSTOK_HAREKETLERI.sth_iskonto1 - objSTOK_HAREKETLERI.sth_iskonto2 - objSTOK_HAREKETLERI.sth_iskonto3
@@ -165,8 +165,8 @@ Partial Public Class frmFis
                         fIskontoTutarFarki += objSTOK_HAREKETLERI.sth_tutar
                     Next i
                     If fIskontoTutarFarki > 0 Then
-                        fIskontoTutarFarki = fIskontoTutarFarki - CDbl(txtIskontoTutar1.Text) - CDbl(txtIskontoTutar2.Text) - CDbl(txtIskontoTutar3.Text) - CDbl(txtIskontoTutar4.Text)
-                        fIskontoYuzdesi = (100 * fIskontoTutar) / fIskontoTutarFarki
+                        fIskontoTutarFarki = fIskontoTutarFarki - TutarDegeri(txtIskontoTutar1.Text) - TutarDegeri(txtIskontoTutar2.Text) - TutarDegeri(txtIskontoTutar3.Text) - TutarDegeri(txtIskontoTutar4.Text)
+                        If fIskontoTutarFarki <> 0 Then fIskontoYuzdesi = (100 * fIskontoTutar) / fIskontoTutarFarki
                         For i = 0 To clSTOK_HAREKETLERI.Count - 1
                             objSTOK_HAREKETLERI = CType(clSTOK_HAREKETLERI(i), clsSTOK_HAREKETLERI)
                             fStokIskontoTutar = objSTOK_HAREKETLERI.sth_tutar - objSTOK_HAREKETLERI.sth_iskonto1 - objSTOK_HAREKETLERI.sth_iskonto2 - objSTOK_HAREKETLERI.sth_iskonto3 - objSTOK_HAREKETLERI.sth_iskonto4
@@ -181,8 +181,8 @@ Partial Public Class frmFis
                         fIskontoTutarFarki += objSTOK_HAREKETLERI.sth_tutar
                     Next i
                     If fIskontoTutarFarki > 0 Then
-                        fIskontoTutarFarki = fIskontoTutarFarki - CDbl(txtIskontoTutar1.Text) - CDbl(txtIskontoTutar2.Text) - CDbl(txtIskontoTutar3.Text) - CDbl(txtIskontoTutar4.Text) - CDbl(txtIskontoTutar5.Text)
-                        fIskontoYuzdesi = (100 * fIskontoTutar) / fIskontoTutarFarki
+                        fIskontoTutarFarki = fIskontoTutarFarki - TutarDegeri(txtIskontoTutar1.Text) - TutarDegeri(txtIskontoTutar2.Text) - TutarDegeri(txtIskontoTutar3.Text) - TutarDegeri(txtIskontoTutar4.Text) - TutarDegeri(txtIskontoTutar5.Text)
+                        If fIskontoTutarFarki <> 0 Then fIskontoYuzdesi = (100 * fIskontoTutar) / fIskontoTutarFarki
                         For i = 0 To clSTOK_HAREKETLERI.Count - 1
                             objSTOK_HAREKETLERI = CType(clSTOK_HAREKETLERI(i), clsSTOK_HAREKETLERI)
                             fStokIskontoTutar = objSTOK_HAREKETLERI.sth_tutar - objSTOK_HAREKETLERI.sth_iskonto1 - objSTOK_HAREKETLERI.sth_iskonto2 - objSTOK_HAREKETLERI.sth_iskonto3 - objSTOK_HAREKETLERI.sth_iskonto4 - objSTOK_HAREKETLERI.sth_iskonto5
@@ -212,8 +212,13 @@ Partial Public Class frmFis
         End If
         Exit Sub
 Hata:
+        bNoAction = False
         MsgBox("(ApplyIskonto) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
+    Private Function TutarDegeri(ByVal sMetin As String) As Double
+        If IsNumeric(sMetin) Then Return CDbl(sMetin)
+        Return 0
+    End Function
     ''' <summary>
     ''' Applies expense nMasrafNo to every line the same way. Type 1 takes a percentage from
     ''' txtMasraf1, and type 2 takes an amount from txtMasrafTutar1, with the same recalculation
@@ -264,9 +269,9 @@ Hata:
                         ' amounts, read from the amount boxes rather than from the lines. Example:
                         ' total 100, discount amounts summing 20 and an expense of 8 give 10%,
                         ' applied to each line's discounted amount.
-                        fMasrafTutarFarki = fMasrafTutarFarki - CDbl(txtIskontoTutar1.Text) - CDbl(txtIskontoTutar2.Text) _
-                        - CDbl(txtIskontoTutar3.Text) - CDbl(txtIskontoTutar4.Text) - CDbl(txtIskontoTutar5.Text) - CDbl(txtIskontoTutar6.Text)
-                        fMasrafYuzdesi = (100 * fMasrafTutar) / fMasrafTutarFarki
+                        fMasrafTutarFarki = fMasrafTutarFarki - TutarDegeri(txtIskontoTutar1.Text) - TutarDegeri(txtIskontoTutar2.Text) _
+                        - TutarDegeri(txtIskontoTutar3.Text) - TutarDegeri(txtIskontoTutar4.Text) - TutarDegeri(txtIskontoTutar5.Text) - TutarDegeri(txtIskontoTutar6.Text)
+                        If fMasrafTutarFarki <> 0 Then fMasrafYuzdesi = (100 * fMasrafTutar) / fMasrafTutarFarki
                         For i = 0 To clSTOK_HAREKETLERI.Count - 1
                             objSTOK_HAREKETLERI = CType(clSTOK_HAREKETLERI(i), clsSTOK_HAREKETLERI)
                             fStokMasrafTutar = objSTOK_HAREKETLERI.sth_tutar - objSTOK_HAREKETLERI.sth_iskonto1 - objSTOK_HAREKETLERI.sth_iskonto2 - objSTOK_HAREKETLERI.sth_iskonto3 - objSTOK_HAREKETLERI.sth_iskonto4 - objSTOK_HAREKETLERI.sth_iskonto5 - objSTOK_HAREKETLERI.sth_iskonto6
@@ -290,6 +295,7 @@ Hata:
         End If
         Exit Sub
 Hata:
+        bNoAction = False
         MsgBox("(ApplyMasraf) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
     Private Sub txtMasraf1_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtMasraf1.LostFocus
