@@ -190,6 +190,7 @@ L15:
                         If StartDBConn() = False Then
                             lResult = True
                             MsgBox("Uzak sunucu bağlantısı kurulamadı!", MsgBoxStyle.OkOnly + MsgBoxStyle.Information + MsgBoxStyle.OkOnly)
+                            .Dispose()
                             Exit Sub
                         Else
                             lConnStarted = True
@@ -209,6 +210,7 @@ L15:
                     ' A connection that was open before this handler ran is left open for its
                     ' owner.
                     If lConnStarted Then StopDBConn()
+                    lConnStarted = False
 
                     ' This overwrites the account held in cCARI_HESAPLAR, replacing any account
                     ' chosen earlier for this document.
@@ -235,6 +237,7 @@ L15:
         End With
         Exit Sub
 L0:
+        If lConnStarted Then StopDBConn()
         MsgBox("(btnIhracatKoduSelect_Click) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -275,6 +278,7 @@ L0:
             ' Hiding the box does not clear its text, so the earlier choice shows again when the
             ' box is rechecked.
             cboKasa.Visible = False
+            lblKasa.Visible = False
         End If
 
     End Sub
