@@ -114,6 +114,7 @@ Partial Public Class frmFis
                 txtEvrakSeri.Text = glb_IrsaliyeGuncelSeriNo
                 txtEvrakSira.Text = glb_IrsaliyeGuncelSira
 
+                FormatForm_Irsaliye()
                 PersonelSelect()
 
                 If glb_CariIslemlerdeCariSor = 1 Then
