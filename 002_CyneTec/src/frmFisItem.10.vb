@@ -337,7 +337,7 @@ TEKRAR:
                         .Parameters.Add(New SqlParameter("@cari_kod", If(cCARI_HESAPLAR.cari_kod, "")))
                         .Parameters.Add(New SqlParameter("@sto_kod", If(cSTOKLAR.sto_kod, "")))
 
-                        dblFiyat = IfDBNull(.ExecuteScalar, 0)
+                        dblFiyat = IfDBNull(If(.ExecuteScalar, dblFiyat), 0)
                     End With
 
                 End If
@@ -414,6 +414,9 @@ Err_:
         End If
         If IsNothing(dr1) = False Then
             dr1.Close()
+        End If
+        If bWasClosed = True Then
+            StopDBConn()
         End If
 
         MsgBox("(FindIskontoFiyat) Hata:" & Err.Number & "-" & Err.Description)
