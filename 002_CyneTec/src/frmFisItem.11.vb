@@ -165,6 +165,8 @@ hata:
             Exit Sub
         End If
 
+        If Not IsNumeric(txtNetTutar.Text) Then Exit Sub
+
         If db_Tutar <> 0 Then
             ' The whole gap between gross and net goes into discount 1 as a percentage. A gross of
             ' 200 and a net of 150 give 100 * 50 / 200 = 25.
@@ -308,12 +310,16 @@ hata:
         MsgBox("(cboODEMEPLANI_SelectedIndexChanged) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
+    Private bEnterKeyDown As Boolean = False
+
     ''' <summary>
-    ''' Enter in the quantity field saves the line.
+    ''' Enter in the quantity field saves the line. The KeyPress that follows the same Enter is
+    ''' skipped, so the line is saved once.
     ''' </summary>
     Private Sub txtMiktar_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtMiktar.KeyDown
 
         If e.KeyCode = Keys.Enter Then
+            bEnterKeyDown = True
             cmdKaydet_Click(sender, e)
         End If
     End Sub
@@ -341,7 +347,12 @@ hata:
 
     Private Sub txtMiktar_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtMiktar.KeyPress
         If e.KeyChar = Chr(13) Then
-            cmdKaydet_Click(sender, e)
+            If bEnterKeyDown Then
+                bEnterKeyDown = False
+                e.Handled = True
+            Else
+                cmdKaydet_Click(sender, e)
+            End If
         End If
     End Sub
 
@@ -391,6 +402,7 @@ hata:
             End If
             rs.Close()
             rs.Dispose()
+            cmd.Dispose()
 
             ' If either discount code is empty, the discount fields keep their current values and
             ' nothing is recalculated.
