@@ -21,15 +21,15 @@ Partial Public Class frmFisItem
 
         For I = 0 To SipSevk_SIPARISLER.Count - 1
             If CType(SipSevk_SIPARISLER(I), clsSIPARISLER).sip_stok_kod = cSTOKLAR.sto_kod Then
-                ' Each matching entry replaces the earlier value rather than adding to it.
+                ' Each matching entry is added to the running total.
                 ' Example: ordered 10 with 4 delivered, and a movement of 3, gives 10 - 4 - 3 = 3.
-                dSiparisMiktari = CType(SipSevk_SIPARISLER(I), clsSIPARISLER).sip_miktar - CType(SipSevk_SIPARISLER(I), clsSIPARISLER).sip_teslim_miktar
+                dSiparisMiktari += CType(SipSevk_SIPARISLER(I), clsSIPARISLER).sip_miktar - CType(SipSevk_SIPARISLER(I), clsSIPARISLER).sip_teslim_miktar
             End If
         Next
 
         For I = 0 To clSTOK_HAREKETLERI.Count - 1
             If CType(clSTOK_HAREKETLERI(I), clsSTOK_HAREKETLERI).sth_stok_kod = cSTOKLAR.sto_kod Then
-                dSatisMiktari = CType(clSTOK_HAREKETLERI(I), clsSTOK_HAREKETLERI).sth_miktar
+                dSatisMiktari += CType(clSTOK_HAREKETLERI(I), clsSTOK_HAREKETLERI).sth_miktar
             End If
         Next
         dBakiye = dSiparisMiktari - dSatisMiktari
