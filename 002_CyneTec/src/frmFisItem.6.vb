@@ -81,6 +81,9 @@ Partial Public Class frmFisItem
                     Return bFonksiyonDurumu
                 End If
 
+                cmd_CE = New SqlServerCe.SqlCeCommand
+                cmd_CE.Connection = dbConnCE
+                cmd_CE.Parameters.Add(New SqlServerCe.SqlCeParameter("@kod", sStokCode & ""))
                 cmd_CE.CommandText = "SELECT     sdp_satisdursun, sdp_sipdursun, sdp_malkabuldursun FROM         STOK_DEPO_DETAYLARI WHERE     (sdp_depo_kod = @kod) AND (sdp_depo_no = '" & DepoNo & "')"
                 rd_CE_2 = cmd_CE.ExecuteReader
                 If rd_CE_2.Read Then
@@ -90,6 +93,7 @@ Partial Public Class frmFisItem
                 End If
                 rd_CE_2.Close()
                 rd_CE_2.Dispose()
+                cmd_CE.Dispose()
 
                 If (EvrakTuru = typEvrakTuru.Fatura_AcikIhracKayitliMalSatis Or EvrakTuru = typEvrakTuru.Fatura_AcikPerakendeSatis Or EvrakTuru = typEvrakTuru.Fatura_AcikToptanSatis Or EvrakTuru = typEvrakTuru.Fatura_KapaliIhracKayitliMalSatis Or EvrakTuru = typEvrakTuru.Fatura_KapaliPerakendeSatis Or EvrakTuru = typEvrakTuru.Fatura_KapaliToptanSatis Or EvrakTuru = typEvrakTuru.Irsaliye_IhracKayitliMalSatis Or EvrakTuru = typEvrakTuru.Irsaliye_PerakendeSatis Or EvrakTuru = typEvrakTuru.Irsaliye_ToptanSatis Or EvrakTuru = typEvrakTuru.Fatura_AcikIhracat) And intstosatis_dursun = 1 Then
                     MsgBox("Ürünün satışı durdurulmuş!", MsgBoxStyle.Information + MsgBoxStyle.OkOnly)
@@ -268,7 +272,7 @@ Partial Public Class frmFisItem
                         End Select
                     End With
 
-                    If glb_BarAnaBirimeCevir = 1 Then
+                    If glb_BarAnaBirimeCevir = 1 And BarcodeType > 0 Then
                         ' The quantity becomes main-unit quantity, for example 24 × 1/12 = 2.
                         ' BarcodeType is then set to 1, so the unit shown is birim1.
                         txtMiktar.Text = myAdet * FiyatBirim
