@@ -393,7 +393,7 @@ L_GoSelection:
                 ''--------------------------------------------------
                 If glb_BarAnaBirimeCevir = 1 Then
                     ''--------------------------------------------------
-                    Dim dBirim As Double
+                    Dim dBirim As Double = 1
                     Dim dTemp As Double
                     dTemp = 0
                     ' A non-numeric quantity counts as 0 here.
@@ -474,9 +474,9 @@ L_GoSelection:
             BirimeGoreFiyatiRevizeEt()
         End If
 
-        ' Reached whenever a stock record number was found, even if Select_Local or
-        ' Select_Online returned False. Every Exit Function above returns False.
-        FindBarcode = True
+        ' Reached whenever a stock record number was found. Returns the result of
+        ' Select_Local or Select_Online. Every Exit Function above returns False.
+        FindBarcode = bResult
         Exit Function
 
 ' Closes whichever readers are open, shows the error and returns False.
