@@ -31,7 +31,8 @@ Partial Public Class frmFisItem
         With f
             If IsNumeric(txtFiyat.Text) Then
                 ' The dialog is seeded from the stored Double, not from the text, which holds the
-                ' local decimal sign.
+                ' local decimal sign. The stored Double is first refreshed from the typed text.
+                mTxtFiyat = CDbl(txtFiyat.Text)
                 .Value = mTxtFiyat
             End If
             .FormInput()
@@ -258,6 +259,7 @@ ErrHandler:
         ' Readers left open by a failed query are closed here.
         If Not IsNothing(mRdrCE) Then mRdrCE.Close()
         If Not IsNothing(mRdr) Then mRdr.Close()
+        If mConOpen Then Call StopDBConn()
         MsgBox("(LoadComboRenkBeden) Hata:" & Err.Number & "-" & Err.Description)
 
     End Sub
