@@ -34,6 +34,7 @@ Public Class frmFisItemUretim
     Dim mTxtTutarIscilikMaliyet As Double
     '------------------------
     Private bConnError As Boolean = False
+    Private bEnterKeyDown As Boolean = False
     Public hxd_bBirimliBarkod As Boolean = False 'pbrKullanarak PLU kodundan fiyat ve birim yakalama
     'PLU kod kullanirken miktar sorunu
     'barkod etiketine fiyat eklendi
@@ -99,15 +100,6 @@ Public Class frmFisItemUretim
             End If
         End If
 
-        ' A barcode hit with this setting saves without showing the dialog. The caller reads
-        ' result, which Tamam sets to OK only on success.
-        If glb_BarkodVarsaDevam = 1 And bStokFound = True Then
-            glb_Timer &= vbCrLf & ",Barkod Kaydet ten önce" & Now.TimeOfDay.ToString
-            cmdKaydet_Click(New Object, New EventArgs)
-            glb_Timer &= vbCrLf & ",Barkod Kaydet ten sonra" & Now.TimeOfDay.ToString
-            Exit Sub
-        End If
-
         If dep_no <> 0 Then
             'dep_no belirtilmisse
             cmd = New SqlServerCe.SqlCeCommand
@@ -125,6 +117,15 @@ Public Class frmFisItemUretim
         ' The balance needs the depot and stock chosen above. Tamam also uses it as the quantity
         ' limit.
         lblBakiye.Text = GetStokBakiye(cDEPOLAR.dep_no, cSTOKLAR.sto_kod)
+
+        ' A barcode hit with this setting saves without showing the dialog. The caller reads
+        ' result, which Tamam sets to OK only on success.
+        If glb_BarkodVarsaDevam = 1 And bStokFound = True Then
+            glb_Timer &= vbCrLf & ",Barkod Kaydet ten önce" & Now.TimeOfDay.ToString
+            cmdKaydet_Click(New Object, New EventArgs)
+            glb_Timer &= vbCrLf & ",Barkod Kaydet ten sonra" & Now.TimeOfDay.ToString
+            Exit Sub
+        End If
 
         Me.ShowDialog()
 
@@ -277,6 +278,7 @@ err_:
                     ' it returns False.
                     If mRecNo_Stok = 0 Then
                         MsgBox("Ürün aktif değil!", MsgBoxStyle.Information)
+                        If mDBConnStart = True Then StopDBConn()
                         Return bFound
                     End If
 
@@ -338,7 +340,7 @@ next_load:
                     If IsNumeric(txtMiktar.Text) Then
                         mMiktarGeriyeKalan = txtMiktar.Text
                     End If
-                    Dim mBirimValue As Double
+                    Dim mBirimValue As Double = 1
 
                     With cSTOKLAR
                         Select Case lngBirim
@@ -404,6 +406,7 @@ next_load:
             BirimeGoreFiyatiRevizeEt()
         End If
 
+        If mDBConnStart = True Then StopDBConn()
         Return True
 
 err_trap:
@@ -422,6 +425,7 @@ err_trap:
         End If
 
 
+        If mDBConnStart = True Then StopDBConn()
         MsgBox("(FindBarcode) Hata:" & Err.Number & "-" & Err.Description)
         Return bFound
     End Function
@@ -507,6 +511,7 @@ err_trap:
 
             If mRecNo_Stok = 0 Then
                 MsgBox("Ürün aktif değil!", MsgBoxStyle.Information)
+                If mDBConnStart = True Then StopDBConn()
                 Return bFound
             End If
         End If
@@ -529,7 +534,7 @@ err_trap:
                     If IsNumeric(txtMiktar.Text) Then
                         mMiktarGeriyeKalan = txtMiktar.Text
                     End If
-                    Dim mBirimValue As Double
+                    Dim mBirimValue As Double = 1
 
                     With cSTOKLAR
                         ' Same conversion to unit 1 as in FindBarcode, driven by birimpntr.
@@ -591,6 +596,7 @@ err_trap:
             BirimeGoreFiyatiRevizeEt()
         End If
 
+        If mDBConnStart = True Then StopDBConn()
         Return True
 
 err_:
@@ -609,6 +615,7 @@ err_:
         End If
 
 
+        If mDBConnStart = True Then StopDBConn()
         MsgBox("(FindCode) Hata:" & Err.Number & "-" & Err.Description)
         Return bFound
     End Function
@@ -728,12 +735,20 @@ err_:
         If cSTOK_HAREKETLERI.sth_miktar <> 0 Then
             mTxtFiyat = cSTOK_HAREKETLERI.sth_tutar / cSTOK_HAREKETLERI.sth_miktar
             txtFiyat.Text = mTxtFiyat
+            mFiyatGenelUretimMaliyet = cSTOK_HAREKETLERI.sth_masraf1 / cSTOK_HAREKETLERI.sth_miktar
+            txtFiyatGenelUretimMaliyet.Text = mFiyatGenelUretimMaliyet
+            mFiyatIscilikMaliyet = cSTOK_HAREKETLERI.sth_masraf2 / cSTOK_HAREKETLERI.sth_miktar
+            txtFiyatIscilikMaliyet.Text = mFiyatIscilikMaliyet
         Else
             txtFiyat.Text = 0
         End If
 
         mTxtTutar = cSTOK_HAREKETLERI.sth_tutar
         txtTutar.Text = Format(mTxtTutar, "#,##0.00")
+        mTxtTutarGenelUretimMaliyet = cSTOK_HAREKETLERI.sth_masraf1
+        txtTutarGenelUretimMaliyet.Text = Format(mTxtTutarGenelUretimMaliyet, "#,##0.00")
+        mTxtTutarIscilikMaliyet = cSTOK_HAREKETLERI.sth_masraf2
+        txtTutarIscilikMaliyet.Text = Format(mTxtTutarIscilikMaliyet, "#,##0.00")
 
         cboVergi.Text = GetVergiAciklamaFromVergiNo(cSTOK_HAREKETLERI.sth_vergi_pntr)
 
@@ -1136,6 +1151,7 @@ err_:
 
 err_:
         MsgBox("(StokSelect) Hata:" & Err.Number & "-" & Err.Description)
+        Return MsgBoxResult.Cancel
     End Function
 
     ''' <summary>
@@ -1352,6 +1368,7 @@ err_:
         Dim dr As SqlServerCe.SqlCeDataReader
         Dim cmdOnline As SqlClient.SqlCommand
         Dim drOnline As SqlClient.SqlDataReader
+        Dim mDBConnStart As Boolean
 
         cboBeden.Items.Clear()
         cboRenk.Items.Clear()
@@ -1359,7 +1376,6 @@ err_:
         If Me.cSTOKLAR.sto_bedenli_takip = 0 And Me.cSTOKLAR.sto_renkDetayli = 0 Then Exit Sub
 
         If glb_OnlineStokKartlari = 1 Then
-            Dim mDBConnStart As Boolean
             If dbConn.State <> ConnectionState.Open Then
                 If Not StartDBConn() Then
                     MsgBox("Uzak server bağlantısı kurulamadı!", MsgBoxStyle.Information)
@@ -1452,6 +1468,7 @@ err_:
             drOnline.Close()
         End If
 
+        If mDBConnStart = True Then StopDBConn()
         MsgBox("(LoadComboRenkBeden) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -1515,13 +1532,19 @@ err_:
 
     Private Sub txtMiktar_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtMiktar.KeyDown
         If e.KeyCode = Keys.Enter Then
+            bEnterKeyDown = True
             cmdKaydet_Click(sender, e)
         End If
     End Sub
 
     Private Sub txtMiktar_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtMiktar.KeyPress
         If e.KeyChar = Chr(13) Then
-            cmdKaydet_Click(sender, e)
+            If bEnterKeyDown Then
+                bEnterKeyDown = False
+                e.Handled = True
+            Else
+                cmdKaydet_Click(sender, e)
+            End If
         End If
     End Sub
 
@@ -1650,6 +1673,7 @@ err_:
             If .Result = MsgBoxResult.OK Then
                 Me.cDEPOLAR = .cDEPOLAR
                 Me.txtDepo.Text = Me.cDEPOLAR.dep_no & "-" & Me.cDEPOLAR.dep_adi
+                lblBakiye.Text = GetStokBakiye(cDEPOLAR.dep_no, cSTOKLAR.sto_kod)
             End If
             .Dispose()
         End With
