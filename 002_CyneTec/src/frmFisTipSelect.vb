@@ -400,7 +400,7 @@ Public Class frmFisTipSelect
             tvMainNode.Nodes.Add(tnNode)
         End With
 
-        Me.Text = "Sipariş Türleri"
+        Me.Text = "Ambar Fişleri"
         Me.ShowDialog()
     End Sub
 
