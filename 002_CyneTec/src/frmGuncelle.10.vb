@@ -162,7 +162,7 @@ Partial Public Class frmGuncelle
                     .sat_det_isk_kriter5 = IfDBNull(rSqlDataReader("sat_det_isk_kriter5"), 0)
                     .sat_det_isk_yuzde5 = IfDBNull(rSqlDataReader("sat_det_isk_yuzde5"), 0)
                     .sat_det_isk_miktar5 = IfDBNull(rSqlDataReader("sat_det_isk_miktar5"), 0)
-                    .sat_det_isk_acik6 = IfDBNull(rSqlDataReader("sat_det_isk_acik6"), 0)
+                    .sat_det_isk_acik6 = IfDBNull(rSqlDataReader("sat_det_isk_acik6"), "")
                     .sat_det_isk_uyg6 = IfDBNull(rSqlDataReader("sat_det_isk_uyg6"), 0)
                     .sat_det_isk_durum6 = IfDBNull(rSqlDataReader("sat_det_isk_durum6"), 0)
                     .sat_det_isk_vergi6 = IfDBNull(rSqlDataReader("sat_det_isk_vergi6"), 0)
@@ -232,6 +232,8 @@ LocalErrHnd:
         If Not rCariHesap Is Nothing Then
             rCariHesap.Close()
         End If
+        If Not cmdCE Is Nothing Then cmdCE.Dispose()
+        If bCloseConnection Then Call StopDBConn()
         MsgBox("(UpdateSatisSartlari) Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
