@@ -76,15 +76,15 @@ Partial Public Class frmGuncelle
         myreader.Dispose()
         SqlCommand.Dispose()
         Return Retval
-' After an error, Retval keeps whatever value it had reached, so it is still True if no unsent row
-' was read before the failure.
+' After an error the result is False, so balances are not downloaded while the state of unsent
+' rows is unknown.
 ErrHandler:
         If IsNothing(myreader) = False Then
             myreader.Close()
         End If
         SqlCommand.Dispose()
         MsgBox("(IsAllCariHareketAreTransferred) Hata:" & Err.Number & "-" & Err.Description)
-        Return Retval
+        Return False
 
     End Function
     Private Function IsAllStokHareketAreTransferred() As Boolean
@@ -105,12 +105,16 @@ ErrHandler:
         While myreader.Read
             Retval = False
         End While
+        myreader.Close()
+        myreader.Dispose()
 
         SqlCommand.CommandText = "SELECT bTransfer FROM STOK_HAREKETLERI WHERE sth_satirno = 0 AND (sth_evraktip= 1 OR sth_evraktip=13) AND bTransfer=0"
         myreader = SqlCommand.ExecuteReader
         While myreader.Read
             Retval = False
         End While
+        myreader.Close()
+        myreader.Dispose()
 
 
         SqlCommand.CommandText = "SELECT bTransfer FROM STOK_HAREKETLERI WHERE sth_satirno = 0 AND (sth_satirno = 0 And sth_evraktip = 2) AND bTransfer=0"
@@ -129,7 +133,7 @@ ErrHandler:
         End If
         MsgBox("(IsAllStokHareketAreTransferred) Hata:" & Err.Number & "-" & Err.Description)
 
-        Return Retval
+        Return False
     End Function
 
 
