@@ -378,7 +378,7 @@ step5:
                     If Trim(glb_CariTemsilciKodu) <> "" Then .sFilter = .sFilter & " AND mye_cari_kod IN " & _
                                             "(SELECT cari_kod FROM CARI_HESAPLAR WHERE cari_temsilci_kodu Like '" & Replace(glb_CariTemsilciKodu, "'", "''") & "') "
 
-                    If .Download_All_FromServer(bUpdated, False) = False Then
+                    If .Download_All_FromServer(bUpdated, bKaldigiYerdenDevam) = False Then
                         GoTo ERR_
                     End If
 
@@ -549,7 +549,9 @@ step10:
                     End If
 
                     .sFilter = ""
-                    .Download_All_FromServer(bUpdated, bKaldigiYerdenDevam)
+                    If .Download_All_FromServer(bUpdated, bKaldigiYerdenDevam) = False Then
+                        GoTo ERR_
+                    End If
 
                     bKaldigiYerdenDevam = False
                 End With
@@ -750,6 +752,8 @@ step18:
                 bKaldigiYerdenDevam = False
             End With
 
+            If glb_ProsesCanceled = True Then GoTo EXIT_
+
 step19:
             SaveSetting(sStepNo, "19")
             glb_ProsesCanceled = False
@@ -763,7 +767,9 @@ step19:
                 End If
 
                 .sFilter = ""
-                .Download_All_FromServer(bUpdated, bKaldigiYerdenDevam)
+                If .Download_All_FromServer(bUpdated, bKaldigiYerdenDevam) = False Then
+                    GoTo ERR_
+                End If
 
                 bKaldigiYerdenDevam = False
             End With
@@ -1088,7 +1094,7 @@ step34:
                 End If
 
                 .sFilter = ""
-                If .Download_All_FromServer(bUpdated, False) = False Then
+                If .Download_All_FromServer(bUpdated, bKaldigiYerdenDevam) = False Then
                     GoTo ERR_
                 End If
 
