@@ -65,11 +65,11 @@ Partial Public Class frmGuncelle
 
 
         For i = 0 To deletedRecsLocalTable.Count - 1
-            ' The newest date is reset for each table so one table's date never carries over into
-            ' the next.
-            LastDeleteDate = DateSerial(1900, 1, 1)
-            deletedRecs = New ArrayList
+            ' The newest date starts from this table's stored date, so one table's date never
+            ' carries over into the next and a pass with no deletions keeps the stored date.
             tempLocalDeletedRecord = deletedRecsLocalTable(i)
+            LastDeleteDate = tempLocalDeletedRecord.LastDeletedDate
+            deletedRecs = New ArrayList
 
             ' The ">=" fetches again the rows stamped exactly at the stored date. Deleting them a
             ' second time matches no row and does no harm.
@@ -82,6 +82,7 @@ Partial Public Class frmGuncelle
                 tempDeletedRecord.ItemRECno = IfDBNull(sdt("del_ItemRECno"), 0)
                 tempDeletedRecord.TableName = IfDBNull(sdt("del_TableName"), 0)
                 tempDeletedRecord.ColumnName = IfDBNull(sdt("del_ColumnName"), 0)
+                tempDeletedRecord.DeletedDate = IfDBNull(sdt("del_DeletedDate"), DateSerial(1900, 1, 1))
                 deletedRecs.Add(tempDeletedRecord)
             End While
             sdt.Close()
@@ -97,9 +98,16 @@ Partial Public Class frmGuncelle
                 CmdLocal.ExecuteNonQuery()
             Next
 
-            CmdLocal.CommandText = "UPDATE tbDELETED_RECORDS_LOCAL_TABLE del_LastDeletedDate=" & SQLDateTime(LastDeleteDate) & " SET WHERE del_TableName = '" & sTableName & "' "
-            CmdLocal.Dispose()
+            CmdLocal.CommandText = "UPDATE tbDELETED_RECORDS_LOCAL_TABLE SET del_LastDeletedDate=" & SQLDateTime(LastDeleteDate) & " WHERE del_TableName = @TableName"
+            CmdLocal.Parameters.Clear()
+            CmdLocal.Parameters.Add(New SqlCeParameter("@TableName", tempLocalDeletedRecord.TableName))
+            ' A table seen for the first time has no local row yet, so the date is inserted.
+            If CmdLocal.ExecuteNonQuery() = 0 Then
+                CmdLocal.CommandText = "INSERT INTO tbDELETED_RECORDS_LOCAL_TABLE (del_TableName, del_LastDeletedDate) VALUES (@TableName, " & SQLDateTime(LastDeleteDate) & ")"
+                CmdLocal.ExecuteNonQuery()
+            End If
         Next
+        CmdLocal.Dispose()
 
 		Return True
 
@@ -154,6 +162,7 @@ PROC_ERR:
         cmd.CommandText = "CREATE INDEX idx7 ON STOKLAR (sto_pasif_fl,sto_kod)"
         cmd.ExecuteNonQuery()
 
+        cmd.Dispose()
     End Function
 
 	Private Function CreateIndex_CARI_HESAPLAR()
