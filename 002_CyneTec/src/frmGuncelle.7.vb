@@ -301,8 +301,8 @@ ERR_:
                     Continue For
                 End If
 
-                txtState.Text = txtState.Text & "İndirilecek toplam kayıt:" & lRecno & vbNewLine & txtState.Text
-                txtState.Text = txtState.Text & "İndiriliyor..." + vbNewLine + txtState.Text
+                txtState.Text = "İndirilecek toplam kayıt:" & lRecno & vbNewLine & txtState.Text
+                txtState.Text = "İndiriliyor..." + vbNewLine + txtState.Text
                 ProgressBar1.Maximum = CInt(lRecno)
 
                 dbCommand.CommandText = sqlCommand
@@ -350,8 +350,8 @@ ERR_:
                 GoTo ExitThisFunction
             End If
 
-            txtState.Text = txtState.Text & "İndirilecek toplam kayıt:" & lRecno & vbNewLine & txtState.Text
-            txtState.Text = txtState.Text & "İndiriliyor..." + vbNewLine + txtState.Text
+            txtState.Text = "İndirilecek toplam kayıt:" & lRecno & vbNewLine & txtState.Text
+            txtState.Text = "İndiriliyor..." + vbNewLine + txtState.Text
             ProgressBar1.Maximum = CInt(lRecno)
 
             dbCommand.CommandText = sqlCommand

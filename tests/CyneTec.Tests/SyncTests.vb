@@ -133,6 +133,7 @@ Public Class SyncTests
             TumKartlar()
             erp.Exec(ErpHareketler, Today)
             glb_SiparisSecimi = 1
+            Dim sDurum As String = ""
             Guncelle(Sub(f)
                          For Each c As CheckBox In {f.chkKartlar, f.chkCariBakiyeler, f.chkCariRiskBakiyeleri, f.chkCariHesapHareketleri, f.chkStokBakiye, f.chkDovizKur,
                                                     f.chkRootIndir, f.chkSiparisSevk, f.chkVerilenSiparis, f.chkDepolarArasiSiparis, f.chkRoute, f.chkStokDepoTanitimKartlari}
@@ -140,6 +141,8 @@ Public Class SyncTests
                          Next
                          f.cmdSeciliOlanlariIndir.PerformClick()
                          f.btnSatisSartlariIndir.PerformClick() ' the batch leaves this step out
+                         f.cmdStokBakiyeleriIndir.PerformClick()
+                         sDurum = f.txtState.Text
                      End Sub,
                      TestEnv.OnMessage("Indirilecek toplam kayıt:1", "Yes"), TestEnv.OnMessage("Indirilecek toplam kayıt:1", "Yes"),
                      TestEnv.OnMessage("Indirilecek toplam kayıt:1", "Yes"))
@@ -150,6 +153,7 @@ Public Class SyncTests
             Assert.Equal(40, CDbl(TestEnv.Local("SELECT risk_bakiye2 FROM CARI_HESAPLAR_RISK_BAKIYE WHERE cari_kod = 'C001'")))
             Assert.Equal(70, CDbl(TestEnv.Local("SELECT SUM(car_tutar) FROM CARI_HAREKETLER WHERE car_kod = 'C001'")))
             Assert.Equal(7, CDbl(TestEnv.Local("SELECT sto_miktar FROM STOKBAKIYE WHERE sto_kod = 'S001' AND sto_dep_no = 1")))
+            Assert.Equal(1, sDurum.Split({"Bağlantı kuruldu."}, StringSplitOptions.None).Length - 1) ' each status line once
             Assert.Equal(30.5, CDbl(TestEnv.Local("SELECT MAX(dov_fiyat1) FROM tbDOVIZ_KURLARI")))
             Assert.Equal("C001", TestEnv.Local("SELECT sCariKod FROM tbRoot WHERE sPersonelKod = 'T1'"))
             Assert.Equal(2, CInt(TestEnv.Local("SELECT COUNT(*) FROM SIPARISLER WHERE bTransfer = -1")))
