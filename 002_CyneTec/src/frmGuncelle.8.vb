@@ -364,6 +364,8 @@ Partial Public Class frmGuncelle
 
     Private Sub frmGuncelle_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Load_SeciliDurum()
+        ' The saved choices may tick a restricted step, so the limits are applied again after them.
+        ApplyYetkiKisit()
     End Sub
 
     Private Sub VScrollBar1_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles VScrollBar1.ValueChanged
@@ -397,46 +399,55 @@ hata:
         ' Cari bakiye
         If GetSetting("kisit_GuncellemeCariBakiye", "") = "0" Then
             Me.chkCariBakiyeler.Enabled = False
+            Me.chkCariBakiyeler.Checked = False
             Me.cmdCariBakiyeleriIndir.Enabled = False
         End If
         ' Cari Risk bakiye
         If GetSetting("kisit_GuncellemeCariRiskBakiye", "") = "0" Then
             Me.chkCariRiskBakiyeleri.Enabled = False
+            Me.chkCariRiskBakiyeleri.Checked = False
             Me.cmdCariRiskBakiyeIndir.Enabled = False
         End If
         ' Stok bakiye
         If GetSetting("kisit_GuncellemeStokBakiye", "") = "0" Then
             Me.chkStokBakiye.Enabled = False
+            Me.chkStokBakiye.Checked = False
             Me.cmdStokBakiyeleriIndir.Enabled = False
         End If
         ' Döviz kuru
         If GetSetting("kisit_GuncellemeDovizKuru", "") = "0" Then
             Me.chkDovizKur.Enabled = False
+            Me.chkDovizKur.Checked = False
             Me.cmdDovizKuru.Enabled = False
         End If
         ' Root indir
         If GetSetting("kisit_GuncellemeRoot", "") = "0" Then
             Me.chkRootIndir.Enabled = False
+            Me.chkRootIndir.Checked = False
             Me.cmdRootIndir.Enabled = False
         End If
         'Sipariş sevk irsaliyeleri
         If GetSetting("kisit_GuncellemeSipSevk", "") = "0" Then
             Me.chkSiparisSevk.Enabled = False
+            Me.chkSiparisSevk.Checked = False
             Me.cmdSipSevkIndir.Enabled = False
         End If
         ' Mal kabule verilen sipariş
         If GetSetting("kisit_GuncellemeSipMalKabul", "") = "0" Then
             Me.chkVerilenSiparis.Enabled = False
+            Me.chkVerilenSiparis.Checked = False
             Me.cmdVerilenSiparisIndir.Enabled = False
         End If
         'Depolar arası sipariş
         If GetSetting("kisit_GuncellemeSipDepo", "") = "0" Then
             Me.chkDepolarArasiSiparis.Enabled = False
+            Me.chkDepolarArasiSiparis.Checked = False
             Me.cmdDepolarArasiSiparisIndir.Enabled = False
         End If
         ' Cari Hesap hareketleri
         If GetSetting("kisit_GuncellemeCariHesapHar", "") = "0" Then
             Me.chkCariHesapHareketleri.Enabled = False
+            Me.chkCariHesapHareketleri.Checked = False
             Me.cmdCariHesapHareketleriIndir.Enabled = False
         End If
     End Sub
@@ -577,6 +588,7 @@ HATA:
         cmd.CommandText = "UPDATE ZIYARET_HAREKETLERI SET bTransfer = -1"
         cmd.ExecuteNonQuery()
         cmd.Dispose()
+        bReturn = True
 
 CikisYap_WithoutDBStop:
         StopDBConn()
@@ -585,8 +597,8 @@ CikisYap_WithoutDBStop:
         Me.Timer1.Enabled = False
         glb_ProsesCanceled = False
         Me.ProgressBar1.Value = 0
-        Me.txtState.Text = "Routlar indirildi." & vbCrLf & txtState.Text
-        Return True
+        If bReturn Then Me.txtState.Text = "Routlar indirildi." & vbCrLf & txtState.Text
+        Return bReturn
 ' Same cleanup as the normal exit, so the controls, timer and progress bar are not left locked
 ' after an error.
 HATA:

@@ -175,6 +175,7 @@ Public Class SyncTests
             TumKartlar()
             erp.Exec(ErpHareketler, Today)
             SaveSetting("kisit_GuncellemeCariRiskBakiye", "0")
+            SaveSetting("frmGuncelle.CariRiskBakiyeleri", "1") ' a saved tick does not survive the lock
             Dim cha As New clsCARI_HESAP_HAREKETLERI(False, False, "CARI_HESAP_HAREKETLERI")
             cha.cha_evrak_tip = 63 : cha.cha_evrakno_seri = "F" : cha.cha_evrakno_sira = 1 : cha.cha_kod = "C001"
             cha.Insert_Local()
@@ -183,7 +184,8 @@ Public Class SyncTests
             zyrt.Insert_Local()
             Dim bKilitli As Boolean
             Guncelle(Sub(f)
-                         bKilitli = Not (f.chkSiparisSevk.Enabled Or f.cmdVerilenSiparisIndir.Enabled Or f.chkCariRiskBakiyeleri.Enabled Or f.cmdCariRiskBakiyeIndir.Enabled)
+                         bKilitli = Not (f.chkSiparisSevk.Enabled Or f.cmdVerilenSiparisIndir.Enabled Or f.chkCariRiskBakiyeleri.Enabled Or f.cmdCariRiskBakiyeIndir.Enabled Or f.chkCariRiskBakiyeleri.Checked)
+                         If Not bKilitli Then Exit Sub ' a locked step still ticked would stop the batch on its Devam? box
                          For Each c As CheckBox In {f.chkCariBakiyeler, f.chkStokBakiye, f.chkRoute, f.chkStokDepoTanitimKartlari}
                              c.Checked = True
                          Next
