@@ -91,6 +91,7 @@ Partial Public Class frmGuncelle
             glb_ProsesActiveRecord = glb_ProsesActiveRecord + 1
 
             System.Windows.Forms.Application.DoEvents()
+            If glb_ProsesCanceled = True Then Exit For
 
             ' Clearing drops @TemsilciKodu from the count and list queries, so only @CariKod goes
             ' to the per-account queries.
@@ -111,7 +112,7 @@ Partial Public Class frmGuncelle
 " FROM         CARI_HESAP_HAREKETLERI H LEFT OUTER JOIN " & _
 "                    CARI_HESAPLAR K ON K.cari_kod = H.cha_kod " & _
 " WHERE     (H.cha_cari_cins = 0) AND (K.cari_kod = @CariKod) " & _
-" ORDER BY H.cha_tarihi DESC "
+" ORDER BY H.cha_tarihi DESC, H.cha_RECno DESC "
 
             RecUrunSvr = dbCmdLocal.ExecuteReader
 
@@ -148,7 +149,7 @@ Partial Public Class frmGuncelle
 "                            FROM          CARI_HESAP_HAREKETLERI H LEFT OUTER JOIN" & _
 "                                                CARI_HESAPLAR K ON K.cari_kod = H.cha_kod" & _
 "                            WHERE      (H.cha_cari_cins = 0) AND (K.cari_kod = @CariKod)" & _
-"                            ORDER BY H.cha_tarihi DESC)"
+"                            ORDER BY H.cha_tarihi DESC, H.cha_RECno DESC)"
 
             RecUrunSvr = dbCmdLocal.ExecuteReader
 
@@ -203,7 +204,7 @@ HATA:
         Timer1.Enabled = False
         glb_ProsesCanceled = False
         ProgressBar1.Value = 0
-        If Not RecUrunSvr.IsClosed Then
+        If Not IsNothing(RecUrunSvr) AndAlso Not RecUrunSvr.IsClosed Then
             RecUrunSvr.Close()
         End If
         MsgBox("(CariHareketIndir) Hata" & Err.Number & " - " & Err.Description)
