@@ -78,6 +78,8 @@ Partial Public Class frmHesapSelect
         Exit Sub
 Hata:
         If Not IsNothing(theReader) Then theReader.Close()
+        If Not IsNothing(theReader) Then theReader.Dispose()
+        If Not IsNothing(theCmd) Then theCmd.Dispose()
         MsgBox("(" & "cmdListele" & ") " & "Hata" & ":" & Err.Number & "-" & Err.Description)
     End Sub
 
