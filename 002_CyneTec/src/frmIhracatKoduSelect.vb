@@ -53,6 +53,7 @@ Partial Public Class frmIhracatKoduSelect
         Exit Sub
 Hata:
         If Not IsNothing(tRdr) Then tRdr.Close()
+        If Not IsNothing(tCmd) Then tCmd.Dispose()
         lwList.Visible = True
         MsgBox("(" & "RefreshList" & ") " & "Hata" & ":" & Err.Number & "-" & Err.Description)
     End Sub
