@@ -167,6 +167,8 @@ Partial Public Class frmMainMenu
             glb_SiparisSecimiValue = glb_SiparisSecimi
         End If
 L0:
+        ' Stays True, which ends serial entry, unless a slip dialog below returns Ok.
+        bAgain = True
         ' The range of the slip-type value picks the form. From 101 to 499, plus the
         ' inter-warehouse order slip, it is frmFis. From 701 to 799 it is the count form, from 801
         ' to 899 the expense form, and from 901 to 999 the receipt form. The exact bounds 100,
@@ -265,8 +267,8 @@ L0:
         End If
 L1:
         ' With serial entry switched on, a new slip of the same type opens again at L0 after each
-        ' pass that leaves bAgain False. bAgain becomes True only when a slip dialog returns a
-        ' result other than Ok.
+        ' pass that leaves bAgain False. bAgain is False only when a slip dialog returned Ok; the
+        ' bulk return waybill, 5xx types and types that open no form leave it True.
         If modDefinitions.glb_bSeriFisGirisiYapilabilsin = 1 And Not bAgain Then
             GoTo L0
         End If

@@ -408,8 +408,8 @@ Public Class SettingsTests
     End Sub
 
     ' Job 19: Paramatre's Kısayollar puts a document type on shortcut 1, a restart keeps it, and the main menu's
-    ' shortcut 1 opens that document directly; the unassigned shortcut 2 opens nothing, also in Cari İşlemler with
-    ' serial entry on.
+    ' shortcut 1 opens that document directly; the unassigned shortcut 2 opens nothing, also with serial entry on, in
+    ' the main menu and in Cari İşlemler.
     <Fact>
     Public Sub AShortcutAssignedInParamatreOpensItsDocument()
         AnaTablolar()
@@ -445,7 +445,10 @@ Public Class SettingsTests
         Assert.Equal(GetEvrakTuru(typEvrakTuru.Fatura_AcikToptanSatis) & "*", sBaslik)
         Assert.Equal(1, TestEnv.FormsSeen.Where(Function(x) x = "frmFis").Count())
         glb_bSeriFisGirisiYapilabilsin = 1
-        OnMainMenu(TestEnv.OnForm(Of frmMainMenu)(Sub(f) TestEnv.Press(f.btnCariIslemler)),
+        OnMainMenu(TestEnv.OnForm(Of frmMainMenu)(Sub(f)
+                                                      f.cmdShortcut2.PerformClick()
+                                                      TestEnv.Press(f.btnCariIslemler)
+                                                  End Sub),
                    TestEnv.OnForm(Of frmCariIslemler)(Sub(f)
                                                           f.cmdShortcut2.PerformClick()
                                                           TestEnv.Press(f.btnAnaMenu)
