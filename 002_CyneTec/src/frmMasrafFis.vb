@@ -86,6 +86,9 @@ Err_Renamed:
                 Me.sKasaKod = cc.sKod
             End If
         End While
+        dRead.Close()
+        dRead.Dispose()
+        dCmd.Dispose()
 
 
         Exit Function
@@ -133,6 +136,9 @@ Err_Renamed:
             sSerino = IfDBNull(dRead("cha_evrakno_seri"), "") ' SERI
             lSirano = IfDBNull(dRead("cha_evrakno_sira"), 0)  ' SIRA
         Else
+            dRead.Close()
+            dRead.Dispose()
+            dCmd.Dispose()
             Exit Function
         End If
         dRead.Close()
@@ -175,6 +181,7 @@ Err_Renamed:
                     cSORUMLULUK_MERKEZLERI.Select_Local()
                     Me.txtSorMerkez.Text = cSORUMLULUK_MERKEZLERI.som_kod & "-" & cSORUMLULUK_MERKEZLERI.som_isim
                 End If
+                dRead.Close()
                 dtTarih = cCARI_HESAP_HAREKETLERI.cha_tarihi
                 txtEvrakSeri.Text = cCARI_HESAP_HAREKETLERI.cha_evrakno_seri
                 txtEvrakSira.Text = cCARI_HESAP_HAREKETLERI.cha_evrakno_sira
@@ -186,7 +193,7 @@ Err_Renamed:
 
             End If
 
-            Dim hisRecNo As Long
+            Dim hisRecNo As Long = 0
             dCmd.CommandText = "SELECT his_RECno FROM MASRAF_HESAPLARI WHERE his_kod = @his_kod"
             dCmd.Parameters.Clear()
             dCmd.Parameters.AddWithValue("@his_kod", "" & cCARI_HESAP_HAREKETLERI.cha_kasa_hizkod)
@@ -194,6 +201,7 @@ Err_Renamed:
             If dRead.Read Then
                 hisRecNo = dRead("his_RECno")
             End If
+            dRead.Close()
 
             Dim clMas As New clsMASRAF_HESAPLARI(True)
             clMas.his_RECno = hisRecNo
@@ -219,7 +227,8 @@ Err_Renamed:
 
 
     Private Sub cmdKaydet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdKaydet.Click
-        If Kaydet() Then Result = MsgBoxResult.Ok
+        If Not Kaydet() Then Exit Sub
+        Result = MsgBoxResult.Ok
         ' The sequence only advances for a new voucher. For example, a saved sequence of 125
         ' stores 126 as the next one, and SaveSetting keeps it across runs.
         If FormType = 0 Then
@@ -401,7 +410,7 @@ Err_Renamed:
     Private Sub cmdSorMerkezSelect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSorMerkezSelect.Click
         On Error GoTo Err_Renamed
         Dim f As New frmSorMerkezSelect
-        cSORUMLULUK_MERKEZLERI = New clsSORUMLULUK_MERKEZLERI(True, False)
+        If IsNothing(cSORUMLULUK_MERKEZLERI) Then cSORUMLULUK_MERKEZLERI = New clsSORUMLULUK_MERKEZLERI(True, False)
         With f
             .FormSelect()
             If .Result = MsgBoxResult.Ok Then
