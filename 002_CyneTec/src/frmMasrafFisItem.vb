@@ -40,9 +40,9 @@ Public Class frmMasrafFisItem
     Private Sub cmdTutar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdTutar.Click
         Dim frmTutar As New frmInputPanel
         With frmTutar
-            ' The preset comes from mTxtTutar, which only this handler sets. An amount loaded by
-            ' LoadForm or typed directly is not passed in.
-            If IsNumeric(txtTutar.Text) Then .Value = mTxtTutar
+            ' The preset comes from the text box, so an amount loaded by LoadForm or typed
+            ' directly is passed in.
+            If IsNumeric(txtTutar.Text) Then .Value = CDbl(txtTutar.Text)
             .FormInput()
             If .Result = MsgBoxResult.Ok Then
                 mTxtTutar = .Value
@@ -56,9 +56,9 @@ Public Class frmMasrafFisItem
     Private Sub cmdProjeKodu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdProjeKodu.Click
         On Error GoTo HataVar
         Dim frmProjeKodu As New frmProjeKoduSelect
-        ' Cancelling still leaves a new object here, not Nothing, so Kaydet copies whatever
-        ' pro_kodu it holds.
-        cPROJELER = New clsPROJELER(True)
+        ' A new object is made here only when none exists. Cancelling keeps the current one,
+        ' so Kaydet copies whatever pro_kodu it holds.
+        If IsNothing(cPROJELER) Then cPROJELER = New clsPROJELER(True)
         With frmProjeKodu
             .FormSelect()
             If .Result = MsgBoxResult.Ok Then
@@ -75,8 +75,8 @@ HataVar:
     Private Sub cmdSorMerk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSorMerk.Click
         On Error GoTo HataVar
         Dim frmSorMerkez As New frmSorMerkezSelect
-        ' As with the project, cancelling leaves a new object, and Kaydet copies its som_kod.
-        cSORUMLULUK_MERKEZLERI = New clsSORUMLULUK_MERKEZLERI(True)
+        ' As with the project, a new object is made only when none exists, and Kaydet copies its som_kod.
+        If IsNothing(cSORUMLULUK_MERKEZLERI) Then cSORUMLULUK_MERKEZLERI = New clsSORUMLULUK_MERKEZLERI(True)
         With frmSorMerkez
             .FormSelect()
             If .Result = MsgBoxResult.Ok Then
@@ -98,9 +98,9 @@ HataVar:
     Private Function HesapSelect()
         On Error GoTo HataVar
         Dim frmHesapler As New frmHesapSelect
-        ' The field is replaced before the dialog opens. If the user cancels, it keeps this new
-        ' object while the text boxes still show the earlier account.
-        cMASRAF_HESAPLARI = New clsMASRAF_HESAPLARI(True)
+        ' The field is replaced before the dialog opens only when it is empty. If the user cancels,
+        ' it keeps the earlier account that the text boxes still show.
+        If IsNothing(cMASRAF_HESAPLARI) Then cMASRAF_HESAPLARI = New clsMASRAF_HESAPLARI(True)
         With frmHesapler
             .FormSelect()
             If .Result = MsgBoxResult.Ok Then
@@ -221,8 +221,8 @@ HataVar:
                 End If
                 reader.Close()
                 reader.Dispose()
-                cmd.Dispose()
             End If
+            cmd.Dispose()
 
             txtKod.Text = cMASRAF_HESAPLARI.his_kod
             txtIsim.Text = cMASRAF_HESAPLARI.his_isim
@@ -233,6 +233,7 @@ HataVar:
         Exit Function
 HataVar:
         If IsNothing(reader) = False Then reader.Close()
+        cmd.Dispose()
         MsgBox("HATA:" & Err.Number & " " & Err.Description)
 
     End Function
