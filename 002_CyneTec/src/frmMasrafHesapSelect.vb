@@ -47,6 +47,8 @@ Dim bOnError As Boolean = False
         Exit Sub
 Err_:
 If Not dbReader Is Nothing Then dbReader.Close()
+If Not dbReader Is Nothing Then dbReader.Dispose()
+If Not dbCommand Is Nothing Then dbCommand.Dispose()
 MsgBox("(RefreshList) Hata:" & Err.Number & "-" & Err.Description)
 
     End Sub
