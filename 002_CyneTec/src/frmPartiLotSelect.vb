@@ -101,6 +101,7 @@ Public Class frmPartiLotSelect
         Exit Sub
 
 HandleError:
+        If LocalConn AndAlso dbConn.State = ConnectionState.Open Then StopDBConn()
         MsgBox("RefreshList: " & Err.Number & " " & Err.Description)
         Exit Sub
     End Sub
