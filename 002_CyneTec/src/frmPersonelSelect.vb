@@ -110,6 +110,9 @@ L0:
 		If Not IsNothing(objSqlConnDR) Then
 			objSqlConnDR.Close()
 		End If
+		If bTmpDBConn = True Then
+			modMain.StopDBConn()
+		End If
 		MsgBox("(RefreshList) Hata:" & Err.Number & "-" & Err.Description)
 	End Sub
 
