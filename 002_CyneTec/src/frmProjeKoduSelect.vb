@@ -79,7 +79,10 @@ Hata_Renamed:
 
         If Not IsNothing(dataread) Then
             dataread.Close()
+            dataread.Dispose()
         End If
+
+        cmd.Dispose()
 
         lwList.Visible = True
 
