@@ -21,13 +21,14 @@ Public Class frmRaporlar
 
         Dim cmd As New SqlServerCe.SqlCeCommand
         Dim dataread As SqlServerCe.SqlCeDataReader
+        Dim PrintForm As frmPrintPreview = Nothing
 
         cmd.Connection = dbConnCE
         cmd.CommandText = modMikro.GetCariTahsilatQuery
 
         dataread = cmd.ExecuteReader
 
-        Dim PrintForm As New frmPrintPreview
+        PrintForm = New frmPrintPreview
 
         ' Preview is shown only when glb_bPrintPreview equals 1; any other value sends the report
         ' straight to print.
@@ -50,6 +51,8 @@ Hata_Renamed:
 
         ' The reader is closed only if ExecuteReader got far enough to assign it before the error.
         If Not IsNothing(dataread) Then dataread.Close()
+        If Not IsNothing(PrintForm) Then PrintForm.Dispose()
+        cmd.Dispose()
         MsgBox("(cmdGunSonuTahsilatRaporu_Click_1) Hata:" & Err.Number & "-" & Err.Description)
 
     End Sub
@@ -60,13 +63,14 @@ Hata_Renamed:
 
         Dim cmd As New SqlServerCe.SqlCeCommand
         Dim dataread As SqlServerCe.SqlCeDataReader
+        Dim PrintForm As frmPrintPreview = Nothing
 
         cmd.Connection = dbConnCE
         cmd.CommandText = modMikro.GetGunSonuSatisQuery
 
         dataread = cmd.ExecuteReader
 
-        Dim PrintForm As New frmPrintPreview
+        PrintForm = New frmPrintPreview
 
         If glb_bPrintPreview = 1 Then bPreview = True Else bPreview = False
 
@@ -83,6 +87,8 @@ Hata_Renamed:
 Hata:
 
         If Not IsNothing(dataread) Then dataread.Close()
+        If Not IsNothing(PrintForm) Then PrintForm.Dispose()
+        cmd.Dispose()
         MsgBox("(Yazdir) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -96,13 +102,14 @@ Hata:
 
         Dim cmd As New SqlServerCe.SqlCeCommand
         Dim dataread As SqlServerCe.SqlCeDataReader
+        Dim PrintForm As frmPrintPreview = Nothing
 
         cmd.Connection = dbConnCE
         cmd.CommandText = modMikro.GetGunSonuQuery
 
         dataread = cmd.ExecuteReader
 
-        Dim PrintForm As New frmPrintPreview
+        PrintForm = New frmPrintPreview
 
         If glb_bPrintPreview = 1 Then bPreview = True Else bPreview = False
 
@@ -120,6 +127,8 @@ Hata:
 Hata_Renamed:
 
         If Not IsNothing(dataread) Then dataread.Close()
+        If Not IsNothing(PrintForm) Then PrintForm.Dispose()
+        cmd.Dispose()
         MsgBox("(cmdgunSonuRaporu_Click) Hata:" & Err.Number & "-" & Err.Description)
 
     End Sub
