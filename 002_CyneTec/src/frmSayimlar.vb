@@ -212,15 +212,14 @@ L0:
         Call SendCariToServer()
         Call SendPartiLotToServer()
         Call SendNewBarcodesToServer()
-        If SendSayimToServer() = False Then
-        Else
-            If bDisconnected Then StopDBConn()
-            RefreshList()
-        End If
+        Call SendSayimToServer()
+        If bDisconnected Then StopDBConn()
+        RefreshList()
         lblWait.Visible = False
         Exit Sub
 L0:
         lblWait.Visible = False
+        If bDisconnected And (dbConn.State = ConnectionState.Open) Then StopDBConn()
         MsgBox("(cmdsisGonder) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -246,11 +245,11 @@ L0:
         dr.Dispose()
         cmd.Dispose()
 
-        Return True
+        Return Not SendFault
 L0:
         If Not IsNothing(dr) Then dr.Close()
         MsgBox("(SendSayimToServer) Hata:" & Err.Number & "-" & Err.Description)
-        Return SendFault
+        Return False
     End Function
 
     Private Function SendTekSayimToServer(ByVal sym_RecNo As Long) As Boolean
@@ -274,11 +273,11 @@ L0:
         dr.Dispose()
         cmd.Dispose()
 
-        Return True
+        Return Not SendFault
 L0:
         If Not IsNothing(dr) Then dr.Close()
         MsgBox("(SendTekSayimToServer) Hata:" & Err.Number & "-" & Err.Description)
-        Return SendFault
+        Return False
     End Function
 
     Private Shared Function SendSayimToServer(ByVal evrakno As Long, ByVal sym_depono As Long, ByVal sym_tarihi As Date) As Boolean
@@ -307,6 +306,7 @@ L0:
         stxt = ""
         stxt = stxt & "SET TRANSACTION ISOLATION LEVEL READ UNCOMMITTED" & vbNewLine
         stxt = stxt & "set implicit_transactions on" & vbNewLine
+        stxt = stxt & "SET XACT_ABORT ON" & vbNewLine
         stxt = stxt & "DECLARE @sym_RECno INT " & vbNewLine
 
 
@@ -341,6 +341,7 @@ L0:
             stxt = stxt & "IF @@TRANCOUNT > 0 COMMIT TRAN" & vbNewLine
             stxt = stxt & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbNewLine
             stxt = stxt & "set implicit_transactions off" & vbNewLine
+            stxt = stxt & "SET XACT_ABORT OFF" & vbNewLine
             cmdSv.CommandText = stxt
             cmdSv.ExecuteNonQuery()
 
@@ -354,11 +355,17 @@ L0:
         If bDisconnected Then StopDBConn()
         Return True
 L0:
+        stxt = "(SendSayimToServer) Hata:" & Err.Number & "-" & Err.Description
+        On Error GoTo -1
+        On Error Resume Next
+        If Not IsNothing(drSv) Then drSv.Close()
+        If Not IsNothing(dr) Then dr.Close()
 
-        cmdSv.CommandText = "ROLLBACK TRANSACTION"
+        cmdSv.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK TRANSACTION" & vbNewLine & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbNewLine & "set implicit_transactions off" & vbNewLine & "SET XACT_ABORT OFF"
         cmdSv.ExecuteNonQuery()
 
         If bDisconnected Then StopDBConn()
+        MsgBox(stxt)
         Return SendFault
 L1:
         MsgBox("(SendSayimToServer) Hata:" & Err.Number & "-" & Err.Description)
