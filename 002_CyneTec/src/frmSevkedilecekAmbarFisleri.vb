@@ -236,6 +236,7 @@ HataVar:
             Komut.Parameters.AddWithValue("@egk_evr_seri", cSTOK_HAREKETLERI.sth_evrakno_seri)
             Komut.Parameters.AddWithValue("@egk_evr_sira", cSTOK_HAREKETLERI.sth_evrakno_sira)
 
+            VeriOkuma.Close()
             VeriOkuma = Komut.ExecuteReader
             If VeriOkuma.Read Then
                 .egk_dosyano = cSTOK_HAREKETLERI.sth_fileid
@@ -257,6 +258,7 @@ HataVar:
                 .egk_evracik10 = VeriOkuma("egk_evracik10")
                 .Insert_Local()
             End If
+            VeriOkuma.Close()
         End With
         '/Verilen evrak açıklamalarını kopyalatıyoruz...
 
@@ -270,6 +272,7 @@ HataVar:
         Return True
 
 HataVar:
+        If Not VeriOkuma Is Nothing Then VeriOkuma.Close()
         MsgBox("(Kaydet_DepolarArasiSiparisFisi) Hata:" & Err.Number & "-" & Err.Description)
         Exit Function
     End Function
