@@ -157,16 +157,12 @@ Partial Public Class frmSiparisSelect2
                          & "          SUM(sip_miktar - sip_teslim_miktar) AS Miktar " _
                          & " FROM SIPARISLER " _
                          & " WHERE     (1 = 1) " & sCariFilter & " AND (sip_depono = " & DepoNo & ") AND (sip_kapat_fl = 0) AND " _
-                         & "           (sip_miktar - sip_teslim_miktar > 0) AND (sip_cins = 0) AND (sip_evrakno_seri IN " _
-                         & "              (SELECT     sip_evrakno_seri " _
-                         & " FROM SIPARISLER " _
-                         & "                WHERE      sip_stok_kod = '" & Replace(sBarcode, "'", "''") & "' AND (sip_tip = " & sip_tip & ") AND (sip_depono =  " & DepoNo & ") AND (sip_kapat_fl = 0) AND " _
-                         & "                                        (sip_miktar - sip_teslim_miktar > 0) AND (sip_cins = " & sip_cins & ")))" _
-                         & " AND (sip_evrakno_sira IN " _
-                         & "              (SELECT     sip_evrakno_sira " _
-                         & " FROM SIPARISLER " _
-                         & "                WHERE      sip_stok_kod = '" & Replace(sBarcode, "'", "''") & "' AND (sip_tip = " & sip_tip & ") AND (sip_depono =  " & DepoNo & ") AND (sip_kapat_fl = 0) AND " _
-                         & "                                        (sip_miktar - sip_teslim_miktar > 0) AND (sip_cins = " & sip_cins & "))) " _
+                         & "           (sip_miktar - sip_teslim_miktar > 0) AND (sip_tip = " & sip_tip & ") AND (sip_cins = " & sip_cins & ") AND EXISTS " _
+                         & "              (SELECT     S2.sip_evrakno_seri " _
+                         & " FROM SIPARISLER S2 " _
+                         & "                WHERE      S2.sip_evrakno_seri = SIPARISLER.sip_evrakno_seri AND S2.sip_evrakno_sira = SIPARISLER.sip_evrakno_sira AND " _
+                         & "                           S2.sip_stok_kod = '" & Replace(sBarcode, "'", "''") & "' AND (S2.sip_tip = " & sip_tip & ") AND (S2.sip_depono =  " & DepoNo & ") AND (S2.sip_kapat_fl = 0) AND " _
+                         & "                                        (S2.sip_miktar - S2.sip_teslim_miktar > 0) AND (S2.sip_cins = " & sip_cins & ")) " _
                          & " GROUP BY sip_musteri_kod, sip_evrakno_seri, sip_evrakno_sira, sip_tarih " _
                          & " ORDER BY sip_tarih, sip_evrakno_seri, sip_evrakno_sira"
             End If
@@ -231,16 +227,12 @@ Partial Public Class frmSiparisSelect2
                         & "          SUM(sip_miktar - sip_teslim_miktar) AS Miktar " _
                         & " FROM SIPARISLER " _
                         & " WHERE     (1 = 1) " & sCariFilter & " AND (sip_depono = " & DepoNo & ") AND (sip_kapat_fl = 0) AND " _
-                        & "           (sip_miktar - sip_teslim_miktar > 0) AND (sip_cins = 0) AND (sip_evrakno_seri IN " _
-                        & "              (SELECT     sip_evrakno_seri " _
-                        & " FROM SIPARISLER " _
-                        & "                WHERE      sip_stok_kod = '" & Replace(sBarcode, "'", "''") & "' AND (sip_tip = " & sip_tip & ") AND (sip_depono =  " & DepoNo & ") AND (sip_kapat_fl = 0) AND " _
-                        & "                                        (sip_miktar - sip_teslim_miktar > 0) AND (sip_cins = " & sip_cins & ")))" _
-                        & " AND (sip_evrakno_sira IN " _
-                        & "              (SELECT     sip_evrakno_sira " _
-                        & " FROM SIPARISLER " _
-                        & "                WHERE      sip_stok_kod = '" & Replace(sBarcode, "'", "''") & "' AND (sip_tip = " & sip_tip & ") AND (sip_depono =  " & DepoNo & ") AND (sip_kapat_fl = 0) AND " _
-                        & "                                        (sip_miktar - sip_teslim_miktar > 0) AND (sip_cins = " & sip_cins & "))) " _
+                        & "           (sip_miktar - sip_teslim_miktar > 0) AND (sip_tip = " & sip_tip & ") AND (sip_cins = " & sip_cins & ") AND EXISTS " _
+                        & "              (SELECT     S2.sip_evrakno_seri " _
+                        & " FROM SIPARISLER S2 " _
+                        & "                WHERE      S2.sip_evrakno_seri = SIPARISLER.sip_evrakno_seri AND S2.sip_evrakno_sira = SIPARISLER.sip_evrakno_sira AND " _
+                        & "                           S2.sip_stok_kod = '" & Replace(sBarcode, "'", "''") & "' AND (S2.sip_tip = " & sip_tip & ") AND (S2.sip_depono =  " & DepoNo & ") AND (S2.sip_kapat_fl = 0) AND " _
+                        & "                                        (S2.sip_miktar - S2.sip_teslim_miktar > 0) AND (S2.sip_cins = " & sip_cins & ")) " _
                         & " GROUP BY sip_musteri_kod, sip_evrakno_seri, sip_evrakno_sira, sip_tarih " _
                         & " ORDER BY sip_tarih, sip_evrakno_seri, sip_evrakno_sira"
             End If
@@ -254,6 +246,9 @@ Partial Public Class frmSiparisSelect2
                 End If
             End With
             ceDA.Dispose()
+            If bRemote Then
+                StopDBConn()
+            End If
             ' The barcode is cleared only after a local refresh. After an online refresh the same
             ' barcode filter is used again on the next call.
             txtBarcode.Text = ""
