@@ -107,6 +107,7 @@ Partial Public Class frmSiparisSelect2
                 Dim stk1 As clsSIPARISLER = clSIPARISLER(j)
                 If Not stk1.Select_Online Then
                     MsgBox("Sipariş yüklenemedi. Lütfen tekrar deneyiniz!", MsgBoxStyle.Information)
+                    If IsOnline Then StopDBConn()
                     Exit Function
                 End If
                 stk1 = Nothing
@@ -114,6 +115,7 @@ Partial Public Class frmSiparisSelect2
                 If stk2.BdnHar_RECno > 0 Then
                     If Not stk2.Select_Online Then
                         MsgBox("Sipariş yüklenemedi. Lütfen tekrar deneyiniz!", MsgBoxStyle.Information)
+                        If IsOnline Then StopDBConn()
                         Exit Function
                     End If
                 End If
@@ -121,6 +123,7 @@ Partial Public Class frmSiparisSelect2
                 Dim stk3 As clsSTOKLAR = clSTOKLAR(j)
                 If Not stk3.Select_Online Then
                     MsgBox("Sipariş yüklenemedi. Lütfen tekrar deneyiniz!", MsgBoxStyle.Information)
+                    If IsOnline Then StopDBConn()
                     Exit Function
                 End If
                 stk3 = Nothing
