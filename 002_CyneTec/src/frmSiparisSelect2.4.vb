@@ -416,6 +416,9 @@ Partial Public Class frmSiparisSelect2
         ' whole load.
         If oBeden.BdnHar_RECno > 0 Then
           If oBeden.Select_Online = False Then
+            If OnlineBaglanti = True Then
+              StopDBConn()
+            End If
             MsgBox("Sipariş yüklenemedi. Lütfen tekrar deneyiniz!", MsgBoxStyle.Information)
             Exit Function
           End If
