@@ -135,6 +135,7 @@ Partial Public Class frmSiparisSelect2
                 ' far while Result stays unset.
                 With CType(clDEPOLAR_ARASI_SIPARISLER(CInt(i)), clsDEPOLAR_ARASI_SIPARISLER)
                     If .Select_Online = False Then
+                        If DepolarArasi_Drm = True Then StopDBConn()
                         MsgBox("Sipariş yüklenemedi. Lütfen tekrar deneyiniz!", vbInformation)
                         Exit Function
                     End If
@@ -182,6 +183,7 @@ Partial Public Class frmSiparisSelect2
                     ' are not selected.
                     If .BdnHar_RECno > CLng(0) Then
                         If .Select_Online() = False Then
+                            If DepolarArasi_Drm = True Then StopDBConn()
                             MsgBox("Sipariş yüklenemedi. Lütfen tekrar deneyiniz!", vbInformation)
                             Exit Function
                         End If
@@ -190,6 +192,7 @@ Partial Public Class frmSiparisSelect2
 
                 With CType(clSTOKLAR(CInt(i)), clsSTOKLAR)
                     If .Select_Online() = False Then
+                        If DepolarArasi_Drm = True Then StopDBConn()
                         MsgBox("Sipariş yüklenemedi. Lütfen tekrar deneyiniz!", vbInformation)
                         Exit Function
                     End If
