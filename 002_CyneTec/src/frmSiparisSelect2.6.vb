@@ -62,8 +62,8 @@ Partial Public Class frmSiparisSelect2
         ' without loading anything.
         If (glb_SipSevkOnlineSec = 1 And glb_OnlineStokKartlari = 1) Then
             ' bDBConOpenedHere records whether this call opened dbConn, so only a connection it
-            ' opened is closed again, either after the loop or in the error handler. A connection
-            ' that was already open stays open.
+            ' opened is closed again, after the loop, on a failed size-record load, or in the
+            ' error handler. A connection that was already open stays open.
             If dbConn.State <> ConnectionState.Open Then
                 If StartDBConn() = False Then
                     ' Style 64 shows the information icon. Nothing has been loaded yet, so no
@@ -379,6 +379,9 @@ Partial Public Class frmSiparisSelect2
                         ' open, Result is not set to Ok, and the lists built so far remain in the
                         ' form's fields.
                         MsgBox("Sipariş yüklenemedi. Lütfen tekrar deneyiniz!", 64)
+                        If bDBConOpenedHere = True Then
+                            StopDBConn()
+                        End If
                         Exit Function
                     End If
                 End If
