@@ -58,6 +58,7 @@ Partial Public Class frmSorMerkezSelect
         Exit Sub
 hata:
         If Not IsNothing(dr) Then dr.Close()
+        If Not IsNothing(cmd) Then cmd.Dispose()
         lwList.Visible = True
 
         MsgBox("(RefreshList) Hata:" & Err.Number & "-" & Err.Description)
