@@ -114,9 +114,8 @@ hata:
                 MsgBox("Uzak sunucu bağlantısı yapılamadı!")
                 Exit Sub
             End If
+            bINTR = True
         End If
-
-        bINTR = True
 
         ' This clause and the @cari_kodu parameter below are added under the same condition.
         ' Changing one without the other leaves the query with an undeclared or unused parameter.
