@@ -25,6 +25,7 @@ Public Class frmStokSelect2
     Private sSeciliSonAltGrup As String
     Private sSeciliSonAnaGrup As String
     Private m_sDepoNo As String
+    Private bSecBaglantiAcildi As Boolean
     Public EvrakTuru As typEvrakTuru
     Public m_sCariKod As String
     Public m_sFilter As String
@@ -597,6 +598,7 @@ TekrarGit:
 
         Exit Sub
 HataVar:
+        If bNeOnlineServer Then StopDBConn()
         MsgBox("(cmdListele) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
     Private Sub cmdVazgec_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdVazgec.Click
@@ -632,6 +634,14 @@ HataVar:
         m_dt = dgList.DataSource
 
         rowDT = m_dt.Rows(lRowNumber)
+
+        If glb_OnlineStokKartlari = 1 And dbConn.State <> ConnectionState.Open Then
+            If Not StartDBConn() Then
+                MsgBox("Uzak sunucu bağlantısı kurulamadı!", vbExclamation)
+                Exit Sub
+            End If
+            bSecBaglantiAcildi = True
+        End If
 
         If glb_bPozisyonBayraklariniDikkateAl = 1 Then
 
@@ -834,6 +844,11 @@ HataVar:
             SaveSetting("sSeciliSonAltGrup", sSeciliSonAltGrup)
         Else
             SaveSetting("sSeciliSonAltGrup", "")
+        End If
+
+        If bSecBaglantiAcildi Then
+            bSecBaglantiAcildi = False
+            StopDBConn()
         End If
 
     End Sub
