@@ -333,7 +333,7 @@ Public Class frmStokSorgu
             Catch ex As Exception
                 MsgBox("(TekUrunListele) Hata:" & Err.Number & "-" & Err.Description)
             Finally
-                rdr.Close()
+                If Not rdr Is Nothing Then rdr.Close()
                 If bStartConn Then StopDBConn()
             End Try
         Else
@@ -363,8 +363,7 @@ Public Class frmStokSorgu
             Catch ex As Exception
                 MsgBox("(TekUrunListele) Hata:" & Err.Number & "-" & Err.Description)
             Finally
-                rdrCE.Close()
-                rdrCE.Dispose()
+                If Not rdrCE Is Nothing Then rdrCE.Close() : rdrCE.Dispose()
                 cmdCE.Dispose()
             End Try
         End If
@@ -423,7 +422,7 @@ Public Class frmStokSorgu
                 cmd.Connection = dbConn
                 cmd.CommandText = "SELECT STOK_SATIS_FIYAT_LISTELERI.sfiyat_stokkod, STOK_SATIS_FIYAT_LISTELERI.sfiyat_fiyati, STOK_SATIS_FIYAT_LISTELERI.sfiyat_doviz,  " & _
                                   "                     STOK_SATIS_FIYAT_LISTE_TANIMLARI.sfl_sirano, STOK_SATIS_FIYAT_LISTE_TANIMLARI.sfl_aciklama FROM         STOK_SATIS_FIYAT_LISTE_TANIMLARI INNER JOIN " & _
-                                  "                     STOK_SATIS_FIYAT_LISTELERI ON STOK_SATIS_FIYAT_LISTE_TANIMLARI.sfl_sirano = STOK_SATIS_FIYAT_LISTELERI.sfiyat_listesirano  WHERE STOK_SATIS_FIYAT_LISTELERI.sfiyat_stokkod Like @sto_kod " & sFiyatFilter & " ORDER BY STOK_SATIS_FIYAT_LISTE_TANIMLARI.sfl_sirano"
+                                  "                     STOK_SATIS_FIYAT_LISTELERI ON STOK_SATIS_FIYAT_LISTE_TANIMLARI.sfl_sirano = STOK_SATIS_FIYAT_LISTELERI.sfiyat_listesirano  WHERE STOK_SATIS_FIYAT_LISTELERI.sfiyat_stokkod = @sto_kod " & sFiyatFilter & " ORDER BY STOK_SATIS_FIYAT_LISTE_TANIMLARI.sfl_sirano"
                 cmd.Parameters.Add(New SqlParameter("@sto_kod", cSTOKLAR.sto_kod))
                 rdr = cmd.ExecuteReader()
                 While rdr.Read
@@ -437,7 +436,7 @@ Public Class frmStokSorgu
             Catch ex As Exception
                 MsgBox("(StokFiyatListele) Hata:" & Err.Number & "-" & Err.Description)
             Finally
-                rdr.Close()
+                If Not rdr Is Nothing Then rdr.Close()
                 If bStartConn Then StopDBConn()
             End Try
         Else
@@ -459,8 +458,7 @@ Public Class frmStokSorgu
             Catch ex As Exception
                 MsgBox("(StokFiyatListele) Hata:" & Err.Number & "-" & Err.Description)
             Finally
-                rdrCE.Close()
-                rdrCE.Dispose()
+                If Not rdrCE Is Nothing Then rdrCE.Close() : rdrCE.Dispose()
                 cmdCE.Dispose()
             End Try
         End If
@@ -477,6 +475,7 @@ Public Class frmStokSorgu
                 cDEPOLAR = .cDEPOLAR
                 txtDepo.Text = cDEPOLAR.dep_no & "-" & cDEPOLAR.dep_adi
             End If
+            .Dispose()
         End With
     End Sub
 
@@ -580,7 +579,7 @@ E0:
             Catch ex As Exception
                 MsgBox("(cmdDepoListele) Hata:" & Err.Number & "-" & Err.Description)
             Finally
-                rdr.Close()
+                If Not rdr Is Nothing Then rdr.Close()
                 If bStartConn Then StopDBConn()
             End Try
         Else
@@ -610,8 +609,7 @@ E0:
             Catch ex As Exception
                 MsgBox("(cmdDepoListele) Hata:" & Err.Number & "-" & Err.Description)
             Finally
-                rdrCe.Close()
-                rdrCe.Dispose()
+                If Not rdrCe Is Nothing Then rdrCe.Close() : rdrCe.Dispose()
                 cmdCe.Dispose()
             End Try
 
@@ -667,11 +665,12 @@ E0:
 
     Private Sub StokYazdir()
         Dim sCustomWhere As String
+        Dim rdrSunucu As SqlDataReader, bStartConn As Boolean = False
         On Error GoTo E0
         Dim frm As New frmPrintPreview
 
         If glb_OnlineStokKartlari = 1 Or glb_bStokDurumuHerZamanOnline = 1 Then
-            Dim cmd As New SqlCommand, rdr As SqlDataReader, bStartConn As Boolean = False
+            Dim cmd As New SqlCommand, rdr As SqlDataReader
             If dbConn.State <> ConnectionState.Open Then
                 If Not StartDBConn() Then
                     MsgBox("Uzak sunucu bağlantısı kurulamadı!", MsgBoxStyle.Information)
@@ -685,6 +684,7 @@ E0:
             ' the warehouse chosen on the depot tab.
             cmd.CommandText = GetStokDokumPRNQuery(sCustomWhere, cDEPOLAR.dep_no, True)
             rdr = cmd.ExecuteReader
+            rdrSunucu = rdr
             With frm
                 ' The open reader is passed to the print form and is closed only after that form
                 ' returns.
@@ -708,6 +708,8 @@ E0:
         End If
         Exit Sub
 E0:
+        If Not rdrSunucu Is Nothing Then rdrSunucu.Close()
+        If bStartConn Then StopDBConn()
         MsgBox("HATA:(StokYazdir)" & Err.Number & " - " & Err.Description)
 
     End Sub
@@ -754,6 +756,7 @@ E0:
                 cSECILI_DEPO = .cDEPOLAR
                 txtStokSorgudaSeciliDepo.Text = cSECILI_DEPO.dep_no & "-" & cSECILI_DEPO.dep_adi
             End If
+            .Dispose()
         End With
 
     End Sub
