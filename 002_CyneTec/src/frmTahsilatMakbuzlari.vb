@@ -139,6 +139,7 @@ Line_Error:
         If Not IsNothing(dr) Then dr.Close()
         If Not IsNothing(dr2) Then dr2.Close()
         If Not IsNothing(drSql2) Then drSql2.Close()
+        If bSqlConnected Then StopDBConn()
 
         MsgBox("(RefreshList) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
@@ -233,6 +234,8 @@ Line_Error:
 
             If iDr.Read Then
                 MsgBox("Tahsilat fisi Faturaya bağlı olduğundan silinemez!")
+                iDr.Close()
+                .Dispose()
                 Exit Sub
             End If
             iDr.Close()
@@ -403,6 +406,8 @@ SALLA:
         Return sonuc
 
 Line_Error:
+        If Not IsNothing(iDr) Then iDr.Close()
+        iCmd.Dispose()
         MsgBox("(SendTahsilatMakbuzlariToServer) HATA" & Err.Number & " " & Err.Description)
         Return sonuc
     End Function
@@ -468,6 +473,7 @@ Line_Error:
         ' committed or rolled back together.
         sSql = sSql & "SET TRANSACTION ISOLATION LEVEL READ UNCOMMITTED" & vbNewLine
         sSql = sSql & "set implicit_transactions on" & vbNewLine
+        sSql = sSql & "SET XACT_ABORT ON" & vbNewLine
 
         ' Declared once for the whole batch, because redeclaring a variable within one T-SQL batch
         ' is an error.
@@ -514,6 +520,9 @@ Line_Error:
                 MsgBox("Çek/Senet No " & "'" & iOdeTahDA.sck_refno & "' sistemde zaten var! Lütfen sistemde olmayan bir seri vererek işleme devam ediniz!")
                 drSql.Close()
                 drCe.Close()
+                iCmdSql.Dispose()
+                iCmdCE.Dispose()
+                If bSqlConnected Then StopDBConn()
                 Return sonuc
             End If
             drSql.Close()
@@ -534,6 +543,7 @@ Line_Error:
             sSql = sSql & "IF @@TRANCOUNT > 0 COMMIT TRAN" & vbNewLine
             sSql = sSql & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbNewLine
             sSql = sSql & "set implicit_transactions off" & vbNewLine
+            sSql = sSql & "SET XACT_ABORT OFF" & vbNewLine
 
             iCmdSql.Parameters.Clear()
             iCmdSql.CommandText = sSql
@@ -722,6 +732,7 @@ Line_Error:
                 If .Result = MsgBoxResult.Ok Then
                     glb_RptTahsilat = .ReportName
                 End If
+                .Dispose()
             End With
         End If
 
