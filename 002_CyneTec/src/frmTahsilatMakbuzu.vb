@@ -235,6 +235,9 @@ lERR:
                 lblCariKod.Text = cCARI_HESAPLAR.cari_kod
                 lblCariUnvan.Text = cCARI_HESAPLAR.cari_unvan1
             End If
+            rs.Close()
+            rs.Dispose()
+            cmCOMMAND.Dispose()
 
             txtBelgeNo.Text = .cha_belge_no
         End With
@@ -408,6 +411,7 @@ lERR:
                         If .Result = MsgBoxResult.Ok Then
                             glb_RptTahsilat = .ReportName
                         End If
+                        .Dispose()
                     End With
                 End If
                 Call Yazdir()
@@ -547,6 +551,8 @@ lErr:
                 MsgBox("Aynı evrak seri numarasından başka kayıt var. Lütfen başka evrak seri veya sıra numarası kullanınız.")
                 Exit Function
             End If
+            rs.Close()
+            rs.Dispose()
         End If
 
         ' The old rows are found and deleted by the EvrakSeri and EvrakSira fields, not by the
@@ -919,6 +925,7 @@ lERR:
                 If .Result = MsgBoxResult.Ok Then
                     glb_RptTahsilat = .ReportName
                 End If
+                .Dispose()
             End With
         End If
         Call Yazdir()
