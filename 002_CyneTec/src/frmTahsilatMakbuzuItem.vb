@@ -96,6 +96,7 @@ Public Class frmTahsilatMakbuzuItem
     End Function
 
     Public Sub FormEdit(ByVal cari_doviz_cinsi_ As Integer)
+        nFormType = 1
         cari_doviz_cinsi = cari_doviz_cinsi_
         ApplyFormDesign()
         ' LoadForm runs after ApplyFormDesign so the stored reference number replaces the fresh
@@ -124,7 +125,7 @@ Public Class frmTahsilatMakbuzuItem
             CMD.Connection = dbConnCE
             CMD.CommandText = "SELECT som_RECno FROM SORUMLULUK_MERKEZLERI WHERE som_kod = @som_kod"
             ' "& """ turns Nothing into an empty string, so the parameter is never null.
-            CMD.Parameters.AddWithValue("@som_kod", .cha_srmrkkodu & "")
+            CMD.Parameters.AddWithValue("@som_kod", .cha_karsisrmrkkodu & "")
             rs = CMD.ExecuteReader
             ' With no match the cost centre object keeps its values and the label shows only "-".
             If rs.Read Then
@@ -208,8 +209,10 @@ ApplyFormDesign_Error:
     End Sub
 
     Private Sub frmTahsilatMakbuzuItem_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-        dtpTarih.Value = Today.Date
-        cboSahibi.SelectedIndex = 0
+        If nFormType = 0 Then
+            dtpTarih.Value = Today.Date
+            cboSahibi.SelectedIndex = 0
+        End If
     End Sub
 
     Private Sub cmdTamam_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdTamam.Click
