@@ -59,7 +59,7 @@ Public Class frmTaksitHesap
 
         Odeme_Hesapla()
         ' Confirming is only possible after a plan has been built. Result stays Cancel otherwise.
-        cmdOnayla.Enabled = True
+        cmdOnayla.Enabled = nOdemeCount > 0
     End Sub
 
     Private Sub Odeme_Hesapla()
@@ -113,6 +113,10 @@ Public Class frmTaksitHesap
         'Peşinat düşüldükten sonra aylık taksitler oluşturulur.
         nCount = 0
         Do
+            If nOdemeCount + 3 > UBound(cOdeme) Then
+                nOdemeCount = 0 : RefreshDetay()
+                MsgBox("Ödeme planı çok uzun, taksit miktarını artırın !") : Exit Sub
+            End If
             nCount += 1
             dtAra = dtAra.AddMonths(1)
             ' Interest is charged each month on the remaining balance and rounded to cents before
@@ -122,7 +126,7 @@ Public Class frmTaksitHesap
             ' The instalment becomes the last one once the balance is below about 1.5 instalments.
             ' It then takes the whole remainder, so rounding differences end up in the final
             ' payment.
-            If Math.Round(mMiktar / mTaksitMiktar, 0) <= 1 Then
+            If mTaksitMiktar <= 0 OrElse Math.Round(mMiktar / mTaksitMiktar, 0) <= 1 Then
                 mTaksitTutar = mMiktar
                 isSon = True
             Else
@@ -170,7 +174,7 @@ Public Class frmTaksitHesap
         mPesinat = CDbl(txtPesinat.Text)
         ' In instalment-count mode this value is replaced by the computed instalment in
         ' Odeme_Hesapla.
-        mTaksitMiktar = CDbl(txtTaksitMiktar.Text)
+        If rbTaksitMiktar.Checked Then mTaksitMiktar = CDbl(txtTaksitMiktar.Text)
         ' The picker limits this to 1..99, so the even split never divides by zero.
         nTaksit = numTaksitSayi.Value
 
@@ -201,7 +205,11 @@ Public Class frmTaksitHesap
             ' reads it back.
             lv.Text = Format(nCount, "000")
             lv.SubItems.Add(cTmp.sAciklama)
-            lv.SubItems.Add(Format(cTmp.dtVade, "dd.MM.yyyy"))
+            If cTmp.dtVade = Nothing Then
+                lv.SubItems.Add("")
+            Else
+                lv.SubItems.Add(Format(cTmp.dtVade, "dd.MM.yyyy"))
+            End If
             lv.SubItems.Add(Format(cTmp.mTutar, "#,##0.00"))
             lwOdeme.Items.Add(lv)
         Next
