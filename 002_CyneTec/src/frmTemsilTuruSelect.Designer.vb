@@ -58,8 +58,8 @@ Partial Public Class frmTemsilTuruSelect
         'lwList
         '
         Me.lwList.Columns.Add(Me.ColumnHeader3)
-        Me.lwList.Columns.Add(Me.ColumnHeader2)
         Me.lwList.Columns.Add(Me.ColumnHeader1)
+        Me.lwList.Columns.Add(Me.ColumnHeader2)
         Me.lwList.FullRowSelect = True
         Me.lwList.HeaderStyle = System.Windows.Forms.ColumnHeaderStyle.Nonclickable
         Me.lwList.Location = New System.Drawing.Point(5, 2)
