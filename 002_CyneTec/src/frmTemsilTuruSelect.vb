@@ -36,6 +36,7 @@ Partial Public Class frmTemsilTuruSelect
         lwList.Items.Clear()
 
         Dim r As SqlCeDataReader
+        Dim rServer As SqlDataReader
 
         ' A value of 1 reads from the central server. Any other value uses the local database.
         ' cmdSec_Click must make the same choice so the record is loaded from the same source as
@@ -50,7 +51,6 @@ Partial Public Class frmTemsilTuruSelect
                 End If
             End If
 
-            Dim rServer As SqlDataReader
             Dim myCmdServer As New SqlCommand
             myCmdServer.Connection = dbConn
             myCmdServer.CommandText = "SELECT tslt_RECno, tslt_kod, tslt_ismi " & _
@@ -96,6 +96,12 @@ Partial Public Class frmTemsilTuruSelect
 err_:
         If Not IsNothing(r) Then
             r.Close()
+        End If
+        If Not IsNothing(rServer) Then
+            rServer.Close()
+        End If
+        If bFlagCloseServerTunnel = True Then
+            StopDBConn()
         End If
         MsgBox("(RefreshList) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
