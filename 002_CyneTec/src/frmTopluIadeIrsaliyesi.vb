@@ -457,7 +457,7 @@ HATA:
         dbComm.CommandText = "SELECT COUNT(*) as ToplamKayit FROM STOK_HAREKETLERI WHERE sth_evraktip=" & cSTOK_HAREKETLERI.sth_evraktip & _
                     "  AND  sth_evrakno_seri=@evrakno_seri AND sth_evrakno_sira >= " & CLng(txtEvrakSira.Text) & _
                     " AND sth_evrakno_sira <= " & CLng(txtEvrakSira.Text) + (aTedarikciList.Count - 1)
-        dbComm.Parameters.Add(New SqlCeParameter("@evrakno_seri", txtEvrakSeri.Text))
+        dbComm.Parameters.Add(New SqlCeParameter("@evrakno_seri", txtEvrakSeri.Text.Trim))
 
         dbReader = dbComm.ExecuteReader
         If dbReader.Read Then
@@ -542,7 +542,7 @@ HATA:
                     .sth_lastup_date = DateAdd(DateInterval.Minute, Now.Minute, .sth_lastup_date)
                     .sth_lastup_date = DateAdd(DateInterval.Second, Now.Second, .sth_lastup_date)
                     'burayısadece locale atılacak sth_RECno kullanılacak
-                    .sth_evrakno_seri = txtEvrakSeri.Text
+                    .sth_evrakno_seri = txtEvrakSeri.Text.Trim
                     .sth_evrakno_sira = nLocalMasterEvrakNo
                     .sth_giris_depo_no = glb_dep_no
                     .sth_cikis_depo_no = glb_dep_no
