@@ -322,6 +322,7 @@ L0:
         ' A query that fails mid-read leaves its reader open. DR is still Nothing if the failure
         ' comes before the first ExecuteReader, hence the check.
         If Not IsNothing(DR) Then DR.Close()
+        If Not IsNothing(CMD) Then CMD.Dispose()
         MsgBox("LoadForm: Form Yüklenemedi!" & ControlChars.NewLine & "Hata:" & Err.Number & "-" & Err.Description)
         Return bResult
     End Function
