@@ -431,6 +431,7 @@ Partial Public Class frmYerelAyarlar
             End While
             dbReader.Close()
             dbReader.Dispose()
+            sqlConn.Dispose()
         Else
             glb_per_RECno = 0
             glb_per_kod = ""
