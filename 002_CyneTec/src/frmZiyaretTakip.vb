@@ -124,6 +124,7 @@ Public Class frmZiyaretTakip
 
             dbREAD.Close()
             dbREAD.Dispose()
+            dbCMD.Dispose()
         Else
         End If
         If lwList.Items.Count > 0 Then
@@ -313,7 +314,7 @@ HELL:
         End If
 
         If lblBaslamaZamani.Text = "" Then
-            cZIYARET_HAREKETLERI.zyrt_bit_zamani = Now()
+            cZIYARET_HAREKETLERI.zyrt_bas_zamani = Now()
         End If
         Dim nChk As Integer
         If chkZiyaretTamamlandi.Checked = True Then

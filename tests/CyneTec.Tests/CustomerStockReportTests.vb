@@ -417,6 +417,20 @@ Public Class CustomerStockReportTests
             Assert.True(SendToServer_Route())
             Dim t As DataTable = erp.Query("SELECT zyrt_tamamlandi_fl, zyrt_Aciklama, zyrt_bas_zamani, zyrt_bit_zamani FROM ZIYARET_HAREKETLERI")
             Assert.Equal({"1", "Sipariş alındı", CStr(Today), CStr(Today)}, {CStr(t.Rows(0)(0)), CStr(t.Rows(0)(1)), CStr(CDate(t.Rows(0)(2)).Date), CStr(CDate(t.Rows(0)(3)).Date)})
+            ' A visit finished without being started gets its start time then too.
+            Dim oZiyaret As New clsZIYARET_HAREKETLERI(True) With {.zyrt_CariKodu = "C001", .zyrt_AdresNo = 1, .zyrt_bas_zamani = Today, .zyrt_bit_zamani = Today, .zyrt_create_date = Today, .zyrt_lastup_date = Today}
+            oZiyaret.Insert_Local()
+            TestEnv.Drive(Sub()
+                              Using f As New frmZiyaretTakip
+                                  f.FormShow()
+                              End Using
+                          End Sub,
+                          TestEnv.OnForm(Of frmZiyaretTakip)(Sub(f)
+                                                                 Sec(f)
+                                                                 f.cmdZiyaretBitir.PerformClick()
+                                                             End Sub, Function(f) f.lwList.Items.Count = 1),
+                          TestEnv.OnMessage("Ziyaret kapatısın mı?", "Yes"))
+            Assert.NotEqual(Today, CDate(TestEnv.Local("SELECT zyrt_bas_zamani FROM ZIYARET_HAREKETLERI WHERE zyrt_RECno = @p0", oZiyaret.zyrt_RECno)))
         End Using
     End Sub
 
