@@ -101,6 +101,13 @@ Partial Module modDatabase
             GoTo NextHeader
 L0:
             SendNakitTahsilatToServer = False
+            If readerServer IsNot Nothing AndAlso readerServer.IsClosed = False Then readerServer.Close()
+            If readerSub IsNot Nothing AndAlso readerSub.IsClosed = False Then readerSub.Close()
+            reader.Close()
+            reader.Dispose()
+            cmdLocalTbl.Dispose()
+            cmdLocal.Dispose()
+            cmdLocalSub.Dispose()
             If cmdServer.Connection.State = ConnectionState.Open Then
                 cmdServer.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK"
                 cmdServer.ExecuteNonQuery()
@@ -185,6 +192,12 @@ L1:
             GoTo NextHeader
 L0:
             SendKasaMasrafToServer = False
+            If readerSub IsNot Nothing AndAlso readerSub.IsClosed = False Then readerSub.Close()
+            reader.Close()
+            reader.Dispose()
+            cmdLocalTbl.Dispose()
+            cmdLocal.Dispose()
+            cmdLocalSub.Dispose()
             If cmdServer.Connection.State = ConnectionState.Open Then
                 cmdServer.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK"
                 cmdServer.ExecuteNonQuery()
@@ -215,7 +228,7 @@ L1:
         Dim cmdLocalTbl As SqlCeCommand
         Dim cmdServer As SqlClient.SqlCommand
         Dim reader, readerSub As SqlCeDataReader
-        Dim nEvrakSno, nID, nID2 As Long
+        Dim nEvrakSno, nID, nID2, nSiraNo As Long
         Dim Db_Mk As Double
         Dim first_header As Boolean = False
         Dim Db_Belge_V_Order As Double = 0
@@ -262,8 +275,8 @@ L1:
             cmdLocalSub.CommandText = "SELECT * FROM tbSiparisSub WHERE nSiparisID=" & reader.Item("nSiparisID")
             readerSub = cmdLocalSub.ExecuteReader
             nID2 = 0
+            nSiraNo = GetEvrakSiraNo(reader.Item("sEvrakNoSeri"), reader.Item("nEvrakTip"), "sip")
             While readerSub.Read
-                nEvrakSno = GetEvrakSiraNo(reader.Item("sEvrakNoSeri"), reader.Item("nEvrakTip"), "sip")
 
                 DipIndirimPay = 0
                 DipIndirimRate = 0
@@ -287,7 +300,7 @@ L1:
 
 
                 nEvrakSno = insertSiparis(dbConn, reader.Item("sCariKod"), reader.Item("dtTarih"), reader.Item("sEvrakNoSeri"), _
-                                            nEvrakSno, nID2, reader.Item("nTip"), reader.Item("nCinsi"), reader.Item("nEvrakTip"), _
+                                            nSiraNo, nID2, reader.Item("nTip"), reader.Item("nCinsi"), reader.Item("nEvrakTip"), _
                                             "", readerSub.Item("sStokKod"), readerSub.Item("mMiktar"), readerSub.Item("mFiyat"), _
                                             DipIndirimPay, readerSub.Item("nVergiNo"), DipIndirimRate, reader.Item("depono1"), _
                                             reader.Item("sCariSrmMerkezi"), readerSub.Item("sStokSrmMerkezi"))
@@ -308,6 +321,12 @@ L1:
             GoTo NextHeader
 L0:
             SendSiparisToServer = False
+            If readerSub IsNot Nothing AndAlso readerSub.IsClosed = False Then readerSub.Close()
+            reader.Close()
+            reader.Dispose()
+            cmdLocalTbl.Dispose()
+            cmdLocal.Dispose()
+            cmdLocalSub.Dispose()
             If cmdServer.Connection.State = ConnectionState.Open Then
                 cmdServer.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK"
                 cmdServer.ExecuteNonQuery()
@@ -391,6 +410,12 @@ L1:
             GoTo NextHeader
 L0:
             SendAmbarFisiToServer = False
+            If readerSub IsNot Nothing AndAlso readerSub.IsClosed = False Then readerSub.Close()
+            reader.Close()
+            reader.Dispose()
+            cmdLocalTbl.Dispose()
+            cmdLocal.Dispose()
+            cmdLocalSub.Dispose()
             If cmdServer.Connection.State = ConnectionState.Open Then
                 cmdServer.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK"
                 cmdServer.ExecuteNonQuery()
