@@ -687,6 +687,8 @@ Hata:
         Exit Function
 
 Hata:
+        If readerCari IsNot Nothing Then readerCari.Dispose()
+        cmmCari.Dispose()
         MsgBox("Get_Cari_Bakiye! Hata oluştu!" & vbCrLf & Err.Number & ":" & Err.Description)
     End Function
 
