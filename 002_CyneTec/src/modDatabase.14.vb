@@ -45,8 +45,9 @@ ilk_hata:
     End Function
 
     ''' <summary>
-    ''' Renames a customer code in six local tables, one UPDATE after another. Returns 1 when all
-    ''' six ran, and 0 when the connection is closed or any statement fails.
+    ''' Renames a customer code in six local tables, one UPDATE after another in one transaction.
+    ''' Returns 1 when all six ran, and 0 when the connection is closed or any statement fails; a
+    ''' failure rolls back the UPDATEs that already ran.
     ''' </summary>
     Public Function Cari_Kod_Degistir(ByVal eski_cari_kod As String, ByVal yeni_cari_kod As String) As Long
 
@@ -56,7 +57,10 @@ ilk_hata:
 
         If dbConnCE.State <> ConnectionState.Open Then Exit Function
 
+        Dim trX As SqlServerCe.SqlCeTransaction = Nothing
+        trX = dbConnCE.BeginTransaction()
         cmdX.Connection = dbConnCE
+        cmdX.Transaction = trX
         ' Both parameters are added once and stay on the command, so each following CommandText
         ' reuses @yeni and @eski.
         cmdX.Parameters.Add(New SqlServerCe.SqlCeParameter("@yeni", yeni_cari_kod))
@@ -89,6 +93,7 @@ ilk_hata:
         End With
         cmdX.ExecuteNonQuery()
 
+        trX.Commit()
         cmdX.Dispose()
 
         Cari_Kod_Degistir = 1
@@ -97,6 +102,7 @@ ilk_hata:
 
 ilk_hata:
         ' False converts to 0 in this Long result.
+        If Not trX Is Nothing Then trX.Rollback()
         Cari_Kod_Degistir = False
         MsgBox("Cari_Kod_Degistir: Hata oluştu!")
 
@@ -167,6 +173,8 @@ ilk_hata:
         ' A missing code returns 0 without running the second query.
         If dbReader.Item("tane") = 0 Then
             GetCariCEID = 0
+            If Not dbReader.IsClosed Then dbReader.Close()
+            cmdX.Dispose()
             Exit Function
         Else
             If Not dbReader.IsClosed Then dbReader.Close()
@@ -225,6 +233,8 @@ ilk_hata:
         Exit Function
 
 ilk_hata:
+        If Not dbReader Is Nothing AndAlso Not dbReader.IsClosed Then dbReader.Close()
+        cmdX.Dispose()
         MsgBox("GetSonaEklenecekCari: Hata oluştu!")
 
 
@@ -494,7 +504,7 @@ ilk_hata:
 
                     mFiyat = mFiyat * mDovizKuru
                     mDovizKuru = GetDovizKuru(nHedefDovizNo, AktifDovizTuru)
-                    mFiyat = mFiyat / mDovizKuru
+                    If mDovizKuru <> 0 Then mFiyat = mFiyat / mDovizKuru Else mFiyat = 0
 
                 Else
                     mFiyat = 0

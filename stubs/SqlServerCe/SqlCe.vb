@@ -61,6 +61,10 @@ Namespace System.Data.SqlServerCe
             If Db IsNot Nothing Then Throw New InvalidOperationException("The connection is already open.")
             Db = CeFile.OpenFile(CeFile.PathOf(ConnectionString))
         End Sub
+        ' SQLite's transaction covers the whole connection, so commands without Transaction run inside it too.
+        Public Function BeginTransaction() As SqlCeTransaction
+            Return New SqlCeTransaction With {.Tx = Db.BeginTransaction()}
+        End Function
         Public Sub Close()
             If Db Is Nothing Then Return
             Db.Close() : Db.Dispose() : Db = Nothing
@@ -70,8 +74,14 @@ Namespace System.Data.SqlServerCe
         End Sub
     End Class
 
-    ' Declared once by the program, never used.
     Public Class SqlCeTransaction
+        Friend Tx As SqliteTransaction
+        Public Sub Commit()
+            Tx.Commit()
+        End Sub
+        Public Sub Rollback()
+            Tx.Rollback()
+        End Sub
     End Class
 
     Public Class SqlCeParameter
@@ -106,12 +116,14 @@ Namespace System.Data.SqlServerCe
         Implements IDisposable
         Public Property Connection As SqlCeConnection
         Public Property CommandText As String
+        Public Property Transaction As SqlCeTransaction
         Public ReadOnly Property Parameters As New SqlCeParameterCollection
 
         ' The translated statement with the parameters it names; parameters it does not use are left out.
         Private Function Prepare() As SqliteCommand
             If Connection Is Nothing OrElse Connection.Db Is Nothing Then Throw New InvalidOperationException("The connection is not open.")
             Dim k = Connection.Db.CreateCommand
+            If Transaction IsNot Nothing Then k.Transaction = Transaction.Tx
             k.CommandText = SqlDialect.Translate(CommandText)
             For Each sName In SqlDialect.ParamNames(k.CommandText)
                 Dim p = Parameters(sName)
