@@ -347,6 +347,8 @@ Partial Module modDatabase
         Exit Function
 ErrorExit:
         MsgBox("(GetBedenKirilim) Hata:" & Err.Number & "-" & Err.Description)
+        If Not dr Is Nothing AndAlso Not dr.IsClosed Then dr.Close()
+        If DBConnOpenedFlag Then StopDBConn()
 
     End Function
 
@@ -417,6 +419,8 @@ ErrorExit:
         Exit Function
 ErrorExit:
         MsgBox("(GerBedenIsim) Hata:" & Err.Number & "-" & Err.Description)
+        If Not dr Is Nothing AndAlso Not dr.IsClosed Then dr.Close()
+        If DBConnOpenedFlag Then StopDBConn()
 
     End Function
 
