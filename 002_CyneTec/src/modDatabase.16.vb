@@ -13,6 +13,7 @@ Partial Module modDatabase
         Dim sSQLEnd As String
         Dim sCariKod As String
         Dim mBakiye As Double, mBorc As Double, mAlacak As Double, mBorc2 As Double, mAlacak2 As Double, mF As Double
+        Dim myRD As SqlClient.SqlDataReader = Nothing
 
         Dim cmd As New SqlClient.SqlCommand
 
@@ -99,7 +100,7 @@ Partial Module modDatabase
             cmd.Parameters.Clear()
             cmd.Parameters.Add(New SqlParameter("@CariKod", sCariKod))
             cmd.CommandText = "SELECT ISNULL(A,0) as A,ISNULL(B,0) as B,ISNULL(C,0) as C,ISNULL(D,0) as D,ISNULL(E,0) as E,ISNULL(F,0) as F FROM dbo.fn_CariHesapDurum('0',0,@CariKod,0,NULL,NULL,'',0)"
-            Dim myRD As SqlClient.SqlDataReader = cmd.ExecuteReader
+            myRD = cmd.ExecuteReader
             If myRD.Read Then
                 mBakiye = IfDBNull(myRD.Item("A"), 0)
                 mBorc = IfDBNull(myRD.Item("B"), 0)
@@ -139,6 +140,9 @@ Partial Module modDatabase
 
         Exit Function
 hata:
+        If myRD IsNot Nothing AndAlso Not myRD.IsClosed Then myRD.Close()
+        If myRDCE IsNot Nothing AndAlso Not myRDCE.IsClosed Then myRDCE.Close()
+        If zOp1 Then StopDBConn()
         MsgBox("(UpdateCariBakiyeler) Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -194,6 +198,7 @@ hata:
     ''' </summary>
     Public Function UpdateCariRiskBakiyeler() As Boolean
         Dim mKredi As Double, mR1 As Double, mR2 As Double
+        Dim myRD As SqlClient.SqlDataReader = Nothing
         On Error GoTo hata
 
         Dim sSQLEnd As String
@@ -275,7 +280,7 @@ hata:
                               " FROM         (SELECT     [#msg_S_1720] AS nTipNo, [msg_S_0300] AS dtVadeTarihi, [msg_S_1475\T] AS mRisk " & _
                               "                    FROM          fn_CariRiskFoyu(0, @CariKod, NULL, NULL, 0, 0) fn_CariRiskFoyu) XXX " & _
                               " WHERE     (nTipNo = 2 OR nTipNo = 4 OR nTipNo = 7) AND (dtVadeTarihi < Getdate())"
-            Dim myRD As SqlClient.SqlDataReader = cmd.ExecuteReader
+            myRD = cmd.ExecuteReader
             While myRD.Read
                 mR1 = IfDBNull(myRD.Item("mRisk"), 0)
             End While
@@ -324,6 +329,9 @@ hata:
 
         Exit Function
 hata:
+        If myRD IsNot Nothing AndAlso Not myRD.IsClosed Then myRD.Close()
+        If myRDCE IsNot Nothing AndAlso Not myRDCE.IsClosed Then myRDCE.Close()
+        If zOp1 Then StopDBConn()
         MsgBox("(UpdateCariRiskBakiyeler) Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -416,11 +424,13 @@ hata:
             If Not b1 Then
                 cBarkod.bar_RECno = 0
                 ' From here on, any error in this or later passes of the loop goes to hata2. That
-                ' path rolls back and returns False with no message.
+                ' path rolls back an upload not yet committed and returns False with no message.
                 On Error GoTo hata2
                 sqlTrans = dbConn.BeginTransaction(IsolationLevel.ReadUncommitted)
                 cBarkod.UploadToServer(sqlTrans)
                 sqlTrans.Commit()
+                sqlTrans = Nothing
+                cBarkod.bar_RECno = myRD.Item("bar_RECno")
             Else
                 ' Every local row with this code is removed, so the reinserted server record
                 ' becomes the only local copy.
@@ -435,8 +445,8 @@ hata:
                 cBarkod.Insert_Local()
             End If
 
-            ' Matches on whatever bar_RECno cBarkod holds after the upload or the local insert,
-            ' not on the value read at the top of the loop.
+            ' After an upload cBarkod holds the local bar_RECno read at the top of the loop again;
+            ' after a local insert it holds the new record's number.
             cmdCE.CommandText = "UPDATE BARKOD_TANIMLARI SET bTransfer = 1 WHERE bTransfer = 2 AND bar_RECno = " & cBarkod.bar_RECno & ""
             cmdCE.ExecuteNonQuery()
         End While
@@ -449,14 +459,17 @@ hata:
         Return True
 
         Exit Function
-' Rolls back only while the server connection is still open, and shows no message.
+' Rolls back only an upload not yet committed, while the server connection is still open, and
+' shows no message.
 hata2:
-        If cmd.Connection.State = ConnectionState.Open Then
+        If myRD IsNot Nothing AndAlso Not myRD.IsClosed Then myRD.Close()
+        If sqlTrans IsNot Nothing AndAlso cmd.Connection.State = ConnectionState.Open Then
             sqlTrans.Rollback()
         End If
         If boolOnline Then StopDBConn()
         Exit Function
 hata:
+        If myRD IsNot Nothing AndAlso Not myRD.IsClosed Then myRD.Close()
         If boolOnline Then StopDBConn()
         MsgBox("(SendNewBarcodesToServer) Hata:" & Err.Number & "-" & Err.Description)
     End Function
