@@ -118,6 +118,8 @@ Partial Module modDatabase
 
         Exit Sub
 Err_:
+        ' sqlDr is Nothing when the error comes before the server reader is opened.
+        If sqlDr Is Nothing = False Then sqlDr.Close()
         ' The connection is released only when this sub opened it, as on the normal path.
         If bCekirdekErp = True Then StopDBConn()
         MsgBox("(Download_OdemePlaniIskonto) Hata:" & Err.Number & "-" & Err.Description)
