@@ -74,9 +74,9 @@ Partial Module modDatabase
                                          "FROM BEDEN_HAREKETLERI " & _
                                          "WHERE BdnHar_Tipi = 'S' AND BdnHar_DRECid_RECno = " & IfDBNull(dbReader("sth_RECno"), 0)
                 oDrBedSip = oCmdBedSip.ExecuteReader()
-                ' Only the first 'S' size row of the stock line is read. If there is none, the
+                ' Every 'S' size row of the stock line is read in turn. If there is none, the
                 ' size step is skipped and the order-line update above still stands.
-                If oDrBedSip.Read = True Then
+                While oDrBedSip.Read = True
                     oCmdBed = New SqlServerCe.SqlCeCommand
                     oCmdBed.Connection = dbConnCE
                     ' This finds the order's size row with the same order record number and the
@@ -108,7 +108,7 @@ Partial Module modDatabase
                     oDr.Close()
                     oDr.Dispose()
                     oCmdBed.Dispose()
-                End If
+                End While
                 oDrBedSip.Close()
                 oDrBedSip.Dispose()
                 oCmdBedSip.Dispose()
@@ -166,7 +166,7 @@ Partial Module modDatabase
                                          "FROM BEDEN_HAREKETLERI " & _
                                          "WHERE BdnHar_Tipi = 'S' AND BdnHar_DRECid_RECno = " & IfDBNull(dbReader("sth_RECno"), 0)
                 oDrBedSip = oCmdBedSip.ExecuteReader()
-                If oDrBedSip.Read = True Then
+                While oDrBedSip.Read = True
                     oCmdBed = New SqlServerCe.SqlCeCommand
                     oCmdBed.Connection = dbConnCE
                     oCmdBed.CommandText = "SELECT MID,BdnHar_RECno,BdnHar_TesMik " & _
@@ -190,7 +190,7 @@ Partial Module modDatabase
                     oDr.Close()
                     oDr.Dispose()
                     oCmdBed.Dispose()
-                End If
+                End While
                 oDrBedSip.Close()
                 oDrBedSip.Dispose()
                 oCmdBedSip.Dispose()
@@ -245,7 +245,7 @@ Partial Module modDatabase
                                          "FROM BEDEN_HAREKETLERI " & _
                                          "WHERE BdnHar_Tipi = 'S' AND BdnHar_DRECid_RECno = " & IfDBNull(dbReader("sth_RECno"), 0)
                 oDrBedSip = oCmdBedSip.ExecuteReader()
-                If oDrBedSip.Read = True Then
+                While oDrBedSip.Read = True
                     oCmdBed = New SqlServerCe.SqlCeCommand
                     oCmdBed.Connection = dbConnCE
                     oCmdBed.CommandText = "SELECT MID,BdnHar_RECno,BdnHar_TesMik " & _
@@ -269,7 +269,7 @@ Partial Module modDatabase
                     oDr.Close()
                     oDr.Dispose()
                     oCmdBed.Dispose()
-                End If
+                End While
                 oDrBedSip.Close()
                 oDrBedSip.Dispose()
                 oCmdBedSip.Dispose()
@@ -297,9 +297,10 @@ Hata:
             oDrBedSip.Close()
         End If
 
-        ' The error is only shown, not rethrown. The caller carries on as though the reversal
-        ' succeeded.
+        ' The error is shown and then rethrown, so the caller does not carry on as though the
+        ' reversal succeeded.
         MsgBox("(SipSevkTesMiktarlariniEskiHalineGetir) Hata:" & Err.Number & "-" & Err.Description)
+        Throw Err.GetException()
     End Sub
 
 End Module

@@ -518,15 +518,20 @@ Public Class DocumentListTests
     End Sub
 
     ' Sil (answered Yes) puts back what an unsent document moved: the invoice its stock, customer balance and
-    ' movement row, the delivered quantity of the downloaded order it served and its linked receipt; the
-    ' waybill and the transfer slip their stock (both warehouses); the receipt the customer balance. A sent
-    ' invoice gives back its stock but keeps its balance and movement row.
+    ' movement row, the delivered quantity of the downloaded order it served (every size) and its linked
+    ' receipt; the waybill and the transfer slip their stock (both warehouses); the receipt the customer
+    ' balance. A sent invoice gives back its stock but keeps its balance and movement row.
     <Fact>
     Public Sub SilPutsBackWhatTheDocumentMoved()
         Hazirla()
         Siparis(900, "SS", 1, -1)
         Fatura(1, "FS", 1)
         TestEnv.Local("UPDATE STOK_HAREKETLERI SET sth_sip_recid_recno = 900 WHERE sth_RECno = 10")
+        ' The line was delivered in two sizes (1 each) against the order's two size rows.
+        For i As Integer = 1 To 2
+            Ekle("BEDEN_HAREKETLERI", "BdnHar_Tipi,BdnHar_DRECid_RECno,BdnHar_BedenNo,BdnHar_HarGor,BdnHar_TesMik", "S", 10, i, 1, 0)
+            Ekle("BEDEN_HAREKETLERI", "BdnHar_Tipi,BdnHar_DRECid_RECno,BdnHar_BedenNo,BdnHar_HarGor,BdnHar_TesMik", "P", 900, i, 2, 1)
+        Next
         Tahsilat(2, "TF", 1)
         Ekle("tbFATURA_TAHSILAT_BAGLANTISI", "Fatura_RecNo,Tahsilat_RecNo,Tahsilat_EvrakSeri,Tahsilat_EvrakSira", 1, 2, "TF", 1)
         Fatura(3, "FS", 2, 1)
@@ -544,6 +549,7 @@ Public Class DocumentListTests
         Assert.Equal(3, CInt(TestEnv.Local("SELECT car_carhar_refid FROM CARI_HAREKETLER")))
         Assert.Equal({0.0, 0.0}, {CDbl(TestEnv.Local("SELECT sto_miktar FROM STOKBAKIYE WHERE sto_dep_no = 1")), CDbl(TestEnv.Local("SELECT sto_miktar FROM STOKBAKIYE WHERE sto_dep_no = 2"))})
         Assert.Equal(0, CDbl(TestEnv.Local("SELECT sip_teslim_miktar FROM SIPARISLER WHERE sip_RECno = 900")))
+        Assert.Equal(0, CDbl(TestEnv.Local("SELECT SUM(BdnHar_TesMik) FROM BEDEN_HAREKETLERI WHERE BdnHar_Tipi = 'P'")))
         Assert.Equal({0, 0}, {CInt(TestEnv.Local("SELECT COUNT(*) FROM CARI_HESAP_HAREKETLERI")), CInt(TestEnv.Local("SELECT COUNT(*) FROM STOK_HAREKETLERI"))})
     End Sub
 
