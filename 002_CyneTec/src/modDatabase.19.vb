@@ -56,10 +56,9 @@ Partial Module modDatabase
                 cmd3.Connection = dbConnCE
                 cmd3.CommandText = "SELECT BdnHar_BedenNo,BdnHar_HarGor FROM BEDEN_HAREKETLERI WHERE BdnHar_Tipi = 'S' AND BdnHar_DRECid_RECno = " & IfDBNull(reader1.Item("sth_RECno"), 0)
                 reader3 = cmd3.ExecuteReader()
-                ' Only the first size row of the stock movement is read, so a movement spread over
-                ' several sizes carries just that one size into the order's per-size delivered
-                ' quantity.
-                If reader3.Read Then
+                ' Every size row of the stock movement is read and carried into the order's per-size
+                ' delivered quantity.
+                While reader3.Read
                     cmd2 = New SqlCeCommand
                     cmd2.Connection = dbConnCE
                     ' Transfer-order size rows are type 'B' and keyed by ssip_RECno. The order
@@ -76,7 +75,7 @@ Partial Module modDatabase
                     reader2.Close()
                     reader2.Dispose()
                     cmd2.Dispose()
-                End If
+                End While
                 reader3.Close()
                 reader3.Dispose()
                 cmd3.Dispose()
@@ -114,7 +113,7 @@ Partial Module modDatabase
                 cmd3.Connection = dbConnCE
                 cmd3.CommandText = "SELECT BdnHar_BedenNo,BdnHar_HarGor FROM BEDEN_HAREKETLERI WHERE BdnHar_Tipi = 'S' AND BdnHar_DRECid_RECno = " & IfDBNull(reader1.Item("sth_RECno"), 0)
                 reader3 = cmd3.ExecuteReader()
-                If reader3.Read Then
+                While reader3.Read
                     cmd2 = New SqlCeCommand
                     cmd2.Connection = dbConnCE
                     cmd2.CommandText = "SELECT MID,BdnHar_RECno,BdnHar_TesMik FROM BEDEN_HAREKETLERI WHERE BdnHar_Tipi = 'P' AND BdnHar_DRECid_RECno = " & IfDBNull(reader1.Item("sip_RECno"), 0) & " AND BdnHar_BedenNo = " & IfDBNull(reader3.Item("BdnHar_BedenNo"), 0)
@@ -126,7 +125,7 @@ Partial Module modDatabase
                     reader2.Close()
                     reader2.Dispose()
                     cmd2.Dispose()
-                End If
+                End While
                 reader3.Close()
                 reader3.Dispose()
                 cmd3.Dispose()
@@ -163,7 +162,7 @@ Partial Module modDatabase
                 cmd3.Connection = dbConnCE
                 cmd3.CommandText = "SELECT BdnHar_BedenNo,BdnHar_HarGor FROM BEDEN_HAREKETLERI WHERE BdnHar_Tipi = 'S' AND BdnHar_DRECid_RECno = " & IfDBNull(reader1.Item("sth_RECno"), 0)
                 reader3 = cmd3.ExecuteReader()
-                If reader3.Read Then
+                While reader3.Read
                     cmd2 = New SqlCeCommand
                     cmd2.Connection = dbConnCE
                     cmd2.CommandText = "SELECT MID,BdnHar_RECno,BdnHar_TesMik FROM BEDEN_HAREKETLERI WHERE BdnHar_Tipi = 'P' AND BdnHar_DRECid_RECno = " & IfDBNull(reader1.Item("sip_RECno"), 0) & " AND BdnHar_BedenNo = " & IfDBNull(reader3.Item("BdnHar_BedenNo"), 0)
@@ -175,7 +174,7 @@ Partial Module modDatabase
                     reader2.Close()
                     reader2.Dispose()
                     cmd2.Dispose()
-                End If
+                End While
                 reader3.Close()
                 reader3.Dispose()
                 cmd3.Dispose()
@@ -233,8 +232,8 @@ Hata:
         ADOCmd1.Connection = dbConn
         ' The subquery takes each customer and address's last movement date. Joining back on that
         ' date, with DISTINCT, leaves one row per last date, representative, customer and address.
-        ' Movements join customers by code only, so every address of a customer is paired with the
-        ' last dates of all that customer's addresses.
+        ' Movements join customers by code and address number, so each address is paired only with
+        ' its own last date.
         ADOCmd1.CommandText = "SELECT DISTINCT " & _
                               "              STOK_HAREKETLERI.sth_tarih rut_son_ziyaret_tarihi, " & _
                               "CARI_HESAP_ADRESLERI.adr_temsilci_kodu as rut_temsilci_kodu, " & _
@@ -242,7 +241,7 @@ Hata:
                               " CARI_HESAP_ADRESLERI.adr_adres_no as rut_cari_hesap_adres_no " & _
                               "   FROM         CARI_HESAP_ADRESLERI INNER JOIN " & _
                               "                        CARI_HESAPLAR ON CARI_HESAP_ADRESLERI.adr_cari_kod = CARI_HESAPLAR.cari_kod INNER JOIN " & _
-                              "                        STOK_HAREKETLERI ON STOK_HAREKETLERI.sth_cari_kodu = CARI_HESAPLAR.cari_kod INNER JOIN " & _
+                              "                        STOK_HAREKETLERI ON STOK_HAREKETLERI.sth_cari_kodu = CARI_HESAPLAR.cari_kod AND STOK_HAREKETLERI.sth_adres_no = CARI_HESAP_ADRESLERI.adr_adres_no INNER JOIN " & _
                               "                            (SELECT     MAX(sth_tarih) AS tarih, sth_cari_kodu, sth_adres_no  " & _
                               "FROM STOK_HAREKETLERI  " & _
                               "                                GROUP BY sth_cari_kodu, sth_adres_no) XXX ON XXX.sth_cari_kodu = STOK_HAREKETLERI.sth_cari_kodu AND " & _
@@ -275,6 +274,7 @@ Hata:
 Hata:
         If reader1 IsNot Nothing Then reader1.Close()
         If reader2 IsNot Nothing Then reader2.Close()
+        If bWasDBConnOpen Then StopDBConn()
         MsgBox("(UpdateRoute) Hata:" & Err.Number & "-" & Err.Description)
         UpdateRoute = bRetVal
     End Function
