@@ -11,8 +11,8 @@ Partial Module modDatabase
     ''' <summary>
     ''' Copies STOKLAR into tbStok and returns True on success. It returns False if either
     ''' connection is not open or any step raises an error, and the error is shown in a message box.
-    ''' There is no transaction, so rows deleted or inserted before an error stay, and a failed run
-    ''' can leave tbStok partly filled.
+    ''' The local changes run in one transaction that is rolled back on error, so a failed run
+    ''' leaves tbStok as it was before the run.
     ''' </summary>
     Public Function Update_Stok() As Boolean
         On Error GoTo err_
@@ -72,6 +72,7 @@ Partial Module modDatabase
         '** CE - Command initialize 
         cmd.Connection = dbConnCE
         With cmd
+            .Transaction = dbConnCE.BeginTransaction()
             '** Tum kayitlari sildir
             If sTemp = "" Then
                 ' A full copy empties the local table first, so rows removed on the server do not
@@ -86,7 +87,7 @@ Partial Module modDatabase
                 If sTemp <> "" Then
                     '** Degistirilmis kayitlari ayikla
                     .Parameters.Clear()
-                    .CommandText = "DELETE FROM tbStok WHERE sto_kod Like @sto_kod"
+                    .CommandText = "DELETE FROM tbStok WHERE sto_kod = @sto_kod"
                     .Parameters.AddWithValue("@sto_kod", dbReader.Item("sto_kod").ToString())
                     .ExecuteNonQuery()
                 End If
@@ -140,31 +141,33 @@ Partial Module modDatabase
 
                 .CommandText = .CommandText & "@sto_anagrup_kod,"
                 .Parameters.AddWithValue("@sto_anagrup_kod", dbReader.Item("sto_anagrup_kod").ToString())
-                .CommandText = .CommandText & dbReader.Item("sto_perakende_vergi") & ","
-                .CommandText = .CommandText & dbReader.Item("sto_toptan_vergi") & ","
+                .CommandText = .CommandText & CommaToPoint(IfDBNull(dbReader.Item("sto_perakende_vergi"), 0)) & ","
+                .CommandText = .CommandText & CommaToPoint(IfDBNull(dbReader.Item("sto_toptan_vergi"), 0)) & ","
 
                 .CommandText = .CommandText & "@sto_birim1_ad,"
                 .Parameters.AddWithValue("@sto_birim1_ad", dbReader.Item("sto_birim1_ad").ToString())
-                .CommandText = .CommandText & dbReader.Item("sto_birim1_katsayi") & ","
+                .CommandText = .CommandText & CommaToPoint(IfDBNull(dbReader.Item("sto_birim1_katsayi"), 0)) & ","
 
                 .CommandText = .CommandText & "@sto_birim2_ad,"
                 .Parameters.AddWithValue("@sto_birim2_ad", dbReader.Item("sto_birim2_ad").ToString())
-                .CommandText = .CommandText & dbReader.Item("sto_birim2_katsayi") & ","
+                .CommandText = .CommandText & CommaToPoint(IfDBNull(dbReader.Item("sto_birim2_katsayi"), 0)) & ","
 
                 .CommandText = .CommandText & "@sto_birim3_ad,"
                 .Parameters.AddWithValue("@sto_birim3_ad", dbReader.Item("sto_birim3_ad").ToString())
-                .CommandText = .CommandText & dbReader.Item("sto_birim3_katsayi") & ","
+                .CommandText = .CommandText & CommaToPoint(IfDBNull(dbReader.Item("sto_birim3_katsayi"), 0)) & ","
 
                 .CommandText = .CommandText & "@sto_birim4_ad,"
                 .Parameters.AddWithValue("@sto_birim4_ad", dbReader.Item("sto_birim4_ad").ToString())
-                .CommandText = .CommandText & dbReader.Item("sto_birim4_katsayi") & ")"
+                .CommandText = .CommandText & CommaToPoint(IfDBNull(dbReader.Item("sto_birim4_katsayi"), 0)) & ")"
 
                 .ExecuteNonQuery()
             End While
-            ' The server reader is closed here only on success. On error, control jumps straight
-            ' to err_.
+            ' The server reader is closed here on success, and in err_ on error.
             dbReader.Close()
             dbReader = Nothing
+            .Transaction.Commit()
+            ' Cleared so that err_ never rolls back a committed transaction.
+            .Transaction = Nothing
 
             .Dispose()
         End With
@@ -177,6 +180,8 @@ Partial Module modDatabase
 ' the message.
 err_:
         Update_Stok = False
+        If Not dbReader Is Nothing Then dbReader.Close()
+        If Not cmd.Transaction Is Nothing Then cmd.Transaction.Rollback()
         MsgBox("Update_Stok: Stok Tablosu yüklenemedi!" & vbNewLine & "Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -242,7 +247,7 @@ err_:
                     .Parameters.Clear()
                     ' The code is the only key used to match a changed main group to its local
                     ' copy.
-                    .CommandText = "DELETE FROM tbStokAnaGrup WHERE san_kod Like @san_kod"
+                    .CommandText = "DELETE FROM tbStokAnaGrup WHERE san_kod = @san_kod"
                     .Parameters.AddWithValue("@san_kod", dbReader.Item("san_kod").ToString())
                     .ExecuteNonQuery()
                 End If
@@ -269,6 +274,7 @@ err_:
 
 err_:
         Update_StokAnaGrup = False
+        If Not dbReader Is Nothing Then dbReader.Close()
         MsgBox("Update_StokAnaGrup: Stok Ana Grup Tablosu yüklenemedi!" & vbNewLine & "Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -332,7 +338,7 @@ err_:
                 If sTemp <> "" Then
                     '** Degistirilmis kayitlari ayikla
                     .Parameters.Clear()
-                    .CommandText = "DELETE FROM tbStokAltGrup WHERE sta_kod Like @sta_kod"
+                    .CommandText = "DELETE FROM tbStokAltGrup WHERE sta_kod = @sta_kod"
                     .Parameters.AddWithValue("@sta_kod", dbReader.Item("sta_kod").ToString())
                     .ExecuteNonQuery()
                 End If
@@ -364,6 +370,7 @@ err_:
 
 err_:
         Update_StokAltGrup = False
+        If Not dbReader Is Nothing Then dbReader.Close()
         MsgBox("Update_StokAltGrup: Stok Alt Grup Tablosu yüklenemedi!" & vbNewLine & "Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
