@@ -437,6 +437,7 @@ HataVar:
         If MsgBox("Satır silinecektir! Onaylıyor musunuz?", MsgBoxStyle.YesNo, "Satır Sil?") = MsgBoxResult.Yes Then
             WillBeDeleted_StokHar.Add(CType(clSTOK_HAREKETLERI(SelectedIndex), clsSTOK_HAREKETLERI).sth_RECno) 'fise toplu dosyadan sonradan stok ekledikten sonra kaydedildiğinde kısmi kayıtlar olmasın diye
             WillBeDeleted_BedenHar.Add(CType(clBEDEN_HAREKETLERI(SelectedIndex), clsBEDEN_HAREKETLERI).BdnHar_RECno) 'fise toplu dosyadan sonradan stok ekledikten sonra kaydedildiğinde kısmi kayıtlar olmasın diye
+            Dim nSilinenMiktar As Double = CType(clSTOK_HAREKETLERI(SelectedIndex), clsSTOK_HAREKETLERI).sth_miktar
             'Sayın ise direkt silinir
             If Not EvrakTuru = typEvrakTuru.Sayim_Sayim Then
                 clCARI_HESAP_HAREKETLERI.RemoveAt(SelectedIndex)
@@ -451,7 +452,7 @@ HataVar:
                 SipSevk_STOKLAR.RemoveAt(SelectedIndex)
                 SipSevk_BEDEN_HAREKETLERI.RemoveAt(SelectedIndex)
             End If
-            SatirCounter -= 1
+            If Not nSilinenMiktar = 0 Then SatirCounter -= 1
             RefreshDetay() 'detayi yenıle.
         End If
         Exit Sub
