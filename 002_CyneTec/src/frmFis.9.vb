@@ -188,6 +188,7 @@ Partial Public Class frmFis
             clsSTOK_HAREKETLERI_SATIR.sth_parti_kodu = clsSatir.sym_parti_kodu
             clsSTOK_HAREKETLERI_SATIR.sth_lot_no = clsSatir.sym_lot_no
             clsSTOK_HAREKETLERI_SATIR.sth_satirno = TmpSatirNo
+            TmpSatirNo = TmpSatirNo + 1
             '----------------------------------------------------------------------------------------------------------------------
             clBEDEN_HAREKETLERI_SATIR = New clsBEDEN_HAREKETLERI(True, False, "BEDEN_HAREKETLERI")
             If (clSTOKLAR_SATIR.sto_bedenli_takip <> 0) And (clSTOKLAR_SATIR.sto_renkDetayli <> 0) Then
