@@ -119,8 +119,9 @@ Err_Alnebex:
     End Sub
 
     ''' <summary>
-    ''' The order matters: confirm, validate, show the wait panel, delete queued rows, convert
-    ''' quantities, write the slip, then advance the number counter. The function returns True only
+    ''' The order matters: confirm, validate, show the wait panel, convert quantities, write the
+    ''' slip (queued rows are deleted once the number check passes), then advance the number
+    ''' counter. The function returns True only
     ''' after Kaydet_UretimFisi succeeds. Every other exit returns False and the form stays open.
     ''' </summary>
     Private Function Kaydet() As Boolean
@@ -149,25 +150,6 @@ Err_Alnebex:
         Dim cSTOK_HAREKETLERI As New clsSTOK_HAREKETLERI(True, False, "STOK_HAREKETLERI")
         Dim cSTOKLAR As New clsSTOKLAR(True, False)
         Dim iRet() As Integer = New Integer(10) {}
-        Dim cmWillDelete As New SqlCeCommand
-        cmWillDelete.Connection = dbConnCE
-        ' Queued stock rows are deleted only for production slips, while queued size rows are
-        ' deleted in every case.
-        Select Case GetAnaEvrakTuru(EvrakTuru)
-            Case typAnaEvrakTuru.UretimFisi
-                Dim i As Long
-                For i = 0 To WillBeDeleted_StokHar.Count - 1
-                    cmWillDelete.CommandText = "DELETE FROM STOK_HAREKETLERI WHERE sth_RECno = " & WillBeDeleted_StokHar(i)
-                    cmWillDelete.ExecuteNonQuery()
-                Next
-        End Select
-        Dim j As Long
-        For j = 0 To WillBeDeleted_BedenHar.Count - 1
-            ' Size rows with bTransfer other than 0 are kept.
-            cmWillDelete.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE bTransfer=0 AND BdnHar_RECno = " & WillBeDeleted_BedenHar(j)
-            cmWillDelete.ExecuteNonQuery()
-        Next
-        cmWillDelete.Dispose()
         'Miktarlar ana birime çevriliyor.
         Dim k As Long
         Dim BirimKatsayi As Double
@@ -215,6 +197,7 @@ Err_Alnebex:
         Select Case GetAnaEvrakTuru(EvrakTuru)
             Case typAnaEvrakTuru.UretimFisi
                 If Not Kaydet_UretimFisi() Then
+                    MiktarlariGeriCevir()
                     GoTo Exit_Kaydet
                 End If
         End Select
@@ -245,9 +228,36 @@ Exit_Kaydet:
         bWorking = False
         Exit Function
 Err_Alnebex:
+        panelWait.Visible = False
         bWorking = False
         MsgBox("(cmdKaydet) Hata:" & Err.Number & "-" & Err.Description)
     End Function
+
+    Private Sub MiktarlariGeriCevir()
+        Dim k As Long
+        Dim BirimKatsayi As Double
+        Dim cSTOKLAR As clsSTOKLAR
+        For k = 0 To clSTOK_HAREKETLERI.Count - 1
+            cSTOKLAR = clSTOKLAR(k)
+            With CType(clSTOK_HAREKETLERI(k), clsSTOK_HAREKETLERI)
+                Select Case .sth_birim_pntr
+                    Case 2
+                        BirimKatsayi = cSTOKLAR.sto_birim2_katsayi
+                    Case 3
+                        BirimKatsayi = cSTOKLAR.sto_birim3_katsayi
+                    Case 4
+                        BirimKatsayi = cSTOKLAR.sto_birim4_katsayi
+                    Case Else
+                        BirimKatsayi = cSTOKLAR.sto_birim1_katsayi
+                End Select
+                If BirimKatsayi > 0 Then
+                    .sth_miktar = .sth_miktar * BirimKatsayi
+                ElseIf BirimKatsayi < 0 Then
+                    .sth_miktar = .sth_miktar / (-1 * BirimKatsayi)
+                End If
+            End With
+        Next
+    End Sub
 
     ''' <summary>
     ''' The function shows a message and returns False at the first failed check. The sequence
@@ -407,6 +417,24 @@ Err_Alnebex:
             drSelect.Close()
         End If
 
+        Dim cmWillDelete As New SqlCeCommand
+        cmWillDelete.Connection = dbConnCE
+        ' Queued stock rows are deleted only for production slips, while queued size rows are
+        ' deleted in every case.
+        Select Case GetAnaEvrakTuru(EvrakTuru)
+            Case typAnaEvrakTuru.UretimFisi
+                For i = 0 To WillBeDeleted_StokHar.Count - 1
+                    cmWillDelete.CommandText = "DELETE FROM STOK_HAREKETLERI WHERE sth_RECno = " & WillBeDeleted_StokHar(i)
+                    cmWillDelete.ExecuteNonQuery()
+                Next
+        End Select
+        For j = 0 To WillBeDeleted_BedenHar.Count - 1
+            ' Size rows with bTransfer other than 0 are kept.
+            cmWillDelete.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE bTransfer=0 AND BdnHar_RECno = " & WillBeDeleted_BedenHar(j)
+            cmWillDelete.ExecuteNonQuery()
+        Next
+        cmWillDelete.Dispose()
+
         ProgressBar1.Value = 3
         System.Windows.Forms.Application.DoEvents()
         ' When editing, the quantities as loaded (arStokMiktar) are passed here with False, and
@@ -525,9 +553,9 @@ Err_Alnebex:
                 ' leaving the new record number in sth_RECno.
                 If .sth_RECno = 0 Then
                     .sth_create_date = .sth_tarih
-                    .sth_create_date = DateAdd(DateInterval.Hour, Now.Hour, .sth_lastup_date)
-                    .sth_create_date = DateAdd(DateInterval.Minute, Now.Minute, .sth_lastup_date)
-                    .sth_create_date = DateAdd(DateInterval.Second, Now.Second, .sth_lastup_date)
+                    .sth_create_date = DateAdd(DateInterval.Hour, Now.Hour, .sth_create_date)
+                    .sth_create_date = DateAdd(DateInterval.Minute, Now.Minute, .sth_create_date)
+                    .sth_create_date = DateAdd(DateInterval.Second, Now.Second, .sth_create_date)
                     .Insert_Local()
                 Else
                     .Update_Local()
@@ -624,7 +652,7 @@ Err_Alnebex:
                             cItemList = arRenkBedenGrupla(j)
                             If cItemList.StokKodu = cSTOK_HAREKETLERI.sth_stok_kod And cItemList.Birim = Birim Then
                                 cItemList.Miktar += Miktar
-                                cItemList.Tutar += Toplam
+                                cItemList.Tutar += cSTOK_HAREKETLERI.sth_tutar
                                 cItemList.Vergi += Vergi
                                 arRenkBedenGrupla(j) = cItemList
                                 bFoundGroup = True
@@ -758,7 +786,7 @@ Err_Alnebex:
                     cmDetay.Parameters.AddWithValue("@CikisDepo", CStr(cSTOK_HAREKETLERI.sth_cikis_depo_no))
                     cmDetay.Parameters.AddWithValue("@StokProjeKodu", If(cSTOK_HAREKETLERI.sth_proje_kodu, ""))
                     cmDetay.Parameters.AddWithValue("@StokAciklama", If(cSTOK_HAREKETLERI.sth_aciklama, ""))
-                    cmDetay.Parameters.AddWithValue("@Barkod", If(Barkod, ""))
+                    cmDetay.Parameters.AddWithValue("@Barkod", If(cItemList.Barkod, ""))
                     cmDetay.Parameters.AddWithValue("@IsEmriNo", If(cISEMIRLERI.is_Kod, ""))
                     cmDetay.ExecuteNonQuery()
                 Next j
@@ -804,6 +832,7 @@ Err_Alnebex:
                     If .Result = MsgBoxResult.Ok Then
                         glb_RptUretimFisi = .ReportName
                     End If
+                    .Dispose()
                 End With
             End If
             UretimFisi_Yazdir()
@@ -1078,6 +1107,7 @@ Err_Alnebex:
                 clSTOK_HAREKETLERI.Add(cSTOK_HAREKETLERI)
                 clBEDEN_HAREKETLERI.Add(cBEDEN_HAREKETLERI)
                 clSTOKLAR.Add(cSTOKLAR)
+                clBarkodlar.Add("")
             End If
         Loop
 
@@ -1234,6 +1264,9 @@ Err_Alnebex:
                         Loop
                         drSelect_Online.Close()
                         cmSelect_Online.Dispose()
+                        If bConnected = False Then
+                            StopDBConn()
+                        End If
                     Else
                         cmSelect = New SqlCeCommand
                         cmSelect.Connection = dbConnCE
@@ -1531,10 +1564,11 @@ Err_Alnebex:
         ' the database untouched.
         WillBeDeleted_StokHar.Add(CType(clSTOK_HAREKETLERI.Item(SatirNo), clsSTOK_HAREKETLERI).sth_RECno)
         WillBeDeleted_BedenHar.Add(CType(clBEDEN_HAREKETLERI.Item(SatirNo), clsBEDEN_HAREKETLERI).BdnHar_RECno)
-        ' All three lists are removed at the same index so they stay aligned.
+        ' The row lists and clBarkodlar are removed at the same index so they stay aligned.
         clSTOK_HAREKETLERI.RemoveAt(SatirNo)
         clSTOKLAR.RemoveAt(SatirNo)
         clBEDEN_HAREKETLERI.RemoveAt(SatirNo)
+        clBarkodlar.RemoveAt(SatirNo)
         SatirCounter -= 1
         RefreshDetay()
         Exit Sub
