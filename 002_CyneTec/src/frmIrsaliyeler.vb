@@ -571,6 +571,9 @@ Hata:
                                       " AND  sth_evrakno_seri='" & Replace(sth_evrakno_seri, "'", "''") & "' AND sth_evrakno_sira = " & CStr(sth_evrakno_sira)
             iCount = dbCmd_RowCount.ExecuteScalar
             If iCount > 0 Then
+                dbRd_Select.Close()
+                dbRd_Select.Dispose()
+                dbCmd_Select.Dispose()
                 GoTo Fatla
             End If
         End If
@@ -626,6 +629,7 @@ Hata:
         ' the same connection.
         sTransferQuery = sTransferQuery & "SET TRANSACTION ISOLATION LEVEL READ UNCOMMITTED" & vbNewLine
         sTransferQuery = sTransferQuery & "set implicit_transactions on" & vbNewLine
+        sTransferQuery = sTransferQuery & "SET XACT_ABORT ON" & vbNewLine
         sTransferQuery = sTransferQuery & "DECLARE @BdnHar_RECno INT " & vbNewLine
         sTransferQuery = sTransferQuery & "DECLARE @BdnHar_DRECid_RECno INT " & vbNewLine
         sTransferQuery = sTransferQuery & "DECLARE @sth_RECno INT " & vbNewLine
@@ -718,6 +722,7 @@ Hata:
         sTransferQuery = sTransferQuery & "IF @@TRANCOUNT > 0 COMMIT TRAN" & vbNewLine
         sTransferQuery = sTransferQuery & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbNewLine
         sTransferQuery = sTransferQuery & "set implicit_transactions off" & vbNewLine
+        sTransferQuery = sTransferQuery & "SET XACT_ABORT OFF" & vbNewLine
 
         dbCmd_RowCount.CommandText = sTransferQuery
         dbCmd_RowCount.ExecuteNonQuery()
@@ -743,7 +748,7 @@ Transation_Error:
         ' Rollback is tried only while the connection is open. The connection is closed only if
         ' this call opened it.
         If dbCmd_RowCount.Connection.State = ConnectionState.Open Then
-            dbCmd_RowCount.CommandText = "ROLLBACK TRANSACTION"
+            dbCmd_RowCount.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK TRANSACTION" & vbNewLine & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbNewLine & "set implicit_transactions off" & vbNewLine & "SET XACT_ABORT OFF"
             dbCmd_RowCount.ExecuteNonQuery()
             If bSunucuBaglantisiAcilsin = True Then
                 StopDBConn()
@@ -759,6 +764,9 @@ Hata:
             dbRd_AC_Uzak.Close()
         End If
 
+        If bSunucuBaglantisiAcilsin = True And dbConn.State = ConnectionState.Open Then
+            StopDBConn()
+        End If
         MsgBox("(SendIrsaliyeToServer) Hata:" & Err.Number & "-" & Err.Description)
         Return False
     End Function
@@ -1075,6 +1083,7 @@ Hata:
                 If .Result = MsgBoxResult.Ok Then
                     glb_RptIrsaliye = .ReportName
                 End If
+                .Dispose()
             End With
         End If
         Dim frmPrP As frmPrintPreview
@@ -1214,6 +1223,9 @@ Hata:
                                       " AND  kon_evrakno_seri='" & Replace(kon_evrakno_seri, "'", "''") & "' AND kon_evrakno_sira = " & CStr(kon_evrakno_sira)
             iCount = dbCmd_RowCount.ExecuteScalar
             If iCount > 0 Then
+                dbRd_Select.Close()
+                dbRd_Select.Dispose()
+                dbCmd_Select.Dispose()
                 GoTo Fatla
             End If
         End If
@@ -1258,6 +1270,7 @@ Hata:
         sTransferQuery = ""
         sTransferQuery = sTransferQuery & "SET TRANSACTION ISOLATION LEVEL READ UNCOMMITTED" & vbNewLine
         sTransferQuery = sTransferQuery & "set implicit_transactions on" & vbNewLine
+        sTransferQuery = sTransferQuery & "SET XACT_ABORT ON" & vbNewLine
         sTransferQuery = sTransferQuery & "DECLARE @BdnHar_RECno INT " & vbNewLine
         sTransferQuery = sTransferQuery & "DECLARE @BdnHar_DRECid_RECno INT " & vbNewLine
         sTransferQuery = sTransferQuery & "DECLARE @kon_RECno INT " & vbNewLine
@@ -1331,6 +1344,7 @@ Hata:
         sTransferQuery = sTransferQuery & "IF @@TRANCOUNT > 0 COMMIT TRAN" & vbNewLine
         sTransferQuery = sTransferQuery & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbNewLine
         sTransferQuery = sTransferQuery & "set implicit_transactions off" & vbNewLine
+        sTransferQuery = sTransferQuery & "SET XACT_ABORT OFF" & vbNewLine
 
         dbCmd_RowCount.CommandText = sTransferQuery
         dbCmd_RowCount.ExecuteNonQuery()
@@ -1353,7 +1367,7 @@ Transation_Error:
         ' Rollback is tried only while the connection is open. The connection is closed only if
         ' this call opened it.
         If dbCmd_RowCount.Connection.State = ConnectionState.Open Then
-            dbCmd_RowCount.CommandText = "ROLLBACK TRANSACTION"
+            dbCmd_RowCount.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK TRANSACTION" & vbNewLine & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbNewLine & "set implicit_transactions off" & vbNewLine & "SET XACT_ABORT OFF"
             dbCmd_RowCount.ExecuteNonQuery()
             If bSunucuBaglantisiAcilsin = True Then
                 StopDBConn()
@@ -1369,6 +1383,9 @@ Hata:
             dbRd_AC_Uzak.Close()
         End If
 
+        If bSunucuBaglantisiAcilsin = True And dbConn.State = ConnectionState.Open Then
+            StopDBConn()
+        End If
         MsgBox("(SendIrsaliyeToServer) Hata:" & Err.Number & "-" & Err.Description)
         Return False
     End Function
