@@ -268,6 +268,7 @@ hata:
         If IsNothing(drMain) = False Then drMain.Close()
         If IsNothing(drDetail) = False Then drDetail.Close()
         If IsNothing(drDetail1) = False Then drDetail1.Close()
+        If bDbConnActive And dbConn.State = ConnectionState.Open Then StopDBConn()
         MsgBox("(RefreshList) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -600,6 +601,7 @@ ExitFunc:
         ' stays open until the COMMIT at the end. Note, lines and size rows therefore land
         ' together or not at all.
         Query = Query & "set implicit_transactions on" & vbNewLine
+        Query = Query & "SET XACT_ABORT ON" & vbNewLine
         Query = Query & "DECLARE @sip_RECno INT " & vbNewLine
         Query = Query & "DECLARE @BdnHar_RECno INT " & vbNewLine
         Query = Query & "DECLARE @BdnHar_DRECid_RECno INT " & vbNewLine
@@ -647,7 +649,7 @@ ExitFunc:
 
                 dbCommand2 = New SqlServerCe.SqlCeCommand()
                 dbCommand2.Connection = dbConnCE
-                dbCommand2.CommandText = "SELECT BdnHar_RECno FROM BEDEN_HAREKETLERI WHERE BdnHar_DRECid_RECno = " & SipRecno
+                dbCommand2.CommandText = "SELECT BdnHar_RECno FROM BEDEN_HAREKETLERI WHERE BdnHar_Tipi='P' AND BdnHar_DRECid_RECno = " & SipRecno
                 dr2 = dbCommand2.ExecuteReader()
 
                 Do While dr2.Read
@@ -674,6 +676,7 @@ ExitFunc:
         Query = Query & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbNewLine
         ' dbConn is shared, so the session settings are put back for later commands.
         Query = Query & "set implicit_transactions off" & vbNewLine
+        Query = Query & "SET XACT_ABORT OFF" & vbNewLine
         dbCommand.CommandText = Query
         dbCommand.ExecuteNonQuery()
 
@@ -694,13 +697,14 @@ Hata:
         ' A rollback is only attempted on an open connection. After the batch has failed, the
         ' connection is closed only if this function opened it.
         If dbCommand.Connection.State = ConnectionState.Open Then
-            dbCommand.CommandText = "ROLLBACK TRANSACTION"
+            dbCommand.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK TRANSACTION" & vbNewLine & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbNewLine & "set implicit_transactions off" & vbNewLine & "SET XACT_ABORT OFF" & vbNewLine
             dbCommand.ExecuteNonQuery()
             If bDbConnActive Then StopDBConn()
         End If
         MsgBox("(SendSiparisToServer) Kayıt sırasında hata oluştu yapılan işlemler geri alındı!" & vbNewLine & "Hata:" & Err.Number & "-" & Err.Description)
         Exit Function
 MsSQLAyrinti:
+        If bDbConnActive And dbConn.State = ConnectionState.Open Then StopDBConn()
         MsgBox("(SendSiparisToServer) Hata:" & Err.Number & "-" & Err.Description)
         Exit Function
     End Function
@@ -751,6 +755,7 @@ MsSQLAyrinti:
         Dim Query As String = ""
         Query = Query & "SET TRANSACTION ISOLATION LEVEL READ UNCOMMITTED" & vbNewLine
         Query = Query & "set implicit_transactions on" & vbNewLine
+        Query = Query & "SET XACT_ABORT ON" & vbNewLine
         Query = Query & "DECLARE @pro_RECno INT " & vbNewLine
         Query = Query & "DECLARE @BdnHar_RECno INT " & vbNewLine
         Query = Query & "DECLARE @BdnHar_DRECid_RECno INT " & vbNewLine
@@ -771,7 +776,7 @@ MsSQLAyrinti:
 
                 dbCommand2 = New SqlServerCe.SqlCeCommand()
                 dbCommand2.Connection = dbConnCE
-                dbCommand2.CommandText = "SELECT BdnHar_RECno FROM BEDEN_HAREKETLERI WHERE BdnHar_DRECid_RECno = " & SipRecno
+                dbCommand2.CommandText = "SELECT BdnHar_RECno FROM BEDEN_HAREKETLERI WHERE BdnHar_Tipi='R' AND BdnHar_DRECid_RECno = " & SipRecno
                 dr2 = dbCommand2.ExecuteReader()
 
                 Do While dr2.Read
@@ -796,6 +801,7 @@ MsSQLAyrinti:
         Query = Query & "IF @@TRANCOUNT > 0 COMMIT TRAN" & vbNewLine
         Query = Query & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbNewLine
         Query = Query & "set implicit_transactions off" & vbNewLine
+        Query = Query & "SET XACT_ABORT OFF" & vbNewLine
         dbCommand.CommandText = Query
         dbCommand.ExecuteNonQuery()
 
@@ -812,13 +818,14 @@ MsSQLAyrinti:
         Exit Function
 Hata:
         If dbCommand.Connection.State = ConnectionState.Open Then
-            dbCommand.CommandText = "ROLLBACK TRANSACTION"
+            dbCommand.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK TRANSACTION" & vbNewLine & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbNewLine & "set implicit_transactions off" & vbNewLine & "SET XACT_ABORT OFF" & vbNewLine
             dbCommand.ExecuteNonQuery()
             If bDbConnActive Then StopDBConn()
         End If
         MsgBox("(SendSiparisToServer) Kayıt sırasında hata oluştu yapılan işlemler geri alındı!" & vbNewLine & "Hata:" & Err.Number & "-" & Err.Description)
         Exit Function
 MsSQLAyrinti:
+        If bDbConnActive And dbConn.State = ConnectionState.Open Then StopDBConn()
         MsgBox("(SendProformaToServer) Hata:" & Err.Number & "-" & Err.Description)
         Exit Function
 
@@ -903,7 +910,7 @@ MsSQLAyrinti:
         Do While drRoot.Read
             dbCommand1 = New SqlServerCe.SqlCeCommand()
             dbCommand1.Connection = dbConnCE
-            dbCommand1.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE  BdnHar_Tipi='P' AND BdnHar_DRECid_RECno = " & drRoot("pro_RECno")
+            dbCommand1.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE  BdnHar_Tipi='R' AND BdnHar_DRECid_RECno = " & drRoot("pro_RECno")
             dbCommand1.ExecuteNonQuery()
 
             dbCommand1.Dispose()
@@ -1052,6 +1059,7 @@ hata:
                     If .Result = MsgBoxResult.Ok Then
                         glb_RptSiparis = .ReportName
                     End If
+                    .Dispose()
                 End With
             End If
 
