@@ -186,6 +186,7 @@ ErrorHandler:
             With frmPrint1
                 .FormShow(typAnaEvrakTuru.UretimFisi)
                 If .Result = MsgBoxResult.Ok Then glb_RptUretimFisi = .ReportName
+                .Dispose()
             End With
         End If
 
@@ -206,6 +207,8 @@ ErrorHandler:
 
         Exit Sub
 ErrorHandler:
+        If IsNothing(DBRs) = False Then DBRs.Close()
+        If IsNothing(DBComm) = False Then DBComm.Dispose()
         MsgBox("(Yazdir) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -294,6 +297,9 @@ ErrorHandler:
 
         Exit Sub
 ErrorHandler:
+        If IsNothing(DBRs) = False Then DBRs.Close()
+        If IsNothing(DBComm) = False Then DBComm.Dispose()
+        If IsNothing(DBComm2) = False Then DBComm2.Dispose()
         MsgBox("(Sil) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -510,7 +516,12 @@ Bitir:
                 ' set.
                 DBCommand.CommandText = "SELECT COUNT(*) as ToplamKayit FROM STOK_HAREKETLERI WITH (NOLOCK) WHERE sth_create_date = " & SQLDateTime(DBRs("sth_create_date")) & " AND sth_miktar= " & CommaToPoint(DBRs("sth_miktar")) & " AND sth_satirno = " & DBRs("sth_satirno") & " AND sth_evraktip= " & sth_evraktip & " AND  sth_evrakno_seri=@seri AND sth_evrakno_sira = " & sth_evrakno_sira
                 DBRsExist = DBCommand.ExecuteScalar()
-                If DBRsExist > 0 Then GoTo isAlreadyExist
+                If DBRsExist > 0 Then
+                    DBRs.Close()
+                    DBRs.Dispose()
+                    DBComm.Dispose()
+                    GoTo isAlreadyExist
+                End If
             End If
             DBRs.Close()
             DBRs.Dispose()
@@ -559,6 +570,7 @@ Bitir:
         ' Nothing is kept until the COMMIT appended at the end of the batch.
         sSQL &= "SET TRANSACTION ISOLATION LEVEL READ UNCOMMITTED" & vbNewLine
         sSQL &= "set implicit_transactions on" & vbNewLine
+        sSQL &= "SET XACT_ABORT ON" & vbNewLine
 
         sSQL &= "DECLARE @BdnHar_RECno INT " & vbNewLine
         sSQL &= "DECLARE @BdnHar_DRECid_RECno INT " & vbNewLine
@@ -747,6 +759,7 @@ Bitir:
         sSQL &= "IF @@TRANCOUNT > 0 COMMIT TRAN" & vbNewLine
         sSQL &= "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbNewLine
         sSQL &= "set implicit_transactions off" & vbNewLine
+        sSQL &= "SET XACT_ABORT OFF" & vbNewLine
 
         srWrite = New System.IO.StreamWriter("\My Documents\Zamanlama.txt")
         srWrite.WriteLine("Hazırlama Tamamlandı. SQL server a gönderiliyor: " & Now.ToString)
@@ -774,7 +787,18 @@ isAlreadyExist:
 
         Return True
 ErrorHandler:
+        If IsNothing(DBRs1) = False Then DBRs1.Close()
+        If IsNothing(DBRs) = False Then DBRs.Close()
+        If IsNothing(DBRsServer) = False Then DBRsServer.Close()
         MsgBox("(SendUretimFisiToServer) Hata:" & Err.Number & "-" & Err.Description)
+        If IsDBTransferOpen = True Then
+            Call StopDBConn()
+        ElseIf dbConn.State = ConnectionState.Open Then
+            DBCommand.Connection = dbConn
+            DBCommand.Parameters.Clear()
+            DBCommand.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK TRAN" & vbNewLine & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbNewLine & "set implicit_transactions off" & vbNewLine & "SET XACT_ABORT OFF"
+            DBCommand.ExecuteNonQuery()
+        End If
     End Function
 
     Public Shared Function SendingError(ByVal sMsg As String) As Boolean
