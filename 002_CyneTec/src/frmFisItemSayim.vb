@@ -348,6 +348,7 @@ Hata:
 
         Exit Sub
 Hata:
+        If bRet Then StopDBConn()
         MsgBox("(LoadComboRenkBeden) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
@@ -569,7 +570,7 @@ Bulundu:
                 If glb_BarAnaBirimeCevir = 1 Then
 
                     Dim dMiktar As Double = 0
-                    Dim dCarpan As Double
+                    Dim dCarpan As Double = 1
 
                     If IsNumeric(txtMiktar.Text) Then dMiktar = txtMiktar.Text
 
