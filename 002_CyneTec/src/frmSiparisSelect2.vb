@@ -316,8 +316,8 @@ ErrHand:
 
             Else
 
-                ' An order is listed when its series and its sequence each appear among open lines
-                ' for the stock item between the same two warehouses.
+                ' An order is listed when one of its own open lines holds the stock item between the
+                ' same two warehouses.
                 sSQLCommand = "SELECT " & _
                                 "ssip_evrakno_seri AS Evrak_Seri, ssip_evrakno_sira AS Evrak_Sira, " & _
                                 "ssip_tarih AS Tarih, SUM(ssip_miktar - ssip_teslim_miktar) AS Miktar " & _
@@ -325,22 +325,15 @@ ErrHand:
                                 "DEPOLAR_ARASI_SIPARISLER " & _
                               " WHERE " & _
                                 "(1 = 1) AND (ssip_kapat_fl = 0) AND (ssip_miktar - ssip_teslim_miktar > 0)" & _
-                                " AND (ssip_evrakno_seri IN " & _
+                                " AND EXISTS " & _
                                     "(SELECT " & _
-                                        "ssip_evrakno_seri " & _
+                                        "S2.ssip_evrakno_seri " & _
                                     "FROM " & _
-                                         " DEPOLAR_ARASI_SIPARISLER " & _
+                                         " DEPOLAR_ARASI_SIPARISLER S2 " & _
                                     "WHERE" & _
-                                     " ssip_stok_kod = @stok_kod1 AND (ssip_cikdepo =  " & DepoNo & ") AND (ssip_girdepo =  " & DepoNo2 & ") AND (ssip_kapat_fl = 0) AND " & _
-                                                     "(ssip_miktar - ssip_teslim_miktar > 0))) " & _
-                                " AND (ssip_evrakno_sira IN " & _
-                                    "(SELECT " & _
-                                        "ssip_evrakno_sira " & _
-                                    "FROM " & _
-                                         " DEPOLAR_ARASI_SIPARISLER " & _
-                                    "WHERE" & _
-                                     " ssip_stok_kod = @stok_kod2 AND (ssip_cikdepo =  " & DepoNo & ") AND (ssip_girdepo =  " & DepoNo2 & ") AND (ssip_kapat_fl = 0) AND " & _
-                                                     "(ssip_miktar - ssip_teslim_miktar > 0))) AND (ssip_cikdepo =  " & DepoNo & ")" & _
+                                     " S2.ssip_evrakno_seri = DEPOLAR_ARASI_SIPARISLER.ssip_evrakno_seri AND S2.ssip_evrakno_sira = DEPOLAR_ARASI_SIPARISLER.ssip_evrakno_sira AND " & _
+                                     " S2.ssip_stok_kod = @stok_kod1 AND (S2.ssip_cikdepo =  " & DepoNo & ") AND (S2.ssip_girdepo =  " & DepoNo2 & ") AND (S2.ssip_kapat_fl = 0) AND " & _
+                                                     "(S2.ssip_miktar - S2.ssip_teslim_miktar > 0)) AND (ssip_cikdepo =  " & DepoNo & ")" & _
                                            " AND (ssip_girdepo =  " & DepoNo2 & ") " & _
                                 " GROUP BY ssip_evrakno_seri, ssip_evrakno_sira, ssip_tarih " & _
                                 " ORDER BY ssip_tarih, ssip_evrakno_seri, ssip_evrakno_sira"
@@ -348,12 +341,11 @@ ErrHand:
 
             End If
 
-            ' Both placeholders are bound separately with the same stock code. The unfiltered text
-            ' has no placeholders, so nothing is added for it.
+            ' The stock code is bound only for the filtered text. The unfiltered text has no
+            ' placeholder, so nothing is added for it.
             dbAdapterOnline = New SqlClient.SqlDataAdapter(sSQLCommand, dbConn)
             If sStokKodu <> "" Then
                 dbAdapterOnline.SelectCommand.Parameters.Add("@stok_kod1", SqlDbType.NVarChar).Value = sStokKodu
-                dbAdapterOnline.SelectCommand.Parameters.Add("@stok_kod2", SqlDbType.NVarChar).Value = sStokKodu
             End If
             dbAdapterOnline.Fill(dTable)
 
@@ -377,8 +369,8 @@ ErrHand:
 
             If sStokKodu = "" Then
 
-                ' The local table adds a bTransfer filter on the outer query only. Its subqueries
-                ' in the filtered form do not repeat it.
+                ' The local table adds a bTransfer filter on the outer query only. Its subquery
+                ' in the filtered form does not repeat it.
                 sSQLCommand = "SELECT " & _
                                 "ssip_evrakno_seri AS Evrak_Seri, ssip_evrakno_sira AS Evrak_Sira, " & _
                                 "ssip_tarih AS Tarih, SUM(ssip_miktar - ssip_teslim_miktar) AS Miktar " & _
@@ -401,22 +393,15 @@ ErrHand:
                                 "DEPOLAR_ARASI_SIPARISLER " & _
                               " WHERE " & _
                                 "(1 = 1) AND (bTransfer = -1 OR bTransfer = -2) AND (ssip_kapat_fl = 0) AND (ssip_miktar - ssip_teslim_miktar > 0)" & _
-                                " AND (ssip_evrakno_seri IN " & _
+                                " AND EXISTS " & _
                                     "(SELECT " & _
-                                        "ssip_evrakno_seri " & _
+                                        "S2.ssip_evrakno_seri " & _
                                     "FROM " & _
-                                         " DEPOLAR_ARASI_SIPARISLER " & _
+                                         " DEPOLAR_ARASI_SIPARISLER S2 " & _
                                     "WHERE" & _
-                                     " ssip_stok_kod = @stok_kod1 AND (ssip_cikdepo =  " & DepoNo & ") AND (ssip_girdepo =  " & DepoNo2 & ") AND (ssip_kapat_fl = 0) AND " & _
-                                                     "(ssip_miktar - ssip_teslim_miktar > 0))) " & _
-                                " AND (ssip_evrakno_sira IN " & _
-                                    "(SELECT " & _
-                                        "ssip_evrakno_sira " & _
-                                    "FROM " & _
-                                         " DEPOLAR_ARASI_SIPARISLER " & _
-                                    "WHERE" & _
-                                     " ssip_stok_kod = @stok_kod2 AND (ssip_cikdepo =  " & DepoNo & ") AND (ssip_girdepo =  " & DepoNo2 & ") AND (ssip_kapat_fl = 0) AND " & _
-                                                     "(ssip_miktar - ssip_teslim_miktar > 0))) AND (ssip_cikdepo =  " & DepoNo & ")" & _
+                                     " S2.ssip_evrakno_seri = DEPOLAR_ARASI_SIPARISLER.ssip_evrakno_seri AND S2.ssip_evrakno_sira = DEPOLAR_ARASI_SIPARISLER.ssip_evrakno_sira AND " & _
+                                     " S2.ssip_stok_kod = @stok_kod1 AND (S2.ssip_cikdepo =  " & DepoNo & ") AND (S2.ssip_girdepo =  " & DepoNo2 & ") AND (S2.ssip_kapat_fl = 0) AND " & _
+                                                     "(S2.ssip_miktar - S2.ssip_teslim_miktar > 0)) AND (ssip_cikdepo =  " & DepoNo & ")" & _
                                            " AND (ssip_girdepo =  " & DepoNo2 & ") " & _
                                 " GROUP BY ssip_evrakno_seri, ssip_evrakno_sira, ssip_tarih " & _
                                 " ORDER BY ssip_tarih, ssip_evrakno_seri, ssip_evrakno_sira"
@@ -426,7 +411,6 @@ ErrHand:
             dbAdapter = New SqlCeDataAdapter(sSQLCommand, dbConnCE)
             If sStokKodu <> "" Then
                 dbAdapter.SelectCommand.Parameters.Add("@stok_kod1", SqlDbType.NVarChar).Value = sStokKodu
-                dbAdapter.SelectCommand.Parameters.Add("@stok_kod2", SqlDbType.NVarChar).Value = sStokKodu
             End If
             dbAdapter.Fill(dTable)
 
@@ -437,6 +421,9 @@ ErrHand:
                 End If
             End With
             dbAdapter.Dispose()
+            If bOpenOnlineHere = True Then
+                StopDBConn()
+            End If
 
             ' On the local path the box is cleared after listing, so the next scan starts from an
             ' empty field.
