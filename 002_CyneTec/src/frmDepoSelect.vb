@@ -103,6 +103,9 @@ RRLHERR:
         If Not cmdx Is Nothing Then
             cmdx.Dispose()
         End If
+        If Not cmd Is Nothing Then
+            cmd.Dispose()
+        End If
         If bAutoConn Then StopDBConn()
 
         MsgBox("(RefreshList) Hata:" & Err.Number & "-" & Err.Description)
