@@ -118,6 +118,7 @@ Public Class frmIsEmirleriSelect
 hata:
         ' Only readers that were created are closed.
         If IsNothing(dbRead) = False Then dbRead.Close()
+        dbComm.Dispose()
         If Not dbReadPs Is Nothing Then
             If dbReadPs.IsClosed = False Then dbReadPs.Close()
         End If
