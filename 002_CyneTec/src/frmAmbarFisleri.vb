@@ -488,6 +488,7 @@ On Error GoTo ChkError2
 		' With implicit transactions on, the first statement of the batch opens a transaction that
 		' the COMMIT at the end closes. The note, lines and size rows therefore go in as one unit.
 		QueryStr = QueryStr & "set implicit_transactions on" & vbCrLf
+		QueryStr = QueryStr & "SET XACT_ABORT ON" & vbCrLf
 		QueryStr = QueryStr & "DECLARE @BdnHar_RECno INT " & vbCrLf
 		QueryStr = QueryStr & "DECLARE @BdnHar_DRECid_RECno INT " & vbCrLf
 		QueryStr = QueryStr & "DECLARE @ssip_RECno INT " & vbCrLf
@@ -555,6 +556,7 @@ On Error GoTo ChkError2
 		QueryStr = QueryStr & "IF @@TRANCOUNT > 0 COMMIT TRAN" & vbCrLf
 		QueryStr = QueryStr & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbCrLf
 		QueryStr = QueryStr & "set implicit_transactions off" & vbCrLf
+		QueryStr = QueryStr & "SET XACT_ABORT OFF" & vbCrLf
 
 		dbComm.Parameters.Clear()
 		dbComm.CommandText = QueryStr
@@ -576,7 +578,7 @@ ChkError2:
 		' before the batch go to ChkError, where nothing has been sent.
 		If dbComm.Connection.State = ConnectionState.Open Then
 			dbComm.Parameters.Clear()
-			dbComm.CommandText = "ROLLBACK TRANSACTION"
+			dbComm.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK TRANSACTION" & vbCrLf & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbCrLf & "set implicit_transactions off" & vbCrLf & "SET XACT_ABORT OFF"
 			dbComm.ExecuteNonQuery()
 			If bAddOwnTrans Then StopDBConn()
 		End If
@@ -708,6 +710,7 @@ ChkError:
 		QueryStr = ""
 		QueryStr = QueryStr & "SET TRANSACTION ISOLATION LEVEL READ UNCOMMITTED" & vbCrLf
 		QueryStr = QueryStr & "set implicit_transactions on" & vbCrLf
+		QueryStr = QueryStr & "SET XACT_ABORT ON" & vbCrLf
 		QueryStr = QueryStr & "DECLARE @BdnHar_RECno INT " & vbCrLf
 		QueryStr = QueryStr & "DECLARE @BdnHar_DRECid_RECno INT " & vbCrLf
 		QueryStr = QueryStr & "DECLARE @sth_RECno INT " & vbCrLf
@@ -876,6 +879,7 @@ ChkError:
 		QueryStr = QueryStr & "IF @@TRANCOUNT > 0 COMMIT TRAN" & vbCrLf
 		QueryStr = QueryStr & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbCrLf
 		QueryStr = QueryStr & "set implicit_transactions off" & vbCrLf
+		QueryStr = QueryStr & "SET XACT_ABORT OFF" & vbCrLf
 
 		st = New System.IO.StreamWriter("\My Documents\Zamanlama.txt")
 		st.WriteLine("Hazırlama Tamamlandı. SQL server a gönderiliyor: " & Now.ToString)
@@ -904,7 +908,7 @@ ChkError:
 		If dbConn.State = ConnectionState.Open Then
 			dbComm.Connection = dbConn
 			dbComm.Parameters.Clear()
-			dbComm.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK TRANSACTION" & vbCrLf & "set implicit_transactions off"
+			dbComm.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK TRANSACTION" & vbCrLf & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbCrLf & "set implicit_transactions off" & vbCrLf & "SET XACT_ABORT OFF"
 			dbComm.ExecuteNonQuery()
 			If bAddOwnTrans Then StopDBConn()
 		End If
