@@ -517,6 +517,7 @@ ErrorHand:
         ' transaction. The COMMIT near the end closes it, so the invoice and all its lines are
         ' written together.
         sSQL = sSQL & "set implicit_transactions on" & vbCrLf
+        sSQL = sSQL & "SET XACT_ABORT ON" & vbCrLf
 
         sSQL = sSQL & "DECLARE @cha_RECno INT " & vbCrLf
         sSQL = sSQL & "DECLARE @BdnHar_RECno INT " & vbCrLf
@@ -705,6 +706,7 @@ ErrorHand:
         sSQL = sSQL & "IF @@TRANCOUNT > 0 COMMIT TRAN" & vbCrLf
         sSQL = sSQL & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbCrLf
         sSQL = sSQL & "set implicit_transactions off" & vbCrLf
+        sSQL = sSQL & "SET XACT_ABORT OFF" & vbCrLf
 
         cmdNET.CommandText = sSQL
 
@@ -728,7 +730,8 @@ HataVar:
 
             cmdNET.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK TRANSACTION" & vbCrLf & _
                 "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbCrLf & _
-                "set implicit_transactions off"
+                "set implicit_transactions off" & vbCrLf & _
+                "SET XACT_ABORT OFF"
             cmdNET.ExecuteNonQuery()
             If bDbConnected = True Then
                 StopDBConn()
