@@ -251,6 +251,7 @@ Sonlandir:
         ' the server together or not at all.
         squery2 = squery2 & "SET TRANSACTION ISOLATION LEVEL READ UNCOMMITTED" & vbCrLf
         squery2 = squery2 & "set implicit_transactions on" & vbCrLf
+        squery2 = squery2 & "SET XACT_ABORT ON" & vbCrLf
         squery2 = squery2 & "DECLARE @cha_RECno INT " & vbCrLf
         SCMD.Connection = dbConnCE
         SCMD.CommandText = "SELECT cha_evrakno_seri,cha_evrakno_sira FROM CARI_HESAP_HAREKETLERI WHERE cha_RECno = " & cls1.cha_RECno & ""
@@ -289,6 +290,7 @@ Sonlandir:
         ' set back here. Otherwise they would stay in force for later commands on it.
         squery2 = squery2 & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbCrLf
         squery2 = squery2 & "set implicit_transactions off" & vbCrLf
+        squery2 = squery2 & "SET XACT_ABORT OFF" & vbCrLf
         SSQL.CommandText = squery2
         SSQL.ExecuteNonQuery()
 
@@ -310,7 +312,7 @@ Sonlandir:
 ' partial voucher stays on the server, and the local rows keep bTransfer = 0.
 stdunRec:
         If SSQL.Connection.State = 1 Then
-            SSQL.CommandText = "ROLLBACK TRANSACTION"
+            SSQL.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK TRANSACTION" & vbCrLf & "SET TRANSACTION ISOLATION LEVEL READ COMMITTED" & vbCrLf & "set implicit_transactions off" & vbCrLf & "SET XACT_ABORT OFF"
             SSQL.ExecuteNonQuery()
             If blnConnCreated Then StopDBConn()
         End If
@@ -553,6 +555,7 @@ Kesin_Sonlandi:
                 If .Result = MsgBoxResult.Ok Then
                     glb_RptMasraf = .ReportName
                 End If
+                .Dispose()
             End With
         End If
 
