@@ -153,6 +153,9 @@ Err_Alnebex:
         'Miktarlar ana birime çevriliyor.
         Dim k As Long
         Dim BirimKatsayi As Double
+        ' The quantities as typed, put back when the save stops, so that saving again converts
+        ' them only once.
+        Dim orjMiktar(clSTOK_HAREKETLERI.Count - 1) As Double
         ' Quantities are converted back with the inverse of the conversion in Load_UretimFisi. A
         ' positive coefficient divides, a negative one multiplies by its absolute value, and zero
         ' leaves the quantity unchanged. With coefficient 12, a screen quantity of 24 is stored as
@@ -162,6 +165,7 @@ Err_Alnebex:
             ' clSTOKLAR is index-aligned with clSTOK_HAREKETLERI, so row k takes its unit
             ' coefficients from entry k.
             cSTOKLAR = clSTOKLAR(k)
+            orjMiktar(k) = cSTOK_HAREKETLERI.sth_miktar
             With cSTOK_HAREKETLERI
                 Select Case .sth_birim_pntr
                     Case 1
@@ -197,7 +201,9 @@ Err_Alnebex:
         Select Case GetAnaEvrakTuru(EvrakTuru)
             Case typAnaEvrakTuru.UretimFisi
                 If Not Kaydet_UretimFisi() Then
-                    MiktarlariGeriCevir()
+                    For k = 0 To clSTOK_HAREKETLERI.Count - 1
+                        CType(clSTOK_HAREKETLERI(k), clsSTOK_HAREKETLERI).sth_miktar = orjMiktar(k)
+                    Next
                     GoTo Exit_Kaydet
                 End If
         End Select
@@ -232,32 +238,6 @@ Err_Alnebex:
         bWorking = False
         MsgBox("(cmdKaydet) Hata:" & Err.Number & "-" & Err.Description)
     End Function
-
-    Private Sub MiktarlariGeriCevir()
-        Dim k As Long
-        Dim BirimKatsayi As Double
-        Dim cSTOKLAR As clsSTOKLAR
-        For k = 0 To clSTOK_HAREKETLERI.Count - 1
-            cSTOKLAR = clSTOKLAR(k)
-            With CType(clSTOK_HAREKETLERI(k), clsSTOK_HAREKETLERI)
-                Select Case .sth_birim_pntr
-                    Case 2
-                        BirimKatsayi = cSTOKLAR.sto_birim2_katsayi
-                    Case 3
-                        BirimKatsayi = cSTOKLAR.sto_birim3_katsayi
-                    Case 4
-                        BirimKatsayi = cSTOKLAR.sto_birim4_katsayi
-                    Case Else
-                        BirimKatsayi = cSTOKLAR.sto_birim1_katsayi
-                End Select
-                If BirimKatsayi > 0 Then
-                    .sth_miktar = .sth_miktar * BirimKatsayi
-                ElseIf BirimKatsayi < 0 Then
-                    .sth_miktar = .sth_miktar / (-1 * BirimKatsayi)
-                End If
-            End With
-        Next
-    End Sub
 
     ''' <summary>
     ''' The function shows a message and returns False at the first failed check. The sequence
