@@ -66,17 +66,17 @@ Partial Module modDatabase
             drCom.Dispose()
         End If
 
-        CreateSystemTables()
+        sonuc = CreateSystemTables()
 
         If bBaglantiAcildi Then
             StopDBConn()
         End If
 
-        Return True
+        Return sonuc
         Exit Function
 hata:
 
-        If dbConn.State = ConnectionState.Open Then
+        If bBaglantiAcildi Then
             StopDBConn()
         End If
 
@@ -205,6 +205,12 @@ hata:
         Dim xID As Integer
         Dim xName As String
 
+        If dbConn.State <> ConnectionState.Open Then
+            If Not StartDBConn() Then
+                Return False
+            End If
+            bBaglantiAcildi = True
+        End If
 
         With comCE
             .Connection = dbConnCE
@@ -219,13 +225,6 @@ hata:
             End If
             .Parameters.Clear()
         End With
-
-        If dbConn.State <> ConnectionState.Open Then
-            If Not StartDBConn() Then
-                Return False
-            End If
-            bBaglantiAcildi = True
-        End If
 
         With com
             .CommandText = "SELECT name, id,crdate,refdate FROM sysobjects WHERE name = @name"
@@ -352,6 +351,10 @@ hata:
             End If
         Loop
 
+        If pFields.Count = 0 Then
+            Return ""
+        End If
+
         For i = 0 To pFields.Count - 1
             sonuc = sonuc & pFields.Item(i).sName & ", "
         Next
@@ -454,6 +457,9 @@ hata:
             If dtReader.Read Then
                 objectid = dtReader.Item("id")
             Else
+                dtReader.Close()
+                dtReader.Dispose()
+                drCom.Dispose()
                 GoTo hata
             End If
             dtReader.Close()
