@@ -79,7 +79,7 @@ Partial Module modDatabase
                 If pFields.Item(i).sValue <> "0" Then
                     sTemp = sTemp + " " + pFields.Item(i).sName + " = " + SQLDateTime(CDate(pFields.Item(i).sValue)).Replace("'1-1-1", "'1900-1-1") + " "
                 Else
-                    sTemp = sTemp + " " + pFields.Item(i).sName + " = " + SQLDateTime(CDate(pFields.Item(i).sValue)) + " "
+                    sTemp = sTemp + " " + pFields.Item(i).sName + " = " + SQLDateTime(DateSerial(1900, 1, 1)) + " "
                 End If
             Else
                 sTemp = sTemp + " " + pFields.Item(i).sName + " = " + pFields.Item(i).sValue + " "
@@ -178,7 +178,7 @@ hata:
                 ElseIf pFields.Item(i).sValue <> "0" Then
                     sTemp = sTemp + " " + pFields.Item(i).sName + " = " + SQLDateTime(CDate(pFields.Item(i).sValue)).Replace("'1-1-1", "'1900-1-1") + " "
                 Else
-                    sTemp = sTemp + " " + pFields.Item(i).sName + " = " + SQLDateTime(CDate(pFields.Item(i).sValue)) + " "
+                    sTemp = sTemp + " " + pFields.Item(i).sName + " = " + SQLDateTime(DateSerial(1900, 1, 1)) + " "
                 End If
             ElseIf pFields.Item(i).sName = sLastupUserColumn Then
                 sTemp = sTemp + " " + pFields.Item(i).sName + " = " & glb_User_no & " "
