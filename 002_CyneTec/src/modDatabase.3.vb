@@ -80,7 +80,7 @@ Partial Module modDatabase
                     ' In incremental mode the local row is matched by bdn_kodu, not bdn_RECno, and
                     ' is removed before the fresh copy is inserted. Quotes are doubled the same
                     ' way as in the insert below, so the two values compare equal.
-                    .CommandText = "DELETE FROM tbStokBeden WHERE bdn_kodu Like '" & Replace(drdSQL.Item("bdn_kodu").ToString(), "'", "''") & "'"
+                    .CommandText = "DELETE FROM tbStokBeden WHERE bdn_kodu = '" & Replace(drdSQL.Item("bdn_kodu").ToString(), "'", "''") & "'"
                     .ExecuteNonQuery()
                 End If
 
@@ -200,6 +200,7 @@ Partial Module modDatabase
 líHata:
 
         bSonuc = False
+        If drdSQL IsNot Nothing AndAlso Not drdSQL.IsClosed Then drdSQL.Close()
         MsgBox("Update_StokBeden: Stok Beden Tablosu yüklenemedi!" & Chr(13) & Chr(10) & "Hata:" & Err.Number & "-" & Err.Description)
 
         Return bSonuc
