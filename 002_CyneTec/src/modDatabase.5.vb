@@ -62,7 +62,7 @@ Partial Module modDatabase
         dbCommMS.CommandText = "SELECT bar_RECno, bar_lastup_date, bar_kodu, bar_stokkodu, bar_birimpntr, bar_bedenpntr, bar_renkpntr" & _
                             " FROM BARKOD_TANIMLARI" & _
                             " WHERE bar_RECno>=0 " & _
-                             " " & strWhereQuery
+                             " " & strWhereQuery & " ORDER BY bar_lastup_date,bar_RECno "
         dbReaderMS = dbCommMS.ExecuteReader
 
         dbCommCE.Connection = dbConnCE
@@ -84,7 +84,7 @@ Partial Module modDatabase
                 If strWhereQuery <> "" Then
                     'Delete First
                     .CommandText = "DELETE FROM tbStokBarkod" & _
-                    " WHERE bar_kodu Like '" & Replace(dbReaderMS.Item("bar_kodu") & "", "'", "''") & "'"
+                    " WHERE bar_kodu = '" & Replace(dbReaderMS.Item("bar_kodu") & "", "'", "''") & "'"
                     .ExecuteNonQuery()
 
                 End If
@@ -100,8 +100,9 @@ Partial Module modDatabase
                 .CommandText = .CommandText & dbReaderMS.Item("bar_bedenpntr") & ","
                 .CommandText = .CommandText & dbReaderMS.Item("bar_renkpntr") & ")"
 
-                ' No transaction wraps this loop. Rows written before an error stay in the table,
-                ' and the next run then works from their newest date.
+                ' No transaction wraps this loop. Rows written before an error stay in the table, and
+                ' the next run then works from their newest date; the rows come in date order, so
+                ' none with an older date is left behind.
                 .ExecuteNonQuery()
             Loop
             dbReaderMS.Close()
@@ -120,6 +121,7 @@ Update_StokBarkod_Error:
         Update_StokBarkod = False
 
         MsgBox("Update_StokBarkod: StokBarkod Tablosu yüklenemedi!" & vbNewLine & "Hata:" & Err.Number & "-" & Err.Description)
+        If Not dbReaderMS Is Nothing Then dbReaderMS.Close()
 
     End Function
 
@@ -172,7 +174,7 @@ Update_StokBarkod_Error:
         dbCommMS.CommandText = "SELECT dep_RECno, dep_lastup_date, dep_no, dep_adi        " & _
                         " FROM DEPOLAR" & _
                         " WHERE  dep_RECno>=0 " & _
-                        " " & strWhereQuery
+                        " " & strWhereQuery & " ORDER BY dep_lastup_date,dep_RECno "
         dbReaderMS = dbCommMS.ExecuteReader
 
         dbCommCE.Connection = dbConnCE
@@ -203,7 +205,7 @@ Update_StokBarkod_Error:
                 .CommandText = .CommandText & dbReaderMS.Item("dep_no") & ","
                 ' Apostrophes in the warehouse name are replaced with spaces rather than doubled,
                 ' so a stored name never contains one.
-                .CommandText = .CommandText & "'" & Replace(dbReaderMS.Item("dep_adi"), "'", " ") & "')"
+                .CommandText = .CommandText & "'" & Replace(dbReaderMS.Item("dep_adi") & "", "'", " ") & "')"
 
                 .ExecuteNonQuery()
             Loop
@@ -219,6 +221,7 @@ Update_Depolar_Error:
         Update_Depolar = False
 
         MsgBox("Update_Depolar: Depolar yüklenemedi!" & vbNewLine & "Hata:" & Err.Number & "-" & Err.Description)
+        If Not dbReaderMS Is Nothing Then dbReaderMS.Close()
 
     End Function
 
@@ -271,7 +274,7 @@ Update_Depolar_Error:
         dbCommMS.CommandText = "SELECT sfl_RECno, sfl_lastup_date, sfl_sirano, sfl_aciklama        " & _
                         " FROM STOK_SATIS_FIYAT_LISTE_TANIMLARI" & _
                         " WHERE  sfl_RECno>=0 " & _
-                        " " & strWhereQuery
+                        " " & strWhereQuery & " ORDER BY sfl_lastup_date,sfl_RECno "
         dbReaderMS = dbCommMS.ExecuteReader
 
         dbCommCE.Connection = dbConnCE
@@ -299,7 +302,7 @@ Update_Depolar_Error:
                 .CommandText = .CommandText & SQLDateTime(dbReaderMS.Item("sfl_lastup_date")) & ","
                 .CommandText = .CommandText & dbReaderMS.Item("sfl_sirano") & ","
                 ' Apostrophes in the description become spaces, as with the warehouse name.
-                .CommandText = .CommandText & "'" & Replace(dbReaderMS.Item("sfl_aciklama"), "'", " ") & "')"
+                .CommandText = .CommandText & "'" & Replace(dbReaderMS.Item("sfl_aciklama") & "", "'", " ") & "')"
 
 
                 .ExecuteNonQuery()
@@ -316,6 +319,7 @@ Update_Fiyat_Tanimlari_Error:
         Update_Fiyat_Tanimlari = False
 
         MsgBox("Update_Fiyat_Tanimlari: Fiyat Tanımları yüklenemedi!" & vbNewLine & "Hata:" & Err.Number & "-" & Err.Description)
+        If Not dbReaderMS Is Nothing Then dbReaderMS.Close()
 
     End Function
 
@@ -368,7 +372,7 @@ Update_Fiyat_Tanimlari_Error:
         dbCommMS.CommandText = "SELECT sfiyat_RECno, sfiyat_lastup_date, sfiyat_stokkod, sfiyat_listesirano, sfiyat_fiyati, sfiyat_iskontokod        " & _
                         " FROM STOK_SATIS_FIYAT_LISTELERI" & _
                         " WHERE  sfiyat_RECno>=0 " & _
-                        " " & strWhereQuery
+                        " " & strWhereQuery & " ORDER BY sfiyat_lastup_date,sfiyat_RECno "
         dbReaderMS = dbCommMS.ExecuteReader
 
         dbCommCE.Connection = dbConnCE
@@ -383,13 +387,13 @@ Update_Fiyat_Tanimlari_Error:
             Do While dbReaderMS.Read
 
 
-                ' This delete matches on sfiyat_stokkod alone, so every local price row for that
-                ' stock code is removed, whatever its sfiyat_listesirano. Only the rows fetched in
-                ' this run are inserted back.
+                ' This delete matches on sfiyat_RECno, so only the local copy of the fetched row is
+                ' removed; the other rows of that stock and list (other warehouses or payment
+                ' plans) stay. The fetched row is then inserted back.
                 If strWhereQuery <> "" Then
                     'Delete First
                     .CommandText = "DELETE FROM tbFiyatlar" & _
-                    " WHERE sfiyat_stokkod ='" & Replace(dbReaderMS.Item("sfiyat_stokkod") & "", "'", "''") & "'"
+                    " WHERE sfiyat_RECno =" & dbReaderMS.Item("sfiyat_RECno")
                     .ExecuteNonQuery()
 
                 End If
@@ -419,6 +423,7 @@ Update_Fiyatlari_Error:
         Update_Fiyatlari = False
 
         MsgBox("Update_Fiyatlari: Fiyatlar yüklenemedi!" & vbNewLine & "Hata:" & Err.Number & "-" & Err.Description)
+        If Not dbReaderMS Is Nothing Then dbReaderMS.Close()
     End Function
 
     ''' <summary>
@@ -472,7 +477,7 @@ Update_Fiyatlari_Error:
         dbCommMS.CommandText = "SELECT cari_per_RECno, cari_per_lastup_date, cari_per_kod, cari_per_adi,cari_per_soyadi        " & _
                         " FROM CARI_PERSONEL_TANIMLARI" & _
                         " WHERE  (cari_per_RECno>=0) " & _
-                        strWhereQuery
+                        strWhereQuery & " ORDER BY cari_per_lastup_date,cari_per_RECno "
         dbReaderMS = dbCommMS.ExecuteReader
 
         dbCommCE.Connection = dbConnCE
@@ -490,7 +495,7 @@ Update_Fiyatlari_Error:
                 If strWhereQuery <> "" Then
                     'Delete First
                     .CommandText = "DELETE FROM tbPersonel" & _
-                    " WHERE per_kod Like '" & Replace(dbReaderMS.Item("cari_per_kod") & "", "'", "''") & "'"
+                    " WHERE per_kod = '" & Replace(dbReaderMS.Item("cari_per_kod") & "", "'", "''") & "'"
                     .ExecuteNonQuery()
 
                 End If
@@ -518,6 +523,7 @@ Update_Personel_Error:
         Update_Personel = False
 
         MsgBox("Update_Personel: Personeller yüklenemedi!" & vbNewLine & "Hata:" & Err.Number & "-" & Err.Description)
+        If Not dbReaderMS Is Nothing Then dbReaderMS.Close()
 
 
     End Function
@@ -571,7 +577,7 @@ Update_Personel_Error:
         dbCommMS.CommandText = "SELECT som_RECno, som_lastup_date, som_kod, som_isim        " & _
                         " FROM SORUMLULUK_MERKEZLERI" & _
                         " WHERE  (som_RECno>=0)" & _
-                        strWhereQuery
+                        strWhereQuery & " ORDER BY som_lastup_date,som_RECno "
 
         dbReaderMS = dbCommMS.ExecuteReader
 
@@ -590,7 +596,7 @@ Update_Personel_Error:
                 If strWhereQuery <> "" Then
                     'Delete First
                     .CommandText = "DELETE FROM tbSorMerkez" & _
-                    " WHERE som_kod Like '" & Replace(dbReaderMS.Item("som_kod") & "", "'", "''") & "'"
+                    " WHERE som_kod = '" & Replace(dbReaderMS.Item("som_kod") & "", "'", "''") & "'"
                     .ExecuteNonQuery()
 
                 End If
@@ -600,7 +606,7 @@ Update_Personel_Error:
                 .CommandText = .CommandText & SQLDateTime(dbReaderMS.Item("som_lastup_date")) & ","
                 .CommandText = .CommandText & "'" & Replace(dbReaderMS.Item("som_kod") & "", "'", "''") & "',"
                 ' Apostrophes in som_isim become spaces, as with the other names.
-                .CommandText = .CommandText & "'" & Replace(dbReaderMS.Item("som_isim"), "'", " ") & "')"
+                .CommandText = .CommandText & "'" & Replace(dbReaderMS.Item("som_isim") & "", "'", " ") & "')"
 
                 .ExecuteNonQuery()
             Loop
@@ -616,6 +622,7 @@ Update_SorMerkez_Error:
         Update_SorMerkez = False
 
         MsgBox("Update_SorMerkez: Sorumluluk merkezleri yüklenemedi!" & vbNewLine & "Hata:" & Err.Number & "-" & Err.Description)
+        If Not dbReaderMS Is Nothing Then dbReaderMS.Close()
     End Function
 
 
