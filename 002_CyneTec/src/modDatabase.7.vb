@@ -113,7 +113,9 @@ Partial Module modDatabase
 ErrorHandler:
         Update_DovizKurlari = False
         ' Any failure in the copy lands here. The function reports False, and the remote
-        ' connection opened above is not closed on this path.
+        ' connection is closed only if this function opened it.
+        If rsMSSQL IsNot Nothing Then rsMSSQL.Close()
+        If bStartConn Then StopDBConn()
         MsgBox("Update_DovizKurlari: Vergi Tablosu yüklenemedi!" & vbCrLf & "Hata:" & CStr(Err.Number) & "-" & Err.Description)
     End Function
 
@@ -194,6 +196,8 @@ ErrorHandler:
         Exit Function
 ErrorHandler:
         Update_KULLANICILAR = False
+        If rsMSSQL IsNot Nothing Then rsMSSQL.Close()
+        If bStartConn Then StopDBConn()
         MsgBox("Update_KULLANICILAR: Vergi Tablosu yüklenemedi!" & vbCrLf & "Hata:" & CStr(Err.Number) & "-" & Err.Description)
     End Function
 
@@ -259,6 +263,8 @@ ErrorHandler:
         Exit Function
 ErrorHandler:
         Cari_Bakiye_Cek = False
+        If rsMSSQL IsNot Nothing Then rsMSSQL.Close()
+        If rs IsNot Nothing Then rs.Close()
         MsgBox("Cari_Bakiye_Cek: Carilerin bakiyeleri yüklenemedi!" & vbCrLf & "Hata:" & CStr(Err.Number) & "-" & Err.Description)
     End Function
 
@@ -312,7 +318,7 @@ ErrorHandler:
         ' to.
         cmdSqlMSSQL.CommandText = "SELECT   isk_lastup_date, isk_stok_kod, isk_cari_kod, isk_isim," & _
         " isk_isk1_yuzde, isk_isk2_yuzde, isk_isk3_yuzde, isk_isk4_yuzde, isk_isk5_yuzde, isk_isk6_yuzde" & _
-        " FROM STOK_CARI_ISKONTO_TANIMLARI WHERE isk_RECno>=0  " & sWhereCls
+        " FROM STOK_CARI_ISKONTO_TANIMLARI WHERE isk_RECno>=0  " & sWhereCls & " ORDER BY isk_lastup_date,isk_RECno "
 
         rsMSSQL = cmdSqlMSSQL.ExecuteReader()
 
@@ -346,18 +352,18 @@ ErrorHandler:
                 ' 12 give "05 12".
                 sAciklama = sAciklama & Format(OrgIsk, "00")
             Next
-            ' The loop leaves iLoopNo at 1 with OrgIsk zero only when the first percentage is
-            ' zero. Such rows carry no discount and are not copied.
-            If iLoopNo = 1 And OrgIsk = 0 Then     Continue Do
-
             If sWhereCls <> "" Then
                 ' Removes the existing local row for the same stock and customer codes before the
                 ' fresh one is inserted.
-                cmdUp.CommandText = "DELETE FROM tbIskonto WHERE isk_stok_kod + isk_cari_kod Like @Kod"
+                cmdUp.CommandText = "DELETE FROM tbIskonto WHERE isk_stok_kod=@StokKod AND isk_cari_kod=@CariKod"
                 cmdUp.Parameters.Clear()
-                cmdUp.Parameters.Add(New SqlCeParameter("@Kod", rsMSSQL.Item("isk_stok_kod") & rsMSSQL.Item("isk_cari_kod")))
+                cmdUp.Parameters.Add(New SqlCeParameter("@StokKod", IfDBNull(rsMSSQL.Item("isk_stok_kod"), "")))
+                cmdUp.Parameters.Add(New SqlCeParameter("@CariKod", IfDBNull(rsMSSQL.Item("isk_cari_kod"), "")))
                 cmdUp.ExecuteNonQuery()
             End If
+            ' The loop leaves iLoopNo at 1 with OrgIsk zero only when the first percentage is
+            ' zero. Such rows carry no discount and are not copied.
+            If iLoopNo = 1 And OrgIsk = 0 Then     Continue Do
             cmdUp.CommandText = "INSERT INTO tbIskonto (isk_lastup_date, isk_stok_kod, isk_cari_kod, isk_isim, mIskonto,sAciklama ) VALUES ("
             cmdUp.CommandText = cmdUp.CommandText & SQLDateTime(rsMSSQL.Item("isk_lastup_date")) & ","
             cmdUp.CommandText = cmdUp.CommandText & "@StokKod,"
@@ -382,6 +388,7 @@ ErrorHandler:
 
 ErrorHandler:
         Update_Iskontolar = False
+        If rsMSSQL IsNot Nothing Then rsMSSQL.Close()
         MsgBox("Update_Iskontolar: İskontolar yüklenemedi!" & vbCrLf & "Hata:" & CStr(Err.Number) & "-" & Err.Description)
     End Function
 
@@ -440,6 +447,8 @@ ErrorHandler:
         Exit Function
 ErrorHandler:
         Stok_Bakiye_Cek = False
+        If rmMSSQL IsNot Nothing Then rmMSSQL.Close()
+        If dbRSql IsNot Nothing Then dbRSql.Close()
         MsgBox("Stok_Bakiye_Cek: Stokların miktarları yüklenemedi!" & vbCrLf & "Hata:" & CStr(Err.Number) & "-" & Err.Description)
 
     End Function
