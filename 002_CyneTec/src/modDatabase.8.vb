@@ -1,3 +1,4 @@
+Imports System.Collections.Generic
 Imports System.Data.SqlClient
 Imports System.Data.SqlServerCe
 Partial Module modDatabase
@@ -14,6 +15,8 @@ Partial Module modDatabase
 		Dim nEvrakSiraNo As Long
 		Dim SqlCESales As New SqlCeCommand()
 		Dim SqlCECari, SqlCEUpdate As New SqlCeCommand()
+		Dim lStokIslem As New List(Of SqlCeCommand)
+		Dim SqlCEStokIslem As SqlCeCommand
 		Dim SqlSalesInsert As New SqlClient.SqlCommand()
 
 		Dim CurrentDate As DateTime
@@ -36,7 +39,7 @@ Partial Module modDatabase
 		SendSalesToServer = False
 
 		' The local connection must already be open. The server connection is opened here and
-		' closed by StopDBConn on every exit except err_.
+		' closed by StopDBConn on every exit.
 		If dbConnCE.State <> ConnectionState.Open Then
 			MsgBox("Yerel veritabanı bağlantısı yok!")
 			Exit Function
@@ -67,6 +70,7 @@ Partial Module modDatabase
 			' committed after its lines.
 			SqlSalesInsert.CommandText = "BEGIN TRANSACTION"
 			SqlSalesInsert.ExecuteNonQuery()
+			lStokIslem.Clear()
 
 			transfer_sth_evrakno_seri = Trim(CStr(dbCEReader("sth_evrakno_seri")))
 
@@ -118,6 +122,7 @@ Partial Module modDatabase
 
 			mAraToplam = CDbl(dbCEReader("mAraToplam"))
 			transfer_sth_evrakno_seri = GetNewEvrakSeri(CLng(dbCEReader("sth_evraktip")), transfer_sth_evrakno_seri, CLng(dbCEReader("sth_evrakno_sira")))
+			If transfer_sth_evrakno_seri Is Nothing Then GoTo err_trans
 
 			' Only sale types 1 to 9 post a customer movement. Other types pass nCariID 0 to the
 			' stock lines.
@@ -160,11 +165,12 @@ Partial Module modDatabase
 				nStokHareketID = InsertStokHareket(dbConn, CDate(dbCEReader("dtTarih")), transfer_sth_evrakno_seri, nSiraNo, sth_sira_no, CLng(dbCEReader("sth_tip")), CLng(dbCEReader("sth_cins")), CLng(dbCEReader("sth_normal_iade")), CLng(dbCEReader("sth_evraktip")), CStr(dbCEReader2("sth_stok_kod")), sth_miktar, CLng(dbCEReader2("sth_birim_pntr")), CStr(dbCEReader("cari_kod")), CStr(dbCEReader("sth_plasiyer_kodu")), nCariID, CDbl(dbCEReader2("sth_tutar")), mIskonto, CLng(dbCEReader("depono1")), CLng(dbCEReader("depono2")), CLng(dbCEReader2("Sayi")), CStr(dbCEReader2("sth_proje_kodu")), CDbl(dbCEReader2("mIskonto1")), CDbl(dbCEReader2("mIskonto2")), CDbl(dbCEReader2("mIskonto3")), CDbl(dbCEReader2("mIskonto4")), CDbl(dbCEReader2("mIskonto5")), CDbl(dbCEReader2("mIskonto6")), CLng(dbCEReader2("nVergiNo")), CDbl(dbCEReader2("mVergiTutar")))
 
 				' Adds or subtracts the raw sth_miktar, not the converted quantity, using the
-				' operator text stored in sTersStokIslemTipi.
-				SqlCEUpdate.CommandText = "update tbStok set stok_islem_bakiye = stok_islem_bakiye " & dbCEReader2("sTersStokIslemTipi") & CommaToPoint(CDbl(dbCEReader2("sth_miktar"))) & " where sto_kod =@stokKod"
-				SqlCEUpdate.Parameters.Clear()
-				SqlCEUpdate.Parameters.Add(New SqlCeParameter("@stokKod", dbCEReader2("sth_stok_kod")))
-				SqlCEUpdate.ExecuteNonQuery()
+				' operator text stored in sTersStokIslemTipi. It is applied after the server commit.
+				SqlCEStokIslem = New SqlCeCommand()
+				SqlCEStokIslem.Connection = dbConnCE
+				SqlCEStokIslem.CommandText = "update tbStok set stok_islem_bakiye = stok_islem_bakiye " & dbCEReader2("sTersStokIslemTipi") & CommaToPoint(CDbl(dbCEReader2("sth_miktar"))) & " where sto_kod =@stokKod"
+				SqlCEStokIslem.Parameters.Add(New SqlCeParameter("@stokKod", dbCEReader2("sth_stok_kod")))
+				lStokIslem.Add(SqlCEStokIslem)
 
 				' This runs inside the open transaction on the same connection, so the server
 				' quantity already includes the lines just inserted for this sale.
@@ -191,6 +197,11 @@ Partial Module modDatabase
 				SqlSalesInsert.CommandText = "IF @@TRANCOUNT > 0 COMMIT TRANSACTION"
 				SqlSalesInsert.ExecuteNonQuery()
 			End If
+
+			For Each SqlCEStokIslem In lStokIslem
+				SqlCEStokIslem.ExecuteNonQuery()
+				SqlCEStokIslem.Dispose()
+			Next
 
 			' The flags are set only after the commit. If a local update below fails, the server
 			' data stays committed while the sale keeps bTransfer = 0.
@@ -232,9 +243,16 @@ Partial Module modDatabase
 		StopDBConn()
 		Return True
 
-' Only the server transaction is undone. Local tbStok changes made earlier in the loop remain.
+' Only the server transaction is undone. Local stok_bakiye changes made earlier in the loop remain.
 err_trans:
 		SendSalesToServer = False
+		If dbReader IsNot Nothing AndAlso Not dbReader.IsClosed Then dbReader.Close()
+		If dbCEReader2 IsNot Nothing AndAlso Not dbCEReader2.IsClosed Then dbCEReader2.Close()
+		If Not dbCEReader.IsClosed Then dbCEReader.Close()
+		dbCEReader.Dispose()
+		For Each SqlCEStokIslem In lStokIslem
+			SqlCEStokIslem.Dispose()
+		Next
 		If SqlSalesInsert.Connection.State = ConnectionState.Open Then
 			SqlSalesInsert.Parameters.Clear()
 			SqlSalesInsert.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK"
@@ -246,6 +264,7 @@ err_trans:
 err_:
 		SendSalesToServer = False
 		MsgBox("SendSalesToServer:Hata oluştu!" & vbCrLf & "Hata:" & Err.Number & "-" & Err.Description)
+		If SqlSalesInsert.Connection IsNot Nothing Then StopDBConn()
 	End Function
 
 	''' <summary>
