@@ -125,16 +125,23 @@ Partial Module modDatabase
         Return True
 Err_:
         SendSayimToServer = False
+        If Not SayimReader Is Nothing AndAlso Not SayimReader.IsClosed Then SayimReader.Close()
         If ServerCommand.Connection.State = ConnectionState.Open Then
             ServerCommand.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK"
             ServerCommand.ExecuteNonQuery()
         End If
+        If Not subReader Is Nothing AndAlso Not subReader.IsClosed Then subReader.Close()
+        If Not StockReader Is Nothing AndAlso Not StockReader.IsClosed Then StockReader.Close()
+        updatecommand.Dispose()
+        command.Dispose()
+        subcommand.Dispose()
 
         StopDBConn()
         Exit Function
 Err_Main:
 
         SendSayimToServer = False
+        If Not ServerCommand.Connection Is Nothing Then StopDBConn()
         MsgBox("SendSayimToServer:Hata oluştu!" & vbNewLine & "Hata:" & Err().Number & "-" & Err().Description)
     End Function
 
@@ -147,6 +154,7 @@ Err_Main:
         Dim subReader As System.Data.SqlServerCe.SqlCeDataReader
         Dim ServerCommand As New System.Data.SqlClient.SqlCommand
         Dim CekSenetReader As System.Data.SqlServerCe.SqlCeDataReader
+        Dim RBakiye As System.Data.SqlClient.SqlDataReader
 
         Dim nTipi_Alacak_Verecek As Long
         Dim nTipi_Donem_Cari_Ticari As Long
@@ -246,7 +254,7 @@ Err_Main:
             updatecommand.ExecuteNonQuery()
 
             ServerCommand.CommandText = "SELECT (ISNULL(E,0)-ISNULL(F,0)) AS Bakiye FROM dbo.fn_CariHesapDurum('0',0,'" & Replace(CekSenetReader("cari_kod").ToString(), "'", "''") & "',0,NULL,NULL,'',0)"
-            Dim RBakiye As System.Data.SqlClient.SqlDataReader = ServerCommand.ExecuteReader
+            RBakiye = ServerCommand.ExecuteReader
             RBakiye.Read()
             subcommand.CommandText = "UPDATE tbCari SET cari_bakiye=" & CommaToPoint(RBakiye.Item("Bakiye")) & " WHERE cari_kod='" & Replace(CekSenetReader("cari_kod").ToString(), "'", "''") & "'"
             subcommand.ExecuteNonQuery()
@@ -264,6 +272,9 @@ Err_Main:
 Err_Main:
         SendCekSenetToServer = False
 
+        If Not RBakiye Is Nothing AndAlso Not RBakiye.IsClosed Then RBakiye.Close()
+        If Not subReader Is Nothing AndAlso Not subReader.IsClosed Then subReader.Close()
+        If Not CekSenetReader Is Nothing AndAlso Not CekSenetReader.IsClosed Then CekSenetReader.Close()
         If ServerCommand.Connection.State = ConnectionState.Open Then
             ServerCommand.CommandText = "IF @@TRANCOUNT > 0 ROLLBACK"
             ServerCommand.ExecuteNonQuery()
@@ -273,6 +284,7 @@ Err_Main:
         Exit Function
 Err_:
         SendCekSenetToServer = False
+        If Not ServerCommand.Connection Is Nothing Then StopDBConn()
         MsgBox("SendCekSenetToServer:Hata oluştu!" & vbNewLine & "Hata:" & Err().Number & "-" & Err().Description)
     End Function
 
