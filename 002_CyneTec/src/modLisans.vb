@@ -121,6 +121,7 @@ Module modLisans
 
 Hata:
         MsgBox("(UpgradeKontrol) Hata:" & Err.Number & "-" & Err.Description)
+        If Mesaj IsNot Nothing Then Mesaj.Dispose()
         Return sonuc
 
 
@@ -133,12 +134,13 @@ Hata:
         Dim buf As Byte()
         Dim LengthOfBuffer As Integer
         Dim ns As Stream
+        Dim hrs As System.Net.HttpWebResponse = Nothing
 
         WebDosyaKopyala = False
         Try
 
             Dim hwr As System.Net.HttpWebRequest = System.Net.WebRequest.Create(Url)
-            Dim hrs As System.Net.HttpWebResponse = hwr.GetResponse
+            hrs = hwr.GetResponse
             ns = hrs.GetResponseStream
             buf = New Byte(10000) {}
             LengthOfBuffer = buf.Length
@@ -162,6 +164,10 @@ Hata:
             Return True
         Catch ex As Exception
             WebDosyaKopyala = False
+        Finally
+            If fs IsNot Nothing Then fs.Close()
+            If ns IsNot Nothing Then ns.Close()
+            If hrs IsNot Nothing Then hrs.Close()
         End Try
 
     End Function
