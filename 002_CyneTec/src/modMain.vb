@@ -127,7 +127,7 @@ LocalDBAc:
         ' main menu returns.
         If dbConnCE Is Nothing = False Then
             dbConnCE.Close()
-            dbConn = Nothing
+            dbConnCE = Nothing
         End If
 
         Application.Exit()
@@ -393,7 +393,7 @@ CONNECT_SQL_HATA:
                     sTemp = "C"
                 Case "ö", "Ö"
                     sTemp = "O"
-                Case "ı", "İ"
+                Case "ı", "İ", "i"
                     sTemp = "I"
                 Case "ğ", "Ğ"
                     sTemp = "G"
