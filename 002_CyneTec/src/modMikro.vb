@@ -127,15 +127,17 @@ L0:
         MsgBox("(NextEvrakSiraNo_Local_CARI_HAREKETLER) Hata:" & Err.Number & "-" & Err.Description)
     End Function
     ''' <summary>
-    ''' Same rule against the server table through dbConn, with the same 0 result on error.
+    ''' Same rule against the server table through dbConn, inside trans, with the same 0 result on
+    ''' error.
     ''' </summary>
-    Function NextEvrakSiraNo_CARI_HAREKETLER(ByVal cha_evrak_tip As Int64, ByVal cha_evrakno_seri As String) As Int64
+    Function NextEvrakSiraNo_CARI_HAREKETLER(ByVal cha_evrak_tip As Int64, ByVal cha_evrakno_seri As String, ByVal trans As SqlClient.SqlTransaction) As Int64
         Dim sqlv As SqlClient.SqlCommand
         On Error GoTo L0
 
         sqlv = New SqlClient.SqlCommand
         NextEvrakSiraNo_CARI_HAREKETLER = 0
         sqlv.Connection = dbConn
+        sqlv.Transaction = trans
         sqlv.CommandText = "SELECT MAX(cha_evrakno_sira) as MAX_Sira FROM CARI_HESAP_HAREKETLERI WHERE cha_evrak_tip = " & cha_evrak_tip & " AND cha_evrakno_seri = '" & Replace(cha_evrakno_seri, "'", "''") & "'"
         NextEvrakSiraNo_CARI_HAREKETLER = IfDBNull(sqlv.ExecuteScalar(), 0)
 OUT:
@@ -193,7 +195,7 @@ L0:
                 ' current maximum for the same type and series. The local number is not carried
                 ' over.
                 .cha_RECno = 0
-                .cha_evrakno_sira = NextEvrakSiraNo_CARI_HAREKETLER(.cha_evrak_tip, .cha_evrakno_seri)
+                .cha_evrakno_sira = NextEvrakSiraNo_CARI_HAREKETLER(.cha_evrak_tip, .cha_evrakno_seri, trans)
                 .UploadToServer(trans)
             End With
         Loop
@@ -218,9 +220,11 @@ L0:
             trans.Commit()
 
             sqlCMDX.Connection = dbConnCE
-            ' This marks the same set selected at the start of the function, as long as no type 6
-            ' row was added locally in between.
+            ' These mark the same sets selected at the start of the function, as long as no type 6
+            ' row or payment order was added locally in between.
             sqlCMDX.CommandText = "UPDATE CARI_HESAP_HAREKETLERI SET bTransfer = 1 WHERE cha_evrak_tip = 6 AND bTransfer = 0 "
+            sqlCMDX.ExecuteNonQuery()
+            sqlCMDX.CommandText = "UPDATE ODEME_EMIRLERI SET bTransfer = 1 WHERE bTransfer = 0 "
             sqlCMDX.ExecuteNonQuery()
             sqlCMDX.Dispose()
         End If
@@ -232,6 +236,7 @@ L0:
 ' Rolls back the whole batch. No message is shown, the result stays False, and the local rows keep
 ' bTransfer 0.
 L0:
+        If Not rd Is Nothing Then rd.Close()
         If SqlCMS.Connection.State = ConnectionState.Open Then
             trans.Rollback()
         End If
@@ -544,7 +549,7 @@ L1:
                 c.cha_cinsi = 13
                 c.cha_normal_Iade = 1
                 c.cha_evrak_tip = 63
-                c.cha_cari_cins = 0
+                c.cha_cari_cins = 4
                 c.cha_kasa_hizmet = 0
                 c.cha_ticaret_turu = 2
                 c.cha_tpoz = 1
@@ -813,7 +818,7 @@ L1:
                 c.sth_cins = 1
                 c.sth_normal_iade = 1
                 c.sth_evraktip = 3
-                c.sth_disticaret_turu = 2
+                c.sth_disticaret_turu = 1
             Case typEvrakTuru.Fatura_KapaliToptanIadeAlis
                 c.sth_tip = 0
                 c.sth_cins = 0
@@ -1200,7 +1205,7 @@ L1:
 
 L0:
         If Not rd Is Nothing Then rd.Close()
-        GetNextCariKod_Local()
+        GetNextCariKod_Local = ""
         MsgBox("() Hata:" & Err.Number & "-" & Err.Description)
     End Function
     ''' <summary>
@@ -1421,10 +1426,10 @@ Check_Next:
                     cARI_HESAP_ADRESLERI.adr_RECno = IfDBNull(rd2.Item("adr_RECno"), 0)
                     mAdrRecRef = cARI_HESAP_ADRESLERI.adr_RECno
                     If cARI_HESAP_ADRESLERI.Select_Local() = True Then
-                        ' The server row with this address number and the local code is deleted
-                        ' inside trans. The address is then uploaded again under the card's
-                        ' current cari_kod.
-                        sqlcmd.CommandText = "DELETE FROM CARI_HESAP_ADRESLERI WHERE adr_adres_no = " & cARI_HESAP_ADRESLERI.adr_adres_no & " AND adr_cari_kod = '" & Replace(cARI_HESAP_ADRESLERI.adr_cari_kod, "'", "''") & "'"
+                        ' The server row with this address number and the card's current
+                        ' cari_kod is deleted inside trans. The address is then uploaded again
+                        ' under that code.
+                        sqlcmd.CommandText = "DELETE FROM CARI_HESAP_ADRESLERI WHERE adr_adres_no = " & cARI_HESAP_ADRESLERI.adr_adres_no & " AND adr_cari_kod = '" & Replace(cARI_HESAPLAR.cari_kod, "'", "''") & "'"
                         sqlcmd.ExecuteNonQuery()
                         ' RECno is set to 0 for the upload; mAdrRecRef keeps the local key so the
                         ' local row can be flagged afterwards.
@@ -1446,8 +1451,8 @@ Check_Next:
                     mYetRecRef = cARI_HESAP_YETKILILERI.mye_RECno
                     If cARI_HESAP_YETKILILERI.Select_Local() = True Then
                         ' Same delete-then-upload step as for the address, applied to the contact
-                        ' record and keyed on the contact's address number and local code.
-                        sqlcmd.CommandText = "DELETE FROM CARI_HESAP_YETKILILERI WHERE mye_adres_no = " & cARI_HESAP_YETKILILERI.mye_adres_no & " AND mye_cari_kod = '" & Replace(cARI_HESAP_YETKILILERI.mye_cari_kod, "'", "''") & "'"
+                        ' record and keyed on the contact's address number and the card's current code.
+                        sqlcmd.CommandText = "DELETE FROM CARI_HESAP_YETKILILERI WHERE mye_adres_no = " & cARI_HESAP_YETKILILERI.mye_adres_no & " AND mye_cari_kod = '" & Replace(cARI_HESAPLAR.cari_kod, "'", "''") & "'"
                         sqlcmd.ExecuteNonQuery()
                         cARI_HESAP_YETKILILERI.mye_RECno = 0
                         cARI_HESAP_YETKILILERI.mye_cari_kod = cARI_HESAPLAR.cari_kod
@@ -1701,7 +1706,7 @@ OUT:
     Public Function GetCariTahsilatQuery() As String
         On Error GoTo L0
         Dim rd As SqlCeDataReader, rd2 As SqlClient.SqlDataReader
-        Dim sqlv As SqlCeCommand, sqlcmd As SqlClient.SqlCommand
+        Dim sqlv As SqlCeCommand, sqlcmd As SqlClient.SqlCommand, bDisconnect As Boolean
         ' Nothing assigned to Int32 and Double gives 0, so the row counter and the balance start
         ' at zero.
         Dim mFilter As String = "", mSiraNo As Int32 = Nothing, mBakiye As Double = Nothing
@@ -1766,7 +1771,7 @@ OUT:
         ' When glb_OnlineCariKart is 1, both queries read from the server; otherwise they read
         ' from the local database. Either way the rows land in the local temporary table.
         If glb_OnlineCariKart = 1 Then
-            Dim bDisconnect As Boolean
+            bDisconnect = False
             If dbConn.State <> ConnectionState.Open Then
                 If StartDBConn() = False Then
                     MsgBox("Uzak sunucu bağlantısı kurulamadı!")
@@ -1866,6 +1871,7 @@ OUT:
         End If
 
 
+        If bDisconnect = True Then StopDBConn()
         ' Rows were inserted carrying a running balance. This statement overwrites Bakiye on every
         ' row with the final total, so each row shows the day's grand total instead of the running
         ' figure.
@@ -1880,6 +1886,7 @@ OUT:
 L0:
         If Not rd Is Nothing Then rd.Close()
         If Not rd2 Is Nothing Then rd2.Close()
+        If bDisconnect = True Then StopDBConn()
         MsgBox("(GetCariTahsilatQuery) Hata:" & Err.Number & "-" & Err.Description)
     End Function
     ''' <summary>

@@ -259,6 +259,16 @@ Public Class CustomerStockReportTests
             Assert.Empty(TestEnv.Messages)
             Assert.Equal({"Ankara", "Çankaya", "600.00", "200.00", "200.00", "5,000.00", "147.50"}, sDetay)
             Assert.Equal({"S001|Stok Bir|6"}, sSiparis)
+
+            ' The office has meanwhile entered its own C004 with address 1: a new local C004 goes up as C005 and
+            ' leaves the office's address alone.
+            erp.Exec("INSERT INTO CARI_HESAPLAR (cari_kod, cari_unvan1, cari_fatura_adres_no) VALUES ('C004', 'Ofis', 1) " &
+                     "INSERT INTO CARI_HESAP_ADRESLERI (adr_cari_kod, adr_adres_no, adr_il) VALUES ('C004', 1, 'İzmir')")
+            TestEnv.Local("INSERT INTO CARI_HESAPLAR (cari_RECno, cari_kod, cari_unvan1, cari_fatura_adres_no, bTransfer) VALUES (90, 'C004', 'Dördüncü', 1, 2)")
+            TestEnv.Local("INSERT INTO CARI_HESAP_ADRESLERI (adr_RECno, adr_cari_kod, adr_adres_no, adr_il, bTransfer) VALUES (90, 'C004', 1, 'Bursa', 2)")
+            TestEnv.Drive(Sub() bGonderildi = SendCariToServer())
+            Assert.True(bGonderildi)
+            Assert.Equal({"C004|İzmir", "C005|Bursa"}, Kurulum.Satirlar(erp.Query("SELECT adr_cari_kod, adr_il FROM CARI_HESAP_ADRESLERI WHERE adr_cari_kod IN ('C004', 'C005') ORDER BY adr_cari_kod"), "adr_cari_kod", "adr_il"))
         End Using
     End Sub
 

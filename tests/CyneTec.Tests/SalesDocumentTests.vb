@@ -280,6 +280,10 @@ Public Class SalesDocumentTests
         Assert.Equal("C001|A|1|63|0|1|300|54|354", Satirlar("SELECT cha_kod,cha_evrakno_seri,cha_evrakno_sira,cha_evrak_tip,cha_tip,cha_normal_Iade,cha_aratoplam,cha_vergi4,cha_meblag FROM CARI_HESAP_HAREKETLERI"))
         Assert.Equal("S001|1|1|1|4", Satirlar("SELECT sth_stok_kod,sth_miktar,sth_tip,sth_normal_iade,sth_evraktip FROM STOK_HAREKETLERI"))
         Assert.Equal("S001|1|49" & vbLf & "C001|354", Bakiyeler())
+        ' A closed export-registered sales return is booked on the cash box as closed (account kind 4), like the
+        ' other closed invoices.
+        Gir(typEvrakTuru.Fatura_KapaliIhracKayitliMalSatisIade, "C001", {BARKOD1, "1"})
+        Assert.Equal("K01|4|1", Satirlar("SELECT cha_kod,cha_cari_cins,cha_tpoz FROM CARI_HESAP_HAREKETLERI WHERE cha_cinsi = 13"))
     End Sub
 
     ' Job 30: sales, sales-return, purchase (into DEPO2, picked with frmDepoSelect), consignment purchase and
