@@ -22,6 +22,7 @@ Module modUtility
             .sSetText = Strx
             .ShowDialog()
             LoadKeyboard = .sGetText
+            .Dispose()
         End With
     End Function
 
@@ -34,8 +35,11 @@ Module modUtility
         End If
         writer = New IO.FileStream(FileName, IO.FileMode.Create)
 
-        thisDataSet.WriteXml(writer)
-        writer.Close()
+        Try
+            thisDataSet.WriteXml(writer)
+        Finally
+            writer.Close()
+        End Try
 
     End Sub
     Public Sub WriteXmlToFile(ByVal thisDataTable As DataTable, ByVal FileName As String)
@@ -47,8 +51,11 @@ Module modUtility
         End If
         writer = New IO.FileStream(FileName, IO.FileMode.Create)
 
-        thisDataTable.WriteXml(writer)
-        writer.Close()
+        Try
+            thisDataTable.WriteXml(writer)
+        Finally
+            writer.Close()
+        End Try
 
     End Sub
     Public Function ReadXmlFromFile(ByVal xmlFileName As String) As DataTable
@@ -58,8 +65,11 @@ Module modUtility
         ' Closing the XmlTextReader also closes the FileStream under it.
         reader = New IO.FileStream(xmlFileName, IO.FileMode.Open)
         myXmlTextReader = New Xml.XmlTextReader(reader)
-        thisDataSet.ReadXml(myXmlTextReader)
-        myXmlTextReader.Close()
+        Try
+            thisDataSet.ReadXml(myXmlTextReader)
+        Finally
+            myXmlTextReader.Close()
+        End Try
         ' Only the first table is returned. A file with no table makes Tables(0) throw.
         ReadXmlFromFile = thisDataSet.Tables(0)
     End Function
@@ -75,9 +85,11 @@ Module modUtility
             System.Windows.Forms.Application.DoEvents()
         Loop
 
-        ' On a False result the function returns False here and dbConnCE is not reopened by this
-        ' method.
-        If Not DBServis(sdestination, bShowError) Then Exit Function
+        ' On a False result dbConnCE is reopened and the function returns False here.
+        If Not DBServis(sdestination, bShowError) Then
+            dbConnCE = ConnectSQLCe(sLocalDB)
+            Exit Function
+        End If
 
         dbConnCE = ConnectSQLCe(sLocalDB)
 
@@ -136,6 +148,7 @@ L0:
         Return (True)
 
 L0:
+        If Not objCompact Is Nothing Then objCompact.Dispose()
         If bShowError Then MsgBox("DBServis işlemi sırasında hata oluştu. " & Err.Number & "-" & Err.Description)
         ' On error this returns False, because the function value was set to False at the start
         ' and never changed.
@@ -168,9 +181,13 @@ L0:
         ' Round half up on the third decimal digit. Example: 7.5 gives "7500", so the decimals are
         ' "50" and the last digit is 0, which leaves 50.
         If CInt(Microsoft.VisualBasic.Right(CStr(x), 1)) >= 5 Then
-            Ondalik = CDbl(Microsoft.VisualBasic.Mid(CStr(x), Len(CStr(x)) - 2, 2)) + 1
+            Ondalik = CDbl(Microsoft.VisualBasic.Left(Microsoft.VisualBasic.Right("000" & CStr(x), 3), 2)) + 1
         Else
-            Ondalik = CDbl(Microsoft.VisualBasic.Mid(CStr(x), Len(CStr(x)) - 2, 2))
+            Ondalik = CDbl(Microsoft.VisualBasic.Left(Microsoft.VisualBasic.Right("000" & CStr(x), 3), 2))
+        End If
+        If Ondalik >= 100 Then
+            Ondalik = Ondalik - 100
+            TamK = TamK + 1
         End If
         tmpMantik = True
 
@@ -230,9 +247,10 @@ L0:
                                 ' number, so 1000 reads "BIN", while 1000000 still reads
                                 ' "BIRMILYON".
                                 TamTmp = TamTmp & Birler(Val(Microsoft.VisualBasic.Mid(CStr(TamK), i + 1, 1)), j Mod 3, Uzun, j)
-                                ' A group name is added after each ones-position digit. Desimal
+                                ' A group name is added after each ones-position digit whose
+                                ' three-digit group is not all zeros. Desimal
                                 ' returns text only at positions 4, 7, 10 and 13.
-                                TamTmp = TamTmp & Desimal(j, Uzun)
+                                If i < 2 OrElse Val(Microsoft.VisualBasic.Mid(CStr(TamK), i - 1, 3)) <> 0 Then TamTmp = TamTmp & Desimal(j, Uzun)
                         End Select
                     End If
                 Next
@@ -968,6 +986,8 @@ L0:
 
 L0:
         bReturnValue = False
+        If Not dr Is Nothing AndAlso Not dr.IsClosed Then dr.Close()
+        If bDBConnectionExist Then StopDBConn()
 
         MsgBox("(UpdatePrinterDesign) Hata:" & Err.Number & "-" & Err.Description)
 
@@ -1051,7 +1071,7 @@ L0:
         Do While drCE.Read
 
             sTmpData = IfDBNull(drCE("prn_dizayn_adi"), "")
-            dteTmpLastUpdateDate = IfDBNull(drCE("prn_lastup_date"), 0)
+            dteTmpLastUpdateDate = IfDBNull(drCE("prn_lastup_date"), DateSerial(1900, 1, 1))
             x = IfDBNull(drCE("prn_ana_evrak_turu"), 0)
             cmd.Connection = dbConn
             cmd.CommandText = "SELECT sName,sDesc,sData,dteEditDate FROM tbPrb_MobileReport WHERE sName=@sName "
@@ -1121,6 +1141,9 @@ L0:
 
 L0:
         bReturnValue = False
+        If Not dr Is Nothing AndAlso Not dr.IsClosed Then dr.Close()
+        If Not drCE Is Nothing AndAlso Not drCE.IsClosed Then drCE.Close()
+        If bDBConnectionExist Then StopDBConn()
 
         MsgBox("(UpdatePrinterDesign) Hata:" & Err.Number & "-" & Err.Description)
 
@@ -1140,7 +1163,8 @@ L0:
     Public Function GetMiliSecondNow() As Double
         ' Seconds since midnight with milliseconds as a fraction. Example: 01:02:03.500 gives
         ' 3723.5. The value starts again from 0 at midnight.
-        GetMiliSecondNow = (Now.Hour * 3600 + Now.Minute * 60 + Now.Second) + (Now.Millisecond / 1000)
+        Dim dteNow As Date = Now
+        GetMiliSecondNow = (dteNow.Hour * 3600 + dteNow.Minute * 60 + dteNow.Second) + (dteNow.Millisecond / 1000)
     End Function
     Public Function GetFilePath(ByVal sFileName As String, Optional ByVal bIncludeSlash As Boolean = False) As String
         On Error GoTo L0

@@ -171,6 +171,24 @@ Public Class PrintTests
         Next
         Assert.Equal("", Kurulum.DosyaBaskisi("Yok")) ' takes away the empty print the file output still writes
         Assert.Equal({"Yazdırma şablonu bulunamadı!", "COM Port or IP value is empty!", "Invalid type of recordset!"}, oMesajlar)
+
+        ' Amounts in words: a thousands group of zeros adds no BIN, and kuruş below ten are spelled.
+        glb_PrnUse = "FILE" : sPrinterPort = "FILE"
+        Dim oYazilar As New List(Of String)
+        For Each d As Double In {5000123, 0.05}
+            TestEnv.Local("UPDATE tmpDeneme SET Tutar = @p0 WHERE MID = 1", d)
+            TestEnv.Drive(Sub()
+                              Dim cmd As New SqlServerCe.SqlCeCommand With {.CommandText = "SELECT * FROM tmpDeneme WHERE MID = 1", .Connection = dbConnCE}
+                              Using p As New frmPrintPreview, r As SqlServerCe.SqlCeDataReader = cmd.ExecuteReader()
+                                  p.FormPrint("Alanlar", r, True, False, True)
+                              End Using
+                          End Sub,
+                          TestEnv.OnForm(Of frmPrintPreview)(Sub(p)
+                                                                 oYazilar.Add(Sayfalar(p)(0).Split({vbCrLf}, StringSplitOptions.None)(1).TrimEnd())
+                                                                 p.cmdCancel.PerformClick()
+                                                             End Sub))
+        Next
+        Assert.Equal({"BESMILYONYUZYIRMIUC TL", "BES KR"}, oYazilar)
     End Sub
 
 End Class
