@@ -18,6 +18,7 @@ Module modVersiyonDegisimleri
             SaveSetting(versiyonKey, "1.0")
             glb_Versiyon = "1.0"
         End If
+        Dim sBaslangicVersiyon As String = glb_Versiyon
 
         'Önceki versiyondan sonraki versiyona güncelle
         If glb_Versiyon = "1.0" Then
@@ -302,6 +303,7 @@ Module modVersiyonDegisimleri
         End If
 
         'Güncelleme olmuşsa uyarı ver
+        bVersionChanged = (glb_Versiyon <> sBaslangicVersiyon)
         If bVersionChanged Then
             MsgBox("Database update edildi." & Chr(13) & "Lütfen güncelleme yapınız", vbCritical)
         End If
@@ -1001,6 +1003,8 @@ Hata_Renamed:
                     frmMesaj.MesajGoster(sMesaj & vbCrLf & i + 1 & "/" & arrSeriList.Count & vbCrLf & "Evrak Seri/Sıra:" & arrSeriList.Item(i) & "-" & iEvrakSira)
                 End If
             Loop
+            rst.Close()
+            rst.Dispose()
 
         Next
         cmdW.Dispose()

@@ -67,7 +67,8 @@ Public NotInheritable Class TestEnv
                   Create_CARI_HESAPLAR_RISK_BAKIYE(False)
                   glb_AlternatifDovizNo = GetAlternatifDovizNo()
               End Sub)
-        Assert.Empty(Messages)
+        ' CreateLocalDatabase makes schema 1.26; versiyon_kontrol brings it to the newest and says so.
+        Assert.Equal({"Database update edildi." & Chr(13) & "Lütfen güncelleme yapınız"}, Messages)
         Return modMain.sProgramPath
     End Function
 
