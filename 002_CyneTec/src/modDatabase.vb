@@ -348,7 +348,7 @@ L0:
                 If sWhere <> "" Then
                     ' The incremental path removes the local row with this account code before
                     ' inserting the fresh copy.
-                    .CommandText = "DELETE FROM tbCari WHERE cari_kod Like @cari_kod"
+                    .CommandText = "DELETE FROM tbCari WHERE cari_kod = @cari_kod"
                     .Parameters.Clear()
                     ' Appending "" turns a DBNull code into an empty string so the parameter
                     ' always holds a string.
@@ -380,6 +380,7 @@ L0:
         Return True
 L0:
         bRet = False
+        If Not dbrSql Is Nothing Then dbrSql.Close()
         MsgBox("Update_Cari: Cariler yüklenemedi!" & vbNewLine & "Hata:" & Err.Number & "-" & Err.Description)
         Return bRet
     End Function
@@ -440,7 +441,7 @@ L0:
 
             Do While dbrSql.Read()
                 If sWhere <> "" Then
-                    .CommandText = "DELETE FROM tbCariAdres WHERE adr_cari_kod Like @adr_cari_kod"
+                    .CommandText = "DELETE FROM tbCariAdres WHERE adr_cari_kod = @adr_cari_kod"
                     .Parameters.Clear()
                     .Parameters.Add(New SqlServerCe.SqlCeParameter("@adr_cari_kod", dbrSql("adr_cari_kod") & ""))
                     .ExecuteNonQuery()
@@ -470,6 +471,7 @@ L0:
         Return True
 L0:
         bRet = False
+        If Not dbrSql Is Nothing Then dbrSql.Close()
         MsgBox("Update_CariAdres: Adresler yüklenemedi!" & vbNewLine & "Hata:" & Err.Number & "-" & Err.Description)
         Return bRet
     End Function
@@ -525,7 +527,7 @@ L0:
                 If sWhere <> "" Then
                     ' In the incremental path, each fetched row first deletes every local contact
                     ' with the same account code and then inserts itself.
-                    .CommandText = "DELETE FROM tbCariYetkili WHERE mye_cari_kod Like @mye_cari_kod"
+                    .CommandText = "DELETE FROM tbCariYetkili WHERE mye_cari_kod = @mye_cari_kod"
                     .Parameters.Clear()
                     .Parameters.Add(New SqlServerCe.SqlCeParameter("@mye_cari_kod", dbrSql("mye_cari_kod") & ""))
                     .ExecuteNonQuery()
@@ -547,6 +549,7 @@ L0:
         Return True
 L0:
         bRet = False
+        If Not dbrSql Is Nothing Then dbrSql.Close()
         MsgBox("Update_CariYetkili: Yetkililer yüklenemedi!" & vbNewLine & "Hata:" & Err.Number & "-" & Err.Description)
         Return bRet
     End Function
