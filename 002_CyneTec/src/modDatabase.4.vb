@@ -66,8 +66,8 @@ Module modDatabase
                 If sWhere <> "" Then                   'update deniyor
                     ' In incremental mode the local row with the same code is removed before the
                     ' insert, so a changed record replaces its old copy. Quotes are doubled here
-                    ' exactly as in the inserted code, so the stored code matches this pattern.
-                    .CommandText = "DELETE FROM tbStokRenk" & " WHERE rnk_kodu Like '" & Replace(dtrLogo("rnk_kodu") & "", "'", "''") & "'"
+                    ' exactly as in the inserted code, so the stored code equals this value.
+                    .CommandText = "DELETE FROM tbStokRenk" & " WHERE rnk_kodu = '" & Replace(dtrLogo("rnk_kodu") & "", "'", "''") & "'"
                     .ExecuteNonQuery()
                 End If
                 'mikro ce
@@ -158,6 +158,7 @@ Module modDatabase
 hata:
         ' The message shows the error number and description so the user can report the failure.
         Update_StokRenk = False
+        If Not dtrLogo Is Nothing Then dtrLogo.Close()
         MsgBox("Update_StokRenk: StokRenk Tablosu yüklenemedi!" & vbNewLine & "Hata:" & Err().Number & "-" & Err().Description)
     End Function
 
