@@ -86,6 +86,7 @@ Partial Module modDatabase
 
 ExceptionHandler:
         bResult = False
+        If Not dbReader Is Nothing Then dbReader.Close()
         ' Any failure shows a message and returns False. Rows already deleted or inserted stay as
         ' they are.
         MsgBox("Update_Kasalar: Kasalar yüklenemedi!" & vbNewLine & _
@@ -145,7 +146,7 @@ ExceptionHandler:
             Do While dbReader.Read()
                 If qSTR <> "" Then
                     'aynı kayıt varsa silinir
-                    dbCmdInsCE.CommandText = "DELETE FROM tbHisemri WHERE his_kod Like '" & Replace(dbReader.Item("his_kod").ToString(), "'", "''") & "'"
+                    dbCmdInsCE.CommandText = "DELETE FROM tbHisemri WHERE his_kod = '" & Replace(dbReader.Item("his_kod").ToString(), "'", "''") & "'"
                     dbCmdInsCE.ExecuteNonQuery()
                 End If
 
@@ -171,6 +172,7 @@ ExceptionHandler:
 
 ExceptionHandler:
         bResult = False
+        If Not dbReader Is Nothing Then dbReader.Close()
         MsgBox("Update_Hisemri: Masraf kodları yüklenemedi!" & vbNewLine & _
         "Hata:" + CStr(Err.Number) + "-" & Err.Description)
         Return bResult
@@ -231,7 +233,7 @@ ExceptionHandler:
             Do While dbReader.Read()
                 If qSTR <> "" Then
                     'aynı kayıt varsa silinir
-                    dbCmdInsCE.CommandText = "DELETE FROM tbProje WHERE pro_kodu Like '" & Replace(dbReader.Item("pro_kodu").ToString(), "'", "''") & "'"
+                    dbCmdInsCE.CommandText = "DELETE FROM tbProje WHERE pro_kodu = '" & Replace(dbReader.Item("pro_kodu").ToString(), "'", "''") & "'"
                     dbCmdInsCE.ExecuteNonQuery()
                 End If
 
@@ -254,6 +256,7 @@ ExceptionHandler:
 
 ExceptionHandler:
         bResult = False
+        If Not dbReader Is Nothing Then dbReader.Close()
         MsgBox("Update_Proje: Tamir Kodları Tablosu yüklenemedi!" & vbNewLine & _
         "Hata:" + CStr(Err.Number) + "-" & Err.Description)
         Return bResult
@@ -435,6 +438,7 @@ ExceptionHandler:
 ExceptionHandler:
         ' The connection opened by this method is closed here as well, so an error does not leave
         ' it open.
+        If Not dbReader Is Nothing Then dbReader.Close()
         If bConnFlag = True Then StopDBConn()
         bResult = False
         MsgBox("Update_VergiTablosu: Vergi Tablosu yüklenemedi!" & vbNewLine & _
