@@ -325,7 +325,7 @@ hata:
         If UpgradeKontrol() Then
             If dbConnCE IsNot Nothing Then
                 dbConnCE.Close()
-                dbConn = Nothing
+                dbConnCE = Nothing
             End If
             Application.Exit()
         Else
