@@ -85,15 +85,12 @@ Module modUtility
             System.Windows.Forms.Application.DoEvents()
         Loop
 
-        ' On a False result dbConnCE is reopened and the function returns False here.
-        If Not DBServis(sdestination, bShowError) Then
-            dbConnCE = ConnectSQLCe(sLocalDB)
-            Exit Function
-        End If
+        ' dbConnCE is reopened whatever DBServis reports, and its result is returned.
+        Dim bServis As Boolean = DBServis(sdestination, bShowError)
 
         dbConnCE = ConnectSQLCe(sLocalDB)
 
-        Return (True)
+        Return bServis
 L0:
 
         Dim bReturnValue As Boolean = False
