@@ -77,14 +77,14 @@ Start_Search:
                 ''''' 2400628100856
                 If Len(IfDBNull(rs("bar_kodu"), "")) = 7 And IfDBNull(rs("bar_icerigi"), 0) = 1 And Len(sBarcode) = 13 Then
                     If IsNumeric(Mid$(sBarcode, 8, 5)) = True Then
-                        dIcerik = CStr(Mid$(sBarcode, 8, 2) & WhatToUseDecimalPointer() & Mid$(sBarcode, 10, 3))
+                        dIcerik = Mid$(sBarcode, 8, 2) & WhatToUseDecimalPointer() & Mid$(sBarcode, 10, 3)
                     End If
                 End If
                 ' Characters 8-12 are read as a whole number and the 13th is ignored. For
                 ' 2600011019090 that is "01909", so dIcerik = 1909.
                 If Len(IfDBNull(rs("bar_kodu"), "")) = 7 And IfDBNull(rs("bar_icerigi"), 0) = 2 And Len(sBarcode) = 13 Then
                     If IsNumeric(Mid$(sBarcode, 8, 5)) = True Then
-                        dIcerik = CStr(Mid$(sBarcode, 8, 5))
+                        dIcerik = Mid$(sBarcode, 8, 5)
                     End If
                 End If
                 ' Needs a "-" or "*" at position 10 and glb_bOzelBirimliBarkodKullanilsin = 1.
@@ -93,7 +93,7 @@ Start_Search:
                 ' "-0025" gives 25.
                 If Len(IfDBNull(rs("bar_kodu"), "")) = 14 And Len(sBarcode) = 14 And (Mid(sBarcode, 10, 1) = "-" Or Mid(sBarcode, 10, 1) = "*") And glb_bOzelBirimliBarkodKullanilsin = 1 Then
                     If IsNumeric(Mid$(sBarcode, 11, 4)) = True Then
-                        dIcerik = CStr(Mid$(sBarcode, 11, 4))
+                        dIcerik = Mid$(sBarcode, 11, 4)
                     End If
                 End If
 
@@ -246,17 +246,17 @@ Start_Search:
                 ''''' 2400628100856
                 If Len(IfDBNull(rs_NW("bar_kodu"), "")) = 7 And IfDBNull(rs_NW("bar_icerigi"), 0) = 1 And Len(sBarcode) = 13 Then
                     If IsNumeric(Mid$(sBarcode, 8, 5)) = True Then
-                        dIcerik = CStr(Mid$(sBarcode, 8, 2) & WhatToUseDecimalPointer() & Mid$(sBarcode, 10, 3))
+                        dIcerik = Mid$(sBarcode, 8, 2) & WhatToUseDecimalPointer() & Mid$(sBarcode, 10, 3)
                     End If
                 End If
                 If Len(IfDBNull(rs_NW("bar_kodu"), "")) = 7 And IfDBNull(rs_NW("bar_icerigi"), 0) = 2 And Len(sBarcode) = 13 Then
                     If IsNumeric(Mid$(sBarcode, 8, 5)) = True Then
-                        dIcerik = CStr(Mid$(sBarcode, 8, 5))
+                        dIcerik = Mid$(sBarcode, 8, 5)
                     End If
                 End If
                 If Len(IfDBNull(rs_NW("bar_kodu"), "")) = 14 And Len(sBarcode) = 14 And (Mid(sBarcode, 10, 1) = "-" Or Mid(sBarcode, 10, 1) = "*") And glb_bOzelBirimliBarkodKullanilsin = 1 Then
                     If IsNumeric(Mid$(sBarcode, 11, 4)) = True Then
-                        dIcerik = CStr(Mid$(sBarcode, 11, 4))
+                        dIcerik = Mid$(sBarcode, 11, 4)
                     End If
                 End If
                 ''------------------------------------

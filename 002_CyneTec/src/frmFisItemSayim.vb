@@ -1296,7 +1296,7 @@ Hata:
     Private Sub cmdFiyat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFiyat.Click
         With New frmInputPanel
             ' Starts from the unrounded price rather than the displayed text.
-            If IsNumeric(txtFiyat.Text) Then .Value = CDbl(mTxtFiyat)
+            If IsNumeric(txtFiyat.Text) Then .Value = mTxtFiyat
             .FormInput()
             If .Result = MsgBoxResult.Ok Then
                 mTxtFiyat = .Value
