@@ -461,10 +461,10 @@ L_GoSelection:
             ' and lTARTIM_RENK come from the matched barcode row, not from the stock card.
             LoadComboRenkBeden()
 
-            If cSTOKLAR.sto_bedenli_takip <> 0 Then
+            If cSTOKLAR.sto_bedenli_takip <> enmBedenliTakip.Farksiz Then
                 cboBeden.Text = modDatabase.GetBedenKirilim(cSTOKLAR.sto_beden_kodu, lTARTIM_BEDEN)
             End If
-            If cSTOKLAR.sto_renkDetayli <> 0 Then
+            If cSTOKLAR.sto_renkDetayli <> enmRenkDetayli.Farksiz Then
                 cboRenk.Text = modDatabase.GetRenkKirilim(cSTOKLAR.sto_renk_kodu, lTARTIM_RENK)
             End If
 

@@ -120,7 +120,7 @@ hata_muhtemel:
             glb_bDepolarArasiSiparisFisiDetayindaAciklamaYerineArizaSebepleriKullanilsin = 1 Then
             cboLINEEXP.Text = cSTOK_HAREKETLERI.sth_aciklama
         End If
-        If cSTOK_HAREKETLERI.sth_tip = 1 Then
+        If cSTOK_HAREKETLERI.sth_tip = enmHarTip.giris Then
             chkGirisMi.Checked = True
         End If
         If cSTOK_HAREKETLERI.sth_miktar <> 0 Then

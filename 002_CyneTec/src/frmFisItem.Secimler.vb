@@ -480,7 +480,7 @@ Hata:
         Select Case cSTOKLAR.sto_detay_takip
             Case 1 'normal db deki fark kolonu
 
-            Case 2 'parti / lot ise
+            Case enmStokDetayTakip.Parti_Lot_BedenRenk 'parti / lot ise
                 PatriLotSelect()
             Case 3  'seri numara ise
         End Select

@@ -245,7 +245,7 @@ Hata:
         Me.cboRenk.Items.Clear()
 
         ' Stock with neither tracking leaves both combos empty, and Kaydet then uses cell 1.
-        If cSTOKLAR.sto_bedenli_takip = 0 And cSTOKLAR.sto_renkDetayli = 0 Then Exit Sub
+        If cSTOKLAR.sto_bedenli_takip = enmBedenliTakip.Farksiz And cSTOKLAR.sto_renkDetayli = enmRenkDetayli.Farksiz Then Exit Sub
 
         If glb_OnlineStokKartlari = 1 Then
 
@@ -625,8 +625,8 @@ Bulundu:
             LoadComboRenkBeden()
             ' The size and colour pointers select the combo entry by its definition text, so
             ' LoadComboRenkBeden must run first.
-            If cSTOKLAR.sto_bedenli_takip <> 0 Then cboBeden.Text = GetBedenKirilim(cSTOKLAR.sto_beden_kodu, lBedenPntr)
-            If cSTOKLAR.sto_renkDetayli <> 0 Then cboRenk.Text = GetRenkKirilim(cSTOKLAR.sto_renk_kodu, lRenkPntr)
+            If cSTOKLAR.sto_bedenli_takip <> enmBedenliTakip.Farksiz Then cboBeden.Text = GetBedenKirilim(cSTOKLAR.sto_beden_kodu, lBedenPntr)
+            If cSTOKLAR.sto_renkDetayli <> enmRenkDetayli.Farksiz Then cboRenk.Text = GetRenkKirilim(cSTOKLAR.sto_renk_kodu, lRenkPntr)
 
             ' The price is found for the main unit first, then scaled to the shown unit, and only
             ' then is the amount recomputed.
@@ -987,10 +987,10 @@ Hata:
             ElseIf cboBirim.SelectedIndex < 0 And cboBirim.Items.Count > 0 Then
                 MsgBox("Lütfen birim seçiniz!", MsgBoxStyle.Information)
                 Exit Function
-            ElseIf (.sto_bedenli_takip <> 0 And cboBeden.SelectedIndex < 0) Then
+            ElseIf (.sto_bedenli_takip <> enmBedenliTakip.Farksiz And cboBeden.SelectedIndex < 0) Then
                 MsgBox("Lütfen beden seçiniz!", MsgBoxStyle.Information)
                 Exit Function
-            ElseIf (.sto_renkDetayli <> 0 And cboRenk.SelectedIndex < 0) Then
+            ElseIf (.sto_renkDetayli <> enmRenkDetayli.Farksiz And cboRenk.SelectedIndex < 0) Then
                 MsgBox("Lütfen renk seçiniz!", MsgBoxStyle.Information)
                 Exit Function
             ' Detail tracking 2 means parti and lot are both required.
@@ -1026,7 +1026,7 @@ Hata:
             Else
                 .sth_birim_pntr = BirimPointerFrom_clsSTOKLAR(cSTOKLAR, cboBirim.Text)
             End If
-            If cSTOKLAR.sto_detay_takip = 2 Then
+            If cSTOKLAR.sto_detay_takip = enmStokDetayTakip.Parti_Lot_BedenRenk Then
                 .sth_parti_kodu = txtPartiKodu.Text
                 .sth_lot_no = txtLotNo.Text
             Else
@@ -1036,13 +1036,13 @@ Hata:
         End With
 
         With cBEDEN_HAREKETLERI
-            If cSTOKLAR.sto_bedenli_takip <> 0 Then
+            If cSTOKLAR.sto_bedenli_takip <> enmBedenliTakip.Farksiz Then
                 lBedenNo = cboBeden.SelectedIndex + 1
             Else
                 lBedenNo = 1
             End If
 
-            If cSTOKLAR.sto_renkDetayli <> 0 Then
+            If cSTOKLAR.sto_renkDetayli <> enmRenkDetayli.Farksiz Then
                 lRenkNo = cboRenk.SelectedIndex + 1
             Else
                 lRenkNo = 1
@@ -1054,7 +1054,7 @@ Hata:
             .BdnHar_BedenNo = (lRenkNo - 1) * 40 + lBedenNo
 
             ' Stock without size or colour gets 0 here; otherwise it gets the counted quantity.
-            If cSTOKLAR.sto_bedenli_takip = 0 And cSTOKLAR.sto_renkDetayli = 0 Then
+            If cSTOKLAR.sto_bedenli_takip = enmBedenliTakip.Farksiz And cSTOKLAR.sto_renkDetayli = enmRenkDetayli.Farksiz Then
                 .BdnHar_HarGor = 0
             Else
                 .BdnHar_HarGor = Me.txtMiktar.Text
@@ -1195,8 +1195,8 @@ Hata:
             lRenkNo = ((cBEDEN_HAREKETLERI.BdnHar_BedenNo - 1) \ 40) + 1
 
 
-            If .sto_bedenli_takip <> 0 Then cboBeden.Text = GetBedenKirilim(cSTOKLAR.sto_beden_kodu, lBedenNo)
-            If .sto_renkDetayli <> 0 Then cboRenk.Text = GetRenkKirilim(cSTOKLAR.sto_renk_kodu, lRenkNo)
+            If .sto_bedenli_takip <> enmBedenliTakip.Farksiz Then cboBeden.Text = GetBedenKirilim(cSTOKLAR.sto_beden_kodu, lBedenNo)
+            If .sto_renkDetayli <> enmRenkDetayli.Farksiz Then cboRenk.Text = GetRenkKirilim(cSTOKLAR.sto_renk_kodu, lRenkNo)
 
         End With
 

@@ -396,8 +396,8 @@ next_load:
             ' rejects a tracked dimension that has no selected index.
             LoadComboRenkBeden()
 
-            If cSTOKLAR.sto_bedenli_takip <> 0 Then cboBeden.Text = GetBedenKirilim(cSTOKLAR.sto_beden_kodu, lngBeden)
-            If cSTOKLAR.sto_renkDetayli <> 0 Then cboRenk.Text = GetRenkKirilim(cSTOKLAR.sto_renk_kodu, lngRenk)
+            If cSTOKLAR.sto_bedenli_takip <> enmBedenliTakip.Farksiz Then cboBeden.Text = GetBedenKirilim(cSTOKLAR.sto_beden_kodu, lngBeden)
+            If cSTOKLAR.sto_renkDetayli <> enmRenkDetayli.Farksiz Then cboRenk.Text = GetRenkKirilim(cSTOKLAR.sto_renk_kodu, lngRenk)
 
             ' FindIskontoFiyat sets AnaBirimFiyat, and BirimeGoreFiyatiRevizeEt then converts it
             ' to the unit shown. Swapping the two would convert a stale price.
@@ -588,8 +588,8 @@ err_trap:
 
             LoadComboRenkBeden()
 
-            If cSTOKLAR.sto_bedenli_takip <> 0 Then cboBeden.Text = GetBedenKirilim(cSTOKLAR.sto_beden_kodu, mIskBedenNo)
-            If cSTOKLAR.sto_renkDetayli <> 0 Then cboRenk.Text = GetRenkKirilim(cSTOKLAR.sto_renk_kodu, mIskRenkNo)
+            If cSTOKLAR.sto_bedenli_takip <> enmBedenliTakip.Farksiz Then cboBeden.Text = GetBedenKirilim(cSTOKLAR.sto_beden_kodu, mIskBedenNo)
+            If cSTOKLAR.sto_renkDetayli <> enmRenkDetayli.Farksiz Then cboRenk.Text = GetRenkKirilim(cSTOKLAR.sto_renk_kodu, mIskRenkNo)
 
             FindIskontoFiyat()
 
@@ -795,8 +795,8 @@ err_:
         Dim mIskBedenNo As Long = (cBEDEN_HAREKETLERI.BdnHar_BedenNo - 1) Mod 40 + 1
         Dim mIskRenkNo As Long = (cBEDEN_HAREKETLERI.BdnHar_BedenNo - 1) \ 40 + 1
 
-        If cSTOKLAR.sto_bedenli_takip <> 0 Then cboBeden.Text = GetBedenKirilim(cSTOKLAR.sto_beden_kodu, mIskBedenNo)
-        If cSTOKLAR.sto_renkDetayli <> 0 Then cboRenk.Text = GetRenkKirilim(cSTOKLAR.sto_renk_kodu, mIskRenkNo)
+        If cSTOKLAR.sto_bedenli_takip <> enmBedenliTakip.Farksiz Then cboBeden.Text = GetBedenKirilim(cSTOKLAR.sto_beden_kodu, mIskBedenNo)
+        If cSTOKLAR.sto_renkDetayli <> enmRenkDetayli.Farksiz Then cboRenk.Text = GetRenkKirilim(cSTOKLAR.sto_renk_kodu, mIskRenkNo)
 
         bNoAction = False
         Exit Sub
@@ -845,12 +845,12 @@ err_:
                 Return False
             End If
 
-            If .sto_bedenli_takip <> 0 And cboBeden.SelectedIndex < 0 Then
+            If .sto_bedenli_takip <> enmBedenliTakip.Farksiz And cboBeden.SelectedIndex < 0 Then
                 MsgBox("Lütfen beden seçiniz!", MsgBoxStyle.Information)
                 Return False
             End If
 
-            If .sto_renkDetayli <> 0 And cboRenk.SelectedIndex < 0 Then
+            If .sto_renkDetayli <> enmRenkDetayli.Farksiz And cboRenk.SelectedIndex < 0 Then
                 MsgBox("Lütfen renk seçiniz!", MsgBoxStyle.Information)
                 Return False
             End If
@@ -927,12 +927,12 @@ err_:
         Dim mRnk As Long
 
         With Me.cBEDEN_HAREKETLERI
-            If Me.cSTOKLAR.sto_bedenli_takip <> 0 Then
+            If Me.cSTOKLAR.sto_bedenli_takip <> enmBedenliTakip.Farksiz Then
                 mBdn = cboBeden.SelectedIndex + 1
             Else
                 mBdn = 1
             End If
-            If Me.cSTOKLAR.sto_renkDetayli <> 0 Then
+            If Me.cSTOKLAR.sto_renkDetayli <> enmRenkDetayli.Farksiz Then
                 mRnk = cboRenk.SelectedIndex + 1
             Else
                 mRnk = 1
@@ -944,7 +944,7 @@ err_:
             .BdnHar_BedenNo = (mRnk - 1) * 40 + mBdn
 
             ' With neither size nor colour tracked, the size record carries quantity 0.
-            If Me.cSTOKLAR.sto_bedenli_takip = 0 And Me.cSTOKLAR.sto_renkDetayli = 0 Then
+            If Me.cSTOKLAR.sto_bedenli_takip = enmBedenliTakip.Farksiz And Me.cSTOKLAR.sto_renkDetayli = enmRenkDetayli.Farksiz Then
                 .BdnHar_HarGor = 0
             Else
                 .BdnHar_HarGor = txtMiktar.Text
@@ -1373,7 +1373,7 @@ err_:
         cboBeden.Items.Clear()
         cboRenk.Items.Clear()
 
-        If Me.cSTOKLAR.sto_bedenli_takip = 0 And Me.cSTOKLAR.sto_renkDetayli = 0 Then Exit Sub
+        If Me.cSTOKLAR.sto_bedenli_takip = enmBedenliTakip.Farksiz And Me.cSTOKLAR.sto_renkDetayli = enmRenkDetayli.Farksiz Then Exit Sub
 
         If glb_OnlineStokKartlari = 1 Then
             If dbConn.State <> ConnectionState.Open Then
@@ -1387,7 +1387,7 @@ err_:
             cmdOnline = New SqlClient.SqlCommand
             cmdOnline.Connection = dbConn
 
-            If Me.cSTOKLAR.sto_bedenli_takip <> 0 Then
+            If Me.cSTOKLAR.sto_bedenli_takip <> enmBedenliTakip.Farksiz Then
                 cmdOnline.CommandText = "SELECT * FROM STOK_BEDEN_TANIMLARI WHERE bdn_kodu = @bdn_kodu"
                 cmdOnline.Parameters.Clear()
                 cmdOnline.Parameters.AddWithValue("@bdn_kodu", Me.cSTOKLAR.sto_beden_kodu)
@@ -1403,7 +1403,7 @@ err_:
                 drOnline.Close()
             End If
 
-            If Me.cSTOKLAR.sto_renkDetayli <> 0 Then
+            If Me.cSTOKLAR.sto_renkDetayli <> enmRenkDetayli.Farksiz Then
                 cmdOnline.CommandText = "SELECT * FROM STOK_RENK_TANIMLARI WHERE rnk_kodu = @rnk_kodu"
                 cmdOnline.Parameters.Clear()
                 cmdOnline.Parameters.AddWithValue("@rnk_kodu", Me.cSTOKLAR.sto_renk_kodu)
@@ -1417,7 +1417,7 @@ err_:
             End If
             If mDBConnStart = True Then StopDBConn()
         Else
-            If Me.cSTOKLAR.sto_bedenli_takip <> 0 Then
+            If Me.cSTOKLAR.sto_bedenli_takip <> enmBedenliTakip.Farksiz Then
                 cmd = New SqlServerCe.SqlCeCommand
                 cmd.Connection = dbConnCE
                 cmd.CommandText = "SELECT * FROM STOK_BEDEN_TANIMLARI WHERE bdn_kodu = @bdn_kodu"
@@ -1438,7 +1438,7 @@ err_:
                 cmd.Dispose()
             End If
 
-            If Me.cSTOKLAR.sto_renkDetayli <> 0 Then
+            If Me.cSTOKLAR.sto_renkDetayli <> enmRenkDetayli.Farksiz Then
                 cmd = New SqlServerCe.SqlCeCommand
                 cmd.Connection = dbConnCE
                 cmd.CommandText = "SELECT * FROM STOK_RENK_TANIMLARI WHERE rnk_kodu = @rnk_kodu"
