@@ -70,7 +70,7 @@ hata:
 
     Private Sub ClearFormVar()
         On Error GoTo hata
-        Result = 2
+        Result = MsgBoxResult.Cancel
         ' Fresh record objects replace the old ones instead of being reset.
         cCARI_HESAP_HAREKETLERI = New clsCARI_HESAP_HAREKETLERI(True, False, "CARI_HESAP_HAREKETLERI")
         cSTOK_HAREKETLERI = New clsSTOK_HAREKETLERI(True, False, "STOK_HAREKETLERI")

@@ -1,6 +1,6 @@
 Public Class frmFisItemUretim
 
-    Public result As MsgBoxResult = 2 ' Result = vbCancel
+    Public result As MsgBoxResult = MsgBoxResult.Cancel ' Result = vbCancel
     Private cDEPOLAR As New clsDEPOLAR(True, False)
     Public cSTOK_HAREKETLERI As New clsSTOK_HAREKETLERI(True, False, "STOK_HAREKETLERI")
     Public cBEDEN_HAREKETLERI As New clsBEDEN_HAREKETLERI(True, False, "BEDEN_HAREKETLERI")
