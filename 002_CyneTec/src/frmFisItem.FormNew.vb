@@ -43,14 +43,14 @@ Partial Public Class frmFisItem
     ''' </summary>
     Private Function GetStokSiparisBakiye(ByVal sip_depono As Long, ByVal sto_kod As String) As Double
         Dim cmd As SqlCommand
-        Dim reader As SqlDataReader, eddd As Exception
+        Dim reader As SqlDataReader, ex As Exception
         Dim bNewConn As Boolean = False
         Dim mMiktar As Double
-        Dim ddd As Integer
+        Dim iSipTip As Integer
 
         ' sip_tip is 1 for purchase documents and 0 otherwise.
         If EvrakTuruAlisMi(EvrakTuru) Then
-            ddd = 1
+            iSipTip = 1
         End If
 
         If glb_OnlineStokKartlari = 1 Then
@@ -69,7 +69,7 @@ Partial Public Class frmFisItem
                     ' the close flag not set.
                     .CommandText = " SELECT     SUM(sip_miktar) AS mMiktar " & _
                     " FROM         SIPARISLER WITH (NOLOCK)" & _
-                     " WHERE     (sip_stok_kod = @sto_kod) AND (sip_tip = " & ddd & ") AND (sip_depono = " & sip_depono & ") AND (sip_cins = 0 OR " & _
+                     " WHERE     (sip_stok_kod = @sto_kod) AND (sip_tip = " & iSipTip & ") AND (sip_depono = " & sip_depono & ") AND (sip_cins = 0 OR " & _
                     "                    sip_cins = 3) AND (sip_miktar > sip_teslim_miktar) AND (sip_kapat_fl = 0)"
                     .Parameters.AddWithValue("@sto_kod", If(sto_kod, ""))
                 End With
@@ -78,7 +78,7 @@ Partial Public Class frmFisItem
                     mMiktar = IfDBNull(reader("mMiktar"), 0)
                 End If
                 reader.Close()
-            Catch eddd
+            Catch ex
             Finally
                 If bNewConn Then StopDBConn()
             End Try

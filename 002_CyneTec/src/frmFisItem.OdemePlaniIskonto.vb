@@ -14,7 +14,7 @@ Partial Public Class frmFisItem
 
         If Not IsNumeric(txtFiyat.Text) Then Exit Sub
 
-        Dim bilebisi1 As Double
+        Dim dCarpan As Double
 
 
         ' A stock without a code, or an empty unit selection, leaves the price alone.
@@ -32,33 +32,33 @@ Partial Public Class frmFisItem
                     ' A positive coefficient divides the base-unit price, and a negative one
                     ' multiplies it by its absolute value. With a base price of 12, a coefficient
                     ' of 12 gives 1 and a coefficient of -12 gives 144.
-                    bilebisi1 = 1 / cSTOKLAR.sto_birim2_katsayi
-                    mTxtFiyat = AnaBirimFiyat * bilebisi1
+                    dCarpan = 1 / cSTOKLAR.sto_birim2_katsayi
+                    mTxtFiyat = AnaBirimFiyat * dCarpan
                     txtFiyat.Text = CStr(mTxtFiyat)
                 Else
                     ' A coefficient of 0 also lands here and yields a price of 0.
-                    bilebisi1 = -1 * cSTOKLAR.sto_birim2_katsayi
-                    mTxtFiyat = AnaBirimFiyat * bilebisi1
+                    dCarpan = -1 * cSTOKLAR.sto_birim2_katsayi
+                    mTxtFiyat = AnaBirimFiyat * dCarpan
                     txtFiyat.Text = CStr(mTxtFiyat)
                 End If
             Case cSTOKLAR.sto_birim3_ad
                 If cSTOKLAR.sto_birim3_katsayi > 0 Then
-                    bilebisi1 = 1 / cSTOKLAR.sto_birim3_katsayi
-                    mTxtFiyat = AnaBirimFiyat * bilebisi1
+                    dCarpan = 1 / cSTOKLAR.sto_birim3_katsayi
+                    mTxtFiyat = AnaBirimFiyat * dCarpan
                     txtFiyat.Text = CStr(mTxtFiyat)
                 Else
-                    bilebisi1 = -1 * cSTOKLAR.sto_birim3_katsayi
-                    mTxtFiyat = AnaBirimFiyat * bilebisi1
+                    dCarpan = -1 * cSTOKLAR.sto_birim3_katsayi
+                    mTxtFiyat = AnaBirimFiyat * dCarpan
                     txtFiyat.Text = CStr(mTxtFiyat)
                 End If
             Case cSTOKLAR.sto_birim4_ad
                 If cSTOKLAR.sto_birim4_katsayi > 0 Then
-                    bilebisi1 = 1 / cSTOKLAR.sto_birim4_katsayi
-                    mTxtFiyat = AnaBirimFiyat * bilebisi1
+                    dCarpan = 1 / cSTOKLAR.sto_birim4_katsayi
+                    mTxtFiyat = AnaBirimFiyat * dCarpan
                     txtFiyat.Text = CStr(mTxtFiyat)
                 Else
-                    bilebisi1 = -1 * cSTOKLAR.sto_birim4_katsayi
-                    mTxtFiyat = AnaBirimFiyat * bilebisi1
+                    dCarpan = -1 * cSTOKLAR.sto_birim4_katsayi
+                    mTxtFiyat = AnaBirimFiyat * dCarpan
                     txtFiyat.Text = CStr(mTxtFiyat)
                 End If
         End Select

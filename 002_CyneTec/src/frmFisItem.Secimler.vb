@@ -481,12 +481,12 @@ Hata:
             Case 1 'normal db deki fark kolonu
 
             Case enmStokDetayTakip.Parti_Lot_BedenRenk 'parti / lot ise
-                PatriLotSelect()
+                PartiLotSelect()
             Case 3  'seri numara ise
         End Select
     End Sub
 
-    Private Sub PatriLotSelect()
+    Private Sub PartiLotSelect()
 
         Dim frmPartiLotSelect As New frmPartiLotSelect
 

@@ -1328,10 +1328,10 @@ Hata:
         txtLotNo.Text = 0
 
         If cSTOKLAR.sto_detay_takip <> 2 Then Exit Sub
-        Call PatriLotSelect()
+        Call PartiLotSelect()
     End Sub
 
-    Private Sub PatriLotSelect()
+    Private Sub PartiLotSelect()
 
         With New frmPartiLotSelect
             .FormSelect(cSTOKLAR.sto_kod)

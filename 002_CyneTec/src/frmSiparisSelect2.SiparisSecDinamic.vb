@@ -104,29 +104,29 @@ Partial Public Class frmSiparisSelect2
             ' Any failed load stops the whole selection and leaves Result unset. Entries already
             ' loaded stay in the lists.
             For j = 0 To clSIPARISLER.Count - 1
-                Dim stk1 As clsSIPARISLER = clSIPARISLER(j)
-                If Not stk1.Select_Online Then
+                Dim oSiparis As clsSIPARISLER = clSIPARISLER(j)
+                If Not oSiparis.Select_Online Then
                     MsgBox("Sipariş yüklenemedi. Lütfen tekrar deneyiniz!", MsgBoxStyle.Information)
                     If IsOnline Then StopDBConn()
                     Exit Function
                 End If
-                stk1 = Nothing
-                Dim stk2 As clsBEDEN_HAREKETLERI = clBEDEN_HAREKETLERI(j)
-                If stk2.BdnHar_RECno > 0 Then
-                    If Not stk2.Select_Online Then
+                oSiparis = Nothing
+                Dim oBeden As clsBEDEN_HAREKETLERI = clBEDEN_HAREKETLERI(j)
+                If oBeden.BdnHar_RECno > 0 Then
+                    If Not oBeden.Select_Online Then
                         MsgBox("Sipariş yüklenemedi. Lütfen tekrar deneyiniz!", MsgBoxStyle.Information)
                         If IsOnline Then StopDBConn()
                         Exit Function
                     End If
                 End If
-                stk2 = Nothing
-                Dim stk3 As clsSTOKLAR = clSTOKLAR(j)
-                If Not stk3.Select_Online Then
+                oBeden = Nothing
+                Dim oStok As clsSTOKLAR = clSTOKLAR(j)
+                If Not oStok.Select_Online Then
                     MsgBox("Sipariş yüklenemedi. Lütfen tekrar deneyiniz!", MsgBoxStyle.Information)
                     If IsOnline Then StopDBConn()
                     Exit Function
                 End If
-                stk3 = Nothing
+                oStok = Nothing
                 ' Forces a collection after every tenth row (j = 10, 20, 30 …) but never at j = 0,
                 ' so memory stays bounded on long orders.
                 If j Mod 10 = 0 And j > 0 Then
@@ -172,33 +172,33 @@ Partial Public Class frmSiparisSelect2
             GC.Collect()
 
             For j = 0 To clSIPARISLER.Count - 1
-                Dim stk1 As clsSIPARISLER = clSIPARISLER(j)
-                If Not stk1.Select_Local Then
+                Dim oSiparis As clsSIPARISLER = clSIPARISLER(j)
+                If Not oSiparis.Select_Local Then
                     MsgBox("Sipariş yüklenemedi. Lütfen tekrar deneyiniz!", MsgBoxStyle.Information)
                     Exit Function
                 End If
-                stk1 = Nothing
-                Dim stk2 As clsBEDEN_HAREKETLERI = clBEDEN_HAREKETLERI(j)
-                If stk2.BdnHar_RECno > 0 Then
-                    If Not stk2.Select_Local(False) Then
+                oSiparis = Nothing
+                Dim oBeden As clsBEDEN_HAREKETLERI = clBEDEN_HAREKETLERI(j)
+                If oBeden.BdnHar_RECno > 0 Then
+                    If Not oBeden.Select_Local(False) Then
                         MsgBox("Sipariş yüklenemedi. Lütfen tekrar deneyiniz!", MsgBoxStyle.Information)
                         Exit Function
                     End If
                 End If
-                stk2 = Nothing
-                Dim stk3 As clsSTOKLAR = clSTOKLAR(j)
+                oBeden = Nothing
+                Dim oStok As clsSTOKLAR = clSTOKLAR(j)
                 If glb_OnlineStokKartlari = 1 Then
-                    If Not stk3.Select_Online Then
+                    If Not oStok.Select_Online Then
                         MsgBox("Sipariş yüklenemedi. Lütfen tekrar deneyiniz!", MsgBoxStyle.Information)
                         Exit Function
                     End If
                 Else
-                    If Not stk3.Select_Local Then
+                    If Not oStok.Select_Local Then
                         MsgBox("Sipariş yüklenemedi. Lütfen tekrar deneyiniz!", MsgBoxStyle.Information)
                         Exit Function
                     End If
                 End If
-                stk3 = Nothing
+                oStok = Nothing
                 If j Mod 10 = 0 And j > 0 Then
                     GC.Collect()
                 End If
