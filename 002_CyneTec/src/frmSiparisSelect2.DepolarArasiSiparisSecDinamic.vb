@@ -43,8 +43,7 @@ Partial Public Class frmSiparisSelect2
             ' An empty grid exits without touching Result or the lists.
             If .VisibleRowCount <= 0 Then Exit Function
 
-            Dim items As DataGridCell = .CurrentCell
-            k = items.RowNumber
+            k = .CurrentCell.RowNumber
 
             ' The grid's DataSource must be a DataTable whose row order matches the grid rows,
             ' since the current cell's row number indexes it directly.

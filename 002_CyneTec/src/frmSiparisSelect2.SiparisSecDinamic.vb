@@ -27,8 +27,7 @@ Partial Public Class frmSiparisSelect2
         With grSiparis
             ' An empty grid exits without a message, and Result stays unchanged.
             If .VisibleRowCount <= 0 Then Exit Function
-            Dim dgc As DataGridCell = .CurrentCell
-            Dim drwIndx As Long = dgc.RowNumber
+            Dim drwIndx As Long = .CurrentCell.RowNumber
             dt = .DataSource
             drw = dt.Rows(drwIndx)
         End With
