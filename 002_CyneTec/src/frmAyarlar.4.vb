@@ -1,4 +1,0 @@
-Partial Public Class frmAyarlar
-    Inherits System.Windows.Forms.Form
-
-End Class
