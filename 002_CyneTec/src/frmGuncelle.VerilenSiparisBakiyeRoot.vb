@@ -20,8 +20,8 @@ Partial Public Class frmGuncelle
         ' Set only when this method opened the connection itself. The exit paths then close only a
         ' connection they own.
         Dim bConnectionOpened As Boolean
-        Dim txtList As ArrayList
         Dim BedenListesi As ArrayList
+        Dim SiparisListesi As ArrayList
         Dim dbCommandLocal As SqlCeCommand
         Dim Siparisler As clsSIPARISLER
         Dim BEDEN_HAREKETLERI As clsBEDEN_HAREKETLERI
@@ -32,8 +32,8 @@ Partial Public Class frmGuncelle
         Siparisler = New clsSIPARISLER(True, False)
         BEDEN_HAREKETLERI = New clsBEDEN_HAREKETLERI(True, False, "BEDEN_HAREKETLERI")
 
-        txtList = New ArrayList
         BedenListesi = New ArrayList
+        SiparisListesi = New ArrayList
 
         ' Every exit, including the early ones, passes through ExitThisFunction or ERR_, which
         ' re-enable the controls.
@@ -122,7 +122,7 @@ Partial Public Class frmGuncelle
             Application.DoEvents()
             Siparisler = New clsSIPARISLER(True, False)
             Siparisler.sip_RECno = IfDBNull(drTmp2("sip_RECno"), 0)
-            BedenListesi.Add(Siparisler)
+            SiparisListesi.Add(Siparisler)
         Loop
         drTmp2.Close()
 
@@ -130,49 +130,49 @@ Partial Public Class frmGuncelle
             ProgressBar1.Maximum = CInt(mTotalKayit)
         End If
         ProgressBar1.Value = 0
-        For lRecno = 0 To BedenListesi.Count - 1
+        For lRecno = 0 To SiparisListesi.Count - 1
             ProgressBar1.Value += 1
             Application.DoEvents()
             ' Only 'P' size lines of this order with remaining quantity (BdnHar_HarGor -
             ' BdnHar_TesMik > 0) are fetched.
             dbCommand.CommandText = "SELECT BdnHar_RECno FROM dbo.BEDEN_HAREKETLERI  " & _
-              " WHERE BdnHar_Tipi = 'P' AND BdnHar_DRECid_RECno = " & DirectCast(BedenListesi.Item(lRecno), clsSIPARISLER).sip_RECno & " AND BdnHar_HarGor-BdnHar_TesMik>0 "
+              " WHERE BdnHar_Tipi = 'P' AND BdnHar_DRECid_RECno = " & DirectCast(SiparisListesi.Item(lRecno), clsSIPARISLER).sip_RECno & " AND BdnHar_HarGor-BdnHar_TesMik>0 "
             drTmp2 = dbCommand.ExecuteReader
             Do While drTmp2.Read
                 BEDEN_HAREKETLERI = New clsBEDEN_HAREKETLERI(True, False, "BEDEN_HAREKETLERI")
                 BEDEN_HAREKETLERI.BdnHar_RECno = IfDBNull(drTmp2("BdnHar_RECno"), 0)
-                txtList.Add(BEDEN_HAREKETLERI)
+                BedenListesi.Add(BEDEN_HAREKETLERI)
             Loop
             drTmp2.Close()
 
             ' An order already at bTransfer = -2 locally is not fetched again, so the local copy
             ' is not overwritten.
-            dbCommandLocal.CommandText = "SELECT COUNT(sip_RECno) as nToplamIslenenSiparis FROM SIPARISLER WHERE bTransfer = -2 AND sip_RECno = " & DirectCast(BedenListesi.Item(lRecno), clsSIPARISLER).sip_RECno
+            dbCommandLocal.CommandText = "SELECT COUNT(sip_RECno) as nToplamIslenenSiparis FROM SIPARISLER WHERE bTransfer = -2 AND sip_RECno = " & DirectCast(SiparisListesi.Item(lRecno), clsSIPARISLER).sip_RECno
             nIslenenKayit = dbCommandLocal.ExecuteScalar
             If nIslenenKayit = 0 Then
-                DirectCast(BedenListesi.Item(lRecno), clsSIPARISLER).Select_Online()
+                DirectCast(SiparisListesi.Item(lRecno), clsSIPARISLER).Select_Online()
                 ' Fresh downloads are marked -1, which is what the purge above and the
                 ' closed-order cleanup below select on.
-                DirectCast(BedenListesi.Item(lRecno), clsSIPARISLER).bTransfer = -1
-                DirectCast(BedenListesi.Item(lRecno), clsSIPARISLER).Insert_Local()
+                DirectCast(SiparisListesi.Item(lRecno), clsSIPARISLER).bTransfer = -1
+                DirectCast(SiparisListesi.Item(lRecno), clsSIPARISLER).Insert_Local()
             End If
 
         Next
 
-        If txtList.Count > 0 Then
-            ProgressBar1.Maximum = CInt(txtList.Count)
+        If BedenListesi.Count > 0 Then
+            ProgressBar1.Maximum = CInt(BedenListesi.Count)
         End If
         ProgressBar1.Value = 0
-        For lRecno = 0 To txtList.Count - 1
+        For lRecno = 0 To BedenListesi.Count - 1
             ProgressBar1.Value += 1
             Application.DoEvents()
             ' Same rule as for orders: a size line already at -2 locally is left untouched.
-            dbCommandLocal.CommandText = "SELECT COUNT(BdnHar_RECno) as nToplamIslenenSiparis FROM BEDEN_HAREKETLERI WHERE bTransfer = -2 AND BdnHar_RECno = " & DirectCast(txtList.Item(lRecno), clsBEDEN_HAREKETLERI).BdnHar_RECno
+            dbCommandLocal.CommandText = "SELECT COUNT(BdnHar_RECno) as nToplamIslenenSiparis FROM BEDEN_HAREKETLERI WHERE bTransfer = -2 AND BdnHar_RECno = " & DirectCast(BedenListesi.Item(lRecno), clsBEDEN_HAREKETLERI).BdnHar_RECno
             nIslenenKayit = dbCommandLocal.ExecuteScalar
             If nIslenenKayit = 0 Then
-                DirectCast(txtList.Item(lRecno), clsBEDEN_HAREKETLERI).Select_Online()
-                DirectCast(txtList.Item(lRecno), clsBEDEN_HAREKETLERI).bTransfer = -1
-                DirectCast(txtList.Item(lRecno), clsBEDEN_HAREKETLERI).Insert_Local()
+                DirectCast(BedenListesi.Item(lRecno), clsBEDEN_HAREKETLERI).Select_Online()
+                DirectCast(BedenListesi.Item(lRecno), clsBEDEN_HAREKETLERI).bTransfer = -1
+                DirectCast(BedenListesi.Item(lRecno), clsBEDEN_HAREKETLERI).Insert_Local()
             End If
         Next
 
