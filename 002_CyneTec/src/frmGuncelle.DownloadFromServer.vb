@@ -464,17 +464,17 @@ step8:
                     End If
 
                     Dim sSektorKodu As String
-                    Dim ata As Collections.ArrayList
+                    Dim KodListesi As Collections.ArrayList
                     Dim st As Long
                     ' The comma list becomes a quoted IN list. For example, "A,B" gives " AND
                     ' sto_sektor_kodu IN ('A','B')". Split does not trim, so "A, B" yields ' B'
                     ' with a leading space.
                     If Trim(glb_sStokSektorKodKisit) <> "" Then
-                        ata = New Collections.ArrayList
-                        ata.AddRange(Split(glb_sStokSektorKodKisit, ","))
-                        For st = 0 To ata.Count - 1
-                            sSektorKodu = sSektorKodu & "'" & Replace(CStr(ata.Item(st)), "'", "''") & "'"
-                            If ata.Count - 1 <> st Then
+                        KodListesi = New Collections.ArrayList
+                        KodListesi.AddRange(Split(glb_sStokSektorKodKisit, ","))
+                        For st = 0 To KodListesi.Count - 1
+                            sSektorKodu = sSektorKodu & "'" & Replace(CStr(KodListesi.Item(st)), "'", "''") & "'"
+                            If KodListesi.Count - 1 <> st Then
                                 sSektorKodu = sSektorKodu & ","
                             End If
                         Next
@@ -483,12 +483,12 @@ step8:
                     ' The main group list is turned into an IN clause in the same way as the
                     ' sector codes. Both clauses must match when both lists are set.
                     If Trim(glb_StokAnaGrupKisit) <> "" Then
-                        ata = New Collections.ArrayList
-                        ata.AddRange(Split(glb_StokAnaGrupKisit, ","))
+                        KodListesi = New Collections.ArrayList
+                        KodListesi.AddRange(Split(glb_StokAnaGrupKisit, ","))
                         Dim sAnaGrupKodu As String
-                        For st = 0 To ata.Count - 1
-                            sAnaGrupKodu = sAnaGrupKodu & "'" & Replace(CStr(ata.Item(st)), "'", "''") & "'"
-                            If ata.Count - 1 <> st Then
+                        For st = 0 To KodListesi.Count - 1
+                            sAnaGrupKodu = sAnaGrupKodu & "'" & Replace(CStr(KodListesi.Item(st)), "'", "''") & "'"
+                            If KodListesi.Count - 1 <> st Then
                                 sAnaGrupKodu = sAnaGrupKodu & ","
                             End If
                         Next

@@ -535,8 +535,8 @@ HATA:
         DisableControls()
 
 
-        Dim z As clsZIYARET_HAREKETLERI
-        z = New clsZIYARET_HAREKETLERI(False)
+        Dim oZiyaretHareketleri As clsZIYARET_HAREKETLERI
+        oZiyaretHareketleri = New clsZIYARET_HAREKETLERI(False)
 
         ' Route download is refused while any visit row still has bTransfer = 0, so unsent visit
         ' data is sent first. The function then returns False, which makes the batch download ask
@@ -576,8 +576,8 @@ HATA:
         ' Style 102 gives yyyy.mm.dd, so the date strings compare in date order. With no personnel
         ' code set, this is the only filter and visits of all personnel are downloaded.
         sPersonelKodu = sPersonelKodu & " AND zyrt_tamamlandi_fl = 0 AND (zyrt_bas_zamani <= CONVERT(VARCHAR(10), GETDATE(), 102)) AND (zyrt_bit_zamani >= CONVERT(VARCHAR(10), GETDATE(), 102)) "
-        z.sFilter = sPersonelKodu
-        z.Download_All_FromServer(False, False)
+        oZiyaretHareketleri.sFilter = sPersonelKodu
+        oZiyaretHareketleri.Download_All_FromServer(False, False)
 
         Dim cmd As SqlCeCommand
         cmd = New SqlCeCommand
