@@ -335,7 +335,7 @@ Partial Public Class frmAyarlar
 
         ' The address is saved as typed. No format check is made here.
         glb_PrinterIP = txtPrinterIP.Text
-        SaveSetting("PrinterIP", CStr(glb_PrinterIP))
+        SaveSetting("PrinterIP", glb_PrinterIP)
 
         ' Non-numeric text falls back to 9100. Numeric text is kept without a port-range check, so
         ' "70000" is saved as 70000.

@@ -160,7 +160,7 @@ Partial Public Class frmGuncelle
         Next
 
         If BedenListesi.Count > 0 Then
-            ProgressBar1.Maximum = CInt(BedenListesi.Count)
+            ProgressBar1.Maximum = BedenListesi.Count
         End If
         ProgressBar1.Value = 0
         For lRecno = 0 To BedenListesi.Count - 1
