@@ -118,8 +118,7 @@ Partial Public Class frmAyarlar
     Private Sub cmdParam_StokAnaGrupKisit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdParam_StokAnaGrupKisit.Click
         ' The whole string is passed on, not just the parameter name. The text after the name
         ' gives the comma-separated code format, e.g. 01,05,06.
-        Dim strParamName As String = "glb_StokAnaGrupKisit İndirilecek Stok Ana Gupları. İndirilecek Stok Ana Gruplarının Kodları virgül ile ayrılarak yazılmalı. Örn:01,05,06 gibi"
-        Call ShowParameterInfo(strParamName)
+        Call ShowParameterInfo("glb_StokAnaGrupKisit İndirilecek Stok Ana Gupları. İndirilecek Stok Ana Gruplarının Kodları virgül ile ayrılarak yazılmalı. Örn:01,05,06 gibi")
     End Sub
 
     Private Sub panelYaziciSablonlari_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles panelYaziciSablonlari.GotFocus
@@ -163,8 +162,7 @@ Partial Public Class frmAyarlar
     Private Sub cmdParam_StokSektorKodKisit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdParam_StokSektorKodKisit.Click
         ' Same pattern as the main group restriction: the name is followed by help text on
         ' comma-separated sector codes.
-        Dim strParamName As String = "glb_sStokSektorKodKisit İndirilecek Sektörler. İndirilecek Sektör Kodları virgül ile ayrılarak yazılmalı. Örn:01,05,06 gibi"
-        Call ShowParameterInfo(strParamName)
+        Call ShowParameterInfo("glb_sStokSektorKodKisit İndirilecek Sektörler. İndirilecek Sektör Kodları virgül ile ayrılarak yazılmalı. Örn:01,05,06 gibi")
     End Sub
 
     Private Sub btnKlavye2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
