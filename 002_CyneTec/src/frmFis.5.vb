@@ -1,4 +1,0 @@
-Partial Public Class frmFis
-    Inherits System.Windows.Forms.Form
-
-End Class
