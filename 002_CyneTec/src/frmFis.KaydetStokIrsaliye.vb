@@ -129,7 +129,7 @@ Partial Public Class frmFis
 
                 For i = 0 To CInt((arStokMiktar.Count - 1))
                     StokMiktar1 = CType(arStokMiktar.Item(i), StokMiktar)
-                    StokBakiyeGuncelle(CLng(StokMiktar1.dep_no_kaynak), CStr(StokMiktar1.sto_kod), CInt(StokMiktar1.sth_tip), CDbl(StokMiktar1.sto_miktar), False)
+                    StokBakiyeGuncelle(CLng(StokMiktar1.dep_no_kaynak), StokMiktar1.sto_kod, StokMiktar1.sth_tip, StokMiktar1.sto_miktar, False)
 
                 Next
 
