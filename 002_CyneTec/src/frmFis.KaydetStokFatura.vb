@@ -121,23 +121,23 @@ Partial Public Class frmFis
         ' txtEvrakSira jumps to Err_. The count is skipped when an existing record keeps its
         ' series and sequence, because it would find itself.
         If srm.cha_RECno = 0 Or _
-           Not srm.cha_evrakno_seri = CType(txtEvrakSeri, Control).Text Or _
-           Not srm.cha_evrakno_sira = CLng(CType(txtEvrakSira, Control).Text) Then
+           Not srm.cha_evrakno_seri = txtEvrakSeri.Text Or _
+           Not srm.cha_evrakno_sira = CLng(txtEvrakSira.Text) Then
             sqlCmdFat.CommandText = _
                     "SELECT COUNT(*) as ToplamKayit FROM CARI_HESAP_HAREKETLERI " + _
                     "WHERE cha_evrak_tip = " + CStr(srm.cha_evrak_tip) + _
                             " AND cha_evrakno_seri = @seri" + _
-                            " AND cha_evrakno_sira = " + CStr(CLng(CType(txtEvrakSira, Control).Text))
+                            " AND cha_evrakno_sira = " + CStr(CLng(txtEvrakSira.Text))
             sqlCmdFat.Parameters.Clear()
             ' & "" turns Nothing into an empty string, so the parameter always has a value.
-            sqlCmdFat.Parameters.Add(New SqlServerCe.SqlCeParameter("@seri", CType(txtEvrakSeri, Control).Text & ""))
+            sqlCmdFat.Parameters.Add(New SqlServerCe.SqlCeParameter("@seri", txtEvrakSeri.Text & ""))
             sqlDaFatura = sqlCmdFat.ExecuteReader
             If sqlDaFatura.Read Then
                 ' A duplicate aborts before the invoice, movement and balance rows are written.
                 If IfDBNull(sqlDaFatura("ToplamKayit"), 0) > 0 Then
                     MsgBox("Aynı evrak seri ve sıra numarasından başka bir kayıt daha var!" + vbNewLine + _
-                          "Evrak Seri:" + CType(txtEvrakSeri, Control).Text + _
-                          "  Sıra No:" + CType(txtEvrakSira, Control).Text)
+                          "Evrak Seri:" + txtEvrakSeri.Text + _
+                          "  Sıra No:" + txtEvrakSira.Text)
 
                     sqlDaFatura.Close()
                     Return False
@@ -172,8 +172,8 @@ Partial Public Class frmFis
                 If nTahsilatRecNo = 0 Then
                     'Tahsilat makbuzu kesiliyor.
                     With New frmTahsilatMakbuzu
-                        .FormNew(CType(lblGenelToplam, Control).Text, cCARI_HESAPLAR, _
-                                 CType(txtEvrakSeri, Control).Text, CType(txtEvrakSira, Control).Text, _
+                        .FormNew(lblGenelToplam.Text, cCARI_HESAPLAR, _
+                                 txtEvrakSeri.Text, txtEvrakSira.Text, _
                                  True)
                         If .Result = MsgBoxResult.Ok Then
                             If .KalanFisTutar > 0 Then
@@ -198,7 +198,7 @@ Partial Public Class frmFis
                         .EvrakTip = 1
                         .EvrakSeri = sTahsilatEvrakSeri
                         .EvrakSira = nTahsilatEvrakSira
-                        .FormEdit(CType(lblGenelToplam, Control).Text)
+                        .FormEdit(lblGenelToplam.Text)
                         If .Result = MsgBoxResult.Ok Then
                             .Dispose()
                         Else
@@ -263,8 +263,8 @@ Partial Public Class frmFis
             .cha_d_kur = dKur
             .cha_altd_kur = nFaturaKur
             .cha_vade = 0
-            .cha_evrakno_seri = CType(txtEvrakSeri, Control).Text
-            .cha_evrakno_sira = CType(txtEvrakSira, Control).Text
+            .cha_evrakno_seri = txtEvrakSeri.Text
+            .cha_evrakno_sira = txtEvrakSira.Text
 
             .cha_satici_kodu = cCARI_PERSONEL_TANIMLARI.cari_per_kod
             .cha_srmrkkodu = cSORUMLULUK_MERKEZLERI.som_kod
@@ -280,7 +280,7 @@ Partial Public Class frmFis
             .cha_reftarihi = DateSerial(1899, 12, 30)
             .cha_vardiya_tarihi = DateSerial(1899, 12, 30)
             .cha_karsid_kur = 1
-            .cha_belge_no = CType(txtBelgeNo, Control).Text
+            .cha_belge_no = txtBelgeNo.Text
             ' Discount and tax totals start at 0 because srm may be a stored record being edited.
             ' The loop below adds each line to these fields.
             .cha_aratoplam = 0
@@ -306,7 +306,7 @@ Partial Public Class frmFis
             .cha_vergi10 = 0
             .cha_miktari = 0
             .cha_vade = sngVadeOp
-            .cha_aciklama = CType(txtAciklama, Control).Text
+            .cha_aciklama = txtAciklama.Text
         End With
 
         With evrakAciklamalar
@@ -317,36 +317,36 @@ Partial Public Class frmFis
                  CStr(srm.cha_fileid) + " AND egk_evr_tip=" + CStr(srm.cha_evrak_tip) + _
                  " AND egk_hareket_tip = " + CStr(srm.cha_tip) + _
                  " AND egk_evr_seri = @seri" + _
-                 " AND egk_evr_sira = " + CStr(CLng(CType(txtEvrakSira, Control).Text))
+                 " AND egk_evr_sira = " + CStr(CLng(txtEvrakSira.Text))
             sqlCmdFat.Parameters.Clear()
-            sqlCmdFat.Parameters.Add(New SqlServerCe.SqlCeParameter("@seri", CType(txtEvrakSeri, Control).Text & ""))
+            sqlCmdFat.Parameters.Add(New SqlServerCe.SqlCeParameter("@seri", txtEvrakSeri.Text & ""))
             sqlCmdFat.ExecuteNonQuery()
-            If Not Trim(CType(txtAciklama1, Control).Text) = "" Or _
-               Not Trim(CType(txtAciklama2, Control).Text) = "" Or _
-               Not Trim(CType(txtAciklama3, Control).Text) = "" Or _
-               Not Trim(CType(txtAciklama4, Control).Text) = "" Or _
-               Not Trim(CType(txtAciklama5, Control).Text) = "" Or _
-               Not Trim(CType(txtAciklama6, Control).Text) = "" Or _
-               Not Trim(CType(txtAciklama7, Control).Text) = "" Or _
-               Not Trim(CType(txtAciklama8, Control).Text) = "" Or _
-               Not Trim(CType(txtAciklama9, Control).Text) = "" Or _
-               Not Trim(CType(txtAciklama10, Control).Text) = "" Then
+            If Not Trim(txtAciklama1.Text) = "" Or _
+               Not Trim(txtAciklama2.Text) = "" Or _
+               Not Trim(txtAciklama3.Text) = "" Or _
+               Not Trim(txtAciklama4.Text) = "" Or _
+               Not Trim(txtAciklama5.Text) = "" Or _
+               Not Trim(txtAciklama6.Text) = "" Or _
+               Not Trim(txtAciklama7.Text) = "" Or _
+               Not Trim(txtAciklama8.Text) = "" Or _
+               Not Trim(txtAciklama9.Text) = "" Or _
+               Not Trim(txtAciklama10.Text) = "" Then
                 .egk_dosyano = srm.cha_fileid
                 .egk_evr_tip = srm.cha_evrak_tip
                 .egk_hareket_tip = srm.cha_tip
-                .egk_evr_seri = CType(txtEvrakSeri, Control).Text
-                .egk_evr_sira = CLng(CType(txtEvrakSira, Control).Text)
+                .egk_evr_seri = txtEvrakSeri.Text
+                .egk_evr_sira = CLng(txtEvrakSira.Text)
                 ' Apostrophes become spaces, so "a'b" is stored as "a b".
-                .egk_evracik1 = Replace(CType(txtAciklama1, Control).Text, "'", " ")
-                .egk_evracik2 = Replace(CType(txtAciklama2, Control).Text, "'", " ")
-                .egk_evracik3 = Replace(CType(txtAciklama3, Control).Text, "'", " ")
-                .egk_evracik4 = Replace(CType(txtAciklama4, Control).Text, "'", " ")
-                .egk_evracik5 = Replace(CType(txtAciklama5, Control).Text, "'", " ")
-                .egk_evracik6 = Replace(CType(txtAciklama6, Control).Text, "'", " ")
-                .egk_evracik7 = Replace(CType(txtAciklama7, Control).Text, "'", " ")
-                .egk_evracik8 = Replace(CType(txtAciklama8, Control).Text, "'", " ")
-                .egk_evracik9 = Replace(CType(txtAciklama9, Control).Text, "'", " ")
-                .egk_evracik10 = Replace(CType(txtAciklama10, Control).Text, "'", " ")
+                .egk_evracik1 = Replace(txtAciklama1.Text, "'", " ")
+                .egk_evracik2 = Replace(txtAciklama2.Text, "'", " ")
+                .egk_evracik3 = Replace(txtAciklama3.Text, "'", " ")
+                .egk_evracik4 = Replace(txtAciklama4.Text, "'", " ")
+                .egk_evracik5 = Replace(txtAciklama5.Text, "'", " ")
+                .egk_evracik6 = Replace(txtAciklama6.Text, "'", " ")
+                .egk_evracik7 = Replace(txtAciklama7.Text, "'", " ")
+                .egk_evracik8 = Replace(txtAciklama8.Text, "'", " ")
+                .egk_evracik9 = Replace(txtAciklama9.Text, "'", " ")
+                .egk_evracik10 = Replace(txtAciklama10.Text, "'", " ")
 
                 .Insert_Local()
 
@@ -620,7 +620,7 @@ Partial Public Class frmFis
                     End If
                     .sth_fis_tarihi = DateSerial(1899, 12, 30)
                     ' CInt fails on empty or non-numeric text in txtSevkAdresi.
-                    .sth_adres_no = CInt(CType(txtSevkAdresi, Control).Text)
+                    .sth_adres_no = CInt(txtSevkAdresi.Text)
                     .sth_vardiya_tarihi = DateSerial(1899, 12, 30)
                     .sth_plasiyer_kodu = cCARI_PERSONEL_TANIMLARI.cari_per_kod
                     ' A line without its own payment option takes the header plan.
