@@ -47,9 +47,9 @@ Partial Public Class frmFis
             .SipSevk_SIPARISLER = SipSevk_SIPARISLER
             .clSTOK_HAREKETLERI = clSTOK_HAREKETLERI
             .FormNew(sto_RECno)
-            ' A result of 1 is MsgBoxResult.Ok. Any other result adds nothing, but still falls
-            ' through to disposal and the reversal reset.
-            If .Result = 1 Then
+            ' Any result other than Ok adds nothing, but still falls through to disposal and
+            ' the reversal reset.
+            If .Result = MsgBoxResult.Ok Then
                 FisItemResult = .Result
                 If Me.clSTOK_HAREKETLERI.Count = 0 Then
                     bIlkKayitGirisi = True
