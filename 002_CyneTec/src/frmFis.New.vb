@@ -175,8 +175,7 @@ Partial Public Class frmFis
                     ' Combo items are matched on the text before the first comma. For example, an
                     ' item "3,..." is selected when cari_odemeplan_no is 3. Items whose first
                     ' field is not numeric are skipped, so CLng never sees non-numeric text.
-                    Dim Sarr() As String = Split(CStr(cboODEMEPLANI.Items(i)), ",")
-                    sStr = Sarr(0)
+                    sStr = Split(CStr(cboODEMEPLANI.Items(i)), ",")(0)
                     If IsNumeric(sStr) Then
                         If CLng(sStr) = cCARI_HESAPLAR.cari_odemeplan_no Then
                             cboODEMEPLANI.SelectedIndex = i

@@ -92,8 +92,7 @@ hata:
         ' Index 0 of each combo means no filter. With every filter empty and listing on open
         ' switched off, the user must confirm before the whole active stock list is fetched.
         If Trim(txtKodIsim.Text) = "" And bStokAcilistaListele = 0 And cboAltGrup.SelectedIndex = 0 And cboAnaGrup.SelectedIndex = 0 And cboKategori.SelectedIndex = 0 Then
-            Dim vb As Microsoft.VisualBasic.MsgBoxResult = MsgBox("Filtre boş! Devam edilsin mi?", MsgBoxStyle.OkCancel)
-            If vb = MsgBoxResult.Cancel Then
+            If MsgBox("Filtre boş! Devam edilsin mi?", MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then
                 Exit Sub
             End If
         End If
