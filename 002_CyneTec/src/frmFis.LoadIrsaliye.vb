@@ -35,7 +35,7 @@ Partial Public Class frmFis
         Dim i As Long
         Dim sipFound As Boolean
 
-        Dim XX As Boolean
+        Dim bStartConn As Boolean
 
         ' Every early exit reports failure unless the function reaches the end.
         Load_Irsaliye = False
@@ -54,14 +54,14 @@ Partial Public Class frmFis
 
         sipFound = False
 
-        ' A remote connection is opened when either online flag is set. XX records that this call
+        ' A remote connection is opened when either online flag is set. bStartConn records that this call
         ' opened it, so only then is it closed at the end.
         If glb_OnlineStokKartlari = 1 Or glb_OnlineCariKart = 1 Then
             If StartDBConn() = False Then
                 MsgBox("Uzak sunucu bağlantısı kurulamadı!", MsgBoxStyle.Information)
                 Exit Function
             End If
-            XX = True
+            bStartConn = True
         End If
 
         ' This movement is read only for its type and note number. It is read again inside the
@@ -508,7 +508,7 @@ Partial Public Class frmFis
         ' The detail grid is refreshed only after all lists are complete.
         RefreshDetay()
 
-        If XX = True Then
+        If bStartConn = True Then
             StopDBConn()
         End If
 
@@ -535,7 +535,7 @@ HataVar:
         If Not rsResultsSQL Is Nothing Then
             rsResultsSQL.Close()
         End If
-        If XX = True Then
+        If bStartConn = True Then
             StopDBConn()
         End If
         Exit Function
@@ -561,7 +561,7 @@ Hata:
         If Not rsResultsSQL Is Nothing Then
             rsResultsSQL.Close()
         End If
-        If XX = True Then
+        If bStartConn = True Then
             StopDBConn()
         End If
         MsgBox("(Load_Irsaliye) Hata:" & Err.Number & "-" & Err.Description)
