@@ -20,24 +20,24 @@ Partial Module modDatabase
         Dim cmdCE As New SqlCeCommand
         Dim cmdCEUPDATE As New SqlCeCommand
 
-        ' zOp1 is True only when this function opened the server connection, so it closes only a
-        ' connection it opened itself.
-        Dim zOp1 As Boolean
+        ' DBConnOpenedFlag is True only when this function opened the server connection, so it closes
+        ' only a connection it opened itself.
+        Dim DBConnOpenedFlag As Boolean
 
 
         UpdateCariBakiyeler = False
-        zOp1 = False
+        DBConnOpenedFlag = False
 
 
         'SQL SERVER BAGLANTISI KONTROL EDILIOYR
         If dbConn.State = ConnectionState.Open Then
-            zOp1 = False
+            DBConnOpenedFlag = False
         Else
             If Not StartDBConn() Then
                 MsgBox("Uzak sunucu bağlantısı kurulamadı!", MsgBoxStyle.Information)
                 Return UpdateCariBakiyeler
             End If
-            zOp1 = True
+            DBConnOpenedFlag = True
         End If
 
 
@@ -135,14 +135,14 @@ Partial Module modDatabase
 
         cmdCE.Dispose() : cmdCEUPDATE.Dispose()
 
-        If zOp1 Then StopDBConn()
+        If DBConnOpenedFlag Then StopDBConn()
         Return True
 
         Exit Function
 hata:
         If myRD IsNot Nothing AndAlso Not myRD.IsClosed Then myRD.Close()
         If myRDCE IsNot Nothing AndAlso Not myRDCE.IsClosed Then myRDCE.Close()
-        If zOp1 Then StopDBConn()
+        If DBConnOpenedFlag Then StopDBConn()
         MsgBox("(UpdateCariBakiyeler) Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -209,21 +209,21 @@ hata:
         Dim cmdCE As New SqlCeCommand
         Dim cmdCEUPDATE As New SqlCeCommand
 
-        Dim zOp1 As Boolean
+        Dim DBConnOpenedFlag As Boolean
 
 
         UpdateCariRiskBakiyeler = False
-        zOp1 = False
+        DBConnOpenedFlag = False
 
         'SQL SERVER BAGLANTISI KONTROL EDILIOYR
         If dbConn.State = ConnectionState.Open Then
-            zOp1 = False
+            DBConnOpenedFlag = False
         Else
             If Not StartDBConn() Then
                 MsgBox("Uzak sunucu bağlantısı kurulamadı!")
                 Return UpdateCariRiskBakiyeler
             End If
-            zOp1 = True
+            DBConnOpenedFlag = True
         End If
 
         'yerel CARI_HESAPLAR_RISK_BAKIYE tablosu oluşturuluyor
@@ -324,14 +324,14 @@ hata:
 
         cmdCE.Dispose() : cmdCEUPDATE.Dispose()
 
-        If zOp1 Then StopDBConn()
+        If DBConnOpenedFlag Then StopDBConn()
         Return True
 
         Exit Function
 hata:
         If myRD IsNot Nothing AndAlso Not myRD.IsClosed Then myRD.Close()
         If myRDCE IsNot Nothing AndAlso Not myRDCE.IsClosed Then myRDCE.Close()
-        If zOp1 Then StopDBConn()
+        If DBConnOpenedFlag Then StopDBConn()
         MsgBox("(UpdateCariRiskBakiyeler) Hata:" & Err.Number & "-" & Err.Description)
     End Function
 
@@ -376,7 +376,7 @@ hata:
     Public Function SendNewBarcodesToServer() As Boolean
         On Error GoTo hata
 
-        Dim b1 As Boolean = False
+        Dim bFound As Boolean = False
         Dim boolOnline As Boolean
         Dim cBarkod As New clsBARKOD_TANIMLARI(True, False)
         Dim cmdCE As SqlCeCommand
@@ -399,7 +399,7 @@ hata:
         cmdCE = New SqlCeCommand
         cmdCE.Connection = dbConnCE
 
-        b1 = True
+        bFound = True
         cmdCE.CommandText = "SELECT bar_RECno FROM BARKOD_TANIMLARI WHERE bTransfer = 2 "
         myRD = cmdCE.ExecuteReader
         Dim sqlTrans As SqlClient.SqlTransaction
@@ -408,7 +408,7 @@ hata:
             cBarkod.bar_RECno = myRD.Item("bar_RECno")
             cBarkod.Select_Local()
 
-            b1 = False
+            bFound = False
             cmd.Parameters.Clear()
             cmd.Parameters.Add(New SqlParameter("@bar_kodu", Trim(cBarkod.bar_kodu)))
             ' Matches on trimmed bar_kodu, and TOP 1 means only the first server row counts when
@@ -416,12 +416,12 @@ hata:
             cmd.CommandText = "SELECT TOP 1 bar_RECno FROM BARKOD_TANIMLARI WHERE bar_kodu = @bar_kodu"
             myRD2 = cmd.ExecuteReader
             If myRD2.Read Then
-                b1 = True
+                bFound = True
                 cBarkod.bar_RECno = IfDBNull(myRD2.Item("bar_RECno"), 0)
             End If
             myRD2.Close()
 
-            If Not b1 Then
+            If Not bFound Then
                 cBarkod.bar_RECno = 0
                 ' From here on, any error in this or later passes of the loop goes to hata2. That
                 ' path rolls back an upload not yet committed and returns False with no message.
@@ -510,13 +510,13 @@ hata:
         On Error GoTo hata
 
         Dim cmd As New SqlClient.SqlCommand
-        Dim b1 As Boolean = False
+        Dim DBConnOpenedFlag As Boolean = False
         If dbConn.State <> ConnectionState.Open Then
             If Not StartDBConn() Then
                 MsgBox("Uzaksunucu bağlantısı kurulamadı!")
                 Exit Sub
             End If
-            b1 = True
+            DBConnOpenedFlag = True
         End If
         cmd.Connection = dbConn
         cmd.CommandText = "SELECT *  FROM mye_CustomFields WHERE (TableID = 72) AND (FieldName = 'Iskonto1')"
@@ -582,10 +582,10 @@ hata:
             myRD.Close()
         End If
 
-        If b1 Then StopDBConn()
+        If DBConnOpenedFlag Then StopDBConn()
         Exit Sub
 hata:
-        If b1 Then StopDBConn()
+        If DBConnOpenedFlag Then StopDBConn()
         MsgBox("(Create_CustomData_OdemePlani) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 
