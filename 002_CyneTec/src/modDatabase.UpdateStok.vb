@@ -115,7 +115,7 @@ Partial Module modDatabase
                 .Parameters.AddWithValue("@sto_kisa_ismi", Replace(dbReader.Item("sto_kisa_ismi"), "'", " "))
 
                 '** SIRALAMA TABLO ILE AYNI OLMALI
-                If CLng(dbReader.Item("sto_bedenli_takip")) = 0 Then
+                If CLng(dbReader.Item("sto_bedenli_takip")) = enmBedenliTakip.Farksiz Then
                     ' Any nonzero value is stored as 1, so the local column only ever holds 0 or
                     ' 1.
                     bUygunlukDurumu = 0
@@ -127,7 +127,7 @@ Partial Module modDatabase
                 .CommandText = .CommandText & "@sto_beden_kodu,"
                 .Parameters.AddWithValue("@sto_beden_kodu", dbReader.Item("sto_beden_kodu").ToString())
 
-                If CLng(dbReader.Item("sto_renkDetayli")) = 0 Then
+                If CLng(dbReader.Item("sto_renkDetayli")) = enmRenkDetayli.Farksiz Then
                     bRenk = 0
                 Else
                     bRenk = 1
