@@ -21,13 +21,13 @@ Partial Public Class clsCARI_HESAP_HAREKETLERI
 
         '-- check the local DB before to avoid
         '-- unexpected runtime  error
-        If (dbConnCE.State <> 1) Then
+        If (dbConnCE.State <> ConnectionState.Open) Then
             MsgBox("Yerel veri tabanı bağlantısı yok!")
             Exit Function
         End If
 
         '--- start the connection to the server using the command object
-        If dbConn.State <> 1 Then
+        If dbConn.State <> ConnectionState.Open Then
             blnStartedConn = False
             If Not (StartDBConn()) Then
                 MsgBox("Uzak sunucu bağlantısı yapılamadı!")

@@ -322,7 +322,7 @@ L0:
         Dim dtr As SqlCeDataReader
         Dim bResult As Boolean = False
 
-        If Not dbConnCE.State = 1 Then
+        If Not dbConnCE.State = ConnectionState.Open Then
             Exit Function
         End If
 
@@ -397,7 +397,7 @@ L0:
         Dim lFLIST As New clsFieldList
         Dim bAlreadyOpen As Boolean
 
-        If Not dbConn.State = 1 Then
+        If Not dbConn.State = ConnectionState.Open Then
             bAlreadyOpen = False
             lOK = StartDBConn()
             If Not lOK Then
@@ -448,12 +448,12 @@ L0:
 
         lCommand = New SqlCommand
 
-        If Not dbConnCE.State = 1 Then
+        If Not dbConnCE.State = ConnectionState.Open Then
             MsgBox("Yerel veri tabanı bağlantısı yok!")
             Exit Function
         End If
 
-        If Not dbConn.State = 1 Then
+        If Not dbConn.State = ConnectionState.Open Then
             bAlreadyOpen = False
             lOK = StartDBConn()
             If Not lOK Then
@@ -539,7 +539,7 @@ L1:
         Dim bResult As Boolean = False
         Dim dtr As SqlDataReader
 
-        If Not dbConn.State = 1 Then
+        If Not dbConn.State = ConnectionState.Open Then
             bAlreadyOpen = False
             lOK = StartDBConn()
             If Not lOK Then
@@ -667,7 +667,7 @@ L0:
     End Function
 
     Public Sub DropTable()
-        If Not dbConnCE.State = 1 Then
+        If Not dbConnCE.State = ConnectionState.Open Then
             Exit Sub
         End If
 
@@ -706,7 +706,7 @@ L0:
         MyBase.New()
         If bNoControl = True Then
         Else
-            If Not dbConnCE.State = 1 Then
+            If Not dbConnCE.State = ConnectionState.Open Then
                 Exit Sub
             End If
 

@@ -262,7 +262,7 @@ Public Class clsEtiketPrint
         Dim dr As SqlCeDataReader
         Select_Local = False
 
-        If dbConnCE.State <> 1 Then Exit Function  'bağlantı kontrolü
+        If dbConnCE.State <> ConnectionState.Open Then Exit Function  'bağlantı kontrolü
 
         With Command
             .Connection = dbConnCE
@@ -325,7 +325,7 @@ hata:
         Select_Online = False
         Dim bWasServerConnOpen As Boolean
 
-        If dbConn.State <> 1 Then 'Bağlantı Kontrolü Yap
+        If dbConn.State <> ConnectionState.Open Then 'Bağlantı Kontrolü Yap
 
             bWasServerConnOpen = False
 
@@ -434,10 +434,10 @@ hata:
         UploadToServer = False
 
         Dim Command As New SqlClient.SqlCommand, bWasServerConnOpen As Boolean
-        If dbConnCE.State <> 1 Then MsgBox("Yerel veri tabanı bağlantısı yok!") : Exit Function 'Yerel veri tabanı bağlantısı aktif değil
+        If dbConnCE.State <> ConnectionState.Open Then MsgBox("Yerel veri tabanı bağlantısı yok!") : Exit Function 'Yerel veri tabanı bağlantısı aktif değil
 
         'Sunucu bağlantısı bak
-        If dbConn.State <> 1 Then 'Bağlantı Kontrolü Yap
+        If dbConn.State <> ConnectionState.Open Then 'Bağlantı Kontrolü Yap
             bWasServerConnOpen = False
             If Not StartDBConn() Then MsgBox("Uzak sunucu bağlantısı yapılamadı!") : Exit Function
         Else
@@ -591,7 +591,7 @@ hata:
 
         Download_All_FromServer = False
 
-        If dbConn.State <> 1 Then 'Bağlantı Kontrolü Yap
+        If dbConn.State <> ConnectionState.Open Then 'Bağlantı Kontrolü Yap
 
             bWasServerConnOpen = False
 
@@ -791,7 +791,7 @@ hata:
     End Function
 
     Public Sub DropTable()
-        If dbConnCE.State <> 1 Then Exit Sub
+        If dbConnCE.State <> ConnectionState.Open Then Exit Sub
 
         Dim Command As New SqlServerCe.SqlCeCommand, bTableIsExist As Boolean, dr As SqlServerCe.SqlCeDataReader
 
@@ -852,7 +852,7 @@ hata:
 
         If Not bNoControl Then
 
-            If dbConnCE.State <> 1 Then Exit Sub
+            If dbConnCE.State <> ConnectionState.Open Then Exit Sub
 
             Dim Command As New SqlServerCe.SqlCeCommand, bTableIsExist As Boolean, dr As SqlServerCe.SqlCeDataReader
             bTableIsExist = False
