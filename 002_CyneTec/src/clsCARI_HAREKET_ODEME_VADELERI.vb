@@ -362,7 +362,7 @@ Public Class clsCARI_HAREKET_ODEME_VADELERI
                 Replace(Trim(cop_evrakno_seri), "'", " ") & "'," & _
                 cop_evrakno_sira & "," & _
                 SQLDateTime(cop_vade) & ", " & _
-                CommaToPoint(CDbl(cop_tutar)) & " )"
+                CommaToPoint(cop_tutar) & " )"
 
                 .ExecuteNonQuery()
 
@@ -397,7 +397,7 @@ Public Class clsCARI_HAREKET_ODEME_VADELERI
                     ",cop_evrakno_seri = '" & Replace(Trim(cop_evrakno_seri), "'", " ") & _
                     "',cop_evrakno_sira = " & cop_evrakno_sira & _
                     ",cop_vade = " & SQLDateTime(cop_vade) & _
-                    ",cop_tutar = " & CommaToPoint(CDbl(cop_tutar)) & _
+                    ",cop_tutar = " & CommaToPoint(cop_tutar) & _
                     " WHERE cop_RECno = " & cop_RECno
 
                 .ExecuteNonQuery()

@@ -758,7 +758,7 @@ HATALI:
                     CStr(pl_fileid) & "," & CStr(pl_hidden) & "," & CStr(pl_kilitli) & "," & _
                     CStr(pl_degisti) & "," & CStr(pl_checksum) & "," & _
                     CStr(glb_User_no) & ", " & _
-                    SQLDateTime(CDate(pl_create_date)) & "," & _
+                    SQLDateTime(pl_create_date) & "," & _
                     CStr(glb_User_no) & ",GETDATE(),'" & _
                     Replace(Trim(pl_ozelkod1), "'", " ") & "','" & _
                     Replace(Trim(pl_ozelkod2), "'", " ") & "','" & _
@@ -777,7 +777,7 @@ HATALI:
                     CommaToPoint(pl_olckalkdeg_deg8) & "," & _
                     CommaToPoint(pl_olckalkdeg_deg9) & "," & _
                     CommaToPoint(pl_olckalkdeg_deg10) & ", " & _
-                    SQLDateTime(CDate(pl_son_kullanim_tar)) & "," & _
+                    SQLDateTime(pl_son_kullanim_tar) & "," & _
                     CommaToPoint(pl_DaraliKilo) & "," & _
                     CommaToPoint(pl_SafiKilo) & "," & _
                     CommaToPoint(pl_En) & "," & _
@@ -826,7 +826,7 @@ HATALI:
                     ",pl_olckalkdeg_deg8 = " & CommaToPoint(pl_olckalkdeg_deg8) & _
                     ",pl_olckalkdeg_deg9 = " & CommaToPoint(pl_olckalkdeg_deg9) & _
                     ",pl_olckalkdeg_deg10 = " & CommaToPoint(pl_olckalkdeg_deg10) & _
-                    ",pl_son_kullanim_tar = " & SQLDateTime(CDate(pl_son_kullanim_tar)) & _
+                    ",pl_son_kullanim_tar = " & SQLDateTime(pl_son_kullanim_tar) & _
                     ",pl_DaraliKilo = " & CommaToPoint(pl_DaraliKilo) & _
                     ",pl_SafiKilo = " & CommaToPoint(pl_SafiKilo) & _
                     ",pl_En = " & CommaToPoint(pl_En) & _
@@ -874,13 +874,13 @@ HATALI:
             .Add(New clsFieldL("pl_create_date", "datetime", CStr(pl_create_date), CStr(0), False, 0))
             .Add(New clsFieldL("pl_lastup_user", "int", CStr(pl_lastup_user), CStr(0), False, 0))
             .Add(New clsFieldL("pl_lastup_date", "datetime", CStr(pl_lastup_date), CStr(0), False, 0))
-            .Add(New clsFieldL("pl_ozelkod1", "nvarchar", CStr(pl_ozelkod1), "", False, 0))
-            .Add(New clsFieldL("pl_ozelkod2", "nvarchar", CStr(pl_ozelkod2), "", False, 0))
-            .Add(New clsFieldL("pl_ozelkod3", "nvarchar", CStr(pl_ozelkod3), "", False, 0))
-            .Add(New clsFieldL("pl_partikodu", "nvarchar", CStr(pl_partikodu), "", False, 0))
+            .Add(New clsFieldL("pl_ozelkod1", "nvarchar", pl_ozelkod1, "", False, 0))
+            .Add(New clsFieldL("pl_ozelkod2", "nvarchar", pl_ozelkod2, "", False, 0))
+            .Add(New clsFieldL("pl_ozelkod3", "nvarchar", pl_ozelkod3, "", False, 0))
+            .Add(New clsFieldL("pl_partikodu", "nvarchar", pl_partikodu, "", False, 0))
             .Add(New clsFieldL("pl_lotno", "int", CStr(pl_lotno), CStr(0), False, 0))
-            .Add(New clsFieldL("pl_stokkodu", "nvarchar", CStr(pl_stokkodu), "", False, 0))
-            .Add(New clsFieldL("pl_aciklama", "nvarchar", CStr(pl_aciklama), "", False, 0))
+            .Add(New clsFieldL("pl_stokkodu", "nvarchar", pl_stokkodu, "", False, 0))
+            .Add(New clsFieldL("pl_aciklama", "nvarchar", pl_aciklama, "", False, 0))
             .Add(New clsFieldL("pl_olckalkdeg_deg1", "float", CStr(pl_olckalkdeg_deg1), CStr(0), False, 0))
             .Add(New clsFieldL("pl_olckalkdeg_deg2", "float", CStr(pl_olckalkdeg_deg2), CStr(0), False, 0))
             .Add(New clsFieldL("pl_olckalkdeg_deg3", "float", CStr(pl_olckalkdeg_deg3), CStr(0), False, 0))
@@ -898,16 +898,16 @@ HATALI:
             .Add(New clsFieldL("pl_Boy", "float", CStr(pl_Boy), CStr(0), False, 0))
             .Add(New clsFieldL("pl_Yukseklik", "float", CStr(pl_Yukseklik), CStr(0), False, 0))
             .Add(New clsFieldL("pl_OzgulAgirlik", "float", CStr(pl_OzgulAgirlik), CStr(0), False, 0))
-            .Add(New clsFieldL("pl_kod1", "nvarchar", CStr(pl_kod1), "", False, 0))
-            .Add(New clsFieldL("pl_kod2", "nvarchar", CStr(pl_kod2), "", False, 0))
-            .Add(New clsFieldL("pl_kod3", "nvarchar", CStr(pl_kod3), "", False, 0))
-            .Add(New clsFieldL("pl_kod4", "nvarchar", CStr(pl_kod4), "", False, 0))
-            .Add(New clsFieldL("pl_kod5", "nvarchar", CStr(pl_kod5), "", False, 0))
-            .Add(New clsFieldL("pl_kod6", "nvarchar", CStr(pl_kod6), "", False, 0))
-            .Add(New clsFieldL("pl_kod7", "nvarchar", CStr(pl_kod7), "", False, 0))
-            .Add(New clsFieldL("pl_kod8", "nvarchar", CStr(pl_kod8), "", False, 0))
-            .Add(New clsFieldL("pl_kod9", "nvarchar", CStr(pl_kod9), "", False, 0))
-            .Add(New clsFieldL("pl_kod10", "nvarchar", CStr(pl_kod10), "", False, 0))
+            .Add(New clsFieldL("pl_kod1", "nvarchar", pl_kod1, "", False, 0))
+            .Add(New clsFieldL("pl_kod2", "nvarchar", pl_kod2, "", False, 0))
+            .Add(New clsFieldL("pl_kod3", "nvarchar", pl_kod3, "", False, 0))
+            .Add(New clsFieldL("pl_kod4", "nvarchar", pl_kod4, "", False, 0))
+            .Add(New clsFieldL("pl_kod5", "nvarchar", pl_kod5, "", False, 0))
+            .Add(New clsFieldL("pl_kod6", "nvarchar", pl_kod6, "", False, 0))
+            .Add(New clsFieldL("pl_kod7", "nvarchar", pl_kod7, "", False, 0))
+            .Add(New clsFieldL("pl_kod8", "nvarchar", pl_kod8, "", False, 0))
+            .Add(New clsFieldL("pl_kod9", "nvarchar", pl_kod9, "", False, 0))
+            .Add(New clsFieldL("pl_kod10", "nvarchar", pl_kod10, "", False, 0))
         End With
     End Function
 
@@ -929,13 +929,13 @@ HATALI:
             .Add(New clsFieldL("pl_create_date", "datetime", CStr(pl_create_date), CStr(0), True, 16))
             .Add(New clsFieldL("pl_lastup_user", "int", CStr(pl_lastup_user), CStr(0), True, 2))
             .Add(New clsFieldL("pl_lastup_date", "datetime", CStr(pl_lastup_date), CStr(0), True, 16))
-            .Add(New clsFieldL("pl_ozelkod1", "nvarchar", CStr(pl_ozelkod1), "''", True, 4))
-            .Add(New clsFieldL("pl_ozelkod2", "nvarchar", CStr(pl_ozelkod2), "''", True, 4))
-            .Add(New clsFieldL("pl_ozelkod3", "nvarchar", CStr(pl_ozelkod3), "''", True, 4))
-            .Add(New clsFieldL("pl_partikodu", "nvarchar", CStr(pl_partikodu), "''", True, 25))
+            .Add(New clsFieldL("pl_ozelkod1", "nvarchar", pl_ozelkod1, "''", True, 4))
+            .Add(New clsFieldL("pl_ozelkod2", "nvarchar", pl_ozelkod2, "''", True, 4))
+            .Add(New clsFieldL("pl_ozelkod3", "nvarchar", pl_ozelkod3, "''", True, 4))
+            .Add(New clsFieldL("pl_partikodu", "nvarchar", pl_partikodu, "''", True, 25))
             .Add(New clsFieldL("pl_lotno", "int", CStr(pl_lotno), CStr(0), True, 4))
-            .Add(New clsFieldL("pl_stokkodu", "nvarchar", CStr(pl_stokkodu), "''", True, 25))
-            .Add(New clsFieldL("pl_aciklama", "nvarchar", CStr(pl_aciklama), "''", True, 50))
+            .Add(New clsFieldL("pl_stokkodu", "nvarchar", pl_stokkodu, "''", True, 25))
+            .Add(New clsFieldL("pl_aciklama", "nvarchar", pl_aciklama, "''", True, 50))
             .Add(New clsFieldL("pl_olckalkdeg_deg1", "float", CStr(pl_olckalkdeg_deg1), CStr(0), True, 8))
             .Add(New clsFieldL("pl_olckalkdeg_deg2", "float", CStr(pl_olckalkdeg_deg2), CStr(0), True, 8))
             .Add(New clsFieldL("pl_olckalkdeg_deg3", "float", CStr(pl_olckalkdeg_deg3), CStr(0), True, 8))
@@ -953,16 +953,16 @@ HATALI:
             .Add(New clsFieldL("pl_Boy", "float", CStr(pl_Boy), CStr(0), True, 8))
             .Add(New clsFieldL("pl_Yukseklik", "float", CStr(pl_Yukseklik), CStr(0), True, 8))
             .Add(New clsFieldL("pl_OzgulAgirlik", "float", CStr(pl_OzgulAgirlik), CStr(0), True, 8))
-            .Add(New clsFieldL("pl_kod1", "nvarchar", CStr(pl_kod1), "''", True, 10))
-            .Add(New clsFieldL("pl_kod2", "nvarchar", CStr(pl_kod2), "''", True, 10))
-            .Add(New clsFieldL("pl_kod3", "nvarchar", CStr(pl_kod3), "''", True, 10))
-            .Add(New clsFieldL("pl_kod4", "nvarchar", CStr(pl_kod4), "''", True, 10))
-            .Add(New clsFieldL("pl_kod5", "nvarchar", CStr(pl_kod5), "''", True, 10))
-            .Add(New clsFieldL("pl_kod6", "nvarchar", CStr(pl_kod6), "''", True, 10))
-            .Add(New clsFieldL("pl_kod7", "nvarchar", CStr(pl_kod7), "''", True, 10))
-            .Add(New clsFieldL("pl_kod8", "nvarchar", CStr(pl_kod8), "''", True, 10))
-            .Add(New clsFieldL("pl_kod9", "nvarchar", CStr(pl_kod9), "''", True, 10))
-            .Add(New clsFieldL("pl_kod10", "nvarchar", CStr(pl_kod10), "''", True, 10))
+            .Add(New clsFieldL("pl_kod1", "nvarchar", pl_kod1, "''", True, 10))
+            .Add(New clsFieldL("pl_kod2", "nvarchar", pl_kod2, "''", True, 10))
+            .Add(New clsFieldL("pl_kod3", "nvarchar", pl_kod3, "''", True, 10))
+            .Add(New clsFieldL("pl_kod4", "nvarchar", pl_kod4, "''", True, 10))
+            .Add(New clsFieldL("pl_kod5", "nvarchar", pl_kod5, "''", True, 10))
+            .Add(New clsFieldL("pl_kod6", "nvarchar", pl_kod6, "''", True, 10))
+            .Add(New clsFieldL("pl_kod7", "nvarchar", pl_kod7, "''", True, 10))
+            .Add(New clsFieldL("pl_kod8", "nvarchar", pl_kod8, "''", True, 10))
+            .Add(New clsFieldL("pl_kod9", "nvarchar", pl_kod9, "''", True, 10))
+            .Add(New clsFieldL("pl_kod10", "nvarchar", pl_kod10, "''", True, 10))
         End With
     End Function
 
