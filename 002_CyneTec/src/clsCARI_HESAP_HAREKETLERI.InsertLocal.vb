@@ -6,19 +6,19 @@ Partial Public Class clsCARI_HESAP_HAREKETLERI
     Function Insert_Local()
         Dim cmd As New SqlServerCe.SqlCeCommand
         Dim MyCmd As New SqlServerCe.SqlCeCommand
-        Dim RdrNck As SqlCeDataReader
+        Dim drMaxID As SqlCeDataReader
         If cha_RECno = 0 Then
             MyCmd.Connection = dbConnCE
             MyCmd.CommandText = "SELECT MAX(cha_RECno) as MAXID FROM " & pTABLENAME & " WHERE 1=1 "
             Try
-                RdrNck = MyCmd.ExecuteReader()
+                drMaxID = MyCmd.ExecuteReader()
                 Try
-                    If RdrNck.Read Then
-                        If Not IsDBNull(RdrNck("MAXID")) Then cha_RECno = CLng(RdrNck("MAXID"))
+                    If drMaxID.Read Then
+                        If Not IsDBNull(drMaxID("MAXID")) Then cha_RECno = CLng(drMaxID("MAXID"))
                     End If
                 Finally
-                    RdrNck.Close()
-                    RdrNck.Dispose()
+                    drMaxID.Close()
+                    drMaxID.Dispose()
                 End Try
             Finally
                 MyCmd.Dispose()

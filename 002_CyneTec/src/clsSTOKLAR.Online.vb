@@ -226,7 +226,7 @@ L0:     If Not IsNothing(pReader) Then pReader.Close()
         Dim SQLstr As String
         Dim bReady As Boolean = False
         Dim pReader As SqlClient.SqlDataReader
-        Dim bx As Boolean
+        Dim bInsert As Boolean
         command = New SqlClient.SqlCommand
         If Not dbConnCE.State = ConnectionState.Open Then
             MsgBox("Yerel veri tabanı bağlantısı yok!")
@@ -244,14 +244,14 @@ L0:     If Not IsNothing(pReader) Then pReader.Close()
 
         command.Connection = dbConn
         command.Transaction = trans
-        bx = True
+        bInsert = True
         If Me.sto_RECno = 0 Then
-            bx = True
+            bInsert = True
         Else
-            bx = False
+            bInsert = False
         End If
 
-        If bx Then
+        If bInsert Then
 
             SQLstr = GenerateInsertQueryOnline(pTABLENAME, "sto_", LoadFieldList)
             ' An empty statement goes to the error path and returns False.

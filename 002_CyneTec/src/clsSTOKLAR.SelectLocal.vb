@@ -17,7 +17,7 @@ Partial Public Class clsSTOKLAR
         '************************************************************************************************
         'YERELDE "SELECT" YAPAR
         '************************************************************************************************
-        Dim cmdLOCAL_Student As New SqlServerCe.SqlCeCommand()
+        Dim cmdLocal As New SqlServerCe.SqlCeCommand()
         Dim lReader As SqlServerCe.SqlCeDataReader
         ' This is set to True only after the query completes. The early exit above returns the
         ' function's default, False.
@@ -29,14 +29,14 @@ Partial Public Class clsSTOKLAR
 
         ' The connection is borrowed, not owned. This method neither opens nor closes dbConnCE, so
         ' it stays open for the caller after the read.
-        cmdLOCAL_Student.Connection = dbConnCE
+        cmdLocal.Connection = dbConnCE
 
-        cmdLOCAL_Student.CommandText = _
+        cmdLocal.CommandText = _
             "SELECT * FROM STOKLAR WHERE sto_RECno = @sto_RECno"
         ' The current value of sto_RECno is the lookup key. It is bound here, before the
         ' assignment below overwrites it with the stored value.
-        cmdLOCAL_Student.Parameters.AddWithValue("@sto_RECno", sto_RECno)
-        lReader = cmdLOCAL_Student.ExecuteReader
+        cmdLocal.Parameters.AddWithValue("@sto_RECno", sto_RECno)
+        lReader = cmdLocal.ExecuteReader
         Try
 
         ' Only the first matching row is read; any further rows are ignored. bTransfer, read at
@@ -209,7 +209,7 @@ Partial Public Class clsSTOKLAR
         Finally
         lReader.Close()
         lReader.Dispose()
-        cmdLOCAL_Student.Dispose()
+        cmdLocal.Dispose()
         End Try
 
         '***********************************************************************************************************

@@ -551,7 +551,7 @@ L1:
         Dim drSel As SqlServerCe.SqlCeDataReader
         Dim drEdit As SqlServerCe.SqlCeDataReader
 
-        Dim cBicep As clsSTOK_BEDEN_TANIMLARI
+        Dim cSTOK_BEDEN_TANIMLARI As clsSTOK_BEDEN_TANIMLARI
 
         Dim retVal As Boolean = False
 
@@ -618,16 +618,16 @@ L1:
         Do While dr.Read()
             glb_ProsesActiveRecord = glb_ProsesActiveRecord + 1
 
-            cBicep = New clsSTOK_BEDEN_TANIMLARI(True)
+            cSTOK_BEDEN_TANIMLARI = New clsSTOK_BEDEN_TANIMLARI(True)
 
-            LoadFrom_SQLDataReader(dr, cBicep)
+            LoadFrom_SQLDataReader(dr, cSTOK_BEDEN_TANIMLARI)
             If sFilter = "" Or bKaldigiYerdenDevanEt And Not bOnlyModified Then
-                cBicep.Insert_Local()
+                cSTOK_BEDEN_TANIMLARI.Insert_Local()
             Else
                 bInsert = True
                 cmdCE = New SqlServerCe.SqlCeCommand
                 cmdCE.Connection = dbConnCE
-                cmdCE.CommandText = "SELECT bdn_RECno FROM " & pTABLENAME & " " & "WHERE bdn_RECno=" & cBicep.bdn_RECno
+                cmdCE.CommandText = "SELECT bdn_RECno FROM " & pTABLENAME & " " & "WHERE bdn_RECno=" & cSTOK_BEDEN_TANIMLARI.bdn_RECno
                 drSel = cmdCE.ExecuteReader
                 If drSel.Read Then bInsert = False
                 drSel.Close()
@@ -635,9 +635,9 @@ L1:
                 cmdCE.Dispose()
 
                 If bInsert Then
-                    cBicep.Insert_Local()
+                    cSTOK_BEDEN_TANIMLARI.Insert_Local()
                 Else
-                    cBicep.Update_Local()
+                    cSTOK_BEDEN_TANIMLARI.Update_Local()
                 End If
             End If
 
