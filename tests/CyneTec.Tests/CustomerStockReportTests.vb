@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Linq
 Imports System.Data.SqlServerCe
 
-' Set-up shared by CustomerStockReportTests and PrintTests (issue 15, jobs 50-57): the ERP rows as an ERP holds
+' Set-up shared by CustomerStockReportTests and PrintTests: the ERP rows as an ERP holds
 ' them, print templates stored on the server, and the downloads of frmGuncelle that bring them to the terminal.
 Friend NotInheritable Class Kurulum
 
@@ -150,11 +150,11 @@ Friend NotInheritable Class Kurulum
 
 End Class
 
-' Jobs 50-56 (issue 15): Cari İşlemler, customer cards, the statement, visits, the stock query, the day-end reports
+' Cari İşlemler, customer cards, the statement, visits, the stock query, the day-end reports
 ' and exchange rates, against the SQL Server stand-in; and the rules they rest on.
 Public Class CustomerStockReportTests
 
-    ' Job 50: with "ask the customer" on, Cari İşlemler opens the picker first; the picked customer shows on the
+    ' With "ask the customer" on, Cari İşlemler opens the picker first; the picked customer shows on the
     ' hub and is the working default while a module (Faturalar) runs; Ana Menü drops it.
     <Fact>
     Public Sub CariIslemlerKeepsThePickedCustomerUntilAnaMenu()
@@ -191,7 +191,7 @@ Public Class CustomerStockReportTests
         End Using
     End Sub
 
-    ' Job 51: Cari Kartlar lists the cards; Yeni stores a new card (next code, bT 2) with its address and contact,
+    ' Cari Kartlar lists the cards; Yeni stores a new card (next code, bT 2) with its address and contact,
     ' Düzelt marks a downloaded card changed (bT 3), and the next send uploads both. Online, the detail panel
     ' shows the server's figures and Siparişler the customer's open orders from the server.
     <Fact>
@@ -272,7 +272,7 @@ Public Class CustomerStockReportTests
         End Using
     End Sub
 
-    ' Job 51's checks: an empty search asks first; Kaydet refuses an empty code or title, no price list and a code
+    ' Cari Kartlar's checks: an empty search asks first; Kaydet refuses an empty code or title, no price list and a code
     ' already in use; a locked customer cannot be picked except for a collection receipt.
     <Fact>
     Public Sub CariKartChecks()
@@ -344,7 +344,7 @@ Public Class CustomerStockReportTests
         End Using
     End Sub
 
-    ' Job 52: Rapor on a customer asks the date range, shows the movements in it with the balance (offline, from the
+    ' Rapor on a customer asks the date range, shows the movements in it with the balance (offline, from the
     ' movements downloaded, none here), and Yazdır previews the server's statement of the range (template CariDokum,
     ' brought by the download) and prints it, online or not.
     <Fact>
@@ -382,7 +382,7 @@ Public Class CustomerStockReportTests
         End Using
     End Sub
 
-    ' Job 53: with route tracking on, Cari İşlemler opens the visits of the route; starting the visit of C001 makes
+    ' With route tracking on, Cari İşlemler opens the visits of the route; starting the visit of C001 makes
     ' it the working customer with the "visit going on" banner, and finishing it (closed) from the route button
     ' drops the banner; the visit is stored on the terminal and reaches the server with the next send.
     <Fact>
@@ -444,7 +444,7 @@ Public Class CustomerStockReportTests
         End Using
     End Sub
 
-    ' Job 54: Stok Fiyat Sorgu finds a scanned EAN-13 whose barcode is stored without its check digit and lists its
+    ' Stok Fiyat Sorgu finds a scanned EAN-13 whose barcode is stored without its check digit and lists its
     ' quantity per warehouse and its prices, from the downloaded balances and then online (fn_DepodakiMiktar, a
     ' movement made on the server since counted); an unknown code is refused; the DEPO tab lists warehouse 1 and
     ' Yazdır prints it, from either side (template StokDokum, brought by the download).
@@ -489,7 +489,7 @@ Public Class CustomerStockReportTests
         End Using
     End Sub
 
-    ' Job 55: Raporlar prints today's day-end report (totals per document kind), sales report (per stock) and
+    ' Raporlar prints today's day-end report (totals per document kind), sales report (per stock) and
     ' collection report (with the day's balance) of the documents saved on the terminal, without preview.
     <Fact>
     Public Sub GunSonuRaporlariPrintTodaysDocuments()
@@ -528,7 +528,7 @@ Public Class CustomerStockReportTests
         End Using
     End Sub
 
-    ' Job 56 (opened from documents and receipts): the downloaded rate of the working rate kind (Ayarlar: selling)
+    ' Exchange rates (opened from documents and receipts): the downloaded rate of the working rate kind (Ayarlar: selling)
     ' shows; a rate that is not a number is
     ' refused; Kaydet stores the four rates, which the documents then use and the form shows next time.
     <Fact>

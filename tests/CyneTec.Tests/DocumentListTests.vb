@@ -2,8 +2,8 @@ Imports System.IO
 Imports System.Linq
 Imports System.Data.SqlServerCe
 
-' Jobs 41-49 (issue 15): the document lists - new, edit, delete, print, send one, send all, clear - against
-' the SQL Server stand-in; and the print query of issue 8 (a saved invoice printed to a file).
+' The document lists - new, edit, delete, print, send one, send all, clear - against the SQL Server
+' stand-in; and the invoice print query (a saved invoice printed to a file).
 Public Class DocumentListTests
     Implements IClassFixture(Of SqlStandIn), IDisposable
 
@@ -274,7 +274,7 @@ Public Class DocumentListTests
         Return TestEnv.OnForm(Of frmPrintPreview)(Sub(p) p.cmdPrint.PerformClick())
     End Function
 
-    ' Job 41: the invoice list shows a saved invoice with its customer and net; F.Gönder sends the chosen one
+    ' The invoice list shows a saved invoice with its customer and net; F.Gönder sends the chosen one
     ' with its line, Temizle takes away only the sent one, Gönder sends the rest.
     <Fact>
     Public Sub FaturalarSendOneClearSendAll()
@@ -292,7 +292,7 @@ Public Class DocumentListTests
         Assert.Equal(2, Sunucu("SELECT * FROM STOK_HAREKETLERI WHERE sth_evrakno_seri = 'FA' AND sth_stok_kod = 'S001' AND sth_miktar = 2"))
     End Sub
 
-    ' Issue 8: a saved invoice of two lines (one with a discount) printed from the invoice list to a file holds
+    ' A saved invoice of two lines (one with a discount) printed from the invoice list to a file holds
     ' its number, both lines and the net total the print query works out (140 - 10 + 23.40).
     <Fact>
     Public Sub FaturaPrintedToAFileHoldsItsLinesAndTotals()
@@ -311,7 +311,7 @@ Public Class DocumentListTests
                      sBaski.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(s) s.TrimEnd()).ToArray())
     End Sub
 
-    ' Job 42: waybills and consignment waybills in one list; Yazdır prints a waybill and a consignment waybill,
+    ' Waybills and consignment waybills in one list; Yazdır prints a waybill and a consignment waybill,
     ' F.Gönder sends the waybill, Temizle takes it away, Gönder sends the consignment.
     <Fact>
     Public Sub IrsaliyelerPrintSendOneClearSendAll()
@@ -334,7 +334,7 @@ Public Class DocumentListTests
         Assert.Equal(1, Sunucu("SELECT * FROM KONSINYE_HAREKETLERI WHERE kon_evrakno_seri = 'KN' AND kon_miktar = 3"))
     End Sub
 
-    ' Job 43: the order list; Yazdır prints an order, F.Gönder sends it, Temizle takes it away, Gönder (asking
+    ' The order list; Yazdır prints an order, F.Gönder sends it, Temizle takes it away, Gönder (asking
     ' first) sends the other.
     <Fact>
     Public Sub SiparislerPrintSendOneClearSendAll()
@@ -354,7 +354,7 @@ Public Class DocumentListTests
         Assert.Equal(2, Sunucu("SELECT * FROM SIPARISLER WHERE sip_evrakno_seri = 'SP' AND sip_miktar = 4"))
     End Sub
 
-    ' Job 44: a warehouse transfer slip and an inter-warehouse order; Yazdır prints the slip, and the order
+    ' A warehouse transfer slip and an inter-warehouse order; Yazdır prints the slip, and the order
     ' through the preview; F.Gönder sends the slip, Temizle takes it away, Gönder sends the order.
     <Fact>
     Public Sub AmbarFisleriPrintSendOneClearSendAll()
@@ -390,7 +390,7 @@ Public Class DocumentListTests
         Assert.Equal(1, Sunucu("SELECT * FROM STOK_HAREKETLERI WHERE sth_evrakno_seri = 'AV' AND sth_evraktip = 6"))
     End Sub
 
-    ' Job 45: a production slip (consumption for a work order); Yazdır prints it, Gönder sends it, Temizle
+    ' A production slip (consumption for a work order); Yazdır prints it, Gönder sends it, Temizle
     ' clears it.
     <Fact>
     Public Sub UretimFisleriPrintSendAndClear()
@@ -413,7 +413,7 @@ Public Class DocumentListTests
         Assert.Equal(1, Sunucu("SELECT * FROM STOK_HAREKETLERI WHERE sth_evrakno_seri = 'UR' AND sth_cins = 7"))
     End Sub
 
-    ' Job 46: counts listed by number with their warehouse and total; F.Gönder sends one to SAYIM_SONUCLARI,
+    ' Counts listed by number with their warehouse and total; F.Gönder sends one to SAYIM_SONUCLARI,
     ' Temizle takes it away, Gönder sends the other.
     <Fact>
     Public Sub SayimlarSendOneClearSendAll()
@@ -430,7 +430,7 @@ Public Class DocumentListTests
         Assert.Equal(2, Sunucu("SELECT * FROM SAYIM_SONUCLARI WHERE sym_Stokkodu = 'S001' AND sym_miktar1 = 7"))
     End Sub
 
-    ' Job 47: expense vouchers of two rows listed with their total; Yazdır prints one through the preview,
+    ' Expense vouchers of two rows listed with their total; Yazdır prints one through the preview,
     ' F.Gönder sends it, Temizle takes it away, Gönder sends the other.
     <Fact>
     Public Sub MasrafPrintSendOneClearSendAll()
@@ -452,7 +452,7 @@ Public Class DocumentListTests
         Assert.Equal(4, Sunucu("SELECT * FROM CARI_HESAP_HAREKETLERI WHERE cha_evrakno_seri = 'MS' AND cha_evrak_tip = 37 AND cha_kasa_hizkod = 'M01'"))
     End Sub
 
-    ' Job 48: a collection receipt; Yazdır prints it through the preview; Gönder refuses a number the server
+    ' A collection receipt; Yazdır prints it through the preview; Gönder refuses a number the server
     ' already has ("Evrak numaraları sistemde mevcut"), so Temizle keeps it; once the number is free Gönder
     ' sends it.
     <Fact>
@@ -481,7 +481,7 @@ Public Class DocumentListTests
         Assert.Equal(1, Sunucu("SELECT * FROM CARI_HESAP_HAREKETLERI WHERE cha_evrakno_seri = 'TH' AND cha_meblag = 50"))
     End Sub
 
-    ' Job 49: labels; Yazdır prints the chosen label through its template, F.Gönder sends it to the server's
+    ' Labels; Yazdır prints the chosen label through its template, F.Gönder sends it to the server's
     ' tbEtiketPrint, Temizle takes it away, B.Gönder with glb_bEtiketleriMiktoTablosunaKaydet = 1 puts the
     ' rest into ETIKETBAS under the label series and moves the number on.
     <Fact>

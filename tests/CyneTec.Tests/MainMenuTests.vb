@@ -1,4 +1,4 @@
-' Job 11 (edition gating of the main menu) and job 13 (Bağ.Test Et against the SQL Server stand-in).
+' Edition gating of the main menu and Bağ.Test Et against the SQL Server stand-in.
 Public Class MainMenuTests
     Implements IClassFixture(Of SqlStandIn)
 

@@ -3,7 +3,7 @@ Imports System.Linq
 Imports System.Net
 Imports System.Net.Sockets
 
-' Job 57 (issue 15): preview and print through frmPrintPreview to the serial printer stand-in, a network printer
+' Preview and print through frmPrintPreview to the serial printer stand-in, a network printer
 ' on 127.0.0.1 and a file, with the templates the download brings; and frmPrintPreview's rules.
 Public Class PrintTests
 
@@ -32,7 +32,7 @@ Public Class PrintTests
         Return p.TabControl1.TabPages.Cast(Of TabPage)().Select(Function(t) t.Controls.OfType(Of TextBox)().First().Text).ToArray()
     End Function
 
-    ' Job 57: the warehouse list of Stok Sorgu with a template of 4-line pages (page header and footer, ESC @
+    ' The warehouse list of Stok Sorgu with a template of 4-line pages (page header and footer, ESC @
     ' before each job, form feed after each copy) brought by the download. The preview shows two pages; Tümünü
     ' Yazdır sends two copies to the serial port, Sayfa 2 Yaz sends page 2 to the network printer, and with file
     ' output the print goes to a file and the preview closes.

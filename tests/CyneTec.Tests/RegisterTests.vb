@@ -1,7 +1,7 @@
 Imports System.IO
 
-' Jobs 5-8: frmRegister's agreement, licence information, upgrade and settings export/import, against the
-' licence stand-in (job 4, the refused activation, is in StartupTests).
+' frmRegister's agreement, licence information, upgrade and settings export/import, against the
+' licence stand-in (the refused activation is in StartupTests).
 Public Class RegisterTests
     Implements IClassFixture(Of LicenceStandIn)
 

@@ -1,5 +1,5 @@
-' Jobs 27-32 (invoices, waybills, bulk return waybill, orders) through frmFisTipSelect, frmFis and frmFisItem,
-' and issue 7's quantity typed on frmInputPanel. Master data goes into the local db by the table classes.
+' Invoices, waybills, bulk return waybill and orders through frmFisTipSelect, frmFis and frmFisItem, and the
+' quantity typed on frmInputPanel. Master data goes into the local db by the table classes.
 Imports System.Linq
 Imports System.Data.SqlServerCe
 
@@ -183,7 +183,7 @@ Public Class SalesDocumentTests
         Return Format(d, "#,##0.00")
     End Function
 
-    ' Job 27: an open and a closed wholesale invoice for C001; S001 costs 10 USD = 300 TL at the rate 30, tax 4 is %18.
+    ' An open and a closed wholesale invoice for C001; S001 costs 10 USD = 300 TL at the rate 30, tax 4 is %18.
     ' The open one has a 10% line discount (frmFisItem) and a 5% general discount 2 (frmFis), both typed on the number
     ' pad, and debits the customer's balance and movements; the closed one is booked on the cash box K01 (account kind
     ' 4, so its subtotal is the net total). A third, in a second unit, converts its quantity once though saved twice.
@@ -229,7 +229,7 @@ Public Class SalesDocumentTests
         Assert.Equal("S002|2|24", Satirlar("SELECT sth_stok_kod,sth_birim_pntr,sth_miktar FROM STOK_HAREKETLERI WHERE sth_evrakno_sira = 3"))
     End Sub
 
-    ' Job 27's order option (order selection on, offline): a downloaded open order (bTransfer -1, 3 x S001 at 250) is
+    ' The invoice's order option (order selection on, offline): a downloaded open order (bTransfer -1, 3 x S001 at 250) is
     ' picked with "Sipariş Seç" (frmSiparisSelect2); the scanned 2 go onto the order line at the order's price; Kaydet
     ' warns that the order stays open, and the save marks 2 as delivered.
     <Fact>
@@ -253,8 +253,8 @@ Public Class SalesDocumentTests
         Assert.Equal("100|3|2|-2", Satirlar("SELECT sip_RECno,sip_miktar,sip_teslim_miktar,bTransfer FROM SIPARISLER"))
     End Sub
 
-    ' Job 28: "Fatura Açık İade Alış" takes goods back in (cha_evrak_tip 0, return, credit): 3.5 x S002 at 50 TL, the
-    ' quantity typed on frmInputPanel's number pad (issue 7); the stock rises, the customer's balance falls.
+    ' "Fatura Açık İade Alış" takes goods back in (cha_evrak_tip 0, return, credit): 3.5 x S002 at 50 TL, the
+    ' quantity typed on frmInputPanel's number pad; the stock rises, the customer's balance falls.
     <Fact>
     Public Sub IadeAlisFaturasi()
         Hazirla()
@@ -271,7 +271,7 @@ Public Class SalesDocumentTests
         Assert.Equal(2L, glb_FatAlisGuncelSira)
     End Sub
 
-    ' Job 29: the sales-return invoice is offered only by the shortcut list; Fatura_AcikToptanSatisIade books a return
+    ' The sales-return invoice is offered only by the shortcut list; Fatura_AcikToptanSatisIade books a return
     ' on the sales side (cha_evrak_tip 63, return, debit) and takes the goods out of the warehouse.
     <Fact>
     Public Sub SatisIadeFaturasiKisayoldan()
@@ -286,7 +286,7 @@ Public Class SalesDocumentTests
         Assert.Equal("K01|4|1", Satirlar("SELECT cha_kod,cha_cari_cins,cha_tpoz FROM CARI_HESAP_HAREKETLERI WHERE cha_cinsi = 13"))
     End Sub
 
-    ' Job 30: sales, sales-return, purchase (into DEPO2, picked with frmDepoSelect), consignment purchase and
+    ' Sales, sales-return, purchase (into DEPO2, picked with frmDepoSelect), consignment purchase and
     ' purchase-return waybills from "İrsaliyeler → Yeni". Each numbers from its own series; consignment goes to
     ' KONSINYE_HAREKETLERI and leaves the stock balance alone.
     <Fact>
@@ -317,7 +317,7 @@ Public Class SalesDocumentTests
         Assert.Equal("S001|" & F2(2) & vbLf & F2(708), Oku(Sub(f) f.FormEdit_Irsaliye(1)))
     End Sub
 
-    ' Job 31: bulk return waybill. Scanned items are grouped per supplier (sto_sat_cari_kod); an item without a supplier
+    ' Bulk return waybill. Scanned items are grouped per supplier (sto_sat_cari_kod); an item without a supplier
     ' is refused; Kaydet writes one purchase-return waybill per supplier, numbered on from the waybill series. A second
     ' form shows the checks: row delete asks, the number must be numeric and must not be taken.
     <Fact>
@@ -368,7 +368,7 @@ Public Class SalesDocumentTests
                       "Kaydetmek istediğinizden emin misiniz?", "Aynı evrak seri ve sıra numarasından başka bir kayıt daha var!" & vbCrLf & "Evrak Seri:I  Sıra No:2"}, TestEnv.Messages)
     End Sub
 
-    ' Job 32: orders from "Siparişler → Yeni". The received order goes to SIPARISLER (fileid 21), the proforma given
+    ' Orders from "Siparişler → Yeni". The received order goes to SIPARISLER (fileid 21), the proforma given
     ' order to PROFORMA_SIPARISLER (fileid 22); neither moves stock or customer balances. The edition resource grants
     ' no key for the normal given order (403) or the export order (404), so the chooser refuses both.
     <Fact>
@@ -398,10 +398,10 @@ Public Class SalesDocumentTests
         Assert.Equal("S002|" & F2(2) & vbLf & F2(118), Oku(Sub(f) f.FormEdit_Proforma(1)))
     End Sub
 
-    ' Issue 19: the customer picker, the document's "Liste" tab and the stock picker of "(+)" open with an empty grid; a
+    ' The customer picker, the document's "Liste" tab and the stock picker of "(+)" open with an empty grid; a
     ' tap on it and then on the search box (the focus leaves the grid), and Seç before Listele, raise no error; the
-    ' searches and the line still work. Issue 22: the grids show no append line: a search that finds nothing, then a tap,
-    ' a double tap or Seç, picks nothing and raises nothing; the next search lists its rows. Issue 25: after the empty
+    ' searches and the line still work. The grids show no append line: a search that finds nothing, then a tap,
+    ' a double tap or Seç, picks nothing and raises nothing; the next search lists its rows. After the empty
     ' search, Enter on a code that lists two customers, a tap on the second and Seç pick the second.
     <Fact>
     Public Sub SecicilerBosListedenAyrilir()

@@ -1,6 +1,6 @@
-' Jobs 9-12 and 14-19: what's new, staff at start, the main menu, Ayarlar (server test, saving every tab, printer
-' test page, local database reset), Paramatre, the online/offline switch and the shortcuts; with issue 7's
-' frmSifre and frmPrintDesigners in Ayarlar and issue 8's SetProperty (settings back after a restart).
+' What's new, staff at start, the main menu, Ayarlar (server test, saving every tab, printer test page, local
+' database reset), Paramatre, the online/offline switch and the shortcuts; with frmSifre and frmPrintDesigners in
+' Ayarlar and SetProperty (settings back after a restart).
 Imports System.IO
 Imports System.Linq
 Imports System.Net
@@ -152,7 +152,7 @@ Public Class SettingsTests
         End Try
     End Sub
 
-    ' Job 11: the labels (version, demo count, the unfinished download), the two pages, İş Sonu answered No then Yes.
+    ' The main menu's labels (version, demo count, the unfinished download), the two pages, İş Sonu answered No then Yes.
     <Fact>
     Public Sub MainMenuPagesLabelsAndIsSonu()
         TestEnv.BehindLicence(typUrun.DEMO, True)
@@ -173,7 +173,7 @@ Public Class SettingsTests
         Assert.Equal(2, TestEnv.Messages.Count)
     End Sub
 
-    ' Job 12 and issue 7: Ayarlar asks its password (wrong, cancelled, then right); Bağlantı Testi with the typed
+    ' Ayarlar asks its password (wrong, cancelled, then right); Bağlantı Testi with the typed
     ' server values on the stand-in's port, on another service's port, and with a port that is not a number.
     <Fact>
     Public Sub AyarlarPasswordAndConnectionTest()
@@ -223,7 +223,7 @@ Public Class SettingsTests
         Assert.Equal("", GetSetting("DBServerName"))
     End Sub
 
-    ' Job 14, issue 7 (a template chosen through frmPrintDesigners; issue 18, the production one) and issue 8 (SetProperty): Kaydet refuses a port
+    ' Kaydet, with templates chosen through frmPrintDesigners (also the production one) and SetProperty, refuses a port
     ' and working years that are not numbers or outside 2010..2050, then saves every tab; after a restart each value
     ' is back in its variable, and Ayarlar shows it again.
     <Fact>
@@ -284,7 +284,7 @@ Public Class SettingsTests
         Assert.Equal({"1500", "2050", "FATURA-A5", "True", "True", "True", "[H] Yerel Ayarlara Girebilsin"}, s)
     End Sub
 
-    ' Job 15: the test page to the serial stand-in (the chosen port COM2, not the saved COM4), to a network
+    ' The test page to the serial stand-in (the chosen port COM2, not the saved COM4), to a network
     ' printer on 127.0.0.1 and to the file; a baud rate, a printer address and a printer port that are refused.
     <Fact>
     Public Sub PrinterTestPageGoesToTheSerialPortTheNetworkAndAFile()
@@ -329,7 +329,7 @@ Public Class SettingsTests
         End Try
     End Sub
 
-    ' Job 16: a wrong password is refused, No keeps the database, Yes creates it anew without the saved settings.
+    ' Local database reset: a wrong password is refused, No keeps the database, Yes creates it anew without the saved settings.
     <Fact>
     Public Sub TheLocalDatabaseIsResetOnlyWithItsPassword()
         SaveSetting("DBServerName", "erp")
@@ -354,7 +354,7 @@ Public Class SettingsTests
         Assert.Equal({"1433", "pelletor"}, {GetSetting("DBPort"), GetSetting("DBUserName")})
     End Sub
 
-    ' Job 17: Paramatre from the menu's second page refuses sequence numbers that are not numbers, then saves the
+    ' Paramatre from the menu's second page refuses sequence numbers that are not numbers, then saves the
     ' series, numbers and warehouse, which a restart loads; kisit_YerelAyarlarGiris = 0 keeps it shut.
     <Fact>
     Public Sub ParamatreChecksNumbersAndSaves()
@@ -383,7 +383,7 @@ Public Class SettingsTests
         Assert.DoesNotContain("frmYerelAyarlar", TestEnv.FormsSeen)
     End Sub
 
-    ' Job 18: in a document the menu item flips the five online flags, saves them and shows ON/OFF.
+    ' In a document the menu item flips the five online flags, saves them and shows ON/OFF.
     <Fact>
     Public Sub OnlineOfflineFlipsTheFiveFlags()
         AnaTablolar()
@@ -407,7 +407,7 @@ Public Class SettingsTests
         Assert.Equal({"ON1111111111", "OFF0000000000"}, s)
     End Sub
 
-    ' Job 19: Paramatre's Kısayollar puts a document type on shortcut 1, a restart keeps it, and the main menu's
+    ' Paramatre's Kısayollar puts a document type on shortcut 1, a restart keeps it, and the main menu's
     ' shortcut 1 opens that document directly; the unassigned shortcut 2 opens nothing, also with serial entry on, in
     ' the main menu and in Cari İşlemler.
     <Fact>

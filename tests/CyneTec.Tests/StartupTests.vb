@@ -1,6 +1,6 @@
 Imports System.IO
 
-' Jobs 1-4 and 11: the start-up as Main runs it, and the register form against the licence stand-in.
+' The start-up as Main runs it, and the register form against the licence stand-in.
 Public Class StartupTests
     Implements IClassFixture(Of LicenceStandIn)
 
@@ -48,7 +48,7 @@ Public Class StartupTests
         Assert.Equal("127.0.0.1", sServer)
     End Sub
 
-    ' Job 4: "DEMO" (the form's default key) is sent to the licence server, which refuses; nothing is written.
+    ' Activation: "DEMO" (the form's default key) is sent to the licence server, which refuses; nothing is written.
     <Fact>
     Public Sub RegisteringDemoShowsTheRefusal()
         Dim sProgram As String = TestEnv.FreshProgram()
@@ -79,7 +79,7 @@ Public Class StartupTests
         Assert.Equal("1", GetSetting("glb_AcceptLicense"))
     End Sub
 
-    ' Job 4: a key that fails the form's own check leaves Etkinleştir disabled and sends nothing.
+    ' Activation: a key that fails the form's own check leaves Etkinleştir disabled and sends nothing.
     <Fact>
     Public Sub AWrongKeyIsRejectedByTheForm()
         TestEnv.FreshProgram()

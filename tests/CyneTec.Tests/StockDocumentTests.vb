@@ -1,5 +1,5 @@
-' Jobs 33-40 (warehouse slips, Otofiş, production slips with the bill of materials, stock count, expense voucher,
-' the line helpers, label print job, collection receipt) from the list forms the menu opens, through the entry
+' Warehouse slips, Otofiş, production slips with the bill of materials, stock count, expense voucher, the line
+' helpers, label print job and collection receipt, from the list forms the menu opens, through the entry
 ' forms and their lookups. Master data goes into the local db as the download leaves it (the table classes).
 Imports System.Linq
 Imports System.Data.SqlServerCe
@@ -113,7 +113,7 @@ Public Class StockDocumentTests
         Return s
     End Function
 
-    ' Job 33: transfer, inter-warehouse order and inter-warehouse sale slips saved from frmAmbarFisleri and read
+    ' Transfer, inter-warehouse order and inter-warehouse sale slips saved from frmAmbarFisleri and read
     ' back by Düzelt; the edition offers no transfer (virman), consumption or product entry slip.
     <Fact>
     Public Sub AmbarFisleri()
@@ -153,7 +153,7 @@ Public Class StockDocumentTests
         Assert.Equal(2, glb_AmbarFisiGuncelSira)
     End Sub
 
-    ' Job 33, the checks of a transfer slip: two equal warehouses refuse the scan and the save, an empty slip and a
+    ' The checks of a transfer slip: two equal warehouses refuse the scan and the save, an empty slip and a
     ' date outside the working year are refused, the demo takes five lines; nothing is saved.
     <Fact>
     Public Sub AmbarFisiKontrolleri()
@@ -187,7 +187,7 @@ Public Class StockDocumentTests
         Assert.Equal("", Satirlar("SELECT sth_RECno FROM STOK_HAREKETLERI"))
     End Sub
 
-    ' Job 34: Araçlar > Otofiş turns a transfer slip into an inter-warehouse order from the slip's entry warehouse
+    ' Araçlar > Otofiş turns a transfer slip into an inter-warehouse order from the slip's entry warehouse
     ' to the one chosen; cancelling the choice creates nothing. The order is read back by Düzelt.
     <Fact>
     Public Sub Otofis()
@@ -232,7 +232,7 @@ Public Class StockDocumentTests
         Assert.Equal("DS7 2-DEPO2>1-DEPO1 1", sOkunan)
     End Sub
 
-    ' Job 35: the edition's type chooser refuses production slips (resUrunYetkilendirme has no 1200 key), so they are
+    ' The edition's type chooser refuses production slips (resUrunYetkilendirme has no 1200 key), so they are
     ' entered through frmFisUretim.FormNew as Yeni opens it for an accepted type: an issue to production that pulls
     ' the bill of materials of P1 for 3 pieces (K1 x1, K2 x4 each) and a product entry of 3 x P1 under work order
     ' IE1. The checks: no warehouse, quantity not numeric, no work order. Read back by Düzelt.
@@ -328,7 +328,7 @@ Public Class StockDocumentTests
         Assert.Equal("K2,K1", sOkunan) ' the newest line on top
     End Sub
 
-    ' Job 36: a count of shelf R-07 in warehouse 2 (5 + 2 x S001) from frmSayimlar, with its checks (no line,
+    ' A count of shelf R-07 in warehouse 2 (5 + 2 x S001) from frmSayimlar, with its checks (no line,
     ' quantity not numeric, a third line past a line limit of 2, no warehouse), saved to SAYIM_SONUCLARI and read
     ' back by Düzelt.
     <Fact>
@@ -368,7 +368,7 @@ Public Class StockDocumentTests
         Assert.Equal("1 R-07 2-DEPO2 2", sOkunan)
     End Sub
 
-    ' Job 37: an expense voucher from frmMasraf on cash box K01 with two expense accounts (12.50 and 30), the amount
+    ' An expense voucher from frmMasraf on cash box K01 with two expense accounts (12.50 and 30), the amount
     ' checks of frmMasrafFisItem, saved as CARI_HESAP_HAREKETLERI type 37 and read back by Düzelt.
     <Fact>
     Public Sub Masraf()
@@ -421,7 +421,7 @@ Public Class StockDocumentTests
         Assert.Equal(2, glb_MasrafGuncelSira)
     End Sub
 
-    ' Job 38, new barcode and lot inside a transfer slip: an unknown EAN-8 is defined on S001 by frmBarkodTanimla
+    ' New barcode and lot inside a transfer slip: an unknown EAN-8 is defined on S001 by frmBarkodTanimla
     ' (checks: EAN-13 length, no stock, a barcode already defined) and the scan goes on; L001 is lot tracked, its
     ' lot P24/7 is made in frmPartiLotItem (checks: no lot code, lot and quality values numeric, the same lot twice)
     ' and chosen in frmPartiLotSelect, after a filter finding none where Seç does nothing. Both wait as new (bTransfer 2)
@@ -482,7 +482,7 @@ Public Class StockDocumentTests
         Assert.Equal("S001|2||0;L001|1|P24|7", Satirlar("SELECT sth_stok_kod,sth_miktar,sth_parti_kodu,sth_lot_no FROM STOK_HAREKETLERI ORDER BY sth_satirno"))
     End Sub
 
-    ' Job 38, the other line helpers: exchange rates entered in frmDovizKurlari (USD not numeric, then 30.5 from
+    ' The other line helpers: exchange rates entered in frmDovizKurlari (USD not numeric, then 30.5 from
     ' the number pad) go to tbDOVIZ_KURLARI; the price of S001 is taken from the local price list, the online price
     ' list is refused offline; "Stokları dosyaya yaz" writes the stock list and the slip follows each scan to its file.
     <Fact>
@@ -533,7 +533,7 @@ Public Class StockDocumentTests
         Assert.Equal("S001;VIDA;2; " & BARKOD, IO.File.ReadAllText("/My Documents/KF-1.txt").Trim())
     End Sub
 
-    ' Job 39: a label job from Araçlar > Etiket: S001 looked up by barcode, its price from list 1, 3 copies, saved to
+    ' A label job from Araçlar > Etiket: S001 looked up by barcode, its price from list 1, 3 copies, saved to
     ' the local tbEtiketPrint (an empty one is refused). Yazdır, hidden in the designer (its handler is called),
     ' writes the job straight into the server's tbEtiketPrint.
     <Fact>
@@ -568,7 +568,7 @@ Public Class StockDocumentTests
         End Using
     End Sub
 
-    ' Job 40: a collection receipt from frmTahsilatMakbuzlari for C001: cash 100 (once refused while no cash box is
+    ' A collection receipt from frmTahsilatMakbuzlari for C001: cash 100 (once refused while no cash box is
     ' set), a cheque of 250 and a note of 300 with due dates and a card payment of 50; the checks before a customer
     ' and a line are chosen. Saved as CARI_HESAP_HAREKETLERI type 1 with ODEME_EMIRLERI, the balance down by 700;
     ' read back by Düzelt; the same number again and a number that is not numeric are refused.

@@ -1,8 +1,8 @@
 Imports System.IO
 Imports System.Data.SqlServerCe
 
-' Jobs 20-26 (issue 13) and the route upload (issue 8): Güncelle, the full download and its resume, deleting the
-' downloaded orders, compacting, Araçlar Gönder / Temizle / İnt. Aç, against the SQL Server stand-in.
+' Güncelle, the full download and its resume, deleting the downloaded orders, compacting, Araçlar Gönder /
+' Temizle / İnt. Aç and the route upload, against the SQL Server stand-in.
 Public Class SyncTests
 
     ' ERP cards: a customer of rep T1 with its address, a stock card with barcode, price and warehouse
@@ -69,7 +69,7 @@ Public Class SyncTests
                       End Sub, oSteps.ToArray())
     End Sub
 
-    ' Job 21 (and DUR of job 20): DUR stops the full download in step 8 (300 more stock cards) and closing
+    ' The full download and DUR: DUR stops the full download in step 8 (300 more stock cards) and closing
     ' meanwhile is refused; the next run resumes step 8 after the cards it has and ends with every card once,
     ' the template file and the step cleared.
     <Fact>
@@ -124,7 +124,7 @@ Public Class SyncTests
                       End Sub, oSteps.ToArray())
     End Sub
 
-    ' Job 20: Seçili Olanları İndir runs every ticked step (Kartlar: the changed cards) into its local table; the
+    ' Seçili Olanları İndir runs every ticked step (Kartlar: the changed cards) into its local table; the
     ' choices are saved on closing.
     <Fact>
     Public Sub SeciliOlanlariIndirFillsEachStepsTable()
@@ -165,7 +165,7 @@ Public Class SyncTests
         End Using
     End Sub
 
-    ' Job 20 rules: the order steps need glb_SiparisSecimi 1 and a kisit_ setting of "0" locks its step; unsent
+    ' Seçili Olanları İndir's rules: the order steps need glb_SiparisSecimi 1 and a kisit_ setting of "0" locks its step; unsent
     ' movements refuse the balances and ask before the stock balances, unsent visits refuse the route; after a
     ' failed step Devam? No skips the steps after it.
     <Fact>
@@ -208,7 +208,7 @@ Public Class SyncTests
         End Using
     End Sub
 
-    ' Job 22: Sil of each downloaded order kind is refused while invoices, waybills or warehouse slips are unsent;
+    ' Sil of each downloaded order kind is refused while invoices, waybills or warehouse slips are unsent;
     ' once they are sent it deletes the downloaded (bTransfer -1/-2) orders only.
     <Fact>
     Public Sub SilDeletesDownloadedOrdersOnlyAfterInvoicesAndWaybillsAreSent()
@@ -243,7 +243,7 @@ Public Class SyncTests
         Assert.Equal(0, CInt(TestEnv.Local("SELECT COUNT(*) FROM DEPOLAR_ARASI_SIPARISLER")))
     End Sub
 
-    ' Job 23: Database Optimize - Başla compacts the local database in place and records the day; the tick is
+    ' Database Optimize - Başla compacts the local database in place and records the day; the tick is
     ' preset from the DB Servis schedule: due daily after three days, not due on the day of the compaction.
     <Fact>
     Public Sub DatabaseOptimizeCompactsInPlaceAndRecordsTheDay()
@@ -332,7 +332,7 @@ Public Class SyncTests
                       End Sub, oSteps.ToArray())
     End Sub
 
-    ' Job 24: Gönder sends a new customer (renumbered past the server's code, with its address), a new lot and
+    ' Gönder sends a new customer (renumbered past the server's code, with its address), a new lot and
     ' barcode, a closed visit and every document kind, each as its batch, and marks each sent; an invoice whose series and
     ' number the server holds is refused with the program's message and stays unsent.
     <Fact>
@@ -390,7 +390,7 @@ Public Class SyncTests
         End Using
     End Sub
 
-    ' Job 25: Temizle deletes the sent documents of every kind with their lines and keeps the unsent ones.
+    ' Temizle deletes the sent documents of every kind with their lines and keeps the unsent ones.
     <Fact>
     Public Sub TemizleDeletesOnlySentDocuments()
         Using erp As New SqlStandIn
@@ -409,7 +409,7 @@ Public Class SyncTests
         Next
     End Sub
 
-    ' Issue 8: the route and route-plan steps bring today's visit and task of rep T1; the visit closed on the
+    ' Route upload: the route and route-plan steps bring today's visit and task of rep T1; the visit closed on the
     ' terminal (frmZiyaretTakip) and the task done (frmFis.KaydetRoot) go back to the server and are marked sent.
     <Fact>
     Public Sub ClosedVisitAndDoneTaskGoBackToTheServer()
@@ -439,7 +439,7 @@ Public Class SyncTests
         End Using
     End Sub
 
-    ' Job 26: İnt. Aç sends a GET for the register address (here the licence stand-in) and shows nothing.
+    ' İnt. Aç sends a GET for the register address (here the licence stand-in) and shows nothing.
     <Fact>
     Public Sub IntAcRequestsTheRegisterAddress()
         TestEnv.FreshProgram()
