@@ -215,9 +215,9 @@ hata:
                 ' The barcode row's size and colour numbers decide which entry FillRenkBeden
                 ' preselects. Both default to 0, which matches no entry, because entries are
                 ' numbered from 1.
-                nBedenID = IfDBNull(Myreader_CE("bar_bedenpntr"), CInt(0))
-                nRenkID = IfDBNull(Myreader_CE("bar_renkpntr"), CInt(0))
-                nBirimPntr = CInt(IfDBNull(Myreader_CE("bar_birimpntr"), CInt(0)))
+                nBedenID = IfDBNull(Myreader_CE("bar_bedenpntr"), 0)
+                nRenkID = IfDBNull(Myreader_CE("bar_renkpntr"), 0)
+                nBirimPntr = CInt(IfDBNull(Myreader_CE("bar_birimpntr"), 0))
 
                 mAgirlik1 = CDbl(IfDBNull(Myreader_CE("sto_birim1_agirlik"), CDbl(0)))
                 mAgirlik2 = CDbl(IfDBNull(Myreader_CE("sto_birim2_agirlik"), CDbl(0)))
@@ -276,9 +276,9 @@ hata:
 
                 txtStokKodu.Text = IfDBNull(Myreader("sto_kod"), "")
                 txtStokIsmi.Text = IfDBNull(Myreader("sto_isim"), "")
-                nBedenID = IfDBNull(Myreader("bar_bedenpntr"), CInt(0))
-                nRenkID = IfDBNull(Myreader("bar_renkpntr"), CInt(0))
-                nBirimPntr = CInt(IfDBNull(Myreader("bar_birimpntr"), CInt(0)))
+                nBedenID = IfDBNull(Myreader("bar_bedenpntr"), 0)
+                nRenkID = IfDBNull(Myreader("bar_renkpntr"), 0)
+                nBirimPntr = CInt(IfDBNull(Myreader("bar_birimpntr"), 0))
 
                 mAgirlik1 = CDbl(IfDBNull(Myreader("sto_birim1_agirlik"), CDbl(0)))
                 mAgirlik2 = CDbl(IfDBNull(Myreader("sto_birim2_agirlik"), CDbl(0)))
@@ -684,7 +684,7 @@ DELIVER:
 
             While Myreader_CE.Read
                 cBarkodFiyatListesi = New clsSTOK_SATIS_FIYAT_LISTELERI(True)
-                cBarkodFiyatListesi.sfiyat_listesirano = CInt(IfDBNull(Myreader_CE("sfiyat_listesirano"), CInt(0)))
+                cBarkodFiyatListesi.sfiyat_listesirano = CInt(IfDBNull(Myreader_CE("sfiyat_listesirano"), 0))
                 cBarkodFiyatListesi.sfiyat_fiyati = CDbl(IfDBNull(Myreader_CE("sfiyat_fiyati"), CDbl(0)))
                 colBarkodFiyatListesi.Add(cBarkodFiyatListesi)
                 bLocalReturn = True
@@ -717,7 +717,7 @@ DELIVER:
 
             While Myreader.Read
                 cBarkodFiyatListesi = New clsSTOK_SATIS_FIYAT_LISTELERI(True)
-                cBarkodFiyatListesi.sfiyat_listesirano = CInt(IfDBNull(Myreader("sfiyat_listesirano"), CInt(0)))
+                cBarkodFiyatListesi.sfiyat_listesirano = CInt(IfDBNull(Myreader("sfiyat_listesirano"), 0))
                 cBarkodFiyatListesi.sfiyat_fiyati = CDbl(IfDBNull(Myreader("sfiyat_fiyati"), CDbl(0)))
                 colBarkodFiyatListesi.Add(cBarkodFiyatListesi)
                 bLocalReturn = True
@@ -1008,8 +1008,8 @@ hata:
 
             ' Prices are saved as formatted text with two decimals, e.g. 1234.5 gives "1,234.50".
             ' The separators follow the device culture.
-            .sFiyat1 = CStr(Format(m_mFiyat1, "#,##0.00"))
-            .sFiyat2 = CStr((Format(m_mFiyat2, "#,##0.00")))
+            .sFiyat1 = Format(m_mFiyat1, "#,##0.00")
+            .sFiyat2 = Format(m_mFiyat2, "#,##0.00")
             ' A nonzero ID updates the existing local row. Otherwise a new one is inserted.
             If .nEtiketPrintID = 0 Then
                 .Insert_Local()

@@ -483,7 +483,7 @@ handler:
         ' a PageHeader column. Otherwise they stay empty.
         sPageBandCode = "1"
         For i = 0 To ds.Tables("Design").Columns.Count - 1
-            If ds.Tables("Design").Columns(CInt(i)).ToString = "PageHeader" Then
+            If ds.Tables("Design").Columns(i).ToString = "PageHeader" Then
                 sPageBandCode = "2"
                 Exit For
             End If

@@ -263,7 +263,7 @@ ErrorHandler:
         DBComm.Parameters.AddWithValue("@seri", STOK_HAREKETLERI.sth_evrakno_seri)
         ' Series quotes are doubled because this filter is built as literal SQL text, not passed
         ' as a parameter.
-        sSQL = "AND sth_tip=" & STOK_HAREKETLERI.sth_tip & " AND sth_cins=" & STOK_HAREKETLERI.sth_cins & " AND sth_normal_iade=" & STOK_HAREKETLERI.sth_normal_iade & " AND sth_evraktip=" & STOK_HAREKETLERI.sth_evraktip & " AND sth_evrakno_seri='" & Replace(CStr(STOK_HAREKETLERI.sth_evrakno_seri), "'", "''") & "' AND sth_evrakno_sira=" & STOK_HAREKETLERI.sth_evrakno_sira & ""
+        sSQL = "AND sth_tip=" & STOK_HAREKETLERI.sth_tip & " AND sth_cins=" & STOK_HAREKETLERI.sth_cins & " AND sth_normal_iade=" & STOK_HAREKETLERI.sth_normal_iade & " AND sth_evraktip=" & STOK_HAREKETLERI.sth_evraktip & " AND sth_evrakno_seri='" & Replace(STOK_HAREKETLERI.sth_evrakno_seri, "'", "''") & "' AND sth_evrakno_sira=" & STOK_HAREKETLERI.sth_evrakno_sira & ""
 
         ' Receives the slip's filter before any of its rows are deleted.
         Call BeforStokBakiyeGuncelle(sSQL, False)
