@@ -73,7 +73,7 @@ Public Class frmBarkodTanimla
 
         ' When the stock tracks neither size nor colour, both lists stay empty and the save checks
         ' skip them.
-        If cSTOKLAR.sto_bedenli_takip = 0 And cSTOKLAR.sto_renkDetayli = 0 Then
+        If cSTOKLAR.sto_bedenli_takip = enmBedenliTakip.Farksiz And cSTOKLAR.sto_renkDetayli = enmRenkDetayli.Farksiz Then
             Exit Sub
         End If
 
@@ -257,12 +257,12 @@ Public Class frmBarkodTanimla
             Exit Sub
         End If
 
-        If cSTOKLAR.sto_bedenli_takip <> 0 And cboBeden.SelectedIndex < 0 Then
+        If cSTOKLAR.sto_bedenli_takip <> enmBedenliTakip.Farksiz And cboBeden.SelectedIndex < 0 Then
             MsgBox("Lütfen beden seçiniz!")
             Exit Sub
         End If
 
-        If cSTOKLAR.sto_renkDetayli <> 0 And cboRenk.SelectedIndex < 0 Then
+        If cSTOKLAR.sto_renkDetayli <> enmRenkDetayli.Farksiz And cboRenk.SelectedIndex < 0 Then
             MsgBox("Lütfen renk seçiniz!")
             Exit Sub
         End If

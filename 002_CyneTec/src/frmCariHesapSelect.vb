@@ -975,7 +975,7 @@ Hata:
 
     Private Sub txtCariKod_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtCariKod.KeyDown
 
-        If e.KeyCode = 13 Then
+        If e.KeyCode = Keys.Enter Then
 
             Call cmdBul_Click(sender, e)
 

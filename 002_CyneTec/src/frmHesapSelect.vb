@@ -16,7 +16,7 @@ Partial Public Class frmHesapSelect
     Public Result As MsgBoxResult = MsgBoxResult.Cancel
 
     ''' <summary>
-    ''' Blocks until the form closes; the caller then reads Result and, when it is 1 (OK), the
+    ''' Blocks until the form closes; the caller then reads Result and, when it is Ok, the
     ''' record loaded into cMASRAF_HESAPLARI.
     ''' </summary>
     Public Sub FormSelect()
@@ -92,12 +92,12 @@ Hata:
             ' If the record cannot be loaded the form stays open and Result is unchanged.
             If Not .Select_Local Then Exit Sub
         End With
-        Result = 1
+        Result = MsgBoxResult.Ok
         Me.Close()
     End Sub
 
     Private Sub cmdVazgec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdVazgec.Click
-        Result = 2
+        Result = MsgBoxResult.Cancel
         Me.Close()
     End Sub
 

@@ -60,8 +60,8 @@ Hata:
 
 
     Private Sub cmdVazgec_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdVazgec.Click
-        ' 2 equals MsgBoxResult.Cancel, the value Result starts with.
-        Result = 2
+        ' Cancel is also the value Result starts with.
+        Result = MsgBoxResult.Cancel
         Me.Close()
     End Sub
 
@@ -71,7 +71,7 @@ Hata:
         cIHRACAT_DOSYALARI.ihr_RECno = lwList.FocusedItem.Text
         ' A failed load keeps the form open with Result unchanged.
         If Not cIHRACAT_DOSYALARI.Select_Local Then Exit Sub
-        Result = 1
+        Result = MsgBoxResult.Ok
         Me.Close()
     End Sub
 

@@ -39,99 +39,99 @@ Public Class frmPartiLotItem
 
         ' Trim makes a party code of only spaces count as empty.
         If Trim(txtPartiKodu.Text) = "" Then
-            MsgBox("Lütfen Parti kodu giriniz!", 64)
+            MsgBox("Lütfen Parti kodu giriniz!", MsgBoxStyle.Information)
             Exit Function
         End If
 
         If Trim(txtStokKod.Text) = "" Then
-            MsgBox("Lütfen Stok kodu giriniz!", 64)
+            MsgBox("Lütfen Stok kodu giriniz!", MsgBoxStyle.Information)
             Exit Function
         End If
 
         ' Every numeric field below starts as "0" in the designer, so a field left untouched
         ' passes its check.
         If Not IsNumeric(txtLotNo.Text) Then
-            MsgBox("Lot No sayısal olmak zorunda!", 64)
+            MsgBox("Lot No sayısal olmak zorunda!", MsgBoxStyle.Information)
             Exit Function
         End If
 
         If Not IsNumeric(txtEn.Text) Then
-            MsgBox("En sayısal olmak zorunda!", 64)
+            MsgBox("En sayısal olmak zorunda!", MsgBoxStyle.Information)
             Exit Function
         End If
 
         If Not IsNumeric(txtBoy.Text) Then
-            MsgBox("Boy sayısal olmak zorunda!", 64)
+            MsgBox("Boy sayısal olmak zorunda!", MsgBoxStyle.Information)
             Exit Function
         End If
 
         If Not IsNumeric(txtYukseklik.Text) Then
-            MsgBox("Yükseklik sayısal olmak zorunda!", 64)
+            MsgBox("Yükseklik sayısal olmak zorunda!", MsgBoxStyle.Information)
             Exit Function
         End If
 
         If Not IsNumeric(txtSafiAgirlik.Text) Then
-            MsgBox("Safi agırlık sayısal olmak zorunda!", 64)
+            MsgBox("Safi agırlık sayısal olmak zorunda!", MsgBoxStyle.Information)
             Exit Function
         End If
 
         If Not IsNumeric(txtOzgulAgirlik.Text) Then
-            MsgBox("Özgul agırlık sayısal olmak zorunda!", 64)
+            MsgBox("Özgul agırlık sayısal olmak zorunda!", MsgBoxStyle.Information)
             Exit Function
         End If
 
         If Not IsNumeric(txtDaraliAgirlik.Text) Then
-            MsgBox("Daralı agırlık sayısal olmak zorunda!", 64)
+            MsgBox("Daralı agırlık sayısal olmak zorunda!", MsgBoxStyle.Information)
             Exit Function
         End If
 
         If Not IsNumeric(txtKaliteKontrolDegeri1.Text) Then
-            MsgBox("Kalite kontrol değeri 1 sayısal olmak zorunda!", 64)
+            MsgBox("Kalite kontrol değeri 1 sayısal olmak zorunda!", MsgBoxStyle.Information)
             Exit Function
         End If
 
         If Not IsNumeric(txtKaliteKontrolDegeri2.Text) Then
-            MsgBox("Kalite kontrol değeri 2 sayısal olmak zorunda!", 64)
+            MsgBox("Kalite kontrol değeri 2 sayısal olmak zorunda!", MsgBoxStyle.Information)
             Exit Function
         End If
 
         If Not IsNumeric(txtKaliteKontrolDegeri3.Text) Then
-            MsgBox("Kalite kontrol değeri 3 sayısal olmak zorunda!", 64)
+            MsgBox("Kalite kontrol değeri 3 sayısal olmak zorunda!", MsgBoxStyle.Information)
             Exit Function
         End If
 
         If Not IsNumeric(txtKaliteKontrolDegeri4.Text) Then
-            MsgBox("Kalite kontrol değeri 4 sayısal olmak zorunda!", 64)
+            MsgBox("Kalite kontrol değeri 4 sayısal olmak zorunda!", MsgBoxStyle.Information)
             Exit Function
         End If
 
         If Not IsNumeric(txtKaliteKontrolDegeri5.Text) Then
-            MsgBox("Kalite kontrol değeri 5 sayısal olmak zorunda!", 64)
+            MsgBox("Kalite kontrol değeri 5 sayısal olmak zorunda!", MsgBoxStyle.Information)
             Exit Function
         End If
 
         If Not IsNumeric(txtKaliteKontrolDegeri6.Text) Then
-            MsgBox("Kalite kontrol değeri 6 sayısal olmak zorunda!", 64)
+            MsgBox("Kalite kontrol değeri 6 sayısal olmak zorunda!", MsgBoxStyle.Information)
             Exit Function
         End If
 
         If Not IsNumeric(txtKaliteKontrolDegeri7.Text) Then
-            MsgBox("Kalite kontrol değeri 7 sayısal olmak zorunda!", 64)
+            MsgBox("Kalite kontrol değeri 7 sayısal olmak zorunda!", MsgBoxStyle.Information)
             Exit Function
         End If
 
         If Not IsNumeric(txtKaliteKontrolDegeri8.Text) Then
-            MsgBox("Kalite kontrol değeri 8 sayısal olmak zorunda!", 64)
+            MsgBox("Kalite kontrol değeri 8 sayısal olmak zorunda!", MsgBoxStyle.Information)
             Exit Function
         End If
 
         If Not IsNumeric(txtKaliteKontrolDegeri9.Text) Then
-            MsgBox("Kalite kontrol değeri 9 sayısal olmak zorunda!", 64)
+            MsgBox("Kalite kontrol değeri 9 sayısal olmak zorunda!", MsgBoxStyle.Information)
             Exit Function
         End If
 
         If Not IsNumeric(txtKaliteKontrolDegeri10.Text) Then
-            MsgBox("Kalite kontrol değeri 10 sayısal olmak zorunda!", 64)
+            MsgBox("Kalite kontrol değeri 10 sayısal olmak zorunda!", MsgBoxStyle.Information)
             Exit Function
         End If
 
@@ -183,7 +183,7 @@ Public Class frmPartiLotItem
                 dbCommand.Dispose()
                 'Bu parti lottan varsa yüklenmesin
                 If ExistLot > 0 Then
-                    MsgBox("Aynı Parti-lot'tan var. Lütfen farklı Parti-lot giriniz!", 64)
+                    MsgBox("Aynı Parti-lot'tan var. Lütfen farklı Parti-lot giriniz!", MsgBoxStyle.Information)
                     Exit Function
                 End If
 
@@ -193,7 +193,7 @@ Public Class frmPartiLotItem
                 If dbConn.State <> ConnectionState.Open Then
                     bTempConn = False
                     If Not StartDBConn() Then
-                        MsgBox("Uzak sunucu bağlantısı yapılamadı!", 64)
+                        MsgBox("Uzak sunucu bağlantısı yapılamadı!", MsgBoxStyle.Information)
                         Exit Function
                     End If
                 Else
@@ -215,7 +215,7 @@ Public Class frmPartiLotItem
                     'Bu parti lottan varsa yüklenmesin
                     If ExistLot > 0 Then
                         dbTrans.Rollback()
-                        MsgBox("Aynı Parti-lot'tan var. Lütfen farklı Parti-lot giriniz!", 64)
+                        MsgBox("Aynı Parti-lot'tan var. Lütfen farklı Parti-lot giriniz!", MsgBoxStyle.Information)
                         Exit Function
                     End If
                     If .UploadToServer(dbTrans) Then
@@ -275,7 +275,7 @@ hata:
             If dbConn.State <> ConnectionState.Open Then
                 bTempConn = False
                 If Not StartDBConn() Then
-                    MsgBox("Uzak sunucu bağlantısı yapılamadı!", 64)
+                    MsgBox("Uzak sunucu bağlantısı yapılamadı!", MsgBoxStyle.Information)
                     Exit Sub
                 End If
             Else
