@@ -45,7 +45,7 @@ hell:
         Dim fItem As ListViewItem
         Dim dtrData_ce As SqlCeDataReader
         Dim dtrData_sql As SqlDataReader
-        If glb_OnlineCariKart = 0 Then
+        If glb_OnlineCariKart = Enums.enmDataLocation.iLocal Then
             cmdData_ce = New SqlCeCommand
             cmdData_ce.Connection = dbConnCE
 
@@ -120,7 +120,7 @@ hell:
         cCARI_HESAP_ADRESLERI.adr_RECno = lwList.FocusedItem.Text
         ' Reload from the same source the list came from, so the record number refers to the same
         ' table.
-        If glb_OnlineCariKart = 0 Then
+        If glb_OnlineCariKart = Enums.enmDataLocation.iLocal Then
             cCARI_HESAP_ADRESLERI.Select_Local()
         Else
             cCARI_HESAP_ADRESLERI.Select_Online()

@@ -112,7 +112,7 @@ Public Class frmCariHesapItem
 
         cCARI_HESAPLAR.cari_RECno = cari_RECno
 
-        If glb_OnlineCariKart = 0 Then
+        If glb_OnlineCariKart = Enums.enmDataLocation.iLocal Then
             If Not cCARI_HESAPLAR.Select_Local() Then
                 Exit Function
             End If
@@ -131,7 +131,7 @@ Public Class frmCariHesapItem
         ' read as 1 to find that same address and contact row.
         If cCARI_HESAPLAR.cari_fatura_adres_no <= 0 Then cCARI_HESAPLAR.cari_fatura_adres_no = 1
         '=============================================================================================
-        If glb_OnlineCariKart = 0 Then
+        If glb_OnlineCariKart = Enums.enmDataLocation.iLocal Then
             SqlCeCMD.Connection = dbConnCE
             '---------------------------------------------------------------
             SqlCeCMD.CommandText = "SELECT adr_RECno FROM CARI_HESAP_ADRESLERI WHERE " & _

@@ -528,7 +528,7 @@ Hata:
         Dim com2 As New SqlCommand
 
         Dim bConnOpenHere As Boolean = False
-        If glb_OnlineCariKart = 0 Then
+        If glb_OnlineCariKart = Enums.enmDataLocation.iLocal Then
             com.Connection = dbConnCE
             com.CommandText = "SELECT A,B,C,D,E,F,mIslemBakiye FROM CARI_HESAPLAR_BAKIYE WHERE cari_kod ='" & Replace(Trim(cari_kod), "'", "''") & "'"
 
@@ -582,7 +582,7 @@ Hata:
 
         Dim bConnOpenHere As Boolean = False
 
-        If glb_OnlineCariKart = 0 Then
+        If glb_OnlineCariKart = Enums.enmDataLocation.iLocal Then
             Dim com As New SqlServerCe.SqlCeCommand
 
             com.Connection = dbConnCE
@@ -636,7 +636,7 @@ Hata:
         On Error Resume Next
         Dim dblLimit As Double = 0
         Dim bConnOpenHere As Boolean = False
-        If glb_OnlineCariKart = 0 Then
+        If glb_OnlineCariKart = Enums.enmDataLocation.iLocal Then
             Dim com As New SqlServerCe.SqlCeCommand
 
             com.Connection = dbConnCE
@@ -697,7 +697,7 @@ Hata:
 
         Dim bConnOpenHere As Boolean = False
 
-        If glb_OnlineCariKart = 0 Then
+        If glb_OnlineCariKart = Enums.enmDataLocation.iLocal Then
             Dim com As New SqlServerCe.SqlCeCommand
 
             com.Connection = dbConnCE
@@ -754,7 +754,7 @@ Hata:
 
         Dim bConnOpenHere As Boolean = False
 
-        If glb_OnlineCariKart = 0 Then
+        If glb_OnlineCariKart = Enums.enmDataLocation.iLocal Then
             Dim com As New SqlServerCe.SqlCeCommand
 
             com.Connection = dbConnCE
@@ -842,7 +842,7 @@ Hata:
 
         cCARI_HESAPLAR.cari_RECno = dgList.Item(dgList.CurrentRowIndex, 0)
 
-        If glb_OnlineCariKart = 0 Then
+        If glb_OnlineCariKart = Enums.enmDataLocation.iLocal Then
             Call cCARI_HESAPLAR.Select_Local()
         Else
             Call cCARI_HESAPLAR.Select_Online()

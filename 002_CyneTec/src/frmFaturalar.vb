@@ -76,7 +76,7 @@ Public Class frmFaturalar
             sCariIsmi = ""
             ' With glb_OnlineCariKart set to 0 the name comes from the local customer table;
             ' otherwise it comes from the server.
-            If glb_OnlineCariKart = 0 Then
+            If glb_OnlineCariKart = Enums.enmDataLocation.iLocal Then
                 cmdCeOther = New SqlCeCommand
                 cmdCeOther.Connection = dbConnCE
                 cmdCeOther.CommandText = "SELECT cari_unvan1 FROM CARI_HESAPLAR WHERE cari_kod Like @cari_kod"

@@ -93,7 +93,7 @@ Public Class frmIrsaliyeler
             ' With glb_OnlineCariKart 0 the customer name comes from the local table; otherwise it
             ' comes from the server. Apostrophes are doubled so the code can sit inside a SQL
             ' string literal.
-            If glb_OnlineCariKart = 0 Then
+            If glb_OnlineCariKart = Enums.enmDataLocation.iLocal Then
                 dbCmd_CariSelect = New SqlServerCe.SqlCeCommand
                 dbCmd_CariSelect.Connection = dbConnCE
                 dbCmd_CariSelect.CommandText = "SELECT cari_unvan1 FROM CARI_HESAPLAR WHERE cari_kod = '" & Replace(CStr(IfDBNull(dbRd.Item("sth_cari_kodu"), "")), "'", "''") & "'"
@@ -157,7 +157,7 @@ Public Class frmIrsaliyeler
             dSonFaturaMiktar = 0
             dCariBakiye = 0
             sCariUnvan1 = ""
-            If glb_OnlineCariKart = 0 Then
+            If glb_OnlineCariKart = Enums.enmDataLocation.iLocal Then
                 dbCmd_CariSelect = New SqlServerCe.SqlCeCommand
                 dbCmd_CariSelect.Connection = dbConnCE
                 dbCmd_CariSelect.CommandText = "SELECT cari_unvan1 FROM CARI_HESAPLAR WHERE cari_kod = '" & Replace(CStr(IfDBNull(dbRd.Item("kon_cari_kod"), "")), "'", "''") & "'"

@@ -117,7 +117,7 @@ Public Class frmSiparisler
             cCari = ""
             ' With glb_OnlineCariKart = 0 the customer title comes from the local table. Otherwise
             ' it comes from the server.
-            If glb_OnlineCariKart = 0 Then
+            If glb_OnlineCariKart = Enums.enmDataLocation.iLocal Then
                 dbCommDetail = New SqlServerCe.SqlCeCommand()
                 dbCommDetail.Connection = dbConnCE
                 dbCommDetail.CommandText = "SELECT cari_unvan1 FROM CARI_HESAPLAR WHERE cari_kod Like @kod"
@@ -209,7 +209,7 @@ Public Class frmSiparisler
             dbCommDetail.Dispose()
 
             cCari = ""
-            If glb_OnlineCariKart = 0 Then
+            If glb_OnlineCariKart = Enums.enmDataLocation.iLocal Then
                 dbCommDetail = New SqlServerCe.SqlCeCommand()
                 dbCommDetail.Connection = dbConnCE
                 dbCommDetail.CommandText = "SELECT cari_unvan1 FROM CARI_HESAPLAR WHERE cari_kod Like @kod"

@@ -90,7 +90,7 @@ Public Class frmTahsilatMakbuzlari
             lwItm.SubItems.Add(IfDBNull(dr.Item("cha_evrakno_sira"), 0))
             lwItm.SubItems.Add(Format(IfDBNull(dr.Item("cha_belge_tarih"), DateSerial(1900, 1, 1)), "dd.MM.yyyy"))
             cariAdi = ""
-            If glb_OnlineCariKart = 0 Then
+            If glb_OnlineCariKart = Enums.enmDataLocation.iLocal Then
                 cmd2 = New SqlServerCe.SqlCeCommand
                 cmd2.Connection = dbConnCE
                 cmd2.CommandText = "SELECT cari_unvan1 FROM CARI_HESAPLAR WHERE cari_kod Like @cari_kod"

@@ -202,7 +202,7 @@ HATA:
 
         ' 0 reads the local database. Any other value queries the remote server, opening the
         ' connection only if it is closed and closing it only if this call opened it.
-        If glb_OnlineCariKart = 0 Then
+        If glb_OnlineCariKart = Enums.enmDataLocation.iLocal Then
             'lokalden okuyor
             dbComm.Connection = dbConnCE
             dbComm.CommandText = "SELECT cari_unvan1 FROM CARI_HESAPLAR WHERE cari_kod = @cari_kod"

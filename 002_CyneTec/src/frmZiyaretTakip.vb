@@ -55,7 +55,7 @@ Public Class frmZiyaretTakip
         Dim dbREAD As SqlCeDataReader
         Dim mySqlREAD As System.Data.SqlClient.SqlDataReader
 
-        If glb_OnlineCariKart = 0 Then
+        If glb_OnlineCariKart = Enums.enmDataLocation.iLocal Then
             dbCMD = New SqlCeCommand()
             dbCMD.Connection = dbConnCE
             ' Only visits with zyrt_tamamlandi_fl = 0 are listed. The inner joins leave out visits
@@ -176,7 +176,7 @@ HELL:
         cAdresNo = lwList.FocusedItem.SubItems(3).Text()
 
 
-        If glb_OnlineCariKart = 0 Then
+        If glb_OnlineCariKart = Enums.enmDataLocation.iLocal Then
 
             dbCMD = New SqlCeCommand()
             dbCMD.Connection = dbConnCE
