@@ -168,7 +168,6 @@ ChkError:
 		Dim frm As frmFis
 		Dim bNoAskAnymore As Boolean
 		Dim frmList As frmFisTipSelect
-		Dim res As MsgBoxResult
 		Dim cmd As SqlCeCommand
 		Dim cmdv As SqlCeCommand
 		Dim w As frmAraclar
@@ -183,8 +182,7 @@ ChkError:
 			cmd.CommandText = "SELECT COUNT(sth_RECno) as x FROM STOK_HAREKETLERI WHERE sth_satirno = 0 AND (sth_evraktip= 0 OR sth_evraktip= 2 OR sth_evraktip= 15 OR sth_evraktip= 12 OR sth_evraktip= 6) AND bTransfer = 0 "
 			cmdv.CommandText = "SELECT COUNT(ssip_RECno) as x FROM DEPOLAR_ARASI_SIPARISLER WHERE ssip_satirno = 0 AND bTransfer = 0 "
 			If cmd.ExecuteScalar > 0 Or cmdv.ExecuteScalar > 0 Then
-				res = MsgBox("Sisteme gönderilmemiş fişler var. Simdi göndermek istermisiniz?", MsgBoxStyle.YesNo + MsgBoxStyle.Question)
-				If res = MsgBoxResult.Yes Then
+				If MsgBox("Sisteme gönderilmemiş fişler var. Simdi göndermek istermisiniz?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
 					w = New frmAraclar
 					w.SendToServerAll()
 					w.Dispose()

@@ -98,7 +98,6 @@ Public Class frmCariIslemler
         Dim bSeciliFisIptal As Boolean = False
         Dim bEvrakTuruGonderilmemisFisVar As Boolean
         Dim Komut As SqlCeCommand
-        Dim YanitVerildi As MsgBoxResult
         Dim ffrmAraclar As frmAraclar
 
         ' Before any new document, checks each document table for rows with bTransfer = 0. The
@@ -156,8 +155,7 @@ Public Class frmCariIslemler
                 End If
             End If
             If bEvrakTuruGonderilmemisFisVar Then
-                YanitVerildi = MsgBox("Sisteme gönderilmemiş fişler var. Simdi göndermek istermisiniz?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question)
-                If YanitVerildi = MsgBoxResult.Yes Then
+                If MsgBox("Sisteme gönderilmemiş fişler var. Simdi göndermek istermisiniz?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
                     ' The tools form is never shown. It is created only to run SendToServerAll and
                     ' is then disposed.
                     ffrmAraclar = New frmAraclar

@@ -99,7 +99,6 @@ Hata:
         On Error GoTo Hata
 
         Dim dbCmd As SqlServerCe.SqlCeCommand
-        Dim boolResult As MsgBoxResult
 
         ' Only a focused row with a numeric ID goes on. CLng then ensures only a number is placed
         ' in the SQL.
@@ -109,8 +108,7 @@ Hata:
             If Not IsNumeric(lwList.FocusedItem.Text) Then Exit Sub
         End If
 
-        boolResult = MsgBox("Kayıt silinsin mi ?", MsgBoxStyle.YesNo)
-        If boolResult = MsgBoxResult.No Then Exit Sub
+        If MsgBox("Kayıt silinsin mi ?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
 
         dbCmd = New SqlServerCe.SqlCeCommand
         dbCmd.CommandText = "DELETE FROM tbEtiketPrint WHERE nEtiketPrintID = " & CLng(lwList.FocusedItem.Text) & ""
@@ -145,15 +143,13 @@ Hata:
     End Sub
 
     Private Sub cmdFisSisGonder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdFisSisGonder.Click
-        Dim boolResult As MsgBoxResult
         If lwList.FocusedItem Is Nothing Then
             Exit Sub
         Else
             If Not IsNumeric(lwList.FocusedItem.Text) Then Exit Sub
         End If
 
-        boolResult = MsgBox("Barkod sisteme gonderilsin mi?", MsgBoxStyle.YesNo)
-        If boolResult = MsgBoxResult.No Then Exit Sub
+        If MsgBox("Barkod sisteme gonderilsin mi?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
 
         ' The list is refreshed whether or not the send worked, so the G column shows the real
         ' state.
@@ -162,10 +158,8 @@ Hata:
     End Sub
 
     Private Sub cmdSisGonder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSisGonder.Click
-        Dim boolResult As MsgBoxResult
 
-        boolResult = MsgBox("Barkodlar sisteme gonderilsin mi?", MsgBoxStyle.YesNo)
-        If boolResult = MsgBoxResult.No Then Exit Sub
+        If MsgBox("Barkodlar sisteme gonderilsin mi?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
 
         Call Me.SendEtiketToServer()
         Me.RefreshList()

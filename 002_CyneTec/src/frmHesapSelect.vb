@@ -30,9 +30,7 @@ Partial Public Class frmHesapSelect
         ' An empty filter lists every account, so the user must confirm; answering No leaves the
         ' current list untouched.
         If Trim(txtKodIsim.Text) = "" Then
-            Dim nResult As MsgBoxResult
-            nResult = MsgBox("Filtre boş! Devam edilsin mi?", MsgBoxStyle.YesNo)
-            If nResult = MsgBoxResult.No Then
+            If MsgBox("Filtre boş! Devam edilsin mi?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                 Exit Sub
             End If
             bAllowAllPerson = True

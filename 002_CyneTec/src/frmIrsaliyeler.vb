@@ -237,9 +237,7 @@ Hata:
             dbCmd.CommandText = "SELECT COUNT(sth_RECno) as ToplamKayit FROM STOK_HAREKETLERI WHERE sth_satirno = 0 AND (sth_evraktip= 1 OR sth_evraktip=13) AND bTransfer = 0 "
             dbCmd.Connection = dbConnCE
             If dbCmd.ExecuteScalar > 0 Then
-                Dim iResultMsg As MsgBoxResult
-                iResultMsg = MsgBox("Sisteme gönderilmemiş fişler var. Simdi göndermek istermisiniz?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question)
-                If iResultMsg = MsgBoxResult.Yes Then
+                If MsgBox("Sisteme gönderilmemiş fişler var. Simdi göndermek istermisiniz?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
                     Dim frmARac As frmAraclar
                     frmARac = New frmAraclar
                     frmARac.SendToServerAll()
@@ -789,11 +787,9 @@ Hata:
 
     Private Sub SisGonder()
         On Error GoTo Hata
-        Dim iConfirm As MsgBoxResult
         Dim bSunucuBaglanisiAcilsin As Boolean
 
-        iConfirm = MsgBox("Tüm fişler gönderilecek. Eminmisin?", MsgBoxStyle.YesNo)
-        If iConfirm = MsgBoxResult.No Then
+        If MsgBox("Tüm fişler gönderilecek. Eminmisin?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
         ' The label is stretched over the whole form. DoEvents lets it paint before the long
@@ -956,9 +952,7 @@ GDenenme:
     ''' The user confirms here, and the list reloads afterwards.
     ''' </summary>
     Private Sub cmdTemizle_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdTemizle.Click
-        Dim iConfirm As MsgBoxResult
-        iConfirm = MsgBox("Sisteme gönderilmiş kayıtlar silinecektir. Onaylıyor musunuz?", MsgBoxStyle.YesNo, "Temizle?")
-        If iConfirm <> MsgBoxResult.Yes Then
+        If MsgBox("Sisteme gönderilmiş kayıtlar silinecektir. Onaylıyor musunuz?", MsgBoxStyle.YesNo, "Temizle?") <> MsgBoxResult.Yes Then
             Exit Sub
         End If
         Call Temizle()

@@ -75,7 +75,6 @@ Partial Public Class frmMainMenu
         ' table that has any, so at most one prompt is shown.
         If glb_bGonderilmemisFisVarsaUyar = 1 Then
             Dim cmd As New SqlCeCommand
-            Dim Onay As Microsoft.VisualBasic.MsgBoxResult
 
             bGonderilmemisFisVar = False
             cmd.Connection = dbConnCE
@@ -135,8 +134,7 @@ Partial Public Class frmMainMenu
             If bGonderilmemisFisVar Then
                     ' On Yes, everything pending is sent through a temporary frmAraclar, which is
                     ' disposed straight after. On No, the new slip still opens.
-                    Onay = MsgBox("Sisteme gönderilmemiş fişler var. Simdi göndermek istermisiniz?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question)
-                    If Onay = MsgBoxResult.Yes Then
+                    If MsgBox("Sisteme gönderilmemiş fişler var. Simdi göndermek istermisiniz?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
                         With New frmAraclar
                             .SendToServerAll()
                             .Dispose()

@@ -45,9 +45,7 @@ Public Class frmMasraf
             ' The prompt appears only when the setting is on and at least one unsent header
             ' exists.
             If SCMD.ExecuteScalar > 0 Then
-                Dim dialog1 As MsgBoxResult
-                dialog1 = MsgBox("Sisteme gönderilmemiş fişler var. Simdi göndermek istermisiniz?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question)
-                If dialog1 = MsgBoxResult.Yes Then
+                If MsgBox("Sisteme gönderilmemiş fişler var. Simdi göndermek istermisiniz?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
                     Dim frm As New frmAraclar
                     frm.SendToServerAll()
                     frm.Dispose()
@@ -88,9 +86,7 @@ And_Devam:
         On Error GoTo Kesin_Sonlandi
         Dim blnConnCreated As Boolean
 
-        Dim dialog1 As MsgBoxResult
-        dialog1 = MsgBox("Tüm fişler gönderilecek. Eminmisin?", MsgBoxStyle.YesNo)
-        If dialog1 = MsgBoxResult.No Then Exit Sub
+        If MsgBox("Tüm fişler gönderilecek. Eminmisin?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
 
         With lblWait
             .Text = vbCrLf & vbCrLf & "Lütfen bekleyiniz. Faturalar sisteme gönderiliyor..."
@@ -328,11 +324,7 @@ ErrHnd:
     ''' Returns True only when the user chooses to continue sending.
     ''' </summary>
     Public Shared Function SendingError(ByVal sMsg As String) As Boolean
-        Dim strMsg As String
-        Dim dialog1 As MsgBoxResult
-        strMsg = "'" & sMsg & "' sırasında hata oluştu! Gönderime devam etmek istiyor musunuz?"
-        dialog1 = MsgBox(strMsg, MsgBoxStyle.YesNo, "Devam?")
-        If dialog1 = MsgBoxResult.Yes Then
+        If MsgBox("'" & sMsg & "' sırasında hata oluştu! Gönderime devam etmek istiyor musunuz?", MsgBoxStyle.YesNo, "Devam?") = MsgBoxResult.Yes Then
             Return True
         Else
             Return False
@@ -404,9 +396,7 @@ Kesin_Sonlandi:
 
     Private Sub cmdTemizle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdTemizle.Click
         On Error GoTo Kesin_Sonlandi
-        Dim dialog1 As MsgBoxResult
-        dialog1 = MsgBox("Sisteme gönderilmiş kayıtlar silinecektir. Onaylıyor musunuz?", MsgBoxStyle.YesNo, "Temizle?")
-        If dialog1 = MsgBoxResult.Yes Then
+        If MsgBox("Sisteme gönderilmiş kayıtlar silinecektir. Onaylıyor musunuz?", MsgBoxStyle.YesNo, "Temizle?") = MsgBoxResult.Yes Then
             Temizle()
             RefreshList()
         End If
@@ -433,7 +423,6 @@ Kesin_Sonlandi:
 
     Private Sub cmdSil_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSil.Click
         On Error GoTo Kesin_Sonlandi
-        Dim dialog1 As MsgBoxResult
         If lwList.FocusedItem Is Nothing Then Exit Sub
         ' Handlers act only on a focused row whose first column is numeric.
         If Not IsNumeric(lwList.FocusedItem.Text) Then Exit Sub
@@ -441,8 +430,7 @@ Kesin_Sonlandi:
         With cls1
             .cha_RECno = lwList.FocusedItem.Text
             .Select_Local()
-            dialog1 = MsgBox("Evrak Seri:" & .cha_evrakno_seri & "  Evrak Sıra:" & .cha_evrakno_sira & vbCrLf & "Fişi silmek istediğinizden emin misiniz?", MsgBoxStyle.YesNo, "Fiş Sil?")
-            If dialog1 <> MsgBoxResult.Yes Then Exit Sub
+            If MsgBox("Evrak Seri:" & .cha_evrakno_seri & "  Evrak Sıra:" & .cha_evrakno_sira & vbCrLf & "Fişi silmek istediğinizden emin misiniz?", MsgBoxStyle.YesNo, "Fiş Sil?") <> MsgBoxResult.Yes Then Exit Sub
         End With
 
         Dim SCMD_Select As SqlCeCommand

@@ -126,7 +126,6 @@ HataVar:
     ''' Returns False on either validation failure, so the form stays open and Result stays Cancel.
     ''' </summary>
     Private Function Kaydet() As Boolean
-        Dim LoRetval As Boolean
 
         ' This check must come before CDbl below, because Kaydet has no error handler and CDbl
         ' would throw on text that is not numeric.
@@ -153,9 +152,8 @@ HataVar:
             If IsNothing(cPROJELER) = False Then .cha_projekodu = cPROJELER.pro_kodu
             If IsNothing(cSORUMLULUK_MERKEZLERI) = False Then .cha_karsisrmrkkodu = cSORUMLULUK_MERKEZLERI.som_kod
         End With
-        LoRetval = True
 
-        Kaydet = LoRetval
+        Kaydet = True
 
     End Function
 

@@ -250,7 +250,6 @@ Public Class frmPrintPreview
         Dim oVariable As clsPrnData
         Dim sFieldName As String
         Dim sText As String = sOriginalText
-        Dim sResult As String
 
 
         While InStr(sText, "@") > 0
@@ -269,9 +268,8 @@ Public Class frmPrintPreview
             ' Prefixing "@@" and removing "@@name,start,length@" drops the placeholder just read,
             ' so the next pass starts after it.
             sText = "@@" & sText
-            sResult = sText
 
-            sText = Replace(sResult, "@@" & oVariable.sName & "," & oVariable.nStartCharacter & "," & oVariable.nLength & "@", "")
+            sText = Replace(sText, "@@" & oVariable.sName & "," & oVariable.nStartCharacter & "," & oVariable.nLength & "@", "")
 
             ArrayVariableCol.Add(oVariable)
         End While

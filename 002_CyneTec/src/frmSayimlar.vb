@@ -104,7 +104,6 @@ L0:
 
     Private Sub cmdYeni_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdYeni.Click
         Dim frmF As frmFis
-        Dim bSecim As MsgBoxResult
         Dim frmX As frmAraclar
 
         If glb_bGonderilmemisFisVarsaUyar = 1 Then
@@ -113,8 +112,7 @@ L0:
             cmd.CommandText = "SELECT COUNT(sym_RECno) as x FROM SAYIM_SONUCLARI WHERE sym_satirno = 0 AND bTransfer = 0"
             cmd.Connection = dbConnCE
             If (cmd.ExecuteScalar > 0) Then
-                bSecim = MsgBox("Sisteme gönderilmemiş fişler var. Simdi göndermek istermisiniz?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question)
-                If bSecim = MsgBoxResult.Yes Then
+                If MsgBox("Sisteme gönderilmemiş fişler var. Simdi göndermek istermisiniz?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
                     frmX = New frmAraclar
                     frmX.SendToServerAll()
                     frmX.Dispose()
@@ -153,7 +151,6 @@ L0:
 
     Private Sub cmdSil_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSil.Click
         On Error GoTo L0
-        Dim bSecim As MsgBoxResult
         Dim evrakno As Long
         Dim cmd As SqlServerCe.SqlCeCommand
         Dim tarih As String
@@ -164,8 +161,7 @@ L0:
         evrakno = lwList.FocusedItem.Text
         tarih = lwList.FocusedItem.SubItems(3).Text
 
-        bSecim = MsgBox("Evrak No:" & evrakno & "  Tarih:" & tarih & vbNewLine & "Sayımı silmek istediğinizden emin misiniz?", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton1, "Fiş Sil?")
-        If bSecim = MsgBoxResult.Yes Then
+        If MsgBox("Evrak No:" & evrakno & "  Tarih:" & tarih & vbNewLine & "Sayımı silmek istediğinizden emin misiniz?", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton1, "Fiş Sil?") = MsgBoxResult.Yes Then
             cmd = New SqlServerCe.SqlCeCommand
             cmd.Connection = dbConnCE
             cmd.CommandText = "DELETE FROM SAYIM_SONUCLARI WHERE sym_evrakno = " & evrakno
@@ -181,12 +177,10 @@ L0:
 
     Private Sub cmdSisGonder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSisGonder.Click
         On Error GoTo L0
-        Dim bSecim As MsgBoxResult
         Dim cmd As SqlServerCe.SqlCeCommand
         Dim bDisconnected As Boolean
 
-        bSecim = MsgBox("Tüm fişler gönderilecek. Eminmisin?", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2)
-        If bSecim = MsgBoxResult.No Then Exit Sub
+        If MsgBox("Tüm fişler gönderilecek. Eminmisin?", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2) = MsgBoxResult.No Then Exit Sub
 
         With lblWait
             .Text = vbNewLine & vbNewLine & "Lütfen bekleyiniz. Sayımlar sisteme gönderiliyor..."
@@ -373,10 +367,8 @@ L1:
     End Function
 
     Private Shared Function SendingError(ByVal sMsg As String) As Boolean
-        Dim sec As MsgBoxResult
 
-        sec = MsgBox("'" & sMsg & "' sırasında hata oluştu! Gönderime devam etmek istiyor musunuz?", MsgBoxStyle.YesNo, "Devam?")
-        If sec = MsgBoxResult.Yes Then
+        If MsgBox("'" & sMsg & "' sırasında hata oluştu! Gönderime devam etmek istiyor musunuz?", MsgBoxStyle.YesNo, "Devam?") = MsgBoxResult.Yes Then
             Return True
         Else
             Return False
@@ -385,10 +377,8 @@ L1:
 
     Private Sub cmdTemizle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdTemizle.Click
         On Error GoTo L0
-        Dim bSecim As MsgBoxResult
 
-        bSecim = MsgBox("Sisteme gönderilmiş kayıtlar silinecektir. Onaylıyor musunuz?", MsgBoxStyle.YesNo, "Temizle?")
-        If bSecim = MsgBoxResult.No Then Exit Sub
+        If MsgBox("Sisteme gönderilmiş kayıtlar silinecektir. Onaylıyor musunuz?", MsgBoxStyle.YesNo, "Temizle?") = MsgBoxResult.No Then Exit Sub
 
         Call Temizle()
         RefreshList()

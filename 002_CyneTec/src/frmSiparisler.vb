@@ -392,11 +392,9 @@ GonderildiHata:
     ''' </summary>
     Private Sub SisGonder()
         On Error GoTo hata
-        Dim temp As MsgBoxResult
         Dim bDbConnActive As Boolean
 
-        temp = MsgBox("Tüm fişler gönderilecek. Eminmisin?", MsgBoxStyle.YesNo)
-        If temp = MsgBoxResult.No Then
+        If MsgBox("Tüm fişler gönderilecek. Eminmisin?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             Exit Sub
         End If
 

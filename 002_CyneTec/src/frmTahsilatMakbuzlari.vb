@@ -152,7 +152,6 @@ Line_Error:
         Dim frm As frmTahsilatMakbuzu
         Dim gncFis As Boolean
         Dim icmd As SqlServerCe.SqlCeCommand
-        Dim iResult As MsgBoxResult
         Dim frmArac As frmAraclar
         If glb_bGonderilmemisFisVarsaUyar = 1 Then
             icmd = New SqlServerCe.SqlCeCommand
@@ -163,8 +162,7 @@ Line_Error:
 
             gncFis = icmd.ExecuteScalar > 0
             If gncFis Then
-                iResult = MsgBox("Sisteme gönderilmemiş fişler var. Simdi göndermek istermisiniz?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question)
-                If iResult = MsgBoxResult.Yes Then
+                If MsgBox("Sisteme gönderilmemiş fişler var. Simdi göndermek istermisiniz?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
                     frmArac = New frmAraclar
                     frmArac.SendToServerAll()
                     frmArac.Dispose()
@@ -329,11 +327,9 @@ Line_Error:
     ''' server connection and reloads the list.
     ''' </summary>
     Private Sub cmdSisGonder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSisGonder.Click
-        Dim iResult As MsgBoxResult
         On Error GoTo Line_Error
 
-        iResult = MsgBox("Tüm fişler gönderilecek. Eminmisin?", MsgBoxStyle.YesNo)
-        If iResult = MsgBoxResult.No Then Exit Sub
+        If MsgBox("Tüm fişler gönderilecek. Eminmisin?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
         bListing = True
         Me.lblWait.Text = vbNewLine & vbNewLine & "Lütfen bekleyiniz. Uzak sunucu bağlantısı yapılıyor..."
         Me.lblWait.Left = 0
