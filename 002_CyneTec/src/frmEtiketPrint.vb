@@ -185,7 +185,6 @@ hata:
         Dim Myreader As SqlClient.SqlDataReader
         Dim Mycommand_CE As New System.Data.SqlServerCe.SqlCeCommand
         Dim Mycommand As New SqlClient.SqlCommand
-        Dim bFound As Boolean = False
         Dim nBedenID As Long = 0
         Dim nRenkID As Long = 0
         Dim bBedenRenk As Boolean = False
@@ -315,7 +314,7 @@ hata:
 
         End If
         If bLocalReturn Then Return True
-        Return bFound
+        Return False
 ' The error path shows the message and falls out of the function, which returns False.
 hata:
         If Not Myreader Is Nothing Then
@@ -334,7 +333,6 @@ hata:
         Dim Myreader As SqlClient.SqlDataReader
         Dim Mycommand_CE As New System.Data.SqlServerCe.SqlCeCommand
         Dim Mycommand As New SqlClient.SqlCommand
-        Dim bFound As Boolean = False
         Dim nBedenID As Long = 0
         Dim nRenkID As Long = 0
         Dim bBedenRenk As Boolean = False
@@ -444,7 +442,7 @@ hata:
 
         End If
         If bLocalReturn Then Return True
-        Return bFound
+        Return False
 hata:
         If Not Myreader Is Nothing Then
             If Not Myreader.IsClosed Then Myreader.Close()
