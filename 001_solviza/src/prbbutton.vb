@@ -109,14 +109,14 @@ Partial Public Class prbbutton
         pnlInside.Width = pnlBorder.Width - 8
     End Sub
     'Yakaladigi MouseEvent lara gore event tetikliyoruz
-    Dim temp As System.Drawing.Color
+    Dim m_BorderColorBeforePress As System.Drawing.Color
 
     ''' <summary>
-    ''' Saves the border color in temp so MouseUp can restore it. The black border and the 2-right,
-    ''' 1-down shift give the sunken look.
+    ''' Saves the border color in m_BorderColorBeforePress so MouseUp can restore it. The black
+    ''' border and the 2-right, 1-down shift give the sunken look.
     ''' </summary>
     Private Sub Resim_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Resim.MouseDown
-        temp = pnlBorder.BackColor
+        m_BorderColorBeforePress = pnlBorder.BackColor
         pnlBorder.BackColor = System.Drawing.Color.Black
 
         pnlInside.Left = pnlInside.Left + 2
@@ -133,7 +133,7 @@ Partial Public Class prbbutton
     ''' picture drifts on every press. pClick fires on any release, wherever the pointer is.
     ''' </summary>
     Private Sub Resim_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Resim.MouseUp
-        pnlBorder.BackColor = temp
+        pnlBorder.BackColor = m_BorderColorBeforePress
         pnlInside.Left = pnlInside.Left - 2
         pnlInside.Top = pnlInside.Top - 1
         Label1.BackColor = m_lblBColor
