@@ -1,4 +1,4 @@
-' Tells a desktop run from one on the Windows CE handheld (frmGuncelle.3 shows the full-card
+' Tells a desktop run from one on the Windows CE handheld (frmGuncelle.FormShow shows the full-card
 ' download view on the desktop).
 Namespace DetectPlatform
     Public NotInheritable Class Platform

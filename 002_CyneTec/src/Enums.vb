@@ -144,8 +144,8 @@ Public Enum typYazdirmaSablonu
 End Enum
 
 ''' <summary>
-''' Local bTransfer states of downloaded orders and size lines (frmGuncelle.6), the same values
-''' frmGuncelle.7 writes as numbers: -1 downloaded, -2 touched by a delivery on this device.
+''' Local bTransfer states of downloaded orders and size lines (frmGuncelle.SiparisIndir and
+''' frmGuncelle.VerilenSiparisBakiyeRoot): -1 downloaded, -2 touched by a delivery on this device.
 ''' </summary>
 Public Enum ECommRetCode
     iSUCCESS = -1
@@ -153,7 +153,7 @@ Public Enum ECommRetCode
 End Enum
 
 ''' <summary>
-''' Stock card flags as frmFisItem.8 compares them: sto_bedenli_takip / sto_renkDetayli 0 means
+''' Stock card flags as frmFisItem.FormEditKaydet compares them: sto_bedenli_takip / sto_renkDetayli 0 means
 ''' no size / colour tracking, sto_detay_takip 2 means batch and lot, sth_tip 1 is an incoming line.
 ''' </summary>
 Public Enum enmBedenliTakip
