@@ -147,7 +147,7 @@ Partial Public Class frmGuncelle
 
             ' An order already at bTransfer = -2 locally is not fetched again, so the local copy
             ' is not overwritten.
-            dbCommandLocal.CommandText = "SELECT COUNT(sip_RECno) as nToplamIslenenSiparis FROM SIPARISLER WHERE bTransfer = " & ECommRetCode.iIN_PROCESS & " AND sip_RECno = " & DirectCast(SiparisListesi.Item(lRecno), clsSIPARISLER).sip_RECno
+            dbCommandLocal.CommandText = "SELECT COUNT(sip_RECno) as nToplamIslenenSiparis FROM SIPARISLER WHERE bTransfer = -2 AND sip_RECno = " & DirectCast(SiparisListesi.Item(lRecno), clsSIPARISLER).sip_RECno
             nIslenenKayit = dbCommandLocal.ExecuteScalar
             If nIslenenKayit = 0 Then
                 DirectCast(SiparisListesi.Item(lRecno), clsSIPARISLER).Select_Online()
@@ -167,7 +167,7 @@ Partial Public Class frmGuncelle
             ProgressBar1.Value += 1
             Application.DoEvents()
             ' Same rule as for orders: a size line already at -2 locally is left untouched.
-            dbCommandLocal.CommandText = "SELECT COUNT(BdnHar_RECno) as nToplamIslenenSiparis FROM BEDEN_HAREKETLERI WHERE bTransfer = " & ECommRetCode.iIN_PROCESS & " AND BdnHar_RECno = " & DirectCast(BedenListesi.Item(lRecno), clsBEDEN_HAREKETLERI).BdnHar_RECno
+            dbCommandLocal.CommandText = "SELECT COUNT(BdnHar_RECno) as nToplamIslenenSiparis FROM BEDEN_HAREKETLERI WHERE bTransfer = -2 AND BdnHar_RECno = " & DirectCast(BedenListesi.Item(lRecno), clsBEDEN_HAREKETLERI).BdnHar_RECno
             nIslenenKayit = dbCommandLocal.ExecuteScalar
             If nIslenenKayit = 0 Then
                 DirectCast(BedenListesi.Item(lRecno), clsBEDEN_HAREKETLERI).Select_Online()
