@@ -5,7 +5,6 @@ Imports System.Data.SqlServerCe
 Imports System.Data.SqlClient
 
 Public Class clsEtiketPrint
-    Private glb_UserID As Long = 0
 
     Public nEtiketPrintID As Long
     Public bDeleted As Long
@@ -488,9 +487,9 @@ hata:
                 ") VALUES (" & _
                    Me.bDeleted & _
                    ", GETDATE() " & _
-                   "," & Me.glb_UserID & _
+                   "," & glb_User_no & _
                    ", GETDATE() " & _
-                   "," & Me.glb_UserID & _
+                   "," & glb_User_no & _
                    ",'" & Replace(Trim(Me.sKod), "'", "''") & "'" & _
                    ",'" & Replace(Trim(Me.sIsim), "'", "''") & "'" & _
                    ", '" & Replace(Trim(Me.sRenk), "'", "''") & "'" & _
@@ -529,7 +528,7 @@ hata:
                     .CommandText = "UPDATE tbEtiketPrint SET " & _
                             "bDeleted = " & Me.bDeleted & _
                             ",dteEditDate = GETDATE() " & _
-                            ",nEditUser = " & Me.glb_UserID & _
+                            ",nEditUser = " & glb_User_no & _
                             ",sKod = '" & Replace(Trim(Me.sKod), "'", "''") & "'" & _
                             ",sIsim = '" & Replace(Trim(Me.sIsim), "'", "''") & "'" & _
                             ",sRenk = '" & Replace(Trim(Me.sRenk), "'", "''") & "'" & _

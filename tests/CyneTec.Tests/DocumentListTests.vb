@@ -481,7 +481,7 @@ Public Class DocumentListTests
         Assert.Equal(1, Sunucu("SELECT * FROM CARI_HESAP_HAREKETLERI WHERE cha_evrakno_seri = 'TH' AND cha_meblag = 50"))
     End Sub
 
-    ' Labels; Yazdır prints the chosen label through its template, F.Gönder sends it to the server's
+    ' Labels; Yazdır prints the chosen label through its template, F.Gönder sends it, as the set user, to the server's
     ' tbEtiketPrint, Temizle takes it away, B.Gönder with glb_bEtiketleriMiktoTablosunaKaydet = 1 puts the
     ' rest into ETIKETBAS under the label series and moves the number on.
     <Fact>
@@ -489,6 +489,7 @@ Public Class DocumentListTests
         Hazirla()
         Etiket(1, "8690001") : Etiket(2, "8690002")
         glb_EtiketGuncelSeriNo = "ET" : glb_EtiketGuncelSiraNo = 4
+        glb_User_no = 7
         Dim sBaski As String = "", sTek As String() = Nothing, sTemiz As String() = Nothing, sSon As String() = Nothing
         Liste(Of frmEtiketler)(Sub(f)
                                    Sec(f.lwList, "1")
@@ -507,7 +508,7 @@ Public Class DocumentListTests
         Assert.Equal({"1|1", "2|0"}, sTek)
         Assert.Equal({"2|0"}, sTemiz)
         Assert.Equal({"2|1"}, sSon)
-        Assert.Equal(1, Sunucu("SELECT * FROM tbEtiketPrint WHERE sBarkod = '8690001'"))
+        Assert.Equal(1, Sunucu("SELECT * FROM tbEtiketPrint WHERE sBarkod = '8690001' AND nCreateUser = 7 AND nEditUser = 7"))
         Assert.Equal(1, Sunucu("SELECT * FROM ETIKETBAS WHERE Etkb_Barkodu = '8690002' AND Etkb_evrakno_seri = 'ET' AND Etkb_evrakno_sira = 4"))
         Assert.Equal(5, glb_EtiketGuncelSiraNo)
         ' A label with colour and size 3, then one without: the second goes up with colour and size 0.
