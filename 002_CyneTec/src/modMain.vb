@@ -414,7 +414,7 @@ CONNECT_SQL_HATA:
 
     End Function
 
-    Public Sub IfNull(ByVal mValue As Object, ByVal Response As Object)
+    Public Sub IfNull(ByRef mValue As Object, ByVal Response As Object)
 
         If mValue Is Nothing Then
             mValue = Response
