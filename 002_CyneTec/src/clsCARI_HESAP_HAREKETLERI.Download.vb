@@ -14,6 +14,7 @@ Partial Public Class clsCARI_HESAP_HAREKETLERI
   Dim cmdRemote As New SqlCommand, drRemote As SqlDataReader
   Dim bSUCCESS As Boolean = False
   Dim Ins As Boolean
+  Dim sModFilter As String = ""
 
   ' bConnOpen records whether the caller already had the connection open, so that only a
   ' connection opened here is closed at the end.
@@ -41,11 +42,11 @@ Partial Public Class clsCARI_HESAP_HAREKETLERI
    cmdLocal.CommandText = "SELECT MAX(cha_lastup_date) as MAX_EditDate FROM  " & pTABLENAME & "  WHERE 1=1 " & sFilter
    drLocal = cmdLocal.ExecuteReader()
    If drLocal.Read Then
-    ' This extends sFilter itself, so the date condition also applies to the count and the row
-    ' query below and stays on sFilter after this call. The comparison is >=, so rows sharing the
-    ' newest stored date are fetched again; the existence check below then updates them instead of
-    ' adding duplicates.
-    If IsDBNull(drLocal("MAX_EditDate")) = False Then sFilter = sFilter & " AND cha_lastup_date>=" & SQLDateTime(CDate(drLocal("MAX_EditDate"))) & " "
+    ' The date condition is kept in sModFilter, beside sFilter, so it applies to the count and
+    ' the row query below but not to a later call on this object. The comparison is >=, so rows
+    ' sharing the newest stored date are fetched again; the existence check below then updates
+    ' them instead of adding duplicates.
+    If IsDBNull(drLocal("MAX_EditDate")) = False Then sModFilter = " AND cha_lastup_date>=" & SQLDateTime(CDate(drLocal("MAX_EditDate"))) & " "
    End If
    drLocal.Close()
    drLocal.Dispose()
@@ -55,7 +56,7 @@ Partial Public Class clsCARI_HESAP_HAREKETLERI
   cmdRemote.Connection = dbConn
   ' The total uses the same filter as the row query, so it can drive the progress display
   ' alongside glb_ProsesActiveRecord.
-  cmdRemote.CommandText = "SELECT COUNT(*) ToplamKayit FROM  " & pTABLENAME & "  WHERE 1=1 " & sFilter
+  cmdRemote.CommandText = "SELECT COUNT(*) ToplamKayit FROM  " & pTABLENAME & "  WHERE 1=1 " & sFilter & sModFilter
   drRemote = cmdRemote.ExecuteReader
   glb_ProsesMaxRecord = 0
   glb_ProsesActiveRecord = 0
@@ -194,7 +195,7 @@ Partial Public Class clsCARI_HESAP_HAREKETLERI
 "cha_meblag_orj_doviz_icin_gecersiz_fl, " & _
 "cha_ciroprim_DBCno, " & _
 "cha_ciroprim_RECno" & _
- " FROM  " & pTABLENAME & "   WHERE 1=1 " & sFilter
+ " FROM  " & pTABLENAME & "   WHERE 1=1 " & sFilter & sModFilter
   ' Rows arrive oldest change first. A run cancelled midway therefore leaves the local table
   ' holding a date-ordered prefix. The next incremental run restarts from the last stored date,
   ' and >= refetches any rows with that same date that were skipped.
@@ -337,7 +338,7 @@ Partial Public Class clsCARI_HESAP_HAREKETLERI
    ' With no filter, either the table was just emptied or nothing else narrows the fetch, so every
    ' row is inserted without a lookup. Any filter, including the date condition added above,
    ' switches to an existence check by cha_RECno.
-   If sFilter = "" Then
+   If sFilter & sModFilter = "" Then
     Insert_Local()
    Else
     Ins = True

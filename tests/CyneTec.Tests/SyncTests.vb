@@ -439,6 +439,23 @@ Public Class SyncTests
         End Using
     End Sub
 
+    ' A full download after an incremental one on the same object fetches every server movement again, not only
+    ' those at or after the newest local change date, and leaves sFilter as the caller set it.
+    <Fact>
+    Public Sub CariHareketFullDownloadAfterIncrementalFetchesEveryRow()
+        Using erp As New SqlStandIn
+            Hazirla(erp)
+            erp.Exec("INSERT INTO CARI_HESAP_HAREKETLERI (cha_kod, cha_evrakno_seri, cha_evrakno_sira, cha_lastup_date) VALUES ('C001', 'X', 1, CONVERT(DATETIME, '2020-1-1', 102)) " &
+                     "INSERT INTO CARI_HESAP_HAREKETLERI (cha_kod, cha_evrakno_seri, cha_evrakno_sira, cha_lastup_date) VALUES ('C001', 'X', 2, CONVERT(DATETIME, '2020-2-1', 102))")
+            Dim cha As New clsCARI_HESAP_HAREKETLERI(False, False, "CARI_HESAP_HAREKETLERI")
+            Assert.True(cha.Download_All_FromServer(False))
+            Assert.True(cha.Download_All_FromServer(True))
+            Assert.True(cha.Download_All_FromServer(False))
+            Assert.Equal(2, CInt(TestEnv.Local("SELECT COUNT(*) FROM CARI_HESAP_HAREKETLERI")))
+            Assert.Equal("", cha.sFilter)
+        End Using
+    End Sub
+
     ' İnt. Aç sends a GET for the register address (here the licence stand-in) and shows nothing.
     <Fact>
     Public Sub IntAcRequestsTheRegisterAddress()
