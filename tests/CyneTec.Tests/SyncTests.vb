@@ -456,6 +456,28 @@ Public Class SyncTests
         End Using
     End Sub
 
+    ' Update_StokRenk stopped by a colour without a name (after the server handed a newer colour first) takes the colours
+    ' dated before the newest copied one on its next run too.
+    <Fact>
+    Public Sub StokRenkCopyStoppedPartwayLeavesNoOlderColourBehind()
+        Using erp As New SqlStandIn
+            Hazirla(erp)
+            Dim sKirilim As String = ""
+            For i As Integer = 1 To 60
+                sKirilim &= ", rnk_kirilim_" & i & " nVARCHAR(40)"
+            Next
+            TestEnv.Local("CREATE TABLE tbStokRenk (rnk_RECno INT, rnk_lastup_date DATETIME, rnk_kodu nVARCHAR(25), rnk_ismi nVARCHAR(40)" & sKirilim & ")")
+            erp.Exec("INSERT INTO STOK_RENK_TANIMLARI (rnk_kodu, rnk_ismi, rnk_lastup_date) VALUES ('K1', 'Kırmızı', CONVERT(DATETIME, '2020-3-1', 102)) " &
+                     "INSERT INTO STOK_RENK_TANIMLARI (rnk_kodu, rnk_ismi, rnk_lastup_date) VALUES ('K2', NULL, CONVERT(DATETIME, '2020-2-1', 102)) " &
+                     "INSERT INTO STOK_RENK_TANIMLARI (rnk_kodu, rnk_ismi, rnk_lastup_date) VALUES ('K3', 'Sarı', CONVERT(DATETIME, '2020-1-1', 102))")
+            TestEnv.Drive(Sub() Assert.False(Update_StokRenk()))
+            Assert.StartsWith("Update_StokRenk: StokRenk Tablosu yüklenemedi!", TestEnv.Messages.Single())
+            erp.Exec("UPDATE STOK_RENK_TANIMLARI SET rnk_ismi = 'Mavi', rnk_lastup_date = CONVERT(DATETIME, '2020-4-1', 102) WHERE rnk_kodu = 'K2'")
+            TestEnv.Drive(Sub() Assert.True(Update_StokRenk()))
+            Assert.Equal("3 Sarı", TestEnv.Local("SELECT COUNT(*) FROM tbStokRenk") & " " & TestEnv.Local("SELECT rnk_ismi FROM tbStokRenk WHERE rnk_kodu = 'K3'"))
+        End Using
+    End Sub
+
     ' İnt. Aç sends a GET for the register address (here the licence stand-in) and shows nothing.
     <Fact>
     Public Sub IntAcRequestsTheRegisterAddress()
