@@ -59,7 +59,7 @@ Partial Module modDatabase
         cmdSQL.Connection = dbConn
         cmdSQL.CommandText = "SELECT     bdn_RECno, bdn_lastup_date, bdn_kodu, bdn_ismi, bdn_kirilim_1, bdn_kirilim_2, bdn_kirilim_3, bdn_kirilim_4, bdn_kirilim_5, bdn_kirilim_6, bdn_kirilim_7, bdn_kirilim_8, bdn_kirilim_9, bdn_kirilim_10, bdn_kirilim_11, bdn_kirilim_12, bdn_kirilim_13, bdn_kirilim_14, " & _
                                 " bdn_kirilim_15, bdn_kirilim_16, bdn_kirilim_17, bdn_kirilim_18, bdn_kirilim_19, bdn_kirilim_20, bdn_kirilim_21, bdn_kirilim_22, bdn_kirilim_23, bdn_kirilim_24, bdn_kirilim_25, bdn_kirilim_26, bdn_kirilim_27, bdn_kirilim_28, bdn_kirilim_29, bdn_kirilim_30, bdn_kirilim_31, bdn_kirilim_32, bdn_kirilim_33, bdn_kirilim_34, bdn_kirilim_35, bdn_kirilim_36, bdn_kirilim_37, bdn_kirilim_38, bdn_kirilim_39, bdn_kirilim_40 " & _
-                                "FROM STOK_BEDEN_TANIMLARI WHERE bdn_RECno>=0  " & stSQL
+                                "FROM STOK_BEDEN_TANIMLARI WHERE bdn_RECno>=0  " & stSQL & " ORDER BY bdn_lastup_date,bdn_RECno "
 
         drdSQL = cmdSQL.ExecuteReader()
 
