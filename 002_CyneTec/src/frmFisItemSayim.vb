@@ -628,8 +628,8 @@ Bulundu:
             If cSTOKLAR.sto_bedenli_takip <> enmBedenliTakip.Farksiz Then cboBeden.Text = GetBedenKirilim(cSTOKLAR.sto_beden_kodu, lBedenPntr)
             If cSTOKLAR.sto_renkDetayli <> enmRenkDetayli.Farksiz Then cboRenk.Text = GetRenkKirilim(cSTOKLAR.sto_renk_kodu, lRenkPntr)
 
-            ' The price is found for the main unit first, then scaled to the shown unit, and only
-            ' then is the amount recomputed.
+            ' The price is found for the main unit first, then scaled to the shown unit, and the
+            ' amount is recomputed last.
             FindIskontoFiyat()
             BirimeGoreFiyatiRevizeEt()
             UpdateTutar()
@@ -1242,6 +1242,10 @@ Hata:
     End Sub
 
     Private Sub txtMiktar_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtMiktar.TextChanged
+        UpdateTutar()
+    End Sub
+
+    Private Sub txtFiyat_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtFiyat.TextChanged
         UpdateTutar()
     End Sub
 

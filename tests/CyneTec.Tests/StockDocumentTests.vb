@@ -368,6 +368,39 @@ Public Class StockDocumentTests
         Assert.Equal("1 R-07 2-DEPO2 2", sOkunan)
     End Sub
 
+    ' Light mode enters a transfer slip's lines in frmFisItemSayim: S001 picked in the stock picker (no barcode)
+    ' and saved at quantity 1 carries its list price 12.50; a scanned S001 given the price 20 from the number pad
+    ' carries 20.
+    <Fact>
+    Public Sub HafifModFiyatTutar()
+        Hazirla()
+        glb_bLightMod = 1
+        glb_AmbarFisiGuncelSeriNo = "HM"
+        Dim sAyrac As String = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
+        Dim s As New List(Of TestEnv.DriveStep) From {TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) Bas(f.cmdYeni)), Tip(typEvrakTuru.AmbarFisi_DepolarArasiSevkFisi)}
+        s.AddRange(Depo(False, 1))
+        s.AddRange(Depo(True, 2))
+        s.AddRange({Okut(""), TestEnv.OnForm(Of frmStokSelect2)(Sub(f)
+                                                                     f.txtKodIsim.Text = "S001"
+                                                                     Bas(f.cmdListele)
+                                                                     Bas(f.cmdSec)
+                                                                 End Sub), TestEnv.OnForm(Of frmFisItemSayim)(Sub(f) Bas(f.cmdKaydet)),
+                    Okut(BARKOD), TestEnv.OnForm(Of frmFisItemSayim)(Sub(f) Bas(f.cmdFiyat)),
+                    TestEnv.OnForm(Of frmInputPanel)(Sub(f)
+                                                         f.txtValue.Text = "20"
+                                                         Bas(f.btnTamam)
+                                                     End Sub), TestEnv.OnForm(Of frmFisItemSayim)(Sub(f) Bas(f.cmdKaydet))})
+        s.AddRange(Kaydet())
+        s.Add(TestEnv.OnForm(Of frmAmbarFisleri)(Sub(f) Bas(f.cmdKapat)))
+        TestEnv.Drive(Sub()
+                          Using f As New frmAmbarFisleri
+                              f.FormShow()
+                          End Using
+                      End Sub, s.ToArray())
+        Assert.Equal({"Kaydetmek istediğinizden emin misiniz?"}, TestEnv.Messages)
+        Assert.Equal("S001|1|12.5;S001|1|20", Satirlar("SELECT sth_stok_kod,sth_miktar,sth_tutar FROM STOK_HAREKETLERI ORDER BY sth_satirno").Replace(sAyrac, "."))
+    End Sub
+
     ' An expense voucher from frmMasraf on cash box K01 with two expense accounts (12.50 and 30), the amount
     ' checks of frmMasrafFisItem, saved as CARI_HESAP_HAREKETLERI type 37 and read back by Düzelt.
     <Fact>
