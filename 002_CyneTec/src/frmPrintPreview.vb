@@ -158,7 +158,7 @@ Public Class frmPrintPreview
             End With
 
         Next
-        fileReader = ReplaceFields(fileReader, rs, fields)
+        fileReader = ReplaceFields(fileReader, rs_, fields)
         ' Apostrophes are printed as spaces.
         Me.txtPrnData.Text = Replace(fileReader, "'", " ")
         If bPreview = True Then
