@@ -707,7 +707,7 @@ handler:
                         If sGrupVarDegeri <> rsSQL(sGroupName) Then
                             sString = sString & sGroupFooter & vbCrLf
                             sGrupBitisDegiskenEkle = sGroupFooter
-                            sGrupVarDegeri = rsSQL(sGroupName)
+                            If Not bTopGroup Then sGrupVarDegeri = rsSQL(sGroupName)
                             bVarChanged = True
                         End If
                     End If
@@ -776,7 +776,7 @@ handler:
                         If sGrupVarDegeri <> rs(sGroupName) Then
                             sString = sString & sGroupFooter & vbCrLf
                             sGrupBitisDegiskenEkle = sGroupFooter
-                            sGrupVarDegeri = rs(sGroupName)
+                            If Not bTopGroup Then sGrupVarDegeri = rs(sGroupName)
                             bVarChanged = True
                         End If
                     End If
