@@ -702,7 +702,6 @@ handler:
                 ' When the group field value changes, the group footer built for the previous
                 ' group is written before the next rows.
                 If i > 1 And bBotGroup Then
-                    sGroupFooter = ReplaceFields(sGrupBitisDegiskenEkle2, rsSQL, fields)
                     If sGroupName <> "" Then
                         If sGrupVarDegeri <> rsSQL(sGroupName) Then
                             sString = sString & sGroupFooter & vbCrLf
@@ -771,7 +770,6 @@ handler:
 
                 End If
                 If i > 1 And bBotGroup Then
-                    sGroupFooter = ReplaceFields(sGrupBitisDegiskenEkle2, rs, fields)
                     If sGroupName <> "" Then
                         If sGrupVarDegeri <> rs(sGroupName) Then
                             sString = sString & sGroupFooter & vbCrLf
