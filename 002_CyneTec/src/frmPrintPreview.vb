@@ -697,6 +697,7 @@ handler:
                     If bAllGroup Then
                         sPageFooter = ReplaceFields(sPageFooter, rsSQL, fields)
                     End If
+                    If Not bTopGroup And sGroupName <> "" Then sGrupVarDegeri = rsSQL(sGroupName)
 
                 End If
                 ' When the group field value changes, the group footer built for the previous
@@ -767,6 +768,7 @@ handler:
                     If bAllGroup Then
                         sPageFooter = ReplaceFields(sPageFooter, rs, fields)
                     End If
+                    If Not bTopGroup And sGroupName <> "" Then sGrupVarDegeri = rs(sGroupName)
 
                 End If
                 If i > 1 And bBotGroup Then
