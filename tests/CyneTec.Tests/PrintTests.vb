@@ -191,4 +191,56 @@ Public Class PrintTests
         Assert.Equal({"BESMILYONYUZYIRMIUC TL", "BES KR"}, oYazilar)
     End Sub
 
+    ' Group bands, from a local and from a server reader: with the group header and footer visible each group
+    ' gets its header and, after its last row, its footer filled from that group's rows; with only the footer
+    ' visible the footer follows each group's last row. A .prn template fills its [Fn] fields from a server reader.
+    <Fact>
+    Public Sub GroupBandsAndServerReader()
+        Using erp As New SqlStandIn
+            TestEnv.FreshProgram()
+            TestEnv.BehindLicence()
+            TestEnv.Local("CREATE TABLE tmpGrup (Grup nVARCHAR(10), Ad nVARCHAR(10))")
+            For Each s As String In {"G1 a1", "G1 a2", "G2 b1", "G3 c1"}
+                TestEnv.Local("INSERT INTO tmpGrup (Grup, Ad) VALUES (@p0, @p1)", s.Split(" "c)(0), s.Split(" "c)(1))
+                erp.Exec("INSERT INTO STOKLAR (sto_kod, sto_isim) VALUES (@p0, @p1)", s.Split(" "c)(1), s.Split(" "c)(0))
+            Next
+            For Each s As String In {"1", "0"}
+                File.WriteAllBytes(sProgramPath & "Grup" & s & ".xml", Kurulum.BantSablonu("Grup|1|Left;Ad|2|Left", "GroupFieldNo=1", "GroupHeaderVisible=" & s,
+                                                                                          "GroupFooterVisible=1", "GroupHeader=<[F1]", "GroupFooter=>[F1][F2]", "Detail=[F2]"))
+            Next
+            File.WriteAllText(sProgramPath & "Etiket.prn", "A10,10,0,[F1]" & vbCrLf)
+            File.WriteAllBytes(sProgramPath & "Etiket.xml", Kurulum.BantSablonu("Grup|1|Left"))
+            glb_PrnUse = "FILE" : sPrinterPort = "FILE"
+            Dim oSayfalar As New List(Of String)
+            For Each s As String In {"Grup1 CE", "Grup1 SQL", "Grup0 CE", "Grup0 SQL", "Etiket SQL"}
+                TestEnv.Drive(Sub()
+                                  Using cn As New SqlClient.SqlConnection(erp.ConnectionString), p As New frmPrintPreview
+                                      Dim r As Object
+                                      If s.EndsWith("CE") Then
+                                          r = New SqlServerCe.SqlCeCommand With {.CommandText = "SELECT Grup, Ad FROM tmpGrup ORDER BY Ad", .Connection = dbConnCE}.ExecuteReader()
+                                      Else
+                                          cn.Open()
+                                          r = New SqlClient.SqlCommand("SELECT sto_isim AS Grup, sto_kod AS Ad FROM STOKLAR ORDER BY sto_kod", cn).ExecuteReader()
+                                      End If
+                                      If s.StartsWith("Etiket") Then
+                                          r.Read()
+                                          p.FormPrint("Etiket", "Etiket", r, True)
+                                      Else
+                                          p.FormPrint(s.Split(" "c)(0), r, True, False, True)
+                                      End If
+                                      r.Close()
+                                  End Using
+                              End Sub,
+                              TestEnv.OnForm(Of frmPrintPreview)(Sub(p)
+                                                                     oSayfalar.Add(String.Join("", Sayfalar(p)))
+                                                                     p.cmdCancel.PerformClick()
+                                                                 End Sub))
+            Next
+            Assert.Empty(TestEnv.Messages)
+            Dim sIkisi As String = Join({"<G1  ", "A1  ", "A2  ", ">G1  A2  ", "<G2  ", "B1  ", ">G2  B1  ", "<G3  ", "C1  ", ">G3  C1  ", ""}, vbCrLf)
+            Dim sAlt As String = Join({"A1  ", "A2  ", ">G1  A2  ", "B1  ", ">G2  B1  ", "C1  ", ">G3  C1  ", ""}, vbCrLf)
+            Assert.Equal({sIkisi, sIkisi, sAlt, sAlt, "A10,10,0,G1  " & vbCrLf}, oSayfalar)
+        End Using
+    End Sub
+
 End Class
