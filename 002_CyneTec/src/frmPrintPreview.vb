@@ -170,8 +170,8 @@ Public Class frmPrintPreview
     End Sub
 
     ''' <summary>
-    ''' This fills a label template with @..@ placeholders from the current row of a
-    ''' SqlCeDataReader, then upper-cases it.
+    ''' This fills a label template with @..@ placeholders from the current row of the
+    ''' reader, then upper-cases it.
     ''' </summary>
     Public Sub FormEtiketPrint(ByVal sPrnDesignFileName_ As String, ByVal rs_ As Object, ByVal bPreview As Boolean)
         sPrnDesignFileName = sProgramPath & sPrnDesignFileName_
@@ -232,8 +232,7 @@ Public Class frmPrintPreview
         Loop
         streamReader.Close()
         fileReader = file
-        ' Only the SqlCeDataReader field rs is passed here.
-        fileReader = ReplacePrnVariables(fileReader, rs)
+        fileReader = ReplacePrnVariables(fileReader, rs_)
         fileReader = UCaseENG(UCase(fileReader))
         Me.txtPrnData.Text = fileReader
         If bPreview = True Then
@@ -243,7 +242,7 @@ Public Class frmPrintPreview
         End If
 
     End Sub
-    Public Function ReplacePrnVariables(ByVal sOriginalText As String, ByVal rs As SqlCeDataReader) As String
+    Public Function ReplacePrnVariables(ByVal sOriginalText As String, ByVal rs As Object) As String
         Dim i, j As Integer
         Dim ArrayVariableCol As New ArrayList
         Dim ArrayString() As Object
