@@ -193,7 +193,8 @@ Public Class PrintTests
 
     ' Group bands, from a local and from a server reader: with the group header and footer visible each group
     ' gets its header and, after its last row, its footer filled from that group's rows; with only the footer
-    ' visible the footer follows each group's last row. A .prn template fills its [Fn] fields from a server reader.
+    ' visible the footer follows each group's last row. A .prn template fills its [Fn] fields, and a label template
+    ' its @name,start,length@ variables, from a server reader.
     <Fact>
     Public Sub GroupBandsAndServerReader()
         Using erp As New SqlStandIn
@@ -210,9 +211,10 @@ Public Class PrintTests
             Next
             File.WriteAllText(sProgramPath & "Etiket.prn", "A10,10,0,[F1]" & vbCrLf)
             File.WriteAllBytes(sProgramPath & "Etiket.xml", Kurulum.BantSablonu("Grup|1|Left"))
+            File.WriteAllText(sProgramPath & "EtiketDegisken.prn", "A10,10,0,@Ad,1,2@" & vbCrLf)
             glb_PrnUse = "FILE" : sPrinterPort = "FILE"
             Dim oSayfalar As New List(Of String)
-            For Each s As String In {"Grup1 CE", "Grup1 SQL", "Grup0 CE", "Grup0 SQL", "Etiket SQL"}
+            For Each s As String In {"Grup1 CE", "Grup1 SQL", "Grup0 CE", "Grup0 SQL", "Etiket SQL", "EtiketDegisken SQL"}
                 TestEnv.Drive(Sub()
                                   Using cn As New SqlClient.SqlConnection(erp.ConnectionString), p As New frmPrintPreview
                                       Dim r As Object
@@ -224,7 +226,7 @@ Public Class PrintTests
                                       End If
                                       If s.StartsWith("Etiket") Then
                                           r.Read()
-                                          p.FormPrint("Etiket", "Etiket", r, True)
+                                          If s.StartsWith("EtiketDegisken") Then p.FormEtiketPrint("EtiketDegisken", r, True) Else p.FormPrint("Etiket", "Etiket", r, True)
                                       Else
                                           p.FormPrint(s.Split(" "c)(0), r, True, False, True)
                                       End If
@@ -239,7 +241,7 @@ Public Class PrintTests
             Assert.Empty(TestEnv.Messages)
             Dim sIkisi As String = Join({"<G1  ", "A1  ", "A2  ", ">G1  A2  ", "<G2  ", "B1  ", ">G2  B1  ", "<G3  ", "C1  ", ">G3  C1  ", ""}, vbCrLf)
             Dim sAlt As String = Join({"A1  ", "A2  ", ">G1  A2  ", "B1  ", ">G2  B1  ", "C1  ", ">G3  C1  ", ""}, vbCrLf)
-            Assert.Equal({sIkisi, sIkisi, sAlt, sAlt, "A10,10,0,G1  " & vbCrLf}, oSayfalar)
+            Assert.Equal({sIkisi, sIkisi, sAlt, sAlt, "A10,10,0,G1  " & vbCrLf, "A10,10,0,A1" & vbCrLf}, oSayfalar)
         End Using
     End Sub
 
