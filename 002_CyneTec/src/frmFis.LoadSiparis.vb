@@ -156,6 +156,10 @@ Partial Public Class frmFis
                 cSTOK_HAREKETLERI.sth_iskonto4 = clSIPARISLER.sip_iskonto_4
                 cSTOK_HAREKETLERI.sth_iskonto5 = clSIPARISLER.sip_iskonto_5
                 cSTOK_HAREKETLERI.sth_iskonto6 = clSIPARISLER.sip_iskonto_6
+                cSTOK_HAREKETLERI.sth_masraf1 = clSIPARISLER.sip_masraf_1
+                cSTOK_HAREKETLERI.sth_masraf2 = clSIPARISLER.sip_masraf_2
+                cSTOK_HAREKETLERI.sth_masraf3 = clSIPARISLER.sip_masraf_3
+                cSTOK_HAREKETLERI.sth_masraf4 = clSIPARISLER.sip_masraf_4
 
                 cSTOK_HAREKETLERI.sth_sat_iskmas1 = clSIPARISLER.sip_isk1
                 cSTOK_HAREKETLERI.sth_sat_iskmas2 = clSIPARISLER.sip_isk2
@@ -163,6 +167,10 @@ Partial Public Class frmFis
                 cSTOK_HAREKETLERI.sth_sat_iskmas4 = clSIPARISLER.sip_isk4
                 cSTOK_HAREKETLERI.sth_sat_iskmas5 = clSIPARISLER.sip_isk5
                 cSTOK_HAREKETLERI.sth_sat_iskmas6 = clSIPARISLER.sip_isk6
+                cSTOK_HAREKETLERI.sth_sat_iskmas7 = clSIPARISLER.sip_mas1
+                cSTOK_HAREKETLERI.sth_sat_iskmas8 = clSIPARISLER.sip_mas2
+                cSTOK_HAREKETLERI.sth_sat_iskmas9 = clSIPARISLER.sip_mas3
+                cSTOK_HAREKETLERI.sth_sat_iskmas10 = clSIPARISLER.sip_mas4
 
                 ' Flag 1 locks the line-level field of that slot. Otherwise a nonzero amount
                 ' locks the general field. Flags are only ever set to False here, so a slot

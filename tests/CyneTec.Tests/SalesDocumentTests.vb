@@ -396,6 +396,9 @@ Public Class SalesDocumentTests
         Assert.Equal({2L, 2L}, {glb_SiparisGuncelSira, glb_ProformaGuncelSira})
         Assert.Equal("S001|" & F2(2) & vbLf & F2(708), Oku(Sub(f) f.FormEdit_Siparis(1)))
         Assert.Equal("S002|" & F2(2) & vbLf & F2(118), Oku(Sub(f) f.FormEdit_Proforma(1)))
+        ' A line carrying expense 1 (20, line-level): the order opens with it and its VAT in the total.
+        Yerel("UPDATE SIPARISLER SET sip_masraf_1 = 20, sip_mas1 = 1")
+        Assert.Equal("S001|" & F2(2) & vbLf & F2(731.6), Oku(Sub(f) f.FormEdit_Siparis(1)))
     End Sub
 
     ' The customer picker, the document's "Liste" tab and the stock picker of "(+)" open with an empty grid; a
