@@ -396,9 +396,16 @@ Public Class SalesDocumentTests
         Assert.Equal({2L, 2L}, {glb_SiparisGuncelSira, glb_ProformaGuncelSira})
         Assert.Equal("S001|" & F2(2) & vbLf & F2(708), Oku(Sub(f) f.FormEdit_Siparis(1)))
         Assert.Equal("S002|" & F2(2) & vbLf & F2(118), Oku(Sub(f) f.FormEdit_Proforma(1)))
-        ' A line carrying expense 1 (20, line-level): the order opens with it and its VAT in the total.
+        ' A line carrying expense 1 (20, line-level): the order opens with it and its VAT in the total, and saving
+        ' it again keeps both.
         Yerel("UPDATE SIPARISLER SET sip_masraf_1 = 20, sip_mas1 = 1")
         Assert.Equal("S001|" & F2(2) & vbLf & F2(731.6), Oku(Sub(f) f.FormEdit_Siparis(1)))
+        TestEnv.Drive(Sub()
+                          Dim f As New frmFis
+                          f.FormEdit_Siparis(1)
+                          f.Dispose()
+                      End Sub, Kaydet(), TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"))
+        Assert.Equal("20|1", Satirlar("SELECT sip_masraf_1,sip_mas1 FROM SIPARISLER"))
     End Sub
 
     ' The customer picker, the document's "Liste" tab and the stock picker of "(+)" open with an empty grid; a
