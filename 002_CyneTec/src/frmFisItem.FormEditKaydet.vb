@@ -410,7 +410,7 @@ hata:
             .sth_malkbl_sevk_tarihi = dtTeslimTarihi.Value.Date
             .sth_odeme_op = lngOdemeOp
             .sth_aciklama = txtLINEEXP.Text
-            If chkGirisMi.Checked = True Then .sth_tip = enmHarTip.giris
+            If chkGirisMi.Checked = True Then .sth_tip = enmHarTip.giris Else .sth_tip = 0
             ' Stock without lot tracking has its batch and lot values cleared, so old values are
             ' not kept.
             If cSTOKLAR.sto_detay_takip = enmStokDetayTakip.Parti_Lot_BedenRenk Then

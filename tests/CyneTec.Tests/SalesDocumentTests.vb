@@ -317,6 +317,33 @@ Public Class SalesDocumentTests
         Assert.Equal("S001|" & F2(2) & vbLf & F2(708), Oku(Sub(f) f.FormEdit_Irsaliye(1)))
     End Sub
 
+    ' A purchase waybill of two lines opened again (the list shows the last line first). S002, re-edited with "giriş
+    ' mi" ticked and then unticked, opens unticked.
+    <Fact>
+    Public Sub IrsaliyeSatirDuzeltVeSil()
+        Hazirla()
+        Gir(typEvrakTuru.Irsaliye_ToptanAlis, "T001", {BARKOD1, "1", BARKOD2, "1"})
+        Dim oGiris As New List(Of Boolean)
+        Dim oSatir = Function(bGiris As Boolean) TestEnv.OnForm(Of frmFisItem)(Sub(i)
+                                                                                  oGiris.Add(i.chkGirisMi.Checked)
+                                                                                  i.chkGirisMi.Checked = bGiris
+                                                                                  i.cmdKaydet.PerformClick()
+                                                                              End Sub)
+        Dim oDuzelt = Function() TestEnv.OnForm(Of frmFis)(Sub(f)
+                                                              f.TabControl1.SelectedTab = f.TabPage2
+                                                              f.lwList.Items(0).Focused = True
+                                                              f.cmdSatirDuzelt.PerformClick()
+                                                          End Sub)
+        TestEnv.Drive(Sub()
+                          Dim f As New frmFis
+                          f.FormEdit_Irsaliye(1)
+                          f.Dispose()
+                      End Sub, oDuzelt(), oSatir(True), oDuzelt(), oSatir(False), oDuzelt(), oSatir(False),
+                      TestEnv.OnForm(Of frmFis)(Sub(f) f.cmdVazgec.PerformClick()),
+                      TestEnv.OnMessage("Yaptığınız işlemler iptal edilecektir", "Yes"))
+        Assert.Equal({False, True, False}, oGiris)
+    End Sub
+
     ' Bulk return waybill. Scanned items are grouped per supplier (sto_sat_cari_kod); an item without a supplier
     ' is refused; Kaydet writes one purchase-return waybill per supplier, numbered on from the waybill series. A second
     ' form shows the checks: row delete asks, the number must be numeric and must not be taken.
