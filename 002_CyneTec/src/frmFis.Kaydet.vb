@@ -54,6 +54,8 @@ Partial Public Class frmFis
         ' and 0 means not set.
         Dim IskMas_Yazildi(10) As Integer
         Dim cmdDeleteQuery As New SqlCeCommand
+        ' The deletes for removed lines are gathered here and run only after the checks below.
+        Dim sSilinecekler As New List(Of String)
 
         If SipSevk_SIPARISLER.Count > 0 Then
             ' The user may go on with open orders or cancel the whole save.
@@ -87,7 +89,7 @@ Partial Public Class frmFis
                     ' CLng turns each entry into a number before it is added to the SQL text, and
                     ' an entry that cannot be converted goes to ERR_.
                     cmdDeleteQuery.CommandText = "DELETE FROM STOK_HAREKETLERI WHERE sth_RECno = " & CLng(WillBeDeleted_StokHar(i))
-                    cmdDeleteQuery.ExecuteNonQuery()
+                    sSilinecekler.Add(cmdDeleteQuery.CommandText)
                 Next i
 
             Case typAnaEvrakTuru.AmbarDepolarArasiSiparisFisi
@@ -102,7 +104,7 @@ Partial Public Class frmFis
                     ' Transfer orders allow no exceptions, so both warehouses must be chosen and
                     ' must differ.
                     cmdDeleteQuery.CommandText = "DELETE FROM DEPOLAR_ARASI_SIPARISLER WHERE ssip_RECno = " & CLng(WillBeDeleted_StokHar(i))
-                    cmdDeleteQuery.ExecuteNonQuery()
+                    sSilinecekler.Add(cmdDeleteQuery.CommandText)
                 Next i
 
             Case typAnaEvrakTuru.Siparis
@@ -110,12 +112,12 @@ Partial Public Class frmFis
                 If EvrakTuru = typEvrakTuru.Siparis_IhracatAlinanSiparisFisi Or EvrakTuru = typEvrakTuru.Siparis_NormalAlinanSiparisFisi Or EvrakTuru = typEvrakTuru.Siparis_NormalMalKabulVerilenSiparisFisi Then
                     For i As Long = 0 To WillBeDeleted_StokHar.Count - 1
                         cmdDeleteQuery.CommandText = "DELETE FROM SIPARISLER WHERE sip_RECno = " & CLng(WillBeDeleted_StokHar(i))
-                        cmdDeleteQuery.ExecuteNonQuery()
+                        sSilinecekler.Add(cmdDeleteQuery.CommandText)
                     Next i
                 ElseIf EvrakTuru = typEvrakTuru.Siparis_ProformaMalKabulVerilenSiparisFisi Then
                     For i As Long = 0 To WillBeDeleted_StokHar.Count - 1
                         cmdDeleteQuery.CommandText = "DELETE FROM PROFORMA_SIPARISLER WHERE pro_RECno = " & CLng(WillBeDeleted_StokHar(i))
-                        cmdDeleteQuery.ExecuteNonQuery()
+                        sSilinecekler.Add(cmdDeleteQuery.CommandText)
                     Next i
                 End If
             Case Else
@@ -131,7 +133,7 @@ Partial Public Class frmFis
                 If EvrakTuru = typEvrakTuru.Irsaliye_KonsinyeAlis Or EvrakTuru = typEvrakTuru.Irsaliye_KonsinyeIadeAlis Or EvrakTuru = typEvrakTuru.Irsaliye_KonsinyeIadeCikis Then
                     For i As Long = 0 To WillBeDeleted_StokHar.Count - 1
                         cmdDeleteQuery.CommandText = "DELETE FROM KONSINYE_HAREKETLERI WHERE kon_RECno = " & CLng(WillBeDeleted_StokHar(i))
-                        cmdDeleteQuery.ExecuteNonQuery()
+                        sSilinecekler.Add(cmdDeleteQuery.CommandText)
                     Next i
                 End If
                 If GetAnaEvrakTuru(EvrakTuru) = typAnaEvrakTuru.Fatura Or GetAnaEvrakTuru(EvrakTuru) = typAnaEvrakTuru.Irsaliye Then
@@ -144,18 +146,15 @@ Partial Public Class frmFis
                 End If
                 For i As Long = 0 To WillBeDeleted_StokHar.Count - 1
                     cmdDeleteQuery.CommandText = "DELETE FROM STOK_HAREKETLERI WHERE sth_RECno = " & CLng(WillBeDeleted_StokHar(i))
-                    cmdDeleteQuery.ExecuteNonQuery()
+                    sSilinecekler.Add(cmdDeleteQuery.CommandText)
                 Next i
         End Select
 
         For i As Long = 0 To WillBeDeleted_BedenHar.Count - 1
             ' Only size rows with bTransfer=0 are deleted, so rows already transferred are kept.
             cmdDeleteQuery.CommandText = "DELETE FROM BEDEN_HAREKETLERI WHERE bTransfer=0 AND BdnHar_RECno = " & CLng(WillBeDeleted_BedenHar(i))
-            cmdDeleteQuery.ExecuteNonQuery()
+            sSilinecekler.Add(cmdDeleteQuery.CommandText)
         Next i
-
-        ' The delete command is not used after this point.
-        cmdDeleteQuery.Dispose()
 
         ' A flag is set to 1 when any line has a positive value in that column and the column is
         ' not edited per line. Once set, it stays 1 for the rest of the loop.
@@ -293,6 +292,14 @@ Partial Public Class frmFis
                 End If
             End If
         End If
+
+        ' The removed lines are deleted only now that every check above has passed. The delete
+        ' command is not used after this point.
+        For Each sSil As String In sSilinecekler
+            cmdDeleteQuery.CommandText = sSil
+            cmdDeleteQuery.ExecuteNonQuery()
+        Next
+        cmdDeleteQuery.Dispose()
 
         ' The save routine depends on the document type, and a False result stops before any
         ' counter moves.

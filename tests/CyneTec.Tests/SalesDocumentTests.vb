@@ -318,11 +318,13 @@ Public Class SalesDocumentTests
     End Sub
 
     ' A purchase waybill of two lines opened again (the list shows the last line first). S002, re-edited with "giriş
-    ' mi" ticked and then unticked, opens unticked.
+    ' mi" ticked and then unticked, opens unticked. S001, removed before a save that the credit limit refuses (T001
+    ' has none), is still stored after leaving without saving.
     <Fact>
     Public Sub IrsaliyeSatirDuzeltVeSil()
         Hazirla()
         Gir(typEvrakTuru.Irsaliye_ToptanAlis, "T001", {BARKOD1, "1", BARKOD2, "1"})
+        glb_bKrediLimitiAsilmasin = 1
         Dim oGiris As New List(Of Boolean)
         Dim oSatir = Function(bGiris As Boolean) TestEnv.OnForm(Of frmFisItem)(Sub(i)
                                                                                   oGiris.Add(i.chkGirisMi.Checked)
@@ -339,9 +341,17 @@ Public Class SalesDocumentTests
                           f.FormEdit_Irsaliye(1)
                           f.Dispose()
                       End Sub, oDuzelt(), oSatir(True), oDuzelt(), oSatir(False), oDuzelt(), oSatir(False),
-                      TestEnv.OnForm(Of frmFis)(Sub(f) f.cmdVazgec.PerformClick()),
+                      TestEnv.OnForm(Of frmFis)(Sub(f)
+                                                    f.lwList.Items(1).Focused = True
+                                                    f.cmdSatirSil.PerformClick()
+                                                    f.cmdKaydet.PerformClick()
+                                                    f.cmdVazgec.PerformClick()
+                                                End Sub),
+                      TestEnv.OnMessage("Satır silinecektir", "Yes"), TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"),
                       TestEnv.OnMessage("Yaptığınız işlemler iptal edilecektir", "Yes"))
         Assert.Equal({False, True, False}, oGiris)
+        Assert.Contains(TestEnv.Messages, Function(m) m.EndsWith("Carinin son bakiyesi kredi limitinden fazla olamaz!"))
+        Assert.Equal("S001|1" & vbLf & "S002|1", Satirlar("SELECT sth_stok_kod,sth_miktar FROM STOK_HAREKETLERI ORDER BY sth_RECno"))
     End Sub
 
     ' Bulk return waybill. Scanned items are grouped per supplier (sto_sat_cari_kod); an item without a supplier
