@@ -220,15 +220,18 @@ Public Class frmPartiLotItem
                     End If
                     If .UploadToServer(dbTrans) Then
                         dbTrans.Commit()
+                        Kaydet = True
                     Else
                         dbTrans.Rollback()
                     End If
                 Catch ex As Exception
-                    ' Any exception from the check or the upload rolls back without showing a
-                    ' message.
+                    ' Any exception from the check or the upload rolls back, shows its message and
+                    ' keeps the form open.
                     dbTrans.Rollback()
+                    MsgBox("HATA(Kaydet): " & Err.Number & " " & Err.Description)
                 End Try
                 If bTempConn Then StopDBConn()
+                If Not Kaydet Then Exit Function
             End If
         End With
         Return True

@@ -515,6 +515,35 @@ Public Class StockDocumentTests
         Assert.Equal("S001|2||0;L001|1|P24|7", Satirlar("SELECT sth_stok_kod,sth_miktar,sth_parti_kodu,sth_lot_no FROM STOK_HAREKETLERI ORDER BY sth_satirno"))
     End Sub
 
+    ' Online (glb_OnlineStokKartlari 1) frmPartiLotItem stays open while the server has not taken the lot: first
+    ' the upload fails (no column list of PARTILOT is downloaded), then the lot check fails (no PARTILOT on the server).
+    <Fact>
+    Public Sub PartiLotSunucuyaYazilamadi()
+        Hazirla()
+        glb_OnlineStokKartlari = 1
+        Using erp As New SqlStandIn()
+            erp.Connect()
+            TestEnv.Drive(Sub()
+                              Using f As New frmPartiLotItem
+                                  f.FormNew("S001")
+                              End Using
+                          End Sub,
+                          TestEnv.OnForm(Of frmPartiLotItem)(Sub(f)
+                                                                 f.txtPartiKodu.Text = "P24" : f.txtLotNo.Text = "7"
+                                                                 Bas(f.cmdKaydet)
+                                                             End Sub),
+                          TestEnv.OnForm(Of frmPartiLotItem)(Sub(f)
+                                                                 Assert.Equal(0, erp.Query("SELECT pl_RECno FROM PARTILOT").Rows.Count)
+                                                                 erp.Exec("DROP TABLE PARTILOT")
+                                                                 Bas(f.cmdKaydet)
+                                                             End Sub),
+                          TestEnv.OnForm(Of frmPartiLotItem)(Sub(f) Bas(f.cmdVazgec)))
+            Assert.Equal(2, TestEnv.Messages.Count)
+            Assert.Equal("Hata:0-", TestEnv.Messages(0))
+            Assert.StartsWith("HATA(Kaydet): 5 Invalid object name 'PARTILOT'.", TestEnv.Messages(1))
+        End Using
+    End Sub
+
     ' The other line helpers: exchange rates entered in frmDovizKurlari (USD not numeric, then 30.5 from
     ' the number pad) go to tbDOVIZ_KURLARI; the price of S001 is taken from the local price list, the online price
     ' list is refused offline; "Stokları dosyaya yaz" writes the stock list and the slip follows each scan to its file.
