@@ -74,7 +74,7 @@ Public Class clsBEDEN_HAREKETLERI
         End With
     End Function
 
-    Public Function Insert_Local()
+    Public Function Insert_Local(Optional ByVal trans As SqlCeTransaction = Nothing)
         Dim cmd As New SqlCeCommand
         Dim cmd2 As New SqlCeCommand
         Dim dReader As SqlCeDataReader
@@ -82,6 +82,7 @@ Public Class clsBEDEN_HAREKETLERI
         If BdnHar_RECno = 0 Then
             With cmd2
                 .Connection = dbConnCE
+                .Transaction = trans
                 .CommandText = "SELECT MAX(BdnHar_RECno) as MAXID FROM " & pTABLENAME & " WHERE 1=1 "
                 dReader = .ExecuteReader()
                 If dReader.Read = True Then
@@ -98,6 +99,7 @@ Public Class clsBEDEN_HAREKETLERI
 
         With cmd
             .Connection = dbConnCE
+            .Transaction = trans
             .CommandText = "INSERT INTO " & pTABLENAME & " (BdnHar_RECno, BdnHar_RECid_DBCno," & _
                 "BdnHar_RECid_RECno,BdnHar_Spec_Rec_no,BdnHar_iptal,BdnHar_fileid,BdnHar_hidden,BdnHar_kilitli, " & _
                 "BdnHar_degisti,BdnHar_checksum,BdnHar_create_user,BdnHar_create_date,BdnHar_lastup_user,BdnHar_lastup_date,BdnHar_special1, " & _
@@ -137,10 +139,11 @@ Public Class clsBEDEN_HAREKETLERI
         End With
     End Function
 
-    Public Function Update_Local()
+    Public Function Update_Local(Optional ByVal trans As SqlCeTransaction = Nothing)
         Dim cmd As New SqlCeCommand
         With cmd
             .Connection = dbConnCE
+            .Transaction = trans
             .CommandText = "UPDATE " & pTABLENAME & " " & _
             "SET BdnHar_RECno = " & BdnHar_RECno & "," & _
             "BdnHar_RECid_DBCno = " & BdnHar_RECid_DBCno & "," & _

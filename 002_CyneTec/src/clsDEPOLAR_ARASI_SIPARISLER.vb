@@ -144,7 +144,7 @@ Public Class clsDEPOLAR_ARASI_SIPARISLER
 
     End Function
 
-    Function Insert_Local()
+    Function Insert_Local(Optional ByVal trans As SqlServerCe.SqlCeTransaction = Nothing)
         Dim SQL_Command As New SqlServerCe.SqlCeCommand
         Dim SQL_Command2 As New SqlServerCe.SqlCeCommand
 
@@ -152,6 +152,7 @@ Public Class clsDEPOLAR_ARASI_SIPARISLER
 
             With SQL_Command2
                 .Connection = dbConnCE
+                .Transaction = trans
                 .CommandText = "SELECT MAX(ssip_RECno) as MAXID FROM " & _
                 "DEPOLAR_ARASI_SIPARISLER" & _
                 " WHERE 1=1 "
@@ -170,6 +171,7 @@ Public Class clsDEPOLAR_ARASI_SIPARISLER
 
         With SQL_Command
             .Connection = dbConnCE
+            .Transaction = trans
             .CommandText = "INSERT INTO " & _
                "DEPOLAR_ARASI_SIPARISLER" & _
                " (ssip_RECno, ssip_RECid_DBCno,ssip_RECid_RECno,ssip_SpecRECno,ssip_iptal,ssip_fileid,ssip_hidden,ssip_kilitli, " & _
@@ -185,11 +187,12 @@ Public Class clsDEPOLAR_ARASI_SIPARISLER
 
     End Function
 
-    Function Update_Local()
+    Function Update_Local(Optional ByVal trans As SqlServerCe.SqlCeTransaction = Nothing)
         Dim SQL_Command As New SqlServerCe.SqlCeCommand
 
         With SQL_Command
             .Connection = dbConnCE
+            .Transaction = trans
             .CommandText = "UPDATE " & _
                 "DEPOLAR_ARASI_SIPARISLER" & _
                 " SET ssip_RECno = " & ssip_RECno & ",ssip_RECid_DBCno = " & ssip_RECid_DBCno & ",ssip_RECid_RECno = " & ssip_RECid_RECno & ",ssip_SpecRECno = " & ssip_SpecRECno & "," & _

@@ -124,13 +124,14 @@ Public Class clsEVRAK_ACIKLAMALARI
         Return retVal
     End Function
 
-    Public Function Insert_Local()
+    Public Function Insert_Local(Optional ByVal trans As SqlServerCe.SqlCeTransaction = Nothing)
         Dim cmd As New SqlServerCe.SqlCeCommand, cmdMax As New SqlServerCe.SqlCeCommand, retVal
         Dim rsAdo As SqlServerCe.SqlCeDataReader
 
         If Me.egk_RECno = 0 Then
             With cmdMax
                 .Connection = dbConnCE
+                .Transaction = trans
                 .CommandText = "SELECT MAX(egk_RECno) as MAXID FROM EVRAK_ACIKLAMALARI WHERE 1=1 "
                 rsAdo = .ExecuteReader
                 If rsAdo.Read Then
@@ -147,6 +148,7 @@ Public Class clsEVRAK_ACIKLAMALARI
 
         With cmd
             .Connection = dbConnCE
+            .Transaction = trans
             .CommandText = "INSERT INTO EVRAK_ACIKLAMALARI (" & _
                 "egk_RECno, " & _
                 "egk_RECid_DBCno," & _

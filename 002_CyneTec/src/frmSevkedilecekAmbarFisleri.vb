@@ -123,6 +123,7 @@ HataVar:
         Dim cEVRAK_ACIKLAMALARI As New clsEVRAK_ACIKLAMALARI(True)
         Dim Komut As New SqlCeCommand
         Dim VeriOkuma As SqlCeDataReader
+        Dim dbTrans As SqlCeTransaction = Nothing
 
         'Önce seçilen stok hareketi kaydını çekiyoruz...
         cSTOK_HAREKETLERI.sth_RECno = sth_RECno
@@ -132,6 +133,10 @@ HataVar:
 
         'Ardından bu stok hareketterine ait tüm kayıtları cursor ile çekip bu kayıtları sipariş evrağına kayıt ediyoruz...
         Komut.Connection = dbConnCE
+        ' The order rows, their size rows and the copied note are written in one transaction, so an
+        ' error part way leaves none of them.
+        dbTrans = dbConnCE.BeginTransaction()
+        Komut.Transaction = dbTrans
         ' This fetches every line of the same document (type, series, number) in line order.
         Komut.CommandText = "SELECT sth_RECno FROM STOK_HAREKETLERI WHERE sth_evraktip = @sth_evraktip" & _
                             " AND sth_evrakno_seri = @sth_evrakno_seri" & _
@@ -188,7 +193,7 @@ HataVar:
                     ' Unit price is derived as total over quantity, e.g. 150 / 3 = 50. The
                     ' sth_miktar > 0 check above keeps this from dividing by zero.
                     .ssip_b_fiyat = cSTOK_HAREKETLERI.sth_tutar / cSTOK_HAREKETLERI.sth_miktar
-                    If .ssip_RECno = 0 Then .Insert_Local() Else .Update_Local()
+                    If .ssip_RECno = 0 Then .Insert_Local(dbTrans) Else .Update_Local(dbTrans)
                 End With
                 'StokHareketlerinin bedenleri
                 Komut.CommandText = "SELECT BdnHar_BedenNo FROM BEDEN_HAREKETLERI WHERE BdnHar_Tipi = 'S' AND BdnHar_DRECid_RECno = @BdnHar_DRECid_RECno"
@@ -210,7 +215,7 @@ HataVar:
                         ' Source size rows are read with type 'S'. The copy is written with type
                         ' 'B' against the order record.
                         .BdnHar_Tipi = "B"
-                        .Insert_Local()
+                        .Insert_Local(dbTrans)
                     End With
 
                 End If
@@ -256,12 +261,12 @@ HataVar:
                 .egk_evracik8 = VeriOkuma("egk_evracik8")
                 .egk_evracik9 = VeriOkuma("egk_evracik9")
                 .egk_evracik10 = VeriOkuma("egk_evracik10")
-                .Insert_Local()
+                .Insert_Local(dbTrans)
             End If
             VeriOkuma.Close()
         End With
         '/Verilen evrak açıklamalarını kopyalatıyoruz...
-
+        dbTrans.Commit()
 
         glb_AmbarFisiSipGuncelSira += 1
         ' This runs only on the success path. An error jumps to HataVar first and leaves the
@@ -273,6 +278,7 @@ HataVar:
 
 HataVar:
         If Not VeriOkuma Is Nothing Then VeriOkuma.Close()
+        If Not dbTrans Is Nothing Then dbTrans.Rollback()
         MsgBox("(Kaydet_DepolarArasiSiparisFisi) Hata:" & Err.Number & "-" & Err.Description)
         Exit Function
     End Function

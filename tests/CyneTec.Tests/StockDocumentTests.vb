@@ -188,7 +188,8 @@ Public Class StockDocumentTests
     End Sub
 
     ' Araçlar > Otofiş turns a transfer slip into an inter-warehouse order from the slip's entry warehouse
-    ' to the one chosen; cancelling the choice creates nothing. The order is read back by Düzelt.
+    ' to the one chosen; cancelling the choice creates nothing, nor does a size row of the slip without a size
+    ' number (its error undoes the order line already written). The order is read back by Düzelt.
     <Fact>
     Public Sub Otofis()
         Hazirla()
@@ -209,8 +210,13 @@ Public Class StockDocumentTests
                       End Sub,
                       TestEnv.OnForm(fOlustur), TestEnv.OnForm(Of frmDepoSelect)(Sub(d) Bas(d.cmdVazgec)),
                       TestEnv.OnForm(fOlustur), DepoSec(1),
+                      TestEnv.OnForm(Of frmSevkedilecekAmbarFisleri)(Sub(f)
+                                                                         TestEnv.Local("INSERT INTO BEDEN_HAREKETLERI (BdnHar_Tipi,BdnHar_DRECid_RECno,BdnHar_BedenNo) SELECT 'S',MAX(sth_RECno),NULL FROM STOK_HAREKETLERI")
+                                                                         fOlustur(f)
+                                                                     End Sub), DepoSec(1),
                       TestEnv.OnForm(Of frmSevkedilecekAmbarFisleri)(Sub(f) Bas(f.cmdKapat)))
-        Assert.Equal({"Depolar arası sevk fişi oluşturulamadı!", "Yeni bir depolar arası sipariş fişi oluşturuldu!"}, TestEnv.Messages)
+        Assert.Equal({"Depolar arası sevk fişi oluşturulamadı!", "Yeni bir depolar arası sipariş fişi oluşturuldu!",
+                      "(Kaydet_DepolarArasiSiparisFisi) Hata:13-Conversion from type 'DBNull' to type 'Integer' is not valid."}, TestEnv.Messages)
         Assert.Equal("DS|7|0|S001|3|1|2|86", Satirlar("SELECT ssip_evrakno_seri,ssip_evrakno_sira,ssip_satirno,ssip_stok_kod,ssip_miktar,ssip_girdepo,ssip_cikdepo,ssip_fileid FROM DEPOLAR_ARASI_SIPARISLER"))
         Assert.Equal(8, glb_AmbarFisiSipGuncelSira)
         Dim sOkunan As String = ""
