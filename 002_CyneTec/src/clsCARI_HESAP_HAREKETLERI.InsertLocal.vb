@@ -3,12 +3,13 @@ Imports System.Data.SqlServerCe
 Partial Public Class clsCARI_HESAP_HAREKETLERI
 
 
-    Function Insert_Local()
+    Function Insert_Local(Optional ByVal trans As SqlCeTransaction = Nothing)
         Dim cmd As New SqlServerCe.SqlCeCommand
         Dim MyCmd As New SqlServerCe.SqlCeCommand
         Dim drMaxID As SqlCeDataReader
         If cha_RECno = 0 Then
             MyCmd.Connection = dbConnCE
+            MyCmd.Transaction = trans
             MyCmd.CommandText = "SELECT MAX(cha_RECno) as MAXID FROM " & pTABLENAME & " WHERE 1=1 "
             Try
                 drMaxID = MyCmd.ExecuteReader()
@@ -27,6 +28,7 @@ Partial Public Class clsCARI_HESAP_HAREKETLERI
         End If
         With cmd
             .Connection = dbConnCE
+            .Transaction = trans
             .CommandText = "INSERT INTO  " & pTABLENAME & "  (cha_RECno, cha_RECid_DBCno,cha_RECid_RECno,cha_SpecRecNo,cha_iptal,cha_fileid,cha_hidden,cha_kilitli, " & _
                             "cha_degisti,cha_CheckSum,cha_create_user,cha_create_date,cha_lastup_user,cha_lastup_date,cha_special1, " & _
                             "cha_special2,cha_special3,cha_firmano,cha_subeno,cha_tarihi,cha_tip,cha_cinsi, " & _

@@ -244,6 +244,7 @@ Err_Renamed:
         On Error GoTo ErrorHandler
 
         Dim i As Integer, dCmd As SqlServerCe.SqlCeCommand, dKur As Double
+        Dim dbTrans As SqlServerCe.SqlCeTransaction = Nothing
 
         Kaydet = False
 
@@ -255,11 +256,14 @@ Err_Renamed:
 
         ' Edit mode removes every type 37 row under this voucher number before the lines are
         ' written again. The number comes from the read-only text boxes, so it matches the rows
-        ' FormLoad read.
+        ' FormLoad read. The DELETE and the inserts run in one transaction, so an error leaves the
+        ' voucher as it was.
+        dbTrans = dbConnCE.BeginTransaction()
         If FormType = 1 Then
             ' Delete from table
             dCmd = New SqlServerCe.SqlCeCommand
             dCmd.Connection = dbConnCE
+            dCmd.Transaction = dbTrans
             dCmd.CommandText = "DELETE FROM CARI_HESAP_HAREKETLERI WHERE cha_evrakno_seri = @seri AND cha_evrakno_sira = @sira AND cha_evrak_tip = 37"
             dCmd.Parameters.AddWithValue("@seri", txtEvrakSeri.Text)
             dCmd.Parameters.AddWithValue("@sira", CLng(txtEvrakSira.Text))
@@ -316,17 +320,19 @@ Err_Renamed:
                 .cha_belge_no = "PPC"
 
                 If .cha_RECno = 0 Then
-                    .Insert_Local()
+                    .Insert_Local(dbTrans)
                 Else
                     .Update_Local()
                 End If
             End With
 
         Next
+        dbTrans.Commit()
 
         Return True
 
 ErrorHandler:
+        If Not dbTrans Is Nothing Then dbTrans.Rollback()
         MsgBox("Hata: " & Err.Number & " " & Err.Description)
         Return False
     End Function

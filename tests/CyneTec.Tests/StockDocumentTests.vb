@@ -408,7 +408,8 @@ Public Class StockDocumentTests
     End Sub
 
     ' An expense voucher from frmMasraf on cash box K01 with two expense accounts (12.50 and 30), the amount
-    ' checks of frmMasrafFisItem, saved as CARI_HESAP_HAREKETLERI type 37 and read back by Düzelt.
+    ' checks of frmMasrafFisItem, saved as CARI_HESAP_HAREKETLERI type 37 and read back by Düzelt. Saved again
+    ' from Düzelt, a database error on its second line (a trigger stands in for it) leaves the voucher as it was.
     <Fact>
     Public Sub Masraf()
         Hazirla()
@@ -446,6 +447,13 @@ Public Class StockDocumentTests
                                                   sOkunan = f.txtEvrakSeri.Text & f.txtEvrakSira.Text & " " & f.lwList.Items.Count & " " & f.lblToplamTutar.Text
                                                   Bas(f.cmdVazgec)
                                               End Sub))
+        s.Add(TestEnv.OnForm(Of frmMasraf)(Sub(f)
+                                               TestEnv.Local("CREATE TRIGGER tHata BEFORE INSERT ON CARI_HESAP_HAREKETLERI WHEN NEW.cha_satir_no = 1 BEGIN SELECT RAISE(ABORT, 'disk full'); END")
+                                               Sec(f.lwList, "M", 2)
+                                               Bas(f.cmdDuzelt)
+                                           End Sub))
+        s.Add(TestEnv.OnForm(Of frmMasrafFis)(Sub(f) Bas(f.cmdKaydet)))
+        s.Add(TestEnv.OnForm(Of frmMasrafFis)(Sub(f) Bas(f.cmdVazgec)))
         s.Add(TestEnv.OnForm(Of frmMasraf)(Sub(f) Bas(f.cmdKapat)))
         TestEnv.Drive(Sub()
                           Using f As New frmMasraf
@@ -454,6 +462,7 @@ Public Class StockDocumentTests
                       End Sub, s.ToArray())
         Assert.Equal(2, TestEnv.Messages.Where(Function(m) m = "Tutar sayısal olmak zorunda!").Count)
         Assert.Equal(2, TestEnv.Messages.Where(Function(m) m = "Tutar sıfırdan büyük bir değer olmak zorundadır!").Count)
+        Assert.Equal("Hata: 5 Abort due to constraint violation" & vbCrLf & "disk full", TestEnv.Messages.Last())
         Assert.Equal("37|1|4|5|K01|770.01|M|1|0|12.5;37|1|4|5|K01|770.02|M|1|1|30",
                      Satirlar("SELECT cha_evrak_tip,cha_tip,cha_cari_cins,cha_kasa_hizmet,cha_kod,cha_kasa_hizkod,cha_evrakno_seri,cha_evrakno_sira,cha_satir_no,cha_meblag FROM CARI_HESAP_HAREKETLERI ORDER BY cha_satir_no").Replace(sAyrac, "."))
         Assert.Equal("M1 2 " & Format(42.5, "#,##0.00"), sOkunan)
