@@ -7,7 +7,7 @@ Partial Public Class clsSTOK_HAREKETLERI
     ''' is 0. Failures are not caught here, so any exception from the query or the insert reaches
     ''' the caller.
     ''' </summary>
-    Public Function Insert_Local()
+    Public Function Insert_Local(Optional ByVal trans As SqlCeTransaction = Nothing)
 
         Dim sqlInsert As New SqlCeCommand
         Dim sqlSelect As New SqlCeCommand
@@ -18,6 +18,7 @@ Partial Public Class clsSTOK_HAREKETLERI
         If sth_RECno = 0 Then
 
             sqlSelect.Connection = dbConnCE
+            sqlSelect.Transaction = trans
             ' The number is read from the same table the insert writes to, so numbering is counted
             ' separately for each table name.
             sqlSelect.CommandText = "SELECT MAX(sth_RECno) as MAXID FROM " + pTABLENAME + " WHERE 1=1 "
@@ -48,6 +49,7 @@ Partial Public Class clsSTOK_HAREKETLERI
 
         With sqlInsert
             .Connection = dbConnCE
+            .Transaction = trans
             ' The column list and the VALUES list are matched by position only. A new field must
             ' go into both lists at the same place, or values land in the wrong columns. Each text
             ' field is trimmed and every single quote is replaced by a space, so "AB'C" is stored

@@ -483,7 +483,9 @@ HATA:
         nLocalMasterEvrakNo = CLng(txtEvrakSira.Text)
 
         ' One delivery note per supplier, in first-seen order. Each note takes the next
-        ' consecutive number and numbers its lines again from 0.
+        ' consecutive number and numbers its lines again from 0. All notes, their size rows and
+        ' the stock balance changes are written in one transaction, so an error leaves none of them.
+        dbTrans = dbConnCE.BeginTransaction()
         For iCount = 0 To aTedarikciList.Count - 1
             cTedarikciBased = aTedarikciList(iCount)
 
@@ -572,12 +574,12 @@ HATA:
 
                     ' Runs only when the setting "frmGuncelle.StokBakiye" is "1", and before the
                     ' row is inserted.
-                    If bStokBakiyeGuncellenecek Then StokBakiyeGuncelle(glb_dep_no, .sth_stok_kod, .sth_tip, .sth_miktar, 1)
+                    If bStokBakiyeGuncellenecek Then StokBakiyeGuncelle(glb_dep_no, .sth_stok_kod, .sth_tip, .sth_miktar, 1, dbTrans)
 
                     If .sth_RECno = 0 Then
-                        .Insert_Local()
+                        .Insert_Local(dbTrans)
                     Else
-                        .Update_Local()
+                        .Update_Local(dbTrans)
                     End If
 
                 End With
@@ -599,9 +601,9 @@ HATA:
                             ' Size rows are written only for positive quantities.
                             If .BdnHar_HarGor > 0 Then
                                 If .BdnHar_RECno = 0 Then
-                                    .Insert_Local()
+                                    .Insert_Local(dbTrans)
                                 Else
-                                    .Update_Local()
+                                    .Update_Local(dbTrans)
                                 End If
                             End If
 
@@ -615,6 +617,7 @@ HATA:
             ' The next supplier's note takes the next number.
             nLocalMasterEvrakNo += 1
         Next
+        dbTrans.Commit()
 
         ' Stores the next free number, not the last one used: starting at 100 with 3 suppliers
         ' saves 103, which FormNew shows next time.
@@ -630,6 +633,7 @@ HATA:
         Exit Sub
 HATA:
         If Not IsNothing(dbReader) Then dbReader.Close()
+        If Not dbTrans Is Nothing Then dbTrans.Rollback()
         MsgBox("cmdKaydet) Hata:" + Err.Number.ToString + "-" + Err.Description)
     End Sub
 

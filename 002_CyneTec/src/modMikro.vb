@@ -1652,13 +1652,14 @@ L2:
     ''' movement and False reverses it; sth_tip values other than 0, 1 and 2 leave the amount
     ''' unchanged but still write the row.
     ''' </summary>
-    Public Function StokBakiyeGuncelle(ByVal dep_no As Int64, ByVal sto_kod As String, ByVal sth_tip As Int32, ByVal sto_miktar As Double, ByRef bInsert As Boolean)
+    Public Function StokBakiyeGuncelle(ByVal dep_no As Int64, ByVal sto_kod As String, ByVal sth_tip As Int32, ByVal sto_miktar As Double, ByRef bInsert As Boolean, Optional ByVal trans As SqlCeTransaction = Nothing)
         'Sistemdeki varsa bir stoğun( sto_kod) deposundaki( sto_dep_no) bakiyesine,
         'yeni gelen bir kaydın(sth_kod) miktarını(sth_miktar) ekler(tip:0) / çıkarır(tip:1)
         Dim mBakiye As Double, sqlCMD As SqlCeCommand, rd As SqlCeDataReader
         Dim bHasRecord As Boolean = False
         sqlCMD = New SqlCeCommand
         sqlCMD.Connection = dbConnCE
+        sqlCMD.Transaction = trans
         sqlCMD.CommandText = "SELECT sto_miktar FROM STOKBAKIYE WHERE sto_kod = '" & Replace(sto_kod, "'", "''") & "' AND sto_dep_no = " & dep_no & ""
         rd = sqlCMD.ExecuteReader()
         ' If several rows exist, the last one read sets the balance. With no row the balance
@@ -1688,6 +1689,7 @@ L2:
         Try
             sqlCMD = New SqlCeCommand
             sqlCMD.Connection = dbConnCE
+            sqlCMD.Transaction = trans
             ' Without an existing row a new one is inserted. A first outgoing movement of 3
             ' therefore stores -3.
             If bHasRecord = True Then

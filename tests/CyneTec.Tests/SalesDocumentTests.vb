@@ -356,7 +356,8 @@ Public Class SalesDocumentTests
 
     ' Bulk return waybill. Scanned items are grouped per supplier (sto_sat_cari_kod); an item without a supplier
     ' is refused; Kaydet writes one purchase-return waybill per supplier, numbered on from the waybill series. A second
-    ' form shows the checks: row delete asks, the number must be numeric and must not be taken.
+    ' form shows the checks: row delete asks, the number must be numeric and must not be taken. On a third, a database
+    ' error on the second supplier's waybill (a trigger stands in for it) leaves no waybill and no balance change.
     <Fact>
     Public Sub TopluIadeIrsaliyesi()
         Hazirla()
@@ -403,6 +404,18 @@ Public Class SalesDocumentTests
                       TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"), TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"))
         Assert.Equal({"Satırı silmek istediğinizden emin misiniz?", "Kaydetmek istediğinizden emin misiniz?", "Evrak Seri numararı sayısal bir ifade olmak zorunda!",
                       "Kaydetmek istediğinizden emin misiniz?", "Aynı evrak seri ve sıra numarasından başka bir kayıt daha var!" & vbCrLf & "Evrak Seri:I  Sıra No:2"}, TestEnv.Messages)
+
+        Yerel("CREATE TRIGGER tHata BEFORE INSERT ON STOK_HAREKETLERI WHEN NEW.sth_evrakno_sira = 4 BEGIN SELECT RAISE(ABORT, 'disk full'); END")
+        TestEnv.Drive(Sub() oAc(DialogResult.Cancel), oIade(BARKOD1), Miktar("1"), oIade(BARKOD2), Miktar("1"),
+                      TestEnv.OnForm(Of frmTopluIadeIrsaliyesi)(Sub(f)
+                                                                    f.TabControl1.SelectedTab = f.TabPage2
+                                                                    f.cmdKaydet.PerformClick()
+                                                                    f.cmdVazgec.PerformClick()
+                                                                End Sub),
+                      TestEnv.OnMessage("Kaydetmek istediğinizden emin misiniz?", "Yes"))
+        Assert.Equal("cmdKaydet) Hata:5-Abort due to constraint violation" & vbCrLf & "disk full", TestEnv.Messages.Last())
+        Assert.Equal(2, Yerel("SELECT sth_RECno FROM STOK_HAREKETLERI").Rows.Count)
+        Assert.Equal("S001|1|47" & vbLf & "S002|1|-3" & vbLf & "C001|0", Bakiyeler())
     End Sub
 
     ' Orders from "Siparişler → Yeni". The received order goes to SIPARISLER (fileid 21), the proforma given
