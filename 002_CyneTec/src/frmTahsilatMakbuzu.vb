@@ -713,10 +713,10 @@ lErr:
                     .sck_fileid = 54
                     .sck_doviz = cCARI_HESAP_HAREKETLERI.cha_karsidcinsi
                     .sck_doviz_kur = cCARI_HESAP_HAREKETLERI.cha_karsid_kur
-                    ' This converts the amount with the counter-currency rate and the account
-                    ' rate. For example, 100 with sck_doviz_kur 2 and cha_d_kur 1 becomes 50.
-                    ' sck_doviz_kur must be non-zero.
-                    .sck_tutar = ((.sck_tutar / .sck_doviz_kur) * cCARI_HESAP_HAREKETLERI.cha_d_kur)
+                    ' This converts the line amount, not a loaded sck_tutar that is already converted,
+                    ' with the counter-currency rate and the account rate. For example, 100 with
+                    ' sck_doviz_kur 2 and cha_d_kur 1 becomes 50. sck_doviz_kur must be non-zero.
+                    .sck_tutar = ((cCARI_HESAP_HAREKETLERI.cha_meblag / .sck_doviz_kur) * cCARI_HESAP_HAREKETLERI.cha_d_kur)
                     .sck_duzen_tarih = DateSerial(1899, 12, 30)
 
                     If .sck_borclu = "" Then

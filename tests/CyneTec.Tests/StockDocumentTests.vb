@@ -734,6 +734,20 @@ Public Class StockDocumentTests
         Assert.Equal("MS-000001|300|300", Satirlar("SELECT sck_refno,sck_tutar,sck_kalan FROM tbSENETLER"))
         Assert.Equal("T1 C001 4 " & Format(700, "#,##0.00"), sOkunan)
         Assert.Equal(2, glb_TahsilatMakbuzuSira)
+        ' The cheque as saved from a box at rate 2 (250 / 2 = 125): Düzelt and Kaydet again keep 125.
+        TestEnv.Local("UPDATE CARI_HESAP_HAREKETLERI SET cha_karsid_kur = 2 WHERE cha_cinsi = 1")
+        TestEnv.Local("UPDATE ODEME_EMIRLERI SET sck_tutar = 125, sck_doviz_kur = 2 WHERE sck_tip = 0")
+        TestEnv.Drive(Sub()
+                          Using f As New frmTahsilatMakbuzlari
+                              f.FormShow()
+                          End Using
+                      End Sub, TestEnv.OnForm(Of frmTahsilatMakbuzlari)(Sub(f)
+                                                                             Sec(f.lwList, "T", 2)
+                                                                             Bas(f.cmdDuzelt)
+                                                                         End Sub),
+                      TestEnv.OnForm(Of frmTahsilatMakbuzu)(Sub(f) Bas(f.cmdKaydet)), TestEnv.OnMessage("Tahsilat fişini yazdırmak ister misiniz?", "No"),
+                      TestEnv.OnForm(Of frmTahsilatMakbuzlari)(Sub(f) Bas(f.cmdKapat)))
+        Assert.Equal("125|250", Satirlar("SELECT sck_tutar,cha_meblag FROM ODEME_EMIRLERI, CARI_HESAP_HAREKETLERI WHERE sck_tip = 0 AND cha_cinsi = 1"))
     End Sub
 
 End Class
