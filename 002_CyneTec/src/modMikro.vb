@@ -1574,7 +1574,7 @@ Check_Next:
                 sqlcmdLocal.CommandText = "UPDATE SAYIM_SONUCLARI SET  sym_lot_no = " & clsPARTILOT.pl_lotno & " WHERE sym_parti_kodu='" & Replace(clsPARTILOT.pl_partikodu, "'", "''") & "' AND sym_Stokkodu = '" & Replace(clsPARTILOT.pl_stokkodu, "'", "''") & "' AND sym_lot_no = " & mEskiLotNo
                 sqlcmdLocal.ExecuteNonQuery()
 
-                sqlcmdLocal.CommandText = "UPDATE SIPARISLER SET  sip_lot_no = " & clsPARTILOT.pl_lotno & " WHERE sip_projekodu='" & Replace(clsPARTILOT.pl_partikodu, "'", "''") & "' AND sip_stok_kod = '" & Replace(clsPARTILOT.pl_stokkodu, "'", "''") & "' AND sip_lot_no = " & mEskiLotNo
+                sqlcmdLocal.CommandText = "UPDATE SIPARISLER SET  sip_lot_no = " & clsPARTILOT.pl_lotno & " WHERE sip_parti_kodu='" & Replace(clsPARTILOT.pl_partikodu, "'", "''") & "' AND sip_stok_kod = '" & Replace(clsPARTILOT.pl_stokkodu, "'", "''") & "' AND sip_lot_no = " & mEskiLotNo
                 sqlcmdLocal.ExecuteNonQuery()
 
                 sqlcmdLocal.CommandText = "UPDATE PROFORMA_SIPARISLER SET  pro_lot_no = " & clsPARTILOT.pl_lotno & " WHERE pro_parti_kodu='" & Replace(clsPARTILOT.pl_partikodu, "'", "''") & "' AND pro_stokkodu = '" & Replace(clsPARTILOT.pl_stokkodu, "'", "''") & "' AND pro_lot_no = " & mEskiLotNo

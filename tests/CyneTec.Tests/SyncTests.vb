@@ -341,6 +341,7 @@ Public Class SyncTests
             Hazirla(erp)
             TumKartlar()
             Belgeler(0)
+            TestEnv.Local("UPDATE SIPARISLER SET sip_parti_kodu = 'P1', sip_lot_no = 1") ' the order's line takes the new lot P1/1
             ' Since the download another terminal has sent customer C002 and invoice F/2; visit 1 of the
             ' server's route was downloaded and is now closed (route tracking on).
             erp.Exec("INSERT INTO CARI_HESAPLAR (cari_kod) VALUES ('C002') INSERT INTO CARI_HESAP_HAREKETLERI (cha_evrak_tip, cha_evrakno_seri, cha_evrakno_sira, cha_kod) VALUES (63, 'F', 2, 'C001') " &
@@ -366,6 +367,7 @@ Public Class SyncTests
             Assert.Equal("İzmir", erp.Query("SELECT adr_il FROM CARI_HESAP_ADRESLERI WHERE adr_cari_kod = 'C003'").Rows(0)(0))
             Assert.Equal("Yeni Müşteri", erp.Query("SELECT cari_unvan1 FROM CARI_HESAPLAR WHERE cari_kod = 'C003'").Rows(0)(0))
             Assert.Equal(2, CInt(erp.Query("SELECT pl_lotno FROM PARTILOT WHERE pl_RECno = 2").Rows(0)(0)))
+            Assert.Equal(2, CInt(TestEnv.Local("SELECT sip_lot_no FROM SIPARISLER WHERE sip_evrakno_seri = 'S'")))
             Assert.Equal(1, erp.Query("SELECT * FROM BARKOD_TANIMLARI WHERE bar_kodu = '8690002'").Rows.Count)
             For Each sSorgu As String In {"CARI_HESAP_HAREKETLERI WHERE cha_evrak_tip = 63 AND cha_evrakno_seri = 'F' AND cha_evrakno_sira = 1",
                                           "STOK_HAREKETLERI WHERE sth_evraktip = 4 AND sth_evrakno_seri = 'F'",
