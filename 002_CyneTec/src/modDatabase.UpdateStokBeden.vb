@@ -96,90 +96,90 @@ Partial Module modDatabase
                 .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kodu").ToString(), "'", "''") & "',"
 
                 ' Single quotes in the name and in every breakdown column become a space, so "A'B"
-                ' is stored as "A B". Unlike bdn_kodu, these values are not passed through
-                ' ToString, so a NULL here raises an error and ends the run through the handler.
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_ismi"), "'", " ") & "',"
+                ' is stored as "A B". Like bdn_kodu, these values pass through ToString, so a NULL
+                ' here is stored as an empty string.
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_ismi").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_1"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_1").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_2"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_2").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_3"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_3").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_4"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_4").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_5"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_5").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_6"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_6").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_7"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_7").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_8"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_8").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_9"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_9").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_10"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_10").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_11"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_11").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_12"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_12").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_13"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_13").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_14"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_14").ToString(), "'", " ") & "',"
 
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_15"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_15").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_16"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_16").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_17"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_17").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_18"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_18").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_19"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_19").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_20"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_20").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_21"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_21").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_22"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_22").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_23"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_23").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_24"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_24").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_25"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_25").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_26"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_26").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_27"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_27").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_28"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_28").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_29"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_29").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_30"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_30").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_31"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_31").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_32"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_32").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_33"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_33").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_34"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_34").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_35"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_35").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_36"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_36").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_37"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_37").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_38"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_38").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_39"), "'", " ") & "',"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_39").ToString(), "'", " ") & "',"
 
-                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_40"), "'", " ") & "')"
+                .CommandText = .CommandText & "'" & Replace(drdSQL.Item("bdn_kirilim_40").ToString(), "'", " ") & "')"
 
                 ' Each insert takes effect on its own. If a later row fails, the rows already
                 ' written stay, and after a full reload the earlier delete stays too.
