@@ -201,6 +201,8 @@ líHata:
 
         bSonuc = False
         If drdSQL IsNot Nothing AndAlso Not drdSQL.IsClosed Then drdSQL.Close()
+        cmdSQL.Dispose()
+        cmdCEY.Dispose()
         MsgBox("Update_StokBeden: Stok Beden Tablosu yüklenemedi!" & Chr(13) & Chr(10) & "Hata:" & Err.Number & "-" & Err.Description)
 
         Return bSonuc

@@ -160,6 +160,8 @@ hata:
         ' The message shows the error number and description so the user can report the failure.
         Update_StokRenk = False
         If Not dtrLogo Is Nothing Then dtrLogo.Close()
+        cmdLogo.Dispose()
+        cmdMsSqlCE.Dispose()
         MsgBox("Update_StokRenk: StokRenk Tablosu yüklenemedi!" & vbNewLine & "Hata:" & Err().Number & "-" & Err().Description)
     End Function
 
