@@ -736,7 +736,7 @@ handler:
                         ReDim Preserve mPrintPageSubTotal(UBound(mPrintPageSubTotal) + 1)
                     End If
                     nAdded = nAdded + 1
-                    sString = sString & ReplaceFields(sDetail, rsSQL, fields) & vbCrLf
+                    sString = sString & ReplaceFields(sDetail, rsSQL, fields, True) & vbCrLf
                 End If
                 If bBotGroup Then
                     sGroupFooter = ReplaceFields(sGrupBitisDegiskenEkle2, rsSQL, fields)
@@ -800,8 +800,6 @@ handler:
                         ReDim Preserve mPrintPageSubTotal(UBound(mPrintPageSubTotal) + 1)
                     End If
                     nAdded = nAdded + 1
-                    ' Only this call passes True for bSUM, so page subtotals accumulate only when
-                    ' the reader is a SqlCeDataReader.
                     sString = sString & ReplaceFields(sDetail, rs, fields, True) & vbCrLf
                 End If
                 If bBotGroup Then

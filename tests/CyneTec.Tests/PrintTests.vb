@@ -193,8 +193,8 @@ Public Class PrintTests
 
     ' Group bands, from a local and from a server reader: with the group header and footer visible each group
     ' gets its header and, after its last row, its footer filled from that group's rows; with only the footer
-    ' visible the footer follows each group's last row. A .prn template fills its [Fn] fields, and a label template
-    ' its @name,start,length@ variables, from a server reader.
+    ' visible the footer follows each group's last row. A page subtotal adds up a server reader's rows page by page.
+    ' A .prn template fills its [Fn] fields, and a label template its @name,start,length@ variables, from a server reader.
     <Fact>
     Public Sub GroupBandsAndServerReader()
         Using erp As New SqlStandIn
@@ -209,12 +209,13 @@ Public Class PrintTests
                 File.WriteAllBytes(sProgramPath & "Grup" & s & ".xml", Kurulum.BantSablonu("Grup|1|Left;Ad|2|Left", "GroupFieldNo=1", "GroupHeaderVisible=" & s,
                                                                                           "GroupFooterVisible=1", "GroupHeader=<[F1]", "GroupFooter=>[F1][F2]", "Detail=[F2]"))
             Next
+            File.WriteAllBytes(sProgramPath & "Ara.xml", Kurulum.BantSablonu("No|1|Right", "PageHeight=3", "Detail=[F1]", "SubTotal=T=#", "PageSubTotalChar=1", "PageSubTotalCharVariable=#"))
             File.WriteAllText(sProgramPath & "Etiket.prn", "A10,10,0,[F1]" & vbCrLf)
             File.WriteAllBytes(sProgramPath & "Etiket.xml", Kurulum.BantSablonu("Grup|1|Left"))
             File.WriteAllText(sProgramPath & "EtiketDegisken.prn", "A10,10,0,@Ad,1,2@" & vbCrLf)
             glb_PrnUse = "FILE" : sPrinterPort = "FILE"
             Dim oSayfalar As New List(Of String)
-            For Each s As String In {"Grup1 CE", "Grup1 SQL", "Grup0 CE", "Grup0 SQL", "Etiket SQL", "EtiketDegisken SQL"}
+            For Each s As String In {"Grup1 CE", "Grup1 SQL", "Grup0 CE", "Grup0 SQL", "Ara SQL", "Etiket SQL", "EtiketDegisken SQL"}
                 TestEnv.Drive(Sub()
                                   Using cn As New SqlClient.SqlConnection(erp.ConnectionString), p As New frmPrintPreview
                                       Dim r As Object
@@ -222,7 +223,7 @@ Public Class PrintTests
                                           r = New SqlServerCe.SqlCeCommand With {.CommandText = "SELECT Grup, Ad FROM tmpGrup ORDER BY Ad", .Connection = dbConnCE}.ExecuteReader()
                                       Else
                                           cn.Open()
-                                          r = New SqlClient.SqlCommand("SELECT sto_isim AS Grup, sto_kod AS Ad FROM STOKLAR ORDER BY sto_kod", cn).ExecuteReader()
+                                          r = New SqlClient.SqlCommand("SELECT sto_isim AS Grup, sto_kod AS Ad, sto_RECno AS No FROM STOKLAR ORDER BY sto_kod", cn).ExecuteReader()
                                       End If
                                       If s.StartsWith("Etiket") Then
                                           r.Read()
@@ -241,7 +242,7 @@ Public Class PrintTests
             Assert.Empty(TestEnv.Messages)
             Dim sIkisi As String = Join({"<G1  ", "A1  ", "A2  ", ">G1  A2  ", "<G2  ", "B1  ", ">G2  B1  ", "<G3  ", "C1  ", ">G3  C1  ", ""}, vbCrLf)
             Dim sAlt As String = Join({"A1  ", "A2  ", ">G1  A2  ", "B1  ", ">G2  B1  ", "C1  ", ">G3  C1  ", ""}, vbCrLf)
-            Assert.Equal({sIkisi, sIkisi, sAlt, sAlt, "A10,10,0,G1  " & vbCrLf, "A10,10,0,A1" & vbCrLf}, oSayfalar)
+            Assert.Equal({sIkisi, sIkisi, sAlt, sAlt, Join({"   1", "   2", "T=3.00", "   3", "   4", "T=10.00", ""}, vbCrLf), "A10,10,0,G1  " & vbCrLf, "A10,10,0,A1" & vbCrLf}, oSayfalar)
         End Using
     End Sub
 
