@@ -357,7 +357,9 @@ handler:
         On Error GoTo handler
 
         If glb_PrnUse = "IP" Then
+            LoadComboPrinterIP()
             sHandle = glb_PrinterIP
+            cboPrinterIP.Visible = True
         Else
             sHandle = sPrinterPort
         End If
@@ -370,6 +372,8 @@ handler:
             Exit Sub
         End If
         If glb_PrnUse = "COM" Then
+            cboCOMPORT.Text = sPrinterPort
+            cboCOMPORT.Visible = True
             If Mid(sHandle, sHandle.Length, 1) <> ":" Then
                 sHandle = sHandle + ":"
             End If

@@ -80,6 +80,22 @@ Public Class PrintTests
             Assert.True(tAg.Wait(10000))
             Assert.Equal(Chr(27) & "@" & sSayfa2, tAg.Result)
             Assert.Equal(sSayfa1 & sSayfa2, Kurulum.DosyaBaskisi("StokDokum"))
+            ' Ready text with no preview goes to the network or serial printer.
+            tAg = AgYazicisi(nIpPort) : glb_PrinterIPPortNo = nIpPort
+            Dim oMesajlar As New List(Of String)
+            For Each s As String In {"IP DENEME", "COM DENEME"}
+                glb_PrnUse = s.Split(" "c)(0)
+                TestEnv.Drive(Sub()
+                                  Using p As New frmPrintPreview
+                                      p.FormPrintText(s.Split(" "c)(1), True, False)
+                                  End Using
+                              End Sub)
+                oMesajlar.AddRange(TestEnv.Messages)
+            Next
+            Assert.True(tAg.Wait(10000))
+            Assert.Equal("DENEME", tAg.Result)
+            Assert.Equal("DENEME" & Chr(0), SeriBaski("COM7"))
+            Assert.Empty(oMesajlar)
         End Using
     End Sub
 
