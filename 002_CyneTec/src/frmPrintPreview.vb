@@ -1660,6 +1660,7 @@ handler:
         sInsertPageEndChr = Replace(sInsertPageEndChr, "|", ",")
         Dim i As Long
         Dim j As Long
+        Dim CommDev As CFPrinting2.CommDevice = Nothing
         If sInsertPageStartChr <> "" Then
             If Mid(sInsertPageStartChr, sInsertPageStartChr.Length, 1) <> "," Then
                 sInsertPageStartChr = sInsertPageStartChr & ","
@@ -1715,7 +1716,7 @@ handler:
             Dim Bytes() As Byte
             Dim BytesCount As Int64
             ' nHandle carries the baud rate on this path.
-            Dim CommDev As New CFPrinting2.CommDevice(Convert.ToUInt32(nHandle))
+            CommDev = New CFPrinting2.CommDevice(Convert.ToUInt32(nHandle))
 
             ' Blank or whitespace-only text sends nothing to the port.
             If Trim(sText) = "" Then Exit Sub
@@ -1804,6 +1805,10 @@ handler:
         End If
         Exit Sub
 handler:
+        If CommDev IsNot Nothing Then
+            CommDev.ClosePort()
+            CommDev.Dispose()
+        End If
         MsgBox("(PrintTextPage) Hata:" & Err.Number & "-" & Err.Description)
     End Sub
 

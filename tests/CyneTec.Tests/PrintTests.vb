@@ -80,10 +80,10 @@ Public Class PrintTests
             Assert.True(tAg.Wait(10000))
             Assert.Equal(Chr(27) & "@" & sSayfa2, tAg.Result)
             Assert.Equal(sSayfa1 & sSayfa2, Kurulum.DosyaBaskisi("StokDokum"))
-            ' Ready text with no preview goes to the network or serial printer.
+            ' Ready text with no preview goes to the network or serial printer; a character above 255 fails only its own print.
             tAg = AgYazicisi(nIpPort) : glb_PrinterIPPortNo = nIpPort
             Dim oMesajlar As New List(Of String)
-            For Each s As String In {"IP DENEME", "COM DENEME"}
+            For Each s As String In {"IP DENEME", "COM Ā", "COM DENEME"}
                 glb_PrnUse = s.Split(" "c)(0)
                 TestEnv.Drive(Sub()
                                   Using p As New frmPrintPreview
@@ -95,7 +95,7 @@ Public Class PrintTests
             Assert.True(tAg.Wait(10000))
             Assert.Equal("DENEME", tAg.Result)
             Assert.Equal("DENEME" & Chr(0), SeriBaski("COM7"))
-            Assert.Empty(oMesajlar)
+            Assert.Equal({"(PrintTextPage) Hata:6"}, oMesajlar.Select(Function(m) m.Split("-"c)(0)))
         End Using
     End Sub
 
