@@ -458,8 +458,9 @@ Public Class SyncTests
         End Using
     End Sub
 
-    ' Update_StokRenk stopped by a colour without a change date takes the colours dated before the newest copied one on its
-    ' next run too, and a colour without a name or kirilim is copied with them; Update_StokBeden copies such a size.
+    ' Update_StokRenk stopped by a colour it can't write (after the server handed a newer colour first) takes the colours
+    ' dated before the newest copied one on its next run too, and a colour without a name or kirilim is copied with them;
+    ' Update_StokBeden copies such a size.
     <Fact>
     Public Sub StokRenkCopyStoppedPartwayLeavesNoOlderColourBehind()
         Using erp As New SqlStandIn
@@ -470,10 +471,12 @@ Public Class SyncTests
             Next
             TestEnv.Local("CREATE TABLE tbStokRenk (rnk_RECno INT, rnk_lastup_date DATETIME, rnk_kodu nVARCHAR(25), rnk_ismi nVARCHAR(40)" & sKirilim & ")")
             erp.Exec("INSERT INTO STOK_RENK_TANIMLARI (rnk_kodu, rnk_ismi, rnk_lastup_date) VALUES ('K1', 'Kırmızı', CONVERT(DATETIME, '2020-3-1', 102)) " &
-                     "INSERT INTO STOK_RENK_TANIMLARI (rnk_kodu, rnk_ismi, rnk_lastup_date) VALUES ('K2', 'Mor', NULL) " &
+                     "INSERT INTO STOK_RENK_TANIMLARI (rnk_kodu, rnk_ismi, rnk_lastup_date) VALUES ('K2', 'Mor', CONVERT(DATETIME, '2020-2-1', 102)) " &
                      "INSERT INTO STOK_RENK_TANIMLARI (rnk_kodu, rnk_ismi, rnk_lastup_date) VALUES ('K3', 'Sarı', CONVERT(DATETIME, '2020-1-1', 102))")
+            TestEnv.Local("CREATE TRIGGER tHata BEFORE INSERT ON tbStokRenk WHEN NEW.rnk_kodu = 'K2' BEGIN SELECT RAISE(ABORT, 'disk full'); END")
             TestEnv.Drive(Sub() Assert.False(Update_StokRenk()))
             Assert.StartsWith("Update_StokRenk: StokRenk Tablosu yüklenemedi!", TestEnv.Messages.Single())
+            TestEnv.Local("DROP TRIGGER tHata")
             erp.Exec("UPDATE STOK_RENK_TANIMLARI SET rnk_ismi = NULL, rnk_kirilim_1 = NULL, rnk_kirilim_60 = NULL, rnk_lastup_date = CONVERT(DATETIME, '2020-4-1', 102) WHERE rnk_kodu = 'K2'")
             TestEnv.Drive(Sub() Assert.True(Update_StokRenk()))
             Assert.Equal("3 Sarı", TestEnv.Local("SELECT COUNT(*) FROM tbStokRenk") & " " & TestEnv.Local("SELECT rnk_ismi FROM tbStokRenk WHERE rnk_kodu = 'K3'"))
